@@ -1,0 +1,144 @@
+Imports CrystalDecisions.CrystalReports.Engine
+Imports CrystalDecisions.ReportSource
+Imports CrystalDecisions.Shared
+Imports System
+Imports System.ComponentModel
+
+''' <summary>
+''' Typed wrapper that loads the embedded CrystalReport_Monthly_installation_list.rpt definition.
+''' </summary>
+Public Class CrystalReport_Monthly_installation_list
+    Inherits ReportClass
+
+    Public Sub New()
+        MyBase.New
+    End Sub
+
+    Public Overrides Property ResourceName() As String
+        Get
+            Return "CrystalReport_Monthly_installation_list.rpt"
+        End Get
+        Set
+            'Do nothing
+        End Set
+    End Property
+
+    Public Overrides Property NewGenerator() As Boolean
+        Get
+            Return true
+        End Get
+        Set
+            'Do nothing
+        End Set
+    End Property
+
+    Public Overrides Property FullResourceName() As String
+        Get
+            ' This must equal the embedded resource name, including the DRAVOTRA namespace.
+            ' Renaming the .rpt or the namespace without changing it stops the report from
+            ' loading. The setters ignore assignments, so these names are fixed.
+            Return "DRAVOTRA.CrystalReport_Monthly_installation_list.rpt"
+        End Get
+        Set
+            'Do nothing
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' Sections are reached by position, with Section1 as Sections(0) up to Section5 as
+    ''' Sections(4). Reordering sections in the .rpt changes what each property returns.
+    ''' </summary>
+    <Browsable(false),  _
+     DesignerSerializationVisibilityAttribute(DesignerSerializationVisibility.Hidden)>  _
+    Public ReadOnly Property Section1() As CrystalDecisions.CrystalReports.Engine.Section
+        Get
+            Return Me.ReportDefinition.Sections(0)
+        End Get
+    End Property
+
+    <Browsable(false),  _
+     DesignerSerializationVisibilityAttribute(DesignerSerializationVisibility.Hidden)>  _
+    Public ReadOnly Property Section2() As CrystalDecisions.CrystalReports.Engine.Section
+        Get
+            Return Me.ReportDefinition.Sections(1)
+        End Get
+    End Property
+
+    <Browsable(false),  _
+     DesignerSerializationVisibilityAttribute(DesignerSerializationVisibility.Hidden)>  _
+    Public ReadOnly Property Section3() As CrystalDecisions.CrystalReports.Engine.Section
+        Get
+            Return Me.ReportDefinition.Sections(2)
+        End Get
+    End Property
+
+    <Browsable(false),  _
+     DesignerSerializationVisibilityAttribute(DesignerSerializationVisibility.Hidden)>  _
+    Public ReadOnly Property Section4() As CrystalDecisions.CrystalReports.Engine.Section
+        Get
+            Return Me.ReportDefinition.Sections(3)
+        End Get
+    End Property
+
+    <Browsable(false),  _
+     DesignerSerializationVisibilityAttribute(DesignerSerializationVisibility.Hidden)>  _
+    Public ReadOnly Property Section5() As CrystalDecisions.CrystalReports.Engine.Section
+        Get
+            Return Me.ReportDefinition.Sections(4)
+        End Get
+    End Property
+End Class
+
+''' <summary>
+''' Cache-facing component that creates new CrystalReport_Monthly_installation_list instances.
+''' </summary>
+<ToolboxBitmapAttribute(GetType(CrystalDecisions.Shared.ExportOptions),"report.bmp")>  _
+Public Class CachedCrystalReport_Monthly_installation_list
+    Inherits Component
+    Implements ICachedReport
+
+    Public Sub New()
+        MyBase.New
+    End Sub
+
+    Public Overridable Property IsCacheable() As Boolean Implements ICachedReport.IsCacheable
+        Get
+            Return true
+        End Get
+        Set
+            'do nothing
+        End Set
+    End Property
+
+    Public Overridable Property ShareDBLogonInfo() As Boolean Implements ICachedReport.ShareDBLogonInfo
+        Get
+            ' Cached instances of this report do not share database logon info.
+            Return false
+        End Get
+        Set
+            'do nothing
+        End Set
+    End Property
+
+    Public Overridable Property CacheTimeOut() As TimeSpan Implements ICachedReport.CacheTimeOut
+        Get
+            Return CachedReportConstants.DEFAULT_TIMEOUT
+        End Get
+        Set
+            'do nothing
+        End Set
+    End Property
+
+    Public Overridable Function CreateReport() As ReportDocument Implements ICachedReport.CreateReport
+        Dim rpt As CrystalReport_Monthly_installation_list = New CrystalReport_Monthly_installation_list
+        ' Hands this component's Site to the new report.
+        rpt.Site = Me.Site
+        Return rpt
+    End Function
+
+    Public Overridable Function GetCustomizedCacheKey(ByVal request As RequestContext) As String Implements ICachedReport.GetCustomizedCacheKey
+        ' Returns Nothing for every request, so no custom cache key is derived from the request.
+        Dim key As String = Nothing
+        Return key
+    End Function
+End Class

@@ -1,0 +1,61 @@
+Partial Class FrmAP_Main
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents tlsWarehouse As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator59 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tlsSecurity As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tlsUser As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tlsPass As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator60 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tlsBalance As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tlsOpenBalance As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tlsCloseMonth As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator61 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tlsBackup As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator62 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tlsExit As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tlsAirline_Sell As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ບສະເໜລາຄາToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ລາຍການໃບສະເໜລາຄາToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator34 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tlsAirline_Bill As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tlsBill_List As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator30 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tlsPlayment As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tlsPlayment_list As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator31 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ລາຍງານToolStripMenuItem4 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tlsReport_All As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tlsAirline_Cus_Unpaid As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ລາຍງານໃບແຈງໜຜສະໜອງToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DfdfToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ອດຕາແລກປຽນToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ບນຊຕດຕາມໜຕອງສງຜສະໜອງToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator29 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ໜຕອງສງຜສະໜອງToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ລາຍງານໃບແຈງໜຜສະໜອງToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ລາຍງານການຊໍາລະເງນປະຈໍາວນToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ລາຍການຮບໃບແຈງໜToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tlslanguages As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tlslang_lao As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tlslang_en As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tlswindow As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tlscascade As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tlstileHorizontal As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tlstileVertical As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem71 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem72 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem73 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem74 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator84 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripMenuItem75 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem76 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem77 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem79 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator85 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripMenuItem80 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem81 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem82 As System.Windows.Forms.ToolStripMenuItem
+
+End Class

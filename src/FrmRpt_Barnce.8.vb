@@ -1,0 +1,384 @@
+Imports ADODB
+
+Partial Public Class FrmRpt_Barnce
+    Inherits System.Windows.Forms.Form
+
+    ''' <summary>
+    ''' Doubles single quotes so a value can sit inside an N'...' literal. Every value put into
+    ''' these query strings passes through here.
+    ''' </summary>
+    Private Function EscapeSql(ByVal value As String) As String
+        Return Replace(value, "'", "''")
+    End Function
+
+    Private Sub Button6_Click(sender As System.Object, e As System.EventArgs)
+        txtNo_id.Text = "ປະຈໍາວັນທີ " & dpFromDate.Value & " - " & dpToDate.Value
+
+    End Sub
+
+    Private Sub dpToDate_ValueChanged(sender As Object, e As System.EventArgs) Handles dpToDate.ValueChanged
+        Dim mAMonth As Integer
+        Dim mAYear As Integer
+        Dim mLastDate As Date
+
+        txtNo_id.Text = "ປະຈໍາວັນທີ " & dpFromDate.Value & " - " & dpToDate.Value
+
+        If OptDuring.Checked = True Then
+            mAYear = Today.Year
+            mAYear = Format(CDate(dpFromDate.Value), "yyyy")
+            mAMonth = Format(CDate(dpFromDate.Value), "MM")
+            ' These date strings put the day first, so CDate reads them as intended only under a
+            ' day-first culture.
+            MdStartDate = Format(CDate("01" & "/" & mAMonth & "/" & Year(dpFromDate.Value)), "dd-MM-yyyy")
+            MdToDate = Format(CDate("31/07" & "/" & Year(dpToDate.Value)), "dd-MM-yyyy")
+
+            ' Months before October fall in the fiscal year that began on 1 October of the
+            ' previous year. For example, dpFromDate = 15/03/2024 sets DT_date1 to 01/10/2023.
+            If mAMonth < "10" Then
+                DT_date1.Value = Format(CDate("1/10" & "/" & mAYear - 1), "dd/MM/yyyy")
+                mLastDate = MdStartDate
+                mLastDate = DateAdd(DateInterval.Day, -1, MdStartDate)
+                DT_date2.Value = dpToDate.Value
+            ElseIf mAMonth = "10" Then
+                DT_date1.Value = "1/10" & "/" & mAYear
+                DT_date2.Value = "30/10" & "/" & mAYear
+            Else
+                ' For November and December, the range runs from 1 October up to the day before
+                ' dpFromDate's month. For example, December 2024 gives 01/10/2024 to 30/11/2024.
+                DT_date1.Value = "1/10" & "/" & mAYear
+                Dim FktDate As Date
+                FktDate = MdStartDate
+
+                FktDate = DateAdd(DateInterval.Day, -1, MdStartDate)
+                DT_date2.Value = FktDate
+            End If
+
+
+        End If
+
+    End Sub
+
+    Private Sub TextBox3_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles TextBox3.KeyDown
+        ' KeyDown fires before the pressed key reaches Text, so the supplier filter uses the text
+        ' as it stood before this key.
+        Sql2 = " AND dbo.AP_Suppliers.Supp_ID Like N'%" & EscapeSql(Trim(TextBox3.Text)) & "%'"
+        Load_Main_CUS()
+
+    End Sub
+
+    Private Sub TextBox3_TextChanged_1(sender As System.Object, e As System.EventArgs) Handles TextBox3.TextChanged
+    End Sub
+
+    Private Sub CheckBox2_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles CheckBox2.CheckedChanged
+        If CheckBox2.Checked = True Then
+            txtST_nm.Items.Clear()
+            ' Only stock items in group 01 are listed.
+            load_Cmb(" SELECT ST_nm FROM AP_Stock where 1=1 and grp_id=01   ORDER BY ST_id ", "ST_nm", txtST_nm)
+            If txtST_nm.Items.Count > 0 Then
+                ' Selecting index 0 fires txtST_nm_SelectedIndexChanged, which fills txtST_id. The
+                ' filter on the next line depends on that having run first.
+                txtST_nm.SelectedIndex = 0
+                Sql = " and AP_Stock.ST_id=N'" & EscapeSql(txtST_id.Text) & "' "
+            Else
+                txtST_id.Text = ""
+                txtST_nm.Text = ""
+            End If
+
+        Else
+            ' An unchecked box means no stock filter, so Sql is emptied.
+            Sql = ""
+            txtST_nm.Items.Clear()
+            txtST_id.Text = ""
+            txtST_nm.Text = ""
+        End If
+    End Sub
+
+    Private Sub txtST_nm_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles txtST_nm.SelectedIndexChanged
+        ' If several stock rows share a name, the ID comes from the first row returned.
+        LoadRs("Select ST_nm,ST_id From AP_Stock Where   ST_nm =N'" & EscapeSql(Trim(txtST_nm.Text)) & "'", rs)
+        If rs.RecordCount > 0 Then
+            txtST_id.Text = Trim(rs.Fields("ST_id").Value)
+            Sql = " and AP_Stock.ST_id=N'" & EscapeSql(txtST_id.Text) & "' "
+        End If
+    End Sub
+    Private Sub CheckBox3_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles CheckBox3.CheckedChanged
+        If CheckBox3.Checked = True Then
+            Cmb_Depart.Enabled = True
+            Cmb_Depart.Items.Clear()
+            load_Cmb("select Depart_nm from Depart where Depart_id<>00 ", "Depart_nm", Cmb_Depart)
+            ' Selecting index 0 fires Cmb_Depart_SelectedIndexChanged, which sets txtdepart_ID
+            ' and, when chk_department is on, reloads the sub-department list.
+            If Cmb_Depart.Items.Count > 0 Then Cmb_Depart.SelectedIndex = 0
+        Else
+            Cmb_Depart.Items.Clear()
+            Cmb_Depart.Text = ""
+        End If
+
+    End Sub
+
+    Private Sub Cmb_Depart_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles Cmb_Depart.SelectedIndexChanged
+        Dim RsDepart As New Recordset
+        LoadRs("Select * From Depart Where Depart_nm=N'" & EscapeSql(Trim(Cmb_Depart.Text)) & "'   ", RsDepart)
+        If RsDepart.RecordCount > 0 Then
+            txtdepart_ID.Text = Trim(RsDepart.Fields("Depart_id").Value)
+            If chk_department.Checked = True Then
+                Cmb_Depart_sub.Items.Clear()
+                load_Cmb("select  *  from Depart_sub   where Depart_id=N'" & EscapeSql(Trim(txtdepart_ID.Text)) & "' ", "Depart_sub_nm", Cmb_Depart_sub)
+                If Cmb_Depart_sub.Items.Count > 0 Then
+                    Cmb_Depart_sub.SelectedIndex = 0
+                Else
+                    ' This clears the previous sub-department ID when the chosen department has
+                    ' none, so the old ID is not left behind.
+                    Cmb_Depart_sub.Text = ""
+                    txt_Depart_sub_id.Text = ""
+                End If
+            End If
+        End If
+    End Sub
+    Private Sub chk_department_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles chk_department.CheckedChanged
+        If CheckBox3.Checked = True Then
+            If chk_department.Checked = True Then
+                Cmb_Depart_sub.Items.Clear()
+                load_Cmb("select  *  from Depart_sub   where Depart_id=N'" & EscapeSql(Trim(txtdepart_ID.Text)) & "' ", "Depart_sub_nm", Cmb_Depart_sub)
+                If Cmb_Depart_sub.Items.Count > 0 Then
+                    ' This fires Cmb_Depart_sub_SelectedIndexChanged, which sets txt_Depart_sub_id
+                    ' before the two filters below read it.
+                    Cmb_Depart_sub.SelectedIndex = 0
+                    ' shr_cuntry is shared with the donor filter in
+                    ' Cmb_donner_SelectedIndexChanged, so whichever of the sub-department or the
+                    ' donor was chosen last decides what shr_cuntry holds. shr_Department filters
+                    ' the Opening table, while shr_cuntry filters gen_jn.
+                    shr_cuntry = " AND gen_jn.Depart_sub_id = N'" & EscapeSql(txt_Depart_sub_id.Text) & "' "
+                    shr_Department = " AND Opening.Depart_sub_id = N'" & EscapeSql(txt_Depart_sub_id.Text) & "' "
+                Else
+                    Cmb_Depart_sub.Text = ""
+                    txt_Depart_sub_id.Text = ""
+                    shr_Department = ""
+                End If
+            Else
+                Cmb_Depart_sub.Items.Clear()
+                shr_cuntry = ""
+                shr_Department = ""
+            End If
+        End If
+
+    End Sub
+    Private Sub Cmb_Depart_sub_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles Cmb_Depart_sub.SelectedIndexChanged
+        Dim RsDepartSub As New Recordset
+        LoadRs("Select * From Depart_sub Where Depart_sub_nm=N'" & EscapeSql(Trim(Cmb_Depart_sub.Text)) & "'   ", RsDepartSub)
+        If RsDepartSub.RecordCount > 0 Then
+            txt_Depart_sub_id.Text = Trim(RsDepartSub.Fields("Depart_sub_id").Value)
+            shr_cuntry = " AND gen_jn.Depart_sub_id = N'" & EscapeSql(txt_Depart_sub_id.Text) & "' "
+            shr_Department = " AND Opening.Depart_sub_id = N'" & EscapeSql(txt_Depart_sub_id.Text) & "' "
+        End If
+
+        If CheckBox4.Checked = True Then
+            cmb_Houang.Enabled = True
+            cmb_Houang.Items.Clear()
+            load_Cmb("select K_Nm from AP_K  where Depart_sub_id=N'" & EscapeSql(Trim(txt_Depart_sub_id.Text)) & "'  ", "K_Nm", cmb_Houang)
+            If cmb_Houang.Items.Count > 0 Then
+                cmb_Houang.SelectedIndex = 0
+            Else
+                cmb_Houang.Items.Clear()
+                cmb_Houang.Text = ""
+            End If
+        Else
+            cmb_Houang.Items.Clear()
+            cmb_Houang.Text = ""
+        End If
+    End Sub
+    Private Sub CheckBox4_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles CheckBox4.CheckedChanged
+        If CheckBox4.Checked = True Then
+            cmb_Houang.Enabled = True
+            cmb_Houang.Items.Clear()
+            load_Cmb("select K_Nm from AP_K  where Depart_sub_id=N'" & EscapeSql(Trim(txt_Depart_sub_id.Text)) & "'  ", "K_Nm", cmb_Houang)
+            If cmb_Houang.Items.Count > 0 Then
+                cmb_Houang.SelectedIndex = 0
+            End If
+        Else
+            cmb_Houang.Items.Clear()
+            cmb_Houang.Text = ""
+        End If
+    End Sub
+
+    Private Sub cmb_Houang_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles cmb_Houang.SelectedIndexChanged
+        Dim RsHouang As New Recordset
+        ' The lookup matches on the sub-department as well as the name, so a unit with the same
+        ' name under another sub-department is not picked.
+        LoadRs("Select * From AP_K Where K_Nm=N'" & EscapeSql(Trim(cmb_Houang.Text)) & "'  and Depart_sub_id=N'" & EscapeSql(Trim(txt_Depart_sub_id.Text)) & "'   ", RsHouang)
+        If RsHouang.RecordCount > 0 Then
+            txtHouang_id.Text = Trim(RsHouang.Fields("K_id").Value)
+        End If
+    End Sub
+
+    Private Sub DT_year1_ValueChanged(sender As System.Object, e As System.EventArgs) Handles DT_year1.ValueChanged
+        dpFromDate.Text = CDate("01/01/" & Year(DT_year1.Value))
+        ' The end date is the first of January of the next year less one day, so 2024 gives
+        ' 01/01/2024 to 31/12/2024. Setting dpToDate fires dpToDate_ValueChanged, which rewrites
+        ' txtNo_id, so the year caption has to come after this line.
+        dpToDate.Text = DateAdd(DateInterval.Day, -1, DateAdd(DateInterval.Month, 12, CDate("01/01/" & Year(DT_year1.Value))))
+        txtNo_id.Text = "ປະຈໍາປີ " & Year(dpFromDate.Value)
+    End Sub
+
+    Private Sub DT_year2_ValueChanged(sender As System.Object, e As System.EventArgs) Handles DT_year2.ValueChanged
+        Dim mYear As Integer
+        mYear = DT_year2.Value.Year
+        ' The fiscal year is named by the year it ends in. DT_year2 = 2025 gives 01/10/2024 to
+        ' 30/09/2025.
+        dpFromDate.Value = Format(CDate("1/10/" & mYear - 1), "dd/MM/yyyy")
+        dpToDate.Value = CDate("30/09/" & mYear)
+        DT_year1.Value = Format(CDate("1/10/" & mYear - 1), "dd/MM/yyyy")
+
+    End Sub
+
+    ''' <summary>
+    ''' Cmbgrp indices 0 to 3 pick quarters 1 to 4 of the year of DateTimePicker1. Each quarter ends
+    ''' three months after its start less one day, so index 1 in 2024 gives 01/04/2024 to
+    ''' 30/06/2024. Any other index leaves both dates unchanged.
+    ''' </summary>
+    Private Sub DateTimePicker1_ValueChanged(sender As System.Object, e As System.EventArgs) Handles DateTimePicker1.ValueChanged
+        If Cmbgrp.SelectedIndex = 0 Then
+            dpFromDate.Text = CDate("01/01/" & Year(DateTimePicker1.Value))
+            dpToDate.Text = DateAdd(DateInterval.Day, -1, DateAdd(DateInterval.Month, 3, CDate("01/01/" & Year(DateTimePicker1.Value))))
+        ElseIf Cmbgrp.SelectedIndex = 1 Then
+            dpFromDate.Text = CDate("01/04/" & Year(DateTimePicker1.Value))
+            dpToDate.Text = DateAdd(DateInterval.Day, -1, DateAdd(DateInterval.Month, 3, CDate("01/04/" & Year(DateTimePicker1.Value))))
+        ElseIf Cmbgrp.SelectedIndex = 2 Then
+            dpFromDate.Text = CDate("01/07/" & Year(DateTimePicker1.Value))
+            dpToDate.Text = DateAdd(DateInterval.Day, -1, DateAdd(DateInterval.Month, 3, CDate("01/07/" & Year(DateTimePicker1.Value))))
+        ElseIf Cmbgrp.SelectedIndex = 3 Then
+            dpFromDate.Text = CDate("01/10/" & Year(DateTimePicker1.Value))
+            dpToDate.Text = DateAdd(DateInterval.Day, -1, DateAdd(DateInterval.Month, 3, CDate("01/10/" & Year(DateTimePicker1.Value))))
+        End If
+
+    End Sub
+
+    Private Sub DateTimePicker2_ValueChanged(sender As System.Object, e As System.EventArgs) Handles DateTimePicker2.ValueChanged
+    End Sub
+
+    Private Sub Cmb_donner_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles Cmb_donner.SelectedIndexChanged
+        Dim RsDonner As New Recordset
+        LoadRs("Select * From AP_Donnor Where Don_nm_L=N'" & EscapeSql(Trim(Cmb_donner.Text)) & "'   ", RsDonner)
+        If RsDonner.RecordCount > 0 Then
+            txtdonner_ID.Text = Trim(RsDonner.Fields("Don_ID").Value)
+        End If
+
+        ' Index 0 is the first donor-list entry and always clears both donor filters.
+        If Cmb_donner.SelectedIndex = 0 Then
+            shr_cuntry = ""
+            Shr_Donnor = ""
+        Else
+            ' This overwrites any sub-department filter held in shr_cuntry. Shr_Donnor carries the
+            ' same donor ID without a table prefix.
+            shr_cuntry = " AND AP_Donnor.Don_ID = N'" & EscapeSql(txtdonner_ID.Text) & "' "
+            Shr_Donnor = " AND Don_ID = N'" & EscapeSql(txtdonner_ID.Text) & "' "
+        End If
+
+    End Sub
+
+    Private Sub DT6month2_ValueChanged(sender As System.Object, e As System.EventArgs) Handles DT6month2.ValueChanged
+
+
+    End Sub
+
+    Private Sub GroupBox5_Enter(sender As System.Object, e As System.EventArgs) Handles GroupBox5.Enter
+
+    End Sub
+
+    Private Sub Panel1_Paint(sender As System.Object, e As System.Windows.Forms.PaintEventArgs) Handles Panel1.Paint
+
+    End Sub
+
+    Private Sub ComboBox1_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles ComboBox1.SelectedIndexChanged
+    End Sub
+
+    Private Sub OptMonth_to_month_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles OptMonth_to_month.CheckedChanged
+        Enable_Search_Data()
+        Hyy.Value = MWorkSetting
+    End Sub
+
+    Private Sub dpMonth_from_ValueChanged(sender As System.Object, e As System.EventArgs)
+
+    End Sub
+
+    Private Sub dpMonth_to_ValueChanged(sender As System.Object, e As System.EventArgs)
+
+    End Sub
+
+    Private Sub dpMonth_year_ValueChanged(sender As System.Object, e As System.EventArgs) Handles Hyy.ValueChanged
+
+    End Sub
+
+    Private Sub M1_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles M1.SelectedIndexChanged
+        ' This keeps M1 no later than M2. Changing M2 here fires M2_SelectedIndexChanged, which
+        ' also calls LoadHalfYear, so the range can be computed twice.
+        If M2.SelectedIndex < M1.SelectedIndex Then M2.SelectedIndex = M1.SelectedIndex
+        LoadHalfYear()
+    End Sub
+    ''' <summary>
+    ''' Builds a range from the first day of month M1 to the last day of month M2 in the year of
+    ''' Hyy. The month number is the index plus 1, so index 0 is January. Both combos need a
+    ''' selection, because index -1 gives month 0 and CDate cannot parse it. The two branches
+    ''' compute the same dates and differ only in the caption, which shows one month when M1 is not
+    ''' before M2.
+    ''' </summary>
+    Private Sub LoadHalfYear()
+        Dim BYy As Double
+        Dim BeginDate As Date
+        Dim LastDate As Date
+        Dim FktDate As Date
+
+        If M1.SelectedIndex < M2.SelectedIndex Then
+            BYy = M1.SelectedIndex + 1
+            Dim EYy As Double
+            EYy = M2.SelectedIndex + 1
+
+            MdStartDate = Format(CDate("01" & "/" & BYy & "/" & Year(Hyy.Value)), "dd-MM-yyyy")
+            MdToDate = Format(CDate("01" & "/" & EYy & "/" & Year(Hyy.Value)), "dd-MM-yyyy")
+            ' The end date is the first of the month after M2 less one day, which covers 28 to 31
+            ' day months. For example, M2 = February and Hyy = 2024 gives 29/02/2024.
+            FktDate = DateAdd(DateInterval.Month, 1, MdToDate)
+            FktDate = DateAdd(DateInterval.Day, -1, FktDate)
+
+
+            MdToDate = Format(FktDate, "dd-MM-yyyy")
+            Lb.Text = "ປະຈຳເດືອນ " & Me.M1.Text & " ຫາ " & M2.Text & "/" & Hyy.Text
+
+        Else
+            BYy = M1.SelectedIndex + 1
+            Dim EYy As Double
+            EYy = M2.SelectedIndex + 1
+
+            MdStartDate = Format(CDate("01" & "/" & BYy & "/" & Year(Hyy.Value)), "dd-MM-yyyy")
+            MdToDate = Format(CDate("01" & "/" & EYy & "/" & Year(Hyy.Value)), "dd-MM-yyyy")
+            FktDate = DateAdd(DateInterval.Month, 1, MdToDate)
+            FktDate = DateAdd(DateInterval.Day, -1, FktDate)
+
+            MdToDate = Format(FktDate, "dd-MM-yyyy")
+            Lb.Text = "ປະຈຳເດືອນ " & Me.M1.Text & "/" & Hyy.Text
+
+        End If
+        ' Setting dpToDate fires dpToDate_ValueChanged, which rewrites txtNo_id, so the caption
+        ' from Lb has to be assigned after these two lines.
+        dpFromDate.Value = MdStartDate
+        dpToDate.Value = MdToDate
+        L5.Text = MdStartDate & " => " & MdToDate
+        txtNo_id.Text = Lb.Text
+
+    End Sub
+
+    Private Sub M2_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles M2.SelectedIndexChanged
+        If M2.SelectedIndex < M1.SelectedIndex Then M1.SelectedIndex = M2.SelectedIndex
+        LoadHalfYear()
+    End Sub
+
+    Private Sub RDO_By_ac_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles RDO_By_ac.CheckedChanged
+    End Sub
+
+    Private Sub RadioButton3_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles RadioButton3.CheckedChanged
+    End Sub
+
+    Private Sub GroupBox2_Enter(sender As System.Object, e As System.EventArgs) Handles GroupBox2.Enter
+    End Sub
+
+End Class

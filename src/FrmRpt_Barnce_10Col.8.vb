@@ -1,0 +1,267 @@
+Imports ADODB
+Partial Public Class FrmRpt_Barnce_10Col
+    Inherits System.Windows.Forms.Form
+
+
+    Private Sub load_data_to_Export_report()
+        Dim sql_bill As String = ""
+        If rdo_All_Cus.Checked = True Then
+            sql_bill = "   "
+        ElseIf rdo_By_Cus.Checked = True Then
+            sql_bill = "  WHERE   (Later<>'' AND Bill_ID IS NULL)    " & txtcus_ID.Text
+        End If
+        rs = New ADODB.Recordset
+        With rs
+            MDConnection.LoadRs("SELECT     dbo.AP_Airline_Rpt_Owing.Bill_ID, dbo.AP_Airline_Rpt_Owing.Date_Bill, dbo.AP_Airline_Rpt_Owing.Total_Price, dbo.AP_Airline_Rpt_Owing.Total_Price_U,   dbo.AP_Airline_Rpt_Owing.Plaid_price, dbo.AP_Airline_Rpt_Owing.Plaid_price_U, dbo.AP_Airline_Rpt_Owing.No_plaid, dbo.AP_Airline_Rpt_Owing.No_plaid_U,   dbo.AP_Airline_Rpt_Owing.Bill_Plaid, dbo.AP_Airline_Rpt_Owing.Date_plaid, dbo.AP_Airline_info.com_in, dbo.AP_Airline_info.com_name, dbo.AP_Airline_info.Sec,   dbo.AP_Airline_info.com_st, dbo.AP_Airline_info.com_tel, dbo.AP_Airline_info.com_fax, dbo.AP_Airline_info.com_post, dbo.AP_Airline_info.Account_K,  dbo.AP_Airline_info.Account_USD, dbo.AP_Airline_info.Na_Account_K,dbo.AP_Airline_Rpt_Owing.Cus_ID, dbo.AP_Airline_Rpt_Owing.Cust_nmL,dbo.AP_Airline_Rpt_Owing.Later,dbo.AP_Airline_Rpt_Owing.Last_Unplaid,  dbo.AP_Airline_Rpt_Owing.Last_Unplaid_U, dbo.AP_Airline_Rpt_Header.Header_name, dbo.AP_Airline_Rpt_Header.Bill_no,   dbo.AP_Airline_Rpt_Header.Signatur_1, dbo.AP_Airline_Rpt_Header.Signatur_2, dbo.AP_Airline_Rpt_Header.Signatur_3, dbo.AP_Airline_Rpt_Header.Signatur_4,Locate_Bill,    (SELECT SUM(Total_Price) FROM AP_Airline_Rpt_Owing WHERE Plaid_Num='1' OR  Plaid_Num='0') + (SELECT SUM(Last_Unplaid)  FROM AP_Airline_Rpt_Owing WHERE Plaid_Num='5' ) AS Real_Price,(SELECT SUM(No_Plaid) FROM AP_Airline_Rpt_Owing WHERE Plaid_Num='2' OR  Plaid_Num='0') AS Real_Unplaid,   (SELECT SUM(Total_Price_U) FROM AP_Airline_Rpt_Owing WHERE Plaid_Num='1' OR  Plaid_Num='0') AS Real_Price_U,(SELECT SUM(No_Plaid_U) FROM AP_Airline_Rpt_Owing WHERE Plaid_Num='2' OR  Plaid_Num='0') AS Real_Unplaid_U   FROM         dbo.AP_Airline_Rpt_Owing CROSS JOIN  dbo.AP_Airline_info  CROSS JOIN    dbo.AP_Airline_Rpt_Header   ORDER BY  dbo.AP_Airline_Rpt_Owing.Bill_ID ASC", rs)
+            If .RecordCount <= 0 Then MsgBox("Data empty", MsgBoxStyle.Information + MsgBoxStyle.OkOnly, "Check") : Exit Sub
+        End With
+    End Sub
+
+    Private Sub Button5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+
+        With rs
+            If rdo_All_Cus.Checked = True Then
+
+                SQLQUERY = "  "
+                Call ADD_Header()
+
+                Call Load_BILL_ID()
+                Call UPDATE_Bill_Plaid_ID()
+                Call load_data_to_Export_report()
+
+            ElseIf rdo_By_Cus.Checked = True Then
+                Dim i, j As Integer : i = 0
+
+                For j = 0 To FG2.Rows - 1
+                    If Not FG2.TextMatrix(j, 0) = "0" Then
+                        i = i + 1
+                    End If
+                Next
+
+                If i = 0 And txtcus_ID.Text = "" Then
+                    MsgBox("ກະລຸນາເລຶອກລູກຄ້າທີ່ທ່ານຕ້ອງການຈະເບິ່ງກ່ອນ !")
+                    Exit Sub
+                ElseIf (Not i = 0) And txtcus_ID.Text = "" Then
+                    MsgBox("Data empty !!")
+                    Exit Sub
+                    '======================== Check By Date
+
+                End If
+
+                If OptDuring.Checked = True Then
+                    MDConnection.LoadRs("SELECT Date_Bill FROM AP_Airline_Bill WHERE  Date_Bill BETWEEN '" & _
+                         Format(dpFromDate.Value, "yyyy-MM-dd") & "' AND '" & _
+                         Format(dpToDate.Value, "yyyy-MM-dd") & "'  " & txtcus_ID.Text & "  ", rs)
+
+                    SQLQUERY = " WHERE    Date_Bill BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'" & _
+                                          "AND '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'  "
+
+                ElseIf OptMonth.Checked = True Then
+
+                    MDConnection.LoadRs("SELECT Date_Bill FROM AP_Airline_Bill WHERE   MONTH(Date_Bill) BETWEEN  '" & dpMonth.Text & "' AND '" & DTmonth_from.Text & "' AND  YEAR(Date_Bill)='" & dpYear.Text & "'   " & txtcus_ID.Text & "  ", rs)
+
+                    SQLQUERY = "  WHERE   MONTH(Date_Bill) BETWEEN '" & dpMonth.Text & "' AND '" & DTmonth_from.Text & "' AND  YEAR(Date_Bill)='" & dpYear.Text & "' "
+
+                ElseIf OptGrp.Checked = True Then
+                    MDConnection.LoadRs("SELECT Date_Bill FROM AP_Airline_Bill WHERE   Date_Bill BETWEEN '" & _
+                                     Format(CDate(lblFromDate.Text), "yyyy-MM-dd") & "' AND '" & _
+                                      Format(CDate(lblToDate.Text), "yyyy-MM-dd") & "'     " & txtcus_ID.Text & "   ", rs)
+
+                    SQLQUERY = "  WHERE  Date_Bill  BETWEEN '" & _
+                                           Format(CDate(lblFromDate.Text), "yyyy-MM-dd") & "' AND '" & _
+                                           Format(CDate(lblToDate.Text), "yyyy-MM-dd") & "'"
+
+                ElseIf Opt6month.Checked = True Then
+                    MDConnection.LoadRs("SELECT Date_Bill FROM AP_Airline_Bill WHERE   Date_Bill BETWEEN '" & _
+                                    Format(CDate(lblFromDate.Text), "yyyy-MM-dd") & "' AND '" & _
+                                     Format(CDate(lblToDate.Text), "yyyy-MM-dd") & "'    " & txtcus_ID.Text & "   ", rs)
+
+                    SQLQUERY = "  WHERE  Date_Bill  BETWEEN '" & _
+                                           Format(CDate(lblFromDate.Text), "yyyy-MM-dd") & "' AND '" & _
+                                           Format(CDate(lblToDate.Text), "yyyy-MM-dd") & "'"
+
+                ElseIf OptYear.Checked = True Then
+                    MDConnection.LoadRs("SELECT Date_Bill FROM AP_Airline_Bill WHERE   YEAR(Date_Bill)='" & dpAllYear.Text & "' " & txtcus_ID.Text & "  ", rs)
+
+                    SQLQUERY = "  WHERE   YEAR(Date_Bill)='" & dpAllYear.Text & "'"
+                End If
+                If .RecordCount > 0 Then
+
+                    Call ADD_Header()
+
+                    Call Load_BILL_ID()
+                    Call UPDATE_Bill_Plaid_ID()
+                    Call load_data_to_Export_report()
+
+                ElseIf .RecordCount <= 0 Then
+                    MsgBox("Data empty !!")
+                    Exit Sub
+                End If
+            End If
+        End With
+    End Sub
+
+    Private Sub dpAllYear_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dpAllYear.ValueChanged
+        Dim D_NOW As Date = Now
+        D_NOW = Format(DateTime.Now, "dd/MM/" & CDbl(dpAllYear.Text) - 1 & " hh:mm:ss tt")
+        dpYear.Value = D_NOW
+        dpFromDate.Value = CDate("1/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy"))
+        DTmonth_from.Value = dpMonth.Value
+        dpToDate.Value = DateAdd("d", -1, DateAdd("m", DateDiff("m", DTmonth_from.Value, DTmonth_from.Value) + 1, CDate(Month(DTmonth_from.Value) & "/" & Year(dpAllYear.Value))))
+
+
+    End Sub
+
+    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Dim r As Integer
+
+        For r = 0 To FG1.Rows - 1
+            FG1.TextMatrix(r, 0) = -1
+        Next
+
+    End Sub
+
+    Private Sub rdo_All_Cus_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles rdo_All_Cus.MouseClick
+        Dim r As Integer
+        For r = 0 To FG1.Rows - 1
+            FG1.TextMatrix(r, 0) = -1
+        Next
+
+    End Sub
+
+    Private Sub TextBox3_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+
+    End Sub
+
+    Private Sub Button2_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs)
+
+    End Sub
+
+    Private Sub CrystalReportViewer1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+
+    End Sub
+
+    Private Sub dpMonth_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dpMonth.ValueChanged
+        Dim yyyy As Integer
+        Dim mm As Integer
+        Dim datenow As Date
+        dpMonth.Value = CDate("01/" & Month(dpMonth.Value) & "/" & Year(dpMonth.Value))
+
+        If dpMonth.Text = "10" Then
+
+
+            dpFromDate.Value = CDate("1/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy"))
+            DTmonth_from.Value = dpMonth.Value
+        ElseIf dpMonth.Text = "11" Then
+
+            dpFromDate.Value = CDate("1/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy"))
+            DTmonth_from.Value = dpMonth.Value
+        ElseIf dpMonth.Text = "12" Then
+            dpFromDate.Value = CDate("1/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy"))
+            DTmonth_from.Value = dpMonth.Value
+
+        Else
+            dpFromDate.Value = CDate("1/" & Format(dpMonth.Value, "MM") & "/" & Format(dpMonth.Value, "yyyy"))
+            DTmonth_from.Value = dpFromDate.Value
+            dpToDate.Value = DateAdd("d", -1, DateAdd("m", DateDiff("m", DTmonth_from.Value, DTmonth_from.Value) + 1, CDate(Month(DTmonth_from.Value) & "/" & Year(dpMonth.Value))))
+        End If
+
+        datenow = Today
+        yyyy = datenow.Year
+        yyyy = Format(dpMonth.Value, "yyyy")
+        mm = Format(dpMonth.Value, "MM")
+        MdStartDate = Format(CDate("01/" & mm & "/" & Year(dpMonth.Value)), "dd-MM-yyyy")
+        MdToDate = Format(CDate("31/07/" & Year(dpMonth.Value)), "dd-MM-yyyy")
+        If mm < "10" Then
+            Me.DT_date1.Value = Format(CDate("1/10/" & yyyy - 1), "dd/MM/yyyy")
+            Dim nextday As Date
+            nextday = MdStartDate
+            nextday = DateAdd("d", -1, MdStartDate)
+            DT_date2.Value = nextday
+        ElseIf mm = "10" Then
+            DT_date1.Value = CDate("1/10/" & yyyy)
+            DT_date2.Value = CDate("30/10/" & yyyy)
+        Else
+            DT_date1.Value = CDate("1/10/" & yyyy)
+            Dim nextday As Date
+            nextday = MdStartDate
+            nextday = DateAdd("d", -1, MdStartDate)
+            DT_date2.Value = nextday
+
+        End If
+        Call Call_Title()
+        txtNo_id.Text = "ປະຈໍາເດືອນ " & Format(dpMonth.Value, "MM/yyyy")
+    End Sub
+
+    Private Sub DTmonth_from_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DTmonth_from.ValueChanged
+        dpToDate.Value = DateAdd("d", -1, DateAdd("m", DateDiff("m", DTmonth_from.Value, DTmonth_from.Value) + 1, CDate(Month(DTmonth_from.Value) & "/" & Year(dpYear.Value))))
+        If DTmonth_from.Text = "10" Then
+            dpToDate.Value = DateAdd("d", -1, DateAdd("m", DateDiff("m", DTmonth_from.Value, DTmonth_from.Value) + 1, CDate(Month(DTmonth_from.Value) & "/" & Year(dpYear.Value))))
+        ElseIf DTmonth_from.Text = "11" Then
+            dpToDate.Value = DateAdd("d", -1, DateAdd("m", DateDiff("m", DTmonth_from.Value, DTmonth_from.Value) + 1, CDate(Month(DTmonth_from.Value) & "/" & Year(dpYear.Value))))
+        ElseIf DTmonth_from.Text = "12" Then
+            dpFromDate.Value = CDate("1/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy"))
+        Else
+            dpToDate.Value = DateAdd("d", -1, DateAdd("m", DateDiff("m", DTmonth_from.Value, DTmonth_from.Value) + 1, CDate(Month(DTmonth_from.Value) & "/" & Year(dpAllYear.Value))))
+        End If
+
+    End Sub
+
+    Private Sub dpYear_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dpYear.ValueChanged
+        Dim D_NOW As Date = Now
+        D_NOW = Format(DateTime.Now, "dd/MM/" & CDbl(dpYear.Text) + 1 & " hh:mm:ss tt")
+        dpAllYear.Value = D_NOW
+        dpFromDate.Value = CDate("1/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy"))
+        DTmonth_from.Value = dpMonth.Value
+
+    End Sub
+
+    Private Sub dpFromDate_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dpFromDate.ValueChanged
+        Dim yyyy As Integer
+        Dim mm As Integer
+        Dim datenow As Date
+        txtNo_id.Text = "ປະຈໍາວັນທີ " & dpFromDate.Value & " - " & dpToDate.Value
+
+        If OptDuring.Checked = True Then
+            datenow = Today
+            yyyy = datenow.Year
+            yyyy = Format(dpFromDate.Value, "yyyy")
+            mm = Format(dpFromDate.Value, "MM")
+            MdStartDate = Format(CDate("01/" & mm & "/" & Year(dpFromDate.Value)), "dd-MM-yyyy")
+            MdToDate = Format(CDate("31/07/" & Year(dpToDate.Value)), "dd-MM-yyyy")
+
+            If mm < "10" Then
+
+                Me.DT_date1.Value = Format(CDate("1/10/" & yyyy - 1), "dd/MM/yyyy")
+
+
+                Dim nextday As Date
+                nextday = MdStartDate
+                nextday = DateAdd("d", -1, MdStartDate)
+
+                DT_date2.Value = dpToDate.Value
+
+            ElseIf mm = "10" Then
+
+                DT_date1.Value = CDate("1/10/" & yyyy)
+                DT_date2.Value = CDate("30/10/" & yyyy)
+
+            Else
+
+                DT_date1.Value = CDate("1/10/" & yyyy)
+                Dim nextday As Date
+                nextday = MdStartDate
+                nextday = DateAdd("d", -1, MdStartDate)
+
+                DT_date2.Value = nextday
+
+            End If
+        End If
+
+
+    End Sub
+
+    Private Sub DTgrpYR_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DTgrpYR.ValueChanged
+        Cmbgrp_SelectedIndexChanged(sender, e)
+    End Sub
+End Class

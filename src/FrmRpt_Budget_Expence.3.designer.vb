@@ -1,0 +1,67 @@
+Partial Class FrmRpt_Budget_Expence
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents txtST_nm As System.Windows.Forms.ComboBox
+    Friend WithEvents CheckBox2 As System.Windows.Forms.CheckBox
+    Friend WithEvents GroupBox8 As System.Windows.Forms.GroupBox
+    Friend WithEvents txtHouang_id As System.Windows.Forms.TextBox
+    Friend WithEvents Cmb_Depart As System.Windows.Forms.ComboBox
+    Friend WithEvents CheckBox3 As System.Windows.Forms.CheckBox
+    Friend WithEvents Cmb_Depart_sub As System.Windows.Forms.ComboBox
+    Friend WithEvents txtdepart_ID As System.Windows.Forms.TextBox
+    Friend WithEvents txt_Depart_sub_id As System.Windows.Forms.TextBox
+    Friend WithEvents CheckBox4 As System.Windows.Forms.CheckBox
+    Friend WithEvents chk_department As System.Windows.Forms.CheckBox
+    Friend WithEvents cmb_Houang As System.Windows.Forms.ComboBox
+    Friend WithEvents DT_year2 As System.Windows.Forms.DateTimePicker
+    Friend WithEvents DT_year1 As System.Windows.Forms.DateTimePicker
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents DateTimePicker1 As System.Windows.Forms.DateTimePicker
+    Friend WithEvents DateTimePicker2 As System.Windows.Forms.DateTimePicker
+    Friend WithEvents DateTimePicker3 As System.Windows.Forms.DateTimePicker
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents Cmb_donner As System.Windows.Forms.ComboBox
+    Friend WithEvents txtdonner_ID As System.Windows.Forms.TextBox
+    Friend WithEvents Panel3 As System.Windows.Forms.Panel
+    Friend WithEvents Rdo_USD As System.Windows.Forms.RadioButton
+    Friend WithEvents Rdo_kip As System.Windows.Forms.RadioButton
+    Friend WithEvents DT6month2 As System.Windows.Forms.DateTimePicker
+    Friend WithEvents DT_date2 As System.Windows.Forms.DateTimePicker
+    Friend WithEvents DT_date1 As System.Windows.Forms.DateTimePicker
+    Friend WithEvents Panel4 As System.Windows.Forms.Panel
+    Friend WithEvents Button2 As System.Windows.Forms.Button
+    Friend WithEvents Panel6 As System.Windows.Forms.Panel
+    Friend WithEvents Panel5 As System.Windows.Forms.Panel
+    Friend WithEvents BtnSave As System.Windows.Forms.Button
+    Friend WithEvents BtnEdit As System.Windows.Forms.Button
+    Friend WithEvents Button4 As System.Windows.Forms.Button
+    Friend WithEvents Button5 As System.Windows.Forms.Button
+    Friend WithEvents Button6 As System.Windows.Forms.Button
+    Friend WithEvents txtSF_id As System.Windows.Forms.TextBox
+    Friend WithEvents BtnSearch As System.Windows.Forms.Button
+    Friend WithEvents Panel7 As System.Windows.Forms.Panel
+    Friend WithEvents chk_USD As System.Windows.Forms.RadioButton
+    Friend WithEvents chk_kip As System.Windows.Forms.RadioButton
+    Friend WithEvents cmb_chek As System.Windows.Forms.ComboBox
+    Friend WithEvents cmb_list As System.Windows.Forms.ComboBox
+    Friend WithEvents L5 As System.Windows.Forms.TextBox
+    Friend WithEvents Label14 As System.Windows.Forms.Label
+    Friend WithEvents Lb As System.Windows.Forms.TextBox
+    Friend WithEvents M2 As System.Windows.Forms.ComboBox
+    Friend WithEvents M1 As System.Windows.Forms.ComboBox
+    Friend WithEvents Hyy As System.Windows.Forms.DateTimePicker
+    Friend WithEvents Label12 As System.Windows.Forms.Label
+    Friend WithEvents OptMonth_to_month As System.Windows.Forms.RadioButton
+    Friend WithEvents txtP As System.Windows.Forms.TextBox
+    Friend WithEvents txtCurr As System.Windows.Forms.TextBox
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents Cmb_Status As System.Windows.Forms.ComboBox
+    Friend WithEvents CheckBox5 As System.Windows.Forms.CheckBox
+
+End Class

@@ -1,0 +1,59 @@
+Partial Class FrmRpt_Fixacc
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents dpToDate As System.Windows.Forms.DateTimePicker
+    Friend WithEvents dpFromDate As System.Windows.Forms.DateTimePicker
+    Friend WithEvents OptDuring As System.Windows.Forms.RadioButton
+    Friend WithEvents lblToDate As System.Windows.Forms.Label
+    Friend WithEvents lblFromDate As System.Windows.Forms.Label
+    Friend WithEvents dpAllYear As System.Windows.Forms.DateTimePicker
+    Friend WithEvents DT6month As System.Windows.Forms.DateTimePicker
+    Friend WithEvents GroupBox5 As System.Windows.Forms.GroupBox
+    Friend WithEvents DTgrpYR As System.Windows.Forms.DateTimePicker
+    Friend WithEvents Cmb6month As System.Windows.Forms.ComboBox
+    Friend WithEvents Cmbgrp As System.Windows.Forms.ComboBox
+    Friend WithEvents dpYear As System.Windows.Forms.DateTimePicker
+    Friend WithEvents DTmonth_from As System.Windows.Forms.DateTimePicker
+    Friend WithEvents dpMonth As System.Windows.Forms.DateTimePicker
+    Friend WithEvents OptYear As System.Windows.Forms.RadioButton
+    Friend WithEvents Opt6month As System.Windows.Forms.RadioButton
+    Friend WithEvents OptGrp As System.Windows.Forms.RadioButton
+    Friend WithEvents OptMonth As System.Windows.Forms.RadioButton
+    Friend WithEvents Panel1 As System.Windows.Forms.Panel
+    Friend WithEvents Button3 As System.Windows.Forms.Button
+    Friend WithEvents Button1 As System.Windows.Forms.Button
+    Friend WithEvents rdo_All_Cus As System.Windows.Forms.RadioButton
+    Friend WithEvents rdo_By_Cus As System.Windows.Forms.RadioButton
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
+    Friend WithEvents FG1 As AxVSFlex8U.AxVSFlexGrid
+    Friend WithEvents GroupBox3 As System.Windows.Forms.GroupBox
+    Friend WithEvents FG2 As AxVSFlex8U.AxVSFlexGrid
+    Friend WithEvents cmbMain_Cus_all As System.Windows.Forms.CheckBox
+    Friend WithEvents CheckBox1 As System.Windows.Forms.CheckBox
+    Friend WithEvents FG_SEARCH As AxVSFlex8U.AxVSFlexGrid
+    Friend WithEvents txtSearch_cus_name As System.Windows.Forms.TextBox
+    Friend WithEvents txtcus_ID As System.Windows.Forms.TextBox
+    Friend WithEvents txtSig4 As System.Windows.Forms.TextBox
+    Friend WithEvents txtSig3 As System.Windows.Forms.TextBox
+    Friend WithEvents txtSig2 As System.Windows.Forms.TextBox
+    Friend WithEvents txtSig1 As System.Windows.Forms.TextBox
+    Friend WithEvents txtNo_id As System.Windows.Forms.TextBox
+    Friend WithEvents txtheader1 As System.Windows.Forms.TextBox
+    Friend WithEvents txtplace As System.Windows.Forms.TextBox
+    Friend WithEvents FG_AC_Book As AxVSFlex8U.AxVSFlexGrid
+    Friend WithEvents FG_AC As AxVSFlex8U.AxVSFlexGrid
+    Friend WithEvents TextBox1 As System.Windows.Forms.TextBox
+    Friend WithEvents GroupBox4 As System.Windows.Forms.GroupBox
+    Friend WithEvents RadioButton3 As System.Windows.Forms.RadioButton
+    Friend WithEvents RadioButton2 As System.Windows.Forms.RadioButton
+    Friend WithEvents RadioButton1 As System.Windows.Forms.RadioButton
+    Friend WithEvents Panel2 As System.Windows.Forms.Panel
+    Friend WithEvents GroupBox6 As System.Windows.Forms.GroupBox
+    Friend WithEvents RadioButton4 As System.Windows.Forms.RadioButton
+    Friend WithEvents RadioButton5 As System.Windows.Forms.RadioButton
+    Friend WithEvents TextBox3 As System.Windows.Forms.TextBox
+    Friend WithEvents txtST_id As System.Windows.Forms.TextBox
+
+End Class

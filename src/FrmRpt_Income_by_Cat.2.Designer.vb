@@ -1,0 +1,57 @@
+Partial Class FrmRpt_Income_by_Cat
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Label10 As Label
+    Friend WithEvents dpToDate As DateTimePicker
+    Friend WithEvents dpFromDate As DateTimePicker
+    Friend WithEvents OptDuring As RadioButton
+    Friend WithEvents lblToDate As Label
+    Friend WithEvents lblFromDate As Label
+    Friend WithEvents dpAllYear As DateTimePicker
+    Friend WithEvents DT6month As DateTimePicker
+    Friend WithEvents GroupBox5 As GroupBox
+    Friend WithEvents DTgrpYR As DateTimePicker
+    Friend WithEvents Cmb6month As ComboBox
+    Friend WithEvents Cmbgrp As ComboBox
+    Friend WithEvents dpYear As DateTimePicker
+    Friend WithEvents DTmonth_from As DateTimePicker
+    Friend WithEvents dpMonth As DateTimePicker
+    Friend WithEvents OptYear As RadioButton
+    Friend WithEvents Opt6month As RadioButton
+    Friend WithEvents OptGrp As RadioButton
+    Friend WithEvents OptMonth As RadioButton
+    Friend WithEvents Panel1 As Panel
+    Friend WithEvents Button3 As Button
+    Friend WithEvents Button1 As Button
+    Friend WithEvents rdo_All_Cus As RadioButton
+    Friend WithEvents rdo_By_Cus As RadioButton
+    Friend WithEvents GroupBox1 As GroupBox
+    Friend WithEvents GroupBox2 As GroupBox
+    Friend WithEvents FG1 As AxVSFlex8U.AxVSFlexGrid
+    Friend WithEvents GroupBox3 As GroupBox
+    Friend WithEvents FG2 As AxVSFlex8U.AxVSFlexGrid
+    Friend WithEvents cmbMain_Cus_all As CheckBox
+    Friend WithEvents CheckBox1 As CheckBox
+    Friend WithEvents FG_SEARCH As AxVSFlex8U.AxVSFlexGrid
+    Friend WithEvents txtSearch_cus_name As TextBox
+    Friend WithEvents txtcus_ID As TextBox
+    Friend WithEvents txtSig4 As TextBox
+    Friend WithEvents txtSig3 As TextBox
+    Friend WithEvents txtSig2 As TextBox
+    Friend WithEvents txtSig1 As TextBox
+    Friend WithEvents txtNo_id As TextBox
+    Friend WithEvents txtheader1 As TextBox
+    Friend WithEvents txtplace As TextBox
+    Friend WithEvents FG_AC_Book As AxVSFlex8U.AxVSFlexGrid
+    Friend WithEvents FG_AC As AxVSFlex8U.AxVSFlexGrid
+    Friend WithEvents TextBox1 As TextBox
+    Friend WithEvents GroupBox4 As GroupBox
+    Friend WithEvents RadioButton3 As RadioButton
+    Friend WithEvents RadioButton2 As RadioButton
+    Friend WithEvents RadioButton1 As RadioButton
+    Friend WithEvents Panel2 As Panel
+    Friend WithEvents GroupBox6 As GroupBox
+    Friend WithEvents RadioButton4 As RadioButton
+    Friend WithEvents RadioButton5 As RadioButton
+    Friend WithEvents TextBox3 As TextBox
+End Class

@@ -1,0 +1,1598 @@
+Partial Class FrmRpt_posted_ledgers_Form2
+    Inherits System.Windows.Forms.Form
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(FrmRpt_posted_ledgers_Form2))
+        Me.Label10 = New System.Windows.Forms.Label()
+        Me.dpToDate = New System.Windows.Forms.DateTimePicker()
+        Me.dpFromDate = New System.Windows.Forms.DateTimePicker()
+        Me.OptDuring = New System.Windows.Forms.RadioButton()
+        Me.lblToDate = New System.Windows.Forms.Label()
+        Me.lblFromDate = New System.Windows.Forms.Label()
+        Me.dpAllYear = New System.Windows.Forms.DateTimePicker()
+        Me.GroupBox5 = New System.Windows.Forms.GroupBox()
+        Me.L5 = New System.Windows.Forms.TextBox()
+        Me.Label14 = New System.Windows.Forms.Label()
+        Me.Lb = New System.Windows.Forms.TextBox()
+        Me.M2 = New System.Windows.Forms.ComboBox()
+        Me.M1 = New System.Windows.Forms.ComboBox()
+        Me.Hyy = New System.Windows.Forms.DateTimePicker()
+        Me.Label13 = New System.Windows.Forms.Label()
+        Me.OptMonth_to_month = New System.Windows.Forms.RadioButton()
+        Me.Cmb_donner = New System.Windows.Forms.ComboBox()
+        Me.txtdonner_ID = New System.Windows.Forms.TextBox()
+        Me.DT6month2 = New System.Windows.Forms.DateTimePicker()
+        Me.Label11 = New System.Windows.Forms.Label()
+        Me.DT6month = New System.Windows.Forms.DateTimePicker()
+        Me.DateTimePicker1 = New System.Windows.Forms.DateTimePicker()
+        Me.DateTimePicker2 = New System.Windows.Forms.DateTimePicker()
+        Me.DateTimePicker3 = New System.Windows.Forms.DateTimePicker()
+        Me.OptGrp = New System.Windows.Forms.RadioButton()
+        Me.DT_year2 = New System.Windows.Forms.DateTimePicker()
+        Me.Cmbgrp = New System.Windows.Forms.ComboBox()
+        Me.Opt6month = New System.Windows.Forms.RadioButton()
+        Me.DT_year1 = New System.Windows.Forms.DateTimePicker()
+        Me.dpMonth = New System.Windows.Forms.DateTimePicker()
+        Me.OptYear = New System.Windows.Forms.RadioButton()
+        Me.Cmb6month = New System.Windows.Forms.ComboBox()
+        Me.OptMonth = New System.Windows.Forms.RadioButton()
+        Me.dpYear = New System.Windows.Forms.DateTimePicker()
+        Me.DTmonth_from = New System.Windows.Forms.DateTimePicker()
+        Me.DTgrpYR = New System.Windows.Forms.DateTimePicker()
+        Me.FG_SEARCH = New AxVSFlex8U.AxVSFlexGrid()
+        Me.Panel1 = New System.Windows.Forms.Panel()
+        Me.Button1 = New System.Windows.Forms.Button()
+        Me.rdo_All_Cus = New System.Windows.Forms.RadioButton()
+        Me.rdo_By_Cus = New System.Windows.Forms.RadioButton()
+        Me.GroupBox1 = New System.Windows.Forms.GroupBox()
+        Me.Chk_Discript = New System.Windows.Forms.CheckBox()
+        Me.GroupBox2 = New System.Windows.Forms.GroupBox()
+        Me.GroupBox4 = New System.Windows.Forms.GroupBox()
+        Me.RadioButton3 = New System.Windows.Forms.RadioButton()
+        Me.RadioButton2 = New System.Windows.Forms.RadioButton()
+        Me.RadioButton1 = New System.Windows.Forms.RadioButton()
+        Me.cmbMain_Cus_all = New System.Windows.Forms.CheckBox()
+        Me.Panel2 = New System.Windows.Forms.Panel()
+        Me.TextBox3 = New System.Windows.Forms.TextBox()
+        Me.FG1 = New AxVSFlex8U.AxVSFlexGrid()
+        Me.GroupBox8 = New System.Windows.Forms.GroupBox()
+        Me.cmb_Houang = New System.Windows.Forms.ComboBox()
+        Me.CheckBox4 = New System.Windows.Forms.CheckBox()
+        Me.Cmb_Depart = New System.Windows.Forms.ComboBox()
+        Me.txtdepart_ID = New System.Windows.Forms.TextBox()
+        Me.CheckBox3 = New System.Windows.Forms.CheckBox()
+        Me.Cmb_Depart_sub = New System.Windows.Forms.ComboBox()
+        Me.chk_department = New System.Windows.Forms.CheckBox()
+        Me.txtHouang_id = New System.Windows.Forms.TextBox()
+        Me.txt_Depart_sub_id = New System.Windows.Forms.TextBox()
+        Me.GroupBox3 = New System.Windows.Forms.GroupBox()
+        Me.CheckBox1 = New System.Windows.Forms.CheckBox()
+        Me.FG2 = New AxVSFlex8U.AxVSFlexGrid()
+        Me.txtSearch_cus_name = New System.Windows.Forms.TextBox()
+        Me.txtcus_ID = New System.Windows.Forms.TextBox()
+        Me.Label8 = New System.Windows.Forms.Label()
+        Me.Label7 = New System.Windows.Forms.Label()
+        Me.Label6 = New System.Windows.Forms.Label()
+        Me.Label5 = New System.Windows.Forms.Label()
+        Me.Label4 = New System.Windows.Forms.Label()
+        Me.txtSig4 = New System.Windows.Forms.TextBox()
+        Me.Label2 = New System.Windows.Forms.Label()
+        Me.txtSig3 = New System.Windows.Forms.TextBox()
+        Me.txtSig2 = New System.Windows.Forms.TextBox()
+        Me.txtSig1 = New System.Windows.Forms.TextBox()
+        Me.txtNo_id = New System.Windows.Forms.TextBox()
+        Me.txtheader1 = New System.Windows.Forms.TextBox()
+        Me.txtplace = New System.Windows.Forms.TextBox()
+        Me.Label9 = New System.Windows.Forms.Label()
+        Me.FG_Plaid = New AxVSFlex8U.AxVSFlexGrid()
+        Me.FG = New AxVSFlex8U.AxVSFlexGrid()
+        Me.TextBox1 = New System.Windows.Forms.TextBox()
+        Me.GroupBox6 = New System.Windows.Forms.GroupBox()
+        Me.RadioButton4 = New System.Windows.Forms.RadioButton()
+        Me.RadioButton5 = New System.Windows.Forms.RadioButton()
+        Me.txtST_id = New System.Windows.Forms.TextBox()
+        Me.txtST_nm = New System.Windows.Forms.ComboBox()
+        Me.CheckBox2 = New System.Windows.Forms.CheckBox()
+        Me.Label1 = New System.Windows.Forms.Label()
+        Me.Panel3 = New System.Windows.Forms.Panel()
+        Me.CheckBox5 = New System.Windows.Forms.CheckBox()
+        Me.Rdo_acc_all = New System.Windows.Forms.RadioButton()
+        Me.Rdo_acc_one = New System.Windows.Forms.RadioButton()
+        Me.txtacc_to = New System.Windows.Forms.TextBox()
+        Me.txtacc_from = New System.Windows.Forms.TextBox()
+        Me.Label3 = New System.Windows.Forms.Label()
+        Me.Chk_ac_new = New System.Windows.Forms.CheckBox()
+        Me.DT_date1 = New System.Windows.Forms.DateTimePicker()
+        Me.DT_date2 = New System.Windows.Forms.DateTimePicker()
+        Me.Panel4 = New System.Windows.Forms.Panel()
+        Me.Rdo_kip = New System.Windows.Forms.RadioButton()
+        Me.Rdo_USD = New System.Windows.Forms.RadioButton()
+        Me.Rdo_All_cur = New System.Windows.Forms.RadioButton()
+        Me.Panel5 = New System.Windows.Forms.Panel()
+        Me.txt_Cat_id = New System.Windows.Forms.TextBox()
+        Me.cmb_Cat = New System.Windows.Forms.ComboBox()
+        Me.Label12 = New System.Windows.Forms.Label()
+        Me.Rdo_by_Cat = New System.Windows.Forms.RadioButton()
+        Me.Rdo_by_Ac = New System.Windows.Forms.RadioButton()
+        Me.Button2 = New System.Windows.Forms.Button()
+        Me.Panel8 = New System.Windows.Forms.Panel()
+        Me.Rdo_LAO_EN = New System.Windows.Forms.RadioButton()
+        Me.Rdo_EN = New System.Windows.Forms.RadioButton()
+        Me.Rdo_LAO = New System.Windows.Forms.RadioButton()
+        CType(Me.FG_SEARCH, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.Panel1.SuspendLayout()
+        Me.GroupBox1.SuspendLayout()
+        Me.GroupBox2.SuspendLayout()
+        Me.GroupBox4.SuspendLayout()
+        Me.Panel2.SuspendLayout()
+        CType(Me.FG1, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.GroupBox8.SuspendLayout()
+        Me.GroupBox3.SuspendLayout()
+        CType(Me.FG2, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.FG_Plaid, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.FG, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.GroupBox6.SuspendLayout()
+        Me.Panel3.SuspendLayout()
+        Me.Panel4.SuspendLayout()
+        Me.Panel5.SuspendLayout()
+        Me.Panel8.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'Label10
+        '
+        Me.Label10.AutoSize = True
+        Me.Label10.Font = New System.Drawing.Font("Saysettha OT", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label10.Location = New System.Drawing.Point(260, 59)
+        Me.Label10.Name = "Label10"
+        Me.Label10.Size = New System.Drawing.Size(38, 24)
+        Me.Label10.TabIndex = 152
+        Me.Label10.Tag = "2013"
+        Me.Label10.Text = "ເຖິງ:"
+        '
+        'dpToDate
+        '
+        Me.dpToDate.CustomFormat = "dd/MM/yyyy"
+        Me.dpToDate.Font = New System.Drawing.Font("Saysettha OT", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.dpToDate.Format = System.Windows.Forms.DateTimePickerFormat.Custom
+        Me.dpToDate.Location = New System.Drawing.Point(300, 55)
+        Me.dpToDate.Name = "dpToDate"
+        Me.dpToDate.ShowUpDown = True
+        Me.dpToDate.Size = New System.Drawing.Size(128, 35)
+        Me.dpToDate.TabIndex = 3
+        '
+        'dpFromDate
+        '
+        Me.dpFromDate.CustomFormat = "dd/MM/yyyy"
+        Me.dpFromDate.Font = New System.Drawing.Font("Saysettha OT", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.dpFromDate.Format = System.Windows.Forms.DateTimePickerFormat.Custom
+        Me.dpFromDate.Location = New System.Drawing.Point(133, 55)
+        Me.dpFromDate.Name = "dpFromDate"
+        Me.dpFromDate.ShowUpDown = True
+        Me.dpFromDate.Size = New System.Drawing.Size(123, 35)
+        Me.dpFromDate.TabIndex = 2
+        '
+        'OptDuring
+        '
+        Me.OptDuring.AutoSize = True
+        Me.OptDuring.Font = New System.Drawing.Font("Saysettha OT", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.OptDuring.Location = New System.Drawing.Point(11, 59)
+        Me.OptDuring.Margin = New System.Windows.Forms.Padding(3, 2, 3, 2)
+        Me.OptDuring.Name = "OptDuring"
+        Me.OptDuring.Size = New System.Drawing.Size(79, 28)
+        Me.OptDuring.TabIndex = 1
+        Me.OptDuring.Tag = "2014"
+        Me.OptDuring.Text = "ແຕ່ວັນທີ່"
+        Me.OptDuring.UseVisualStyleBackColor = True
+        '
+        'lblToDate
+        '
+        Me.lblToDate.BackColor = System.Drawing.Color.White
+        Me.lblToDate.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
+        Me.lblToDate.Font = New System.Drawing.Font("Saysettha OT", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblToDate.Location = New System.Drawing.Point(880, 516)
+        Me.lblToDate.Name = "lblToDate"
+        Me.lblToDate.Size = New System.Drawing.Size(110, 29)
+        Me.lblToDate.TabIndex = 15
+        Me.lblToDate.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        Me.lblToDate.Visible = False
+        '
+        'lblFromDate
+        '
+        Me.lblFromDate.BackColor = System.Drawing.Color.White
+        Me.lblFromDate.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
+        Me.lblFromDate.Font = New System.Drawing.Font("Saysettha OT", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblFromDate.Location = New System.Drawing.Point(880, 465)
+        Me.lblFromDate.Name = "lblFromDate"
+        Me.lblFromDate.Size = New System.Drawing.Size(110, 30)
+        Me.lblFromDate.TabIndex = 11
+        Me.lblFromDate.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        Me.lblFromDate.Visible = False
+        '
+        'dpAllYear
+        '
+        Me.dpAllYear.CustomFormat = "yyyy"
+        Me.dpAllYear.Font = New System.Drawing.Font("Saysettha OT", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.dpAllYear.Format = System.Windows.Forms.DateTimePickerFormat.Custom
+        Me.dpAllYear.Location = New System.Drawing.Point(868, 4)
+        Me.dpAllYear.Name = "dpAllYear"
+        Me.dpAllYear.ShowUpDown = True
+        Me.dpAllYear.Size = New System.Drawing.Size(66, 35)
+        Me.dpAllYear.TabIndex = 17
+        Me.dpAllYear.Visible = False
+        '
+        'GroupBox5
+        '
+        Me.GroupBox5.FlatStyle = System.Windows.Forms.FlatStyle.System
+        Me.GroupBox5.Location = New System.Drawing.Point(525, 273)
+        Me.GroupBox5.Margin = New System.Windows.Forms.Padding(3, 2, 3, 2)
+        Me.GroupBox5.Name = "GroupBox5"
+        Me.GroupBox5.Padding = New System.Windows.Forms.Padding(3, 2, 3, 2)
+        Me.GroupBox5.Size = New System.Drawing.Size(61, 49)
+        Me.GroupBox5.TabIndex = 250
+        Me.GroupBox5.TabStop = False
+        Me.GroupBox5.Visible = False
+        '
+        'L5
+        '
+        Me.L5.BackColor = System.Drawing.Color.FromArgb(CType(CType(201, Byte), Integer), CType(CType(221, Byte), Integer), CType(CType(254, Byte), Integer))
+        Me.L5.ForeColor = System.Drawing.Color.FromArgb(CType(CType(192, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer))
+        Me.L5.Location = New System.Drawing.Point(525, 208)
+        Me.L5.Name = "L5"
+        Me.L5.Size = New System.Drawing.Size(64, 30)
+        Me.L5.TabIndex = 45950
+        Me.L5.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
+        Me.L5.Visible = False
+        '
+        'Label14
+        '
+        Me.Label14.AutoSize = True
+        Me.Label14.Font = New System.Drawing.Font("Saysettha OT", 12.0!)
+        Me.Label14.Location = New System.Drawing.Point(1092, 347)
+        Me.Label14.Name = "Label14"
+        Me.Label14.Size = New System.Drawing.Size(30, 24)
+        Me.Label14.TabIndex = 45956
+        Me.Label14.Tag = "2013"
+        Me.Label14.Text = "ຫາ"
+        Me.Label14.Visible = False
+        '
+        'Lb
+        '
+        Me.Lb.BackColor = System.Drawing.Color.FromArgb(CType(CType(201, Byte), Integer), CType(CType(221, Byte), Integer), CType(CType(254, Byte), Integer))
+        Me.Lb.ForeColor = System.Drawing.Color.FromArgb(CType(CType(192, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer))
+        Me.Lb.Location = New System.Drawing.Point(525, 178)
+        Me.Lb.Name = "Lb"
+        Me.Lb.Size = New System.Drawing.Size(64, 30)
+        Me.Lb.TabIndex = 45949
+        Me.Lb.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
+        Me.Lb.Visible = False
+        '
+        'M2
+        '
+        Me.M2.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.M2.Font = New System.Drawing.Font("Saysettha OT", 12.0!)
+        Me.M2.FormattingEnabled = True
+        Me.M2.Items.AddRange(New Object() {"01", "02", "03", "04", "05", "06", "07", "08", "09", "10", "11", "12"})
+        Me.M2.Location = New System.Drawing.Point(1123, 344)
+        Me.M2.Name = "M2"
+        Me.M2.Size = New System.Drawing.Size(68, 32)
+        Me.M2.TabIndex = 45955
+        Me.M2.Visible = False
+        '
+        'M1
+        '
+        Me.M1.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.M1.Font = New System.Drawing.Font("Saysettha OT", 12.0!)
+        Me.M1.FormattingEnabled = True
+        Me.M1.Items.AddRange(New Object() {"01", "02", "03", "04", "05", "06", "07", "08", "09", "10", "11", "12"})
+        Me.M1.Location = New System.Drawing.Point(1024, 342)
+        Me.M1.Name = "M1"
+        Me.M1.Size = New System.Drawing.Size(65, 32)
+        Me.M1.TabIndex = 45954
+        Me.M1.Visible = False
+        '
+        'Hyy
+        '
+        Me.Hyy.CustomFormat = "yyyy"
+        Me.Hyy.Font = New System.Drawing.Font("Saysettha OT", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Hyy.Format = System.Windows.Forms.DateTimePickerFormat.Custom
+        Me.Hyy.Location = New System.Drawing.Point(1235, 344)
+        Me.Hyy.Name = "Hyy"
+        Me.Hyy.ShowUpDown = True
+        Me.Hyy.Size = New System.Drawing.Size(65, 35)
+        Me.Hyy.TabIndex = 45953
+        Me.Hyy.Visible = False
+        '
+        'Label13
+        '
+        Me.Label13.Font = New System.Drawing.Font("Saysettha OT", 11.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label13.Location = New System.Drawing.Point(1188, 351)
+        Me.Label13.Name = "Label13"
+        Me.Label13.Size = New System.Drawing.Size(51, 24)
+        Me.Label13.TabIndex = 45952
+        Me.Label13.Tag = "2008"
+        Me.Label13.Text = "ປີ"
+        Me.Label13.TextAlign = System.Drawing.ContentAlignment.MiddleRight
+        Me.Label13.Visible = False
+        '
+        'OptMonth_to_month
+        '
+        Me.OptMonth_to_month.AutoSize = True
+        Me.OptMonth_to_month.Font = New System.Drawing.Font("Saysettha OT", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.OptMonth_to_month.Location = New System.Drawing.Point(904, 342)
+        Me.OptMonth_to_month.Margin = New System.Windows.Forms.Padding(3, 2, 3, 2)
+        Me.OptMonth_to_month.Name = "OptMonth_to_month"
+        Me.OptMonth_to_month.Size = New System.Drawing.Size(84, 28)
+        Me.OptMonth_to_month.TabIndex = 45951
+        Me.OptMonth_to_month.Tag = "2012"
+        Me.OptMonth_to_month.Text = "ແຕ່ເດືອນ"
+        Me.OptMonth_to_month.UseVisualStyleBackColor = True
+        Me.OptMonth_to_month.Visible = False
+        '
+        'Cmb_donner
+        '
+        Me.Cmb_donner.Font = New System.Drawing.Font("Saysettha OT", 11.25!)
+        Me.Cmb_donner.FormattingEnabled = True
+        Me.Cmb_donner.Location = New System.Drawing.Point(318, 201)
+        Me.Cmb_donner.Name = "Cmb_donner"
+        Me.Cmb_donner.Size = New System.Drawing.Size(136, 32)
+        Me.Cmb_donner.TabIndex = 45911
+        Me.Cmb_donner.Visible = False
+        '
+        'txtdonner_ID
+        '
+        Me.txtdonner_ID.BackColor = System.Drawing.Color.White
+        Me.txtdonner_ID.Location = New System.Drawing.Point(318, 204)
+        Me.txtdonner_ID.Name = "txtdonner_ID"
+        Me.txtdonner_ID.ReadOnly = True
+        Me.txtdonner_ID.Size = New System.Drawing.Size(28, 30)
+        Me.txtdonner_ID.TabIndex = 45913
+        Me.txtdonner_ID.Visible = False
+        '
+        'DT6month2
+        '
+        Me.DT6month2.CustomFormat = "yyyy"
+        Me.DT6month2.Font = New System.Drawing.Font("Saysettha OT", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.DT6month2.Format = System.Windows.Forms.DateTimePickerFormat.Custom
+        Me.DT6month2.Location = New System.Drawing.Point(329, 162)
+        Me.DT6month2.Name = "DT6month2"
+        Me.DT6month2.ShowUpDown = True
+        Me.DT6month2.Size = New System.Drawing.Size(66, 35)
+        Me.DT6month2.TabIndex = 45928
+        Me.DT6month2.Visible = False
+        '
+        'Label11
+        '
+        Me.Label11.Font = New System.Drawing.Font("Saysettha OT", 11.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label11.Location = New System.Drawing.Point(213, 202)
+        Me.Label11.Name = "Label11"
+        Me.Label11.Size = New System.Drawing.Size(99, 24)
+        Me.Label11.TabIndex = 45912
+        Me.Label11.Tag = "2006"
+        Me.Label11.Text = "ຜູ້ໃຫ້ທຶນ:"
+        Me.Label11.TextAlign = System.Drawing.ContentAlignment.MiddleRight
+        Me.Label11.Visible = False
+        '
+        'DT6month
+        '
+        Me.DT6month.CustomFormat = "yyyy"
+        Me.DT6month.Font = New System.Drawing.Font("Saysettha OT", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.DT6month.Format = System.Windows.Forms.DateTimePickerFormat.Custom
+        Me.DT6month.Location = New System.Drawing.Point(261, 162)
+        Me.DT6month.Name = "DT6month"
+        Me.DT6month.ShowUpDown = True
+        Me.DT6month.Size = New System.Drawing.Size(65, 35)
+        Me.DT6month.TabIndex = 14
+        '
+        'DateTimePicker1
+        '
+        Me.DateTimePicker1.CustomFormat = "yyyy"
+        Me.DateTimePicker1.Font = New System.Drawing.Font("Saysettha OT", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.DateTimePicker1.Format = System.Windows.Forms.DateTimePickerFormat.Custom
+        Me.DateTimePicker1.Location = New System.Drawing.Point(261, 127)
+        Me.DateTimePicker1.Name = "DateTimePicker1"
+        Me.DateTimePicker1.ShowUpDown = True
+        Me.DateTimePicker1.Size = New System.Drawing.Size(65, 35)
+        Me.DateTimePicker1.TabIndex = 45926
+        '
+        'DateTimePicker2
+        '
+        Me.DateTimePicker2.CustomFormat = "yyyy"
+        Me.DateTimePicker2.Font = New System.Drawing.Font("Saysettha OT", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.DateTimePicker2.Format = System.Windows.Forms.DateTimePickerFormat.Custom
+        Me.DateTimePicker2.Location = New System.Drawing.Point(329, 127)
+        Me.DateTimePicker2.Name = "DateTimePicker2"
+        Me.DateTimePicker2.ShowUpDown = True
+        Me.DateTimePicker2.Size = New System.Drawing.Size(66, 35)
+        Me.DateTimePicker2.TabIndex = 45927
+        Me.DateTimePicker2.Visible = False
+        '
+        'DateTimePicker3
+        '
+        Me.DateTimePicker3.CustomFormat = "MM"
+        Me.DateTimePicker3.Font = New System.Drawing.Font("Saysettha OT", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.DateTimePicker3.Format = System.Windows.Forms.DateTimePickerFormat.Custom
+        Me.DateTimePicker3.Location = New System.Drawing.Point(262, 127)
+        Me.DateTimePicker3.Name = "DateTimePicker3"
+        Me.DateTimePicker3.ShowUpDown = True
+        Me.DateTimePicker3.Size = New System.Drawing.Size(54, 35)
+        Me.DateTimePicker3.TabIndex = 45925
+        '
+        'OptGrp
+        '
+        Me.OptGrp.AutoSize = True
+        Me.OptGrp.Font = New System.Drawing.Font("Saysettha OT", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.OptGrp.Location = New System.Drawing.Point(11, 132)
+        Me.OptGrp.Margin = New System.Windows.Forms.Padding(3, 2, 3, 2)
+        Me.OptGrp.Name = "OptGrp"
+        Me.OptGrp.Size = New System.Drawing.Size(56, 28)
+        Me.OptGrp.TabIndex = 8
+        Me.OptGrp.Tag = "2010"
+        Me.OptGrp.Text = "ງວດ"
+        Me.OptGrp.UseVisualStyleBackColor = True
+        '
+        'DT_year2
+        '
+        Me.DT_year2.CustomFormat = "yyyy"
+        Me.DT_year2.Font = New System.Drawing.Font("Saysettha OT", 11.25!)
+        Me.DT_year2.Format = System.Windows.Forms.DateTimePickerFormat.Custom
+        Me.DT_year2.Location = New System.Drawing.Point(531, 234)
+        Me.DT_year2.Name = "DT_year2"
+        Me.DT_year2.ShowUpDown = True
+        Me.DT_year2.Size = New System.Drawing.Size(65, 34)
+        Me.DT_year2.TabIndex = 45924
+        Me.DT_year2.Visible = False
+        '
+        'Cmbgrp
+        '
+        Me.Cmbgrp.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.Cmbgrp.Font = New System.Drawing.Font("Saysettha OT", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Cmbgrp.FormattingEnabled = True
+        Me.Cmbgrp.Items.AddRange(New Object() {"ງວດ 1", "ງວດ 2", "ງວດ 3", "ງວດ 4"})
+        Me.Cmbgrp.Location = New System.Drawing.Point(133, 129)
+        Me.Cmbgrp.Margin = New System.Windows.Forms.Padding(3, 2, 3, 2)
+        Me.Cmbgrp.Name = "Cmbgrp"
+        Me.Cmbgrp.Size = New System.Drawing.Size(123, 32)
+        Me.Cmbgrp.TabIndex = 9
+        '
+        'Opt6month
+        '
+        Me.Opt6month.AutoSize = True
+        Me.Opt6month.Font = New System.Drawing.Font("Saysettha OT", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Opt6month.Location = New System.Drawing.Point(11, 164)
+        Me.Opt6month.Margin = New System.Windows.Forms.Padding(3, 2, 3, 2)
+        Me.Opt6month.Name = "Opt6month"
+        Me.Opt6month.Size = New System.Drawing.Size(73, 28)
+        Me.Opt6month.TabIndex = 12
+        Me.Opt6month.Tag = "2011"
+        Me.Opt6month.Text = "6ເດືອນ"
+        Me.Opt6month.UseVisualStyleBackColor = True
+        '
+        'DT_year1
+        '
+        Me.DT_year1.CustomFormat = "yyyy"
+        Me.DT_year1.Font = New System.Drawing.Font("Saysettha OT", 11.25!)
+        Me.DT_year1.Format = System.Windows.Forms.DateTimePickerFormat.Custom
+        Me.DT_year1.Location = New System.Drawing.Point(133, 199)
+        Me.DT_year1.Name = "DT_year1"
+        Me.DT_year1.ShowUpDown = True
+        Me.DT_year1.Size = New System.Drawing.Size(74, 34)
+        Me.DT_year1.TabIndex = 45923
+        '
+        'dpMonth
+        '
+        Me.dpMonth.CustomFormat = "MM/yyyy"
+        Me.dpMonth.Font = New System.Drawing.Font("Saysettha OT", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.dpMonth.Format = System.Windows.Forms.DateTimePickerFormat.Custom
+        Me.dpMonth.Location = New System.Drawing.Point(133, 92)
+        Me.dpMonth.Name = "dpMonth"
+        Me.dpMonth.ShowUpDown = True
+        Me.dpMonth.Size = New System.Drawing.Size(123, 35)
+        Me.dpMonth.TabIndex = 5
+        '
+        'OptYear
+        '
+        Me.OptYear.AutoSize = True
+        Me.OptYear.Font = New System.Drawing.Font("Saysettha OT", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.OptYear.Location = New System.Drawing.Point(11, 202)
+        Me.OptYear.Margin = New System.Windows.Forms.Padding(3, 2, 3, 2)
+        Me.OptYear.Name = "OptYear"
+        Me.OptYear.Size = New System.Drawing.Size(38, 28)
+        Me.OptYear.TabIndex = 16
+        Me.OptYear.Tag = "2008"
+        Me.OptYear.Text = "ປີ"
+        Me.OptYear.UseVisualStyleBackColor = True
+        '
+        'Cmb6month
+        '
+        Me.Cmb6month.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.Cmb6month.Font = New System.Drawing.Font("Saysettha OT", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Cmb6month.FormattingEnabled = True
+        Me.Cmb6month.Items.AddRange(New Object() {"ຕົ້ນປີ", "ທ້າຍປີ"})
+        Me.Cmb6month.Location = New System.Drawing.Point(132, 163)
+        Me.Cmb6month.Margin = New System.Windows.Forms.Padding(3, 2, 3, 2)
+        Me.Cmb6month.Name = "Cmb6month"
+        Me.Cmb6month.Size = New System.Drawing.Size(123, 32)
+        Me.Cmb6month.TabIndex = 13
+        '
+        'OptMonth
+        '
+        Me.OptMonth.AutoSize = True
+        Me.OptMonth.Checked = True
+        Me.OptMonth.Font = New System.Drawing.Font("Saysettha OT", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.OptMonth.Location = New System.Drawing.Point(11, 97)
+        Me.OptMonth.Margin = New System.Windows.Forms.Padding(3, 2, 3, 2)
+        Me.OptMonth.Name = "OptMonth"
+        Me.OptMonth.Size = New System.Drawing.Size(64, 28)
+        Me.OptMonth.TabIndex = 4
+        Me.OptMonth.TabStop = True
+        Me.OptMonth.Tag = "2009"
+        Me.OptMonth.Text = "ເດືອນ"
+        Me.OptMonth.UseVisualStyleBackColor = True
+        '
+        'dpYear
+        '
+        Me.dpYear.CustomFormat = "yyyy"
+        Me.dpYear.Font = New System.Drawing.Font("Saysettha OT", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.dpYear.Format = System.Windows.Forms.DateTimePickerFormat.Custom
+        Me.dpYear.Location = New System.Drawing.Point(801, 3)
+        Me.dpYear.Name = "dpYear"
+        Me.dpYear.ShowUpDown = True
+        Me.dpYear.Size = New System.Drawing.Size(65, 35)
+        Me.dpYear.TabIndex = 7
+        Me.dpYear.Visible = False
+        '
+        'DTmonth_from
+        '
+        Me.DTmonth_from.CustomFormat = "MM"
+        Me.DTmonth_from.Font = New System.Drawing.Font("Saysettha OT", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.DTmonth_from.Format = System.Windows.Forms.DateTimePickerFormat.Custom
+        Me.DTmonth_from.Location = New System.Drawing.Point(749, 2)
+        Me.DTmonth_from.Name = "DTmonth_from"
+        Me.DTmonth_from.ShowUpDown = True
+        Me.DTmonth_from.Size = New System.Drawing.Size(43, 35)
+        Me.DTmonth_from.TabIndex = 6
+        Me.DTmonth_from.Visible = False
+        '
+        'DTgrpYR
+        '
+        Me.DTgrpYR.CustomFormat = "yyyy"
+        Me.DTgrpYR.Font = New System.Drawing.Font("Saysettha OT", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.DTgrpYR.Format = System.Windows.Forms.DateTimePickerFormat.Custom
+        Me.DTgrpYR.Location = New System.Drawing.Point(707, 493)
+        Me.DTgrpYR.Name = "DTgrpYR"
+        Me.DTgrpYR.ShowUpDown = True
+        Me.DTgrpYR.Size = New System.Drawing.Size(65, 35)
+        Me.DTgrpYR.TabIndex = 10
+        Me.DTgrpYR.Visible = False
+        '
+        'FG_SEARCH
+        '
+        Me.FG_SEARCH.DataSource = Nothing
+        Me.FG_SEARCH.Location = New System.Drawing.Point(1068, 428)
+        Me.FG_SEARCH.Name = "FG_SEARCH"
+        Me.FG_SEARCH.OcxState = CType(resources.GetObject("FG_SEARCH.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.FG_SEARCH.Size = New System.Drawing.Size(192, 192)
+        Me.FG_SEARCH.TabIndex = 259
+        Me.FG_SEARCH.Visible = False
+        '
+        'Panel1
+        '
+        Me.Panel1.Controls.Add(Me.Button1)
+        Me.Panel1.Location = New System.Drawing.Point(12, 8)
+        Me.Panel1.Name = "Panel1"
+        Me.Panel1.Size = New System.Drawing.Size(63, 40)
+        Me.Panel1.TabIndex = 253
+        '
+        'Button1
+        '
+        Me.Button1.BackColor = System.Drawing.Color.FromArgb(CType(CType(192, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer))
+        Me.Button1.FlatStyle = System.Windows.Forms.FlatStyle.Popup
+        Me.Button1.Font = New System.Drawing.Font("Saysettha OT", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Button1.Image = CType(resources.GetObject("Button1.Image"), System.Drawing.Image)
+        Me.Button1.Location = New System.Drawing.Point(1, 2)
+        Me.Button1.Margin = New System.Windows.Forms.Padding(3, 2, 3, 2)
+        Me.Button1.Name = "Button1"
+        Me.Button1.Size = New System.Drawing.Size(47, 35)
+        Me.Button1.TabIndex = 163
+        Me.Button1.UseVisualStyleBackColor = False
+        '
+        'rdo_All_Cus
+        '
+        Me.rdo_All_Cus.AutoSize = True
+        Me.rdo_All_Cus.Location = New System.Drawing.Point(33, 20)
+        Me.rdo_All_Cus.Name = "rdo_All_Cus"
+        Me.rdo_All_Cus.Size = New System.Drawing.Size(134, 28)
+        Me.rdo_All_Cus.TabIndex = 256
+        Me.rdo_All_Cus.Tag = "9125"
+        Me.rdo_All_Cus.Text = "ຜູ້ສະໜອງທັງໝົດ"
+        Me.rdo_All_Cus.UseVisualStyleBackColor = True
+        '
+        'rdo_By_Cus
+        '
+        Me.rdo_By_Cus.AutoSize = True
+        Me.rdo_By_Cus.Location = New System.Drawing.Point(238, 18)
+        Me.rdo_By_Cus.Name = "rdo_By_Cus"
+        Me.rdo_By_Cus.Size = New System.Drawing.Size(118, 28)
+        Me.rdo_By_Cus.TabIndex = 256
+        Me.rdo_By_Cus.Tag = "9126"
+        Me.rdo_By_Cus.Text = "ຕາມຜູ້ສະໜອງ"
+        Me.rdo_By_Cus.UseVisualStyleBackColor = True
+        '
+        'GroupBox1
+        '
+        Me.GroupBox1.Controls.Add(Me.Chk_Discript)
+        Me.GroupBox1.Controls.Add(Me.rdo_By_Cus)
+        Me.GroupBox1.Controls.Add(Me.rdo_All_Cus)
+        Me.GroupBox1.Font = New System.Drawing.Font("Saysettha OT", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.GroupBox1.Location = New System.Drawing.Point(11, 349)
+        Me.GroupBox1.Name = "GroupBox1"
+        Me.GroupBox1.Size = New System.Drawing.Size(612, 50)
+        Me.GroupBox1.TabIndex = 257
+        Me.GroupBox1.TabStop = False
+        '
+        'Chk_Discript
+        '
+        Me.Chk_Discript.AutoSize = True
+        Me.Chk_Discript.Checked = True
+        Me.Chk_Discript.CheckState = System.Windows.Forms.CheckState.Checked
+        Me.Chk_Discript.Font = New System.Drawing.Font("Saysettha OT", 12.0!)
+        Me.Chk_Discript.ForeColor = System.Drawing.Color.Red
+        Me.Chk_Discript.Location = New System.Drawing.Point(435, 18)
+        Me.Chk_Discript.Name = "Chk_Discript"
+        Me.Chk_Discript.Size = New System.Drawing.Size(176, 28)
+        Me.Chk_Discript.TabIndex = 45934
+        Me.Chk_Discript.Tag = "9142"
+        Me.Chk_Discript.Text = "ສະແດງເນື້ອໃນລາຍການ"
+        Me.Chk_Discript.UseVisualStyleBackColor = True
+        '
+        'GroupBox2
+        '
+        Me.GroupBox2.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
+            Or System.Windows.Forms.AnchorStyles.Left) _
+            Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.GroupBox2.Controls.Add(Me.GroupBox4)
+        Me.GroupBox2.Controls.Add(Me.cmbMain_Cus_all)
+        Me.GroupBox2.Font = New System.Drawing.Font("Saysettha OT", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.GroupBox2.Location = New System.Drawing.Point(671, 401)
+        Me.GroupBox2.Name = "GroupBox2"
+        Me.GroupBox2.Size = New System.Drawing.Size(172, 115)
+        Me.GroupBox2.TabIndex = 258
+        Me.GroupBox2.TabStop = False
+        Me.GroupBox2.Text = "ຜູ້ສະໜອງ"
+        Me.GroupBox2.Visible = False
+        '
+        'GroupBox4
+        '
+        Me.GroupBox4.Controls.Add(Me.RadioButton3)
+        Me.GroupBox4.Controls.Add(Me.RadioButton2)
+        Me.GroupBox4.Controls.Add(Me.RadioButton1)
+        Me.GroupBox4.Location = New System.Drawing.Point(282, 85)
+        Me.GroupBox4.Name = "GroupBox4"
+        Me.GroupBox4.Size = New System.Drawing.Size(393, 59)
+        Me.GroupBox4.TabIndex = 282
+        Me.GroupBox4.TabStop = False
+        '
+        'RadioButton3
+        '
+        Me.RadioButton3.AutoSize = True
+        Me.RadioButton3.Checked = True
+        Me.RadioButton3.Font = New System.Drawing.Font("Saysettha OT", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.RadioButton3.Location = New System.Drawing.Point(19, 15)
+        Me.RadioButton3.Name = "RadioButton3"
+        Me.RadioButton3.Size = New System.Drawing.Size(72, 28)
+        Me.RadioButton3.TabIndex = 280
+        Me.RadioButton3.TabStop = True
+        Me.RadioButton3.Text = "ທັງໝົດ"
+        Me.RadioButton3.UseVisualStyleBackColor = True
+        '
+        'RadioButton2
+        '
+        Me.RadioButton2.AutoSize = True
+        Me.RadioButton2.Font = New System.Drawing.Font("Saysettha OT", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.RadioButton2.Location = New System.Drawing.Point(271, 16)
+        Me.RadioButton2.Name = "RadioButton2"
+        Me.RadioButton2.Size = New System.Drawing.Size(48, 28)
+        Me.RadioButton2.TabIndex = 257
+        Me.RadioButton2.Text = "ລົດ"
+        Me.RadioButton2.UseVisualStyleBackColor = True
+        '
+        'RadioButton1
+        '
+        Me.RadioButton1.AutoSize = True
+        Me.RadioButton1.Font = New System.Drawing.Font("Saysettha OT", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.RadioButton1.Location = New System.Drawing.Point(161, 16)
+        Me.RadioButton1.Name = "RadioButton1"
+        Me.RadioButton1.Size = New System.Drawing.Size(66, 28)
+        Me.RadioButton1.TabIndex = 279
+        Me.RadioButton1.Text = "ອາໄຫຼ່"
+        Me.RadioButton1.UseVisualStyleBackColor = True
+        '
+        'cmbMain_Cus_all
+        '
+        Me.cmbMain_Cus_all.AutoSize = True
+        Me.cmbMain_Cus_all.Location = New System.Drawing.Point(10, 27)
+        Me.cmbMain_Cus_all.Name = "cmbMain_Cus_all"
+        Me.cmbMain_Cus_all.Size = New System.Drawing.Size(73, 28)
+        Me.cmbMain_Cus_all.TabIndex = 1
+        Me.cmbMain_Cus_all.Text = "ທັງໝົດ"
+        Me.cmbMain_Cus_all.UseVisualStyleBackColor = True
+        '
+        'Panel2
+        '
+        Me.Panel2.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
+            Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
+        Me.Panel2.Controls.Add(Me.TextBox3)
+        Me.Panel2.Controls.Add(Me.FG1)
+        Me.Panel2.Location = New System.Drawing.Point(12, 401)
+        Me.Panel2.Name = "Panel2"
+        Me.Panel2.Size = New System.Drawing.Size(611, 119)
+        Me.Panel2.TabIndex = 283
+        '
+        'TextBox3
+        '
+        Me.TextBox3.Font = New System.Drawing.Font("Saysettha OT", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.TextBox3.Location = New System.Drawing.Point(205, 176)
+        Me.TextBox3.Margin = New System.Windows.Forms.Padding(3, 2, 3, 2)
+        Me.TextBox3.Name = "TextBox3"
+        Me.TextBox3.Size = New System.Drawing.Size(398, 35)
+        Me.TextBox3.TabIndex = 282
+        Me.TextBox3.Visible = False
+        '
+        'FG1
+        '
+        Me.FG1.DataSource = Nothing
+        Me.FG1.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.FG1.Location = New System.Drawing.Point(0, 0)
+        Me.FG1.Name = "FG1"
+        Me.FG1.OcxState = CType(resources.GetObject("FG1.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.FG1.Size = New System.Drawing.Size(611, 119)
+        Me.FG1.TabIndex = 0
+        '
+        'GroupBox8
+        '
+        Me.GroupBox8.Controls.Add(Me.cmb_Houang)
+        Me.GroupBox8.Controls.Add(Me.CheckBox4)
+        Me.GroupBox8.Controls.Add(Me.Cmb_Depart)
+        Me.GroupBox8.Controls.Add(Me.txtdepart_ID)
+        Me.GroupBox8.Controls.Add(Me.CheckBox3)
+        Me.GroupBox8.Controls.Add(Me.Cmb_Depart_sub)
+        Me.GroupBox8.Controls.Add(Me.chk_department)
+        Me.GroupBox8.Controls.Add(Me.txtHouang_id)
+        Me.GroupBox8.Controls.Add(Me.txt_Depart_sub_id)
+        Me.GroupBox8.Font = New System.Drawing.Font("Saysettha OT", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.GroupBox8.Location = New System.Drawing.Point(643, 330)
+        Me.GroupBox8.Name = "GroupBox8"
+        Me.GroupBox8.Size = New System.Drawing.Size(629, 198)
+        Me.GroupBox8.TabIndex = 419
+        Me.GroupBox8.TabStop = False
+        Me.GroupBox8.Text = "ກົມກອງ"
+        Me.GroupBox8.Visible = False
+        '
+        'cmb_Houang
+        '
+        Me.cmb_Houang.Font = New System.Drawing.Font("Saysettha OT", 11.25!)
+        Me.cmb_Houang.FormattingEnabled = True
+        Me.cmb_Houang.Location = New System.Drawing.Point(124, 88)
+        Me.cmb_Houang.Name = "cmb_Houang"
+        Me.cmb_Houang.Size = New System.Drawing.Size(271, 32)
+        Me.cmb_Houang.TabIndex = 45891
+        '
+        'CheckBox4
+        '
+        Me.CheckBox4.AutoSize = True
+        Me.CheckBox4.Location = New System.Drawing.Point(17, 90)
+        Me.CheckBox4.Name = "CheckBox4"
+        Me.CheckBox4.Size = New System.Drawing.Size(57, 28)
+        Me.CheckBox4.TabIndex = 45890
+        Me.CheckBox4.Text = "ຮ່ວງ"
+        Me.CheckBox4.UseVisualStyleBackColor = True
+        '
+        'Cmb_Depart
+        '
+        Me.Cmb_Depart.Font = New System.Drawing.Font("Saysettha OT", 11.25!)
+        Me.Cmb_Depart.FormattingEnabled = True
+        Me.Cmb_Depart.Location = New System.Drawing.Point(124, 21)
+        Me.Cmb_Depart.Name = "Cmb_Depart"
+        Me.Cmb_Depart.Size = New System.Drawing.Size(271, 32)
+        Me.Cmb_Depart.TabIndex = 45889
+        '
+        'txtdepart_ID
+        '
+        Me.txtdepart_ID.BackColor = System.Drawing.Color.White
+        Me.txtdepart_ID.Location = New System.Drawing.Point(130, 18)
+        Me.txtdepart_ID.Name = "txtdepart_ID"
+        Me.txtdepart_ID.ReadOnly = True
+        Me.txtdepart_ID.Size = New System.Drawing.Size(28, 35)
+        Me.txtdepart_ID.TabIndex = 420
+        Me.txtdepart_ID.Visible = False
+        '
+        'CheckBox3
+        '
+        Me.CheckBox3.AutoSize = True
+        Me.CheckBox3.Location = New System.Drawing.Point(16, 23)
+        Me.CheckBox3.Name = "CheckBox3"
+        Me.CheckBox3.Size = New System.Drawing.Size(99, 28)
+        Me.CheckBox3.TabIndex = 45888
+        Me.CheckBox3.Text = "ກົມກອງຫຼັກ"
+        Me.CheckBox3.UseVisualStyleBackColor = True
+        '
+        'Cmb_Depart_sub
+        '
+        Me.Cmb_Depart_sub.Font = New System.Drawing.Font("Saysettha OT", 11.25!)
+        Me.Cmb_Depart_sub.FormattingEnabled = True
+        Me.Cmb_Depart_sub.Location = New System.Drawing.Point(124, 55)
+        Me.Cmb_Depart_sub.Name = "Cmb_Depart_sub"
+        Me.Cmb_Depart_sub.Size = New System.Drawing.Size(271, 32)
+        Me.Cmb_Depart_sub.TabIndex = 45887
+        '
+        'chk_department
+        '
+        Me.chk_department.AutoSize = True
+        Me.chk_department.Location = New System.Drawing.Point(17, 59)
+        Me.chk_department.Name = "chk_department"
+        Me.chk_department.Size = New System.Drawing.Size(107, 28)
+        Me.chk_department.TabIndex = 45886
+        Me.chk_department.Text = "ກົມກອງຍ່ອຍ"
+        Me.chk_department.UseVisualStyleBackColor = True
+        '
+        'txtHouang_id
+        '
+        Me.txtHouang_id.Font = New System.Drawing.Font("Saysettha OT", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.txtHouang_id.Location = New System.Drawing.Point(122, 90)
+        Me.txtHouang_id.Margin = New System.Windows.Forms.Padding(3, 2, 3, 2)
+        Me.txtHouang_id.Name = "txtHouang_id"
+        Me.txtHouang_id.ReadOnly = True
+        Me.txtHouang_id.Size = New System.Drawing.Size(83, 30)
+        Me.txtHouang_id.TabIndex = 348
+        '
+        'txt_Depart_sub_id
+        '
+        Me.txt_Depart_sub_id.BackColor = System.Drawing.Color.White
+        Me.txt_Depart_sub_id.Location = New System.Drawing.Point(124, 57)
+        Me.txt_Depart_sub_id.Name = "txt_Depart_sub_id"
+        Me.txt_Depart_sub_id.ReadOnly = True
+        Me.txt_Depart_sub_id.Size = New System.Drawing.Size(28, 35)
+        Me.txt_Depart_sub_id.TabIndex = 420
+        Me.txt_Depart_sub_id.Visible = False
+        '
+        'GroupBox3
+        '
+        Me.GroupBox3.Controls.Add(Me.CheckBox1)
+        Me.GroupBox3.Controls.Add(Me.FG2)
+        Me.GroupBox3.Font = New System.Drawing.Font("Saysettha OT", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.GroupBox3.Location = New System.Drawing.Point(849, 401)
+        Me.GroupBox3.Name = "GroupBox3"
+        Me.GroupBox3.Size = New System.Drawing.Size(69, 10)
+        Me.GroupBox3.TabIndex = 258
+        Me.GroupBox3.TabStop = False
+        Me.GroupBox3.Text = "ລູກຄ້າຍ່ອຍ"
+        Me.GroupBox3.Visible = False
+        '
+        'CheckBox1
+        '
+        Me.CheckBox1.AutoSize = True
+        Me.CheckBox1.Location = New System.Drawing.Point(10, 25)
+        Me.CheckBox1.Name = "CheckBox1"
+        Me.CheckBox1.Size = New System.Drawing.Size(73, 28)
+        Me.CheckBox1.TabIndex = 1
+        Me.CheckBox1.Text = "ທັງໝົດ"
+        Me.CheckBox1.UseVisualStyleBackColor = True
+        '
+        'FG2
+        '
+        Me.FG2.DataSource = Nothing
+        Me.FG2.Location = New System.Drawing.Point(6, 54)
+        Me.FG2.Name = "FG2"
+        Me.FG2.OcxState = CType(resources.GetObject("FG2.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.FG2.Size = New System.Drawing.Size(372, 224)
+        Me.FG2.TabIndex = 0
+        '
+        'txtSearch_cus_name
+        '
+        Me.txtSearch_cus_name.Location = New System.Drawing.Point(895, 20)
+        Me.txtSearch_cus_name.Multiline = True
+        Me.txtSearch_cus_name.Name = "txtSearch_cus_name"
+        Me.txtSearch_cus_name.Size = New System.Drawing.Size(102, 34)
+        Me.txtSearch_cus_name.TabIndex = 260
+        Me.txtSearch_cus_name.Visible = False
+        '
+        'txtcus_ID
+        '
+        Me.txtcus_ID.Location = New System.Drawing.Point(566, 3)
+        Me.txtcus_ID.Multiline = True
+        Me.txtcus_ID.Name = "txtcus_ID"
+        Me.txtcus_ID.Size = New System.Drawing.Size(48, 35)
+        Me.txtcus_ID.TabIndex = 260
+        Me.txtcus_ID.Visible = False
+        '
+        'Label8
+        '
+        Me.Label8.Font = New System.Drawing.Font("Saysettha OT", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label8.Location = New System.Drawing.Point(595, 256)
+        Me.Label8.Name = "Label8"
+        Me.Label8.Size = New System.Drawing.Size(134, 24)
+        Me.Label8.TabIndex = 273
+        Me.Label8.Tag = "2032"
+        Me.Label8.Text = "ລາຍເຊັນ4:"
+        Me.Label8.TextAlign = System.Drawing.ContentAlignment.MiddleRight
+        '
+        'Label7
+        '
+        Me.Label7.Font = New System.Drawing.Font("Saysettha OT", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label7.Location = New System.Drawing.Point(595, 220)
+        Me.Label7.Name = "Label7"
+        Me.Label7.Size = New System.Drawing.Size(134, 24)
+        Me.Label7.TabIndex = 272
+        Me.Label7.Tag = "2031"
+        Me.Label7.Text = "ລາຍເຊັນ3:"
+        Me.Label7.TextAlign = System.Drawing.ContentAlignment.MiddleRight
+        '
+        'Label6
+        '
+        Me.Label6.Font = New System.Drawing.Font("Saysettha OT", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label6.Location = New System.Drawing.Point(595, 184)
+        Me.Label6.Name = "Label6"
+        Me.Label6.Size = New System.Drawing.Size(134, 24)
+        Me.Label6.TabIndex = 271
+        Me.Label6.Tag = "2030"
+        Me.Label6.Text = "ລາຍເຊັນ2:"
+        Me.Label6.TextAlign = System.Drawing.ContentAlignment.MiddleRight
+        '
+        'Label5
+        '
+        Me.Label5.Font = New System.Drawing.Font("Saysettha OT", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label5.Location = New System.Drawing.Point(595, 148)
+        Me.Label5.Name = "Label5"
+        Me.Label5.Size = New System.Drawing.Size(134, 24)
+        Me.Label5.TabIndex = 270
+        Me.Label5.Tag = "2029"
+        Me.Label5.Text = "ລາຍເຊັນ1:"
+        Me.Label5.TextAlign = System.Drawing.ContentAlignment.MiddleRight
+        '
+        'Label4
+        '
+        Me.Label4.Font = New System.Drawing.Font("Saysettha OT", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label4.Location = New System.Drawing.Point(595, 112)
+        Me.Label4.Name = "Label4"
+        Me.Label4.Size = New System.Drawing.Size(134, 24)
+        Me.Label4.TabIndex = 269
+        Me.Label4.Tag = "2028"
+        Me.Label4.Text = "ຫົວຂໍ້ນ້ອຍ:"
+        Me.Label4.TextAlign = System.Drawing.ContentAlignment.MiddleRight
+        '
+        'txtSig4
+        '
+        Me.txtSig4.BackColor = System.Drawing.Color.FromArgb(CType(CType(192, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer))
+        Me.txtSig4.Font = New System.Drawing.Font("Saysettha OT", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.txtSig4.Location = New System.Drawing.Point(731, 254)
+        Me.txtSig4.Margin = New System.Windows.Forms.Padding(3, 2, 3, 2)
+        Me.txtSig4.Name = "txtSig4"
+        Me.txtSig4.Size = New System.Drawing.Size(533, 35)
+        Me.txtSig4.TabIndex = 267
+        Me.txtSig4.Text = "ຜູ້ສະຫຼຸບ"
+        '
+        'Label2
+        '
+        Me.Label2.Font = New System.Drawing.Font("Saysettha OT", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label2.Location = New System.Drawing.Point(599, 75)
+        Me.Label2.Name = "Label2"
+        Me.Label2.Size = New System.Drawing.Size(130, 24)
+        Me.Label2.TabIndex = 268
+        Me.Label2.Tag = "2027"
+        Me.Label2.Text = "ຫົວຂໍ້ໃຫ່ຍ:"
+        Me.Label2.TextAlign = System.Drawing.ContentAlignment.MiddleRight
+        '
+        'txtSig3
+        '
+        Me.txtSig3.BackColor = System.Drawing.Color.FromArgb(CType(CType(192, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer))
+        Me.txtSig3.Font = New System.Drawing.Font("Saysettha OT", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.txtSig3.Location = New System.Drawing.Point(731, 218)
+        Me.txtSig3.Margin = New System.Windows.Forms.Padding(3, 2, 3, 2)
+        Me.txtSig3.Name = "txtSig3"
+        Me.txtSig3.Size = New System.Drawing.Size(533, 35)
+        Me.txtSig3.TabIndex = 266
+        '
+        'txtSig2
+        '
+        Me.txtSig2.BackColor = System.Drawing.Color.FromArgb(CType(CType(192, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer))
+        Me.txtSig2.Font = New System.Drawing.Font("Saysettha OT", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.txtSig2.Location = New System.Drawing.Point(731, 182)
+        Me.txtSig2.Margin = New System.Windows.Forms.Padding(3, 2, 3, 2)
+        Me.txtSig2.Name = "txtSig2"
+        Me.txtSig2.Size = New System.Drawing.Size(533, 35)
+        Me.txtSig2.TabIndex = 265
+        '
+        'txtSig1
+        '
+        Me.txtSig1.BackColor = System.Drawing.Color.FromArgb(CType(CType(192, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer))
+        Me.txtSig1.Font = New System.Drawing.Font("Saysettha OT", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.txtSig1.Location = New System.Drawing.Point(731, 145)
+        Me.txtSig1.Margin = New System.Windows.Forms.Padding(3, 2, 3, 2)
+        Me.txtSig1.Name = "txtSig1"
+        Me.txtSig1.Size = New System.Drawing.Size(533, 35)
+        Me.txtSig1.TabIndex = 264
+        Me.txtSig1.Text = "ພະແນກການເງິນ"
+        '
+        'txtNo_id
+        '
+        Me.txtNo_id.BackColor = System.Drawing.Color.FromArgb(CType(CType(192, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer))
+        Me.txtNo_id.Font = New System.Drawing.Font("Saysettha OT", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.txtNo_id.Location = New System.Drawing.Point(731, 109)
+        Me.txtNo_id.Margin = New System.Windows.Forms.Padding(3, 2, 3, 2)
+        Me.txtNo_id.Name = "txtNo_id"
+        Me.txtNo_id.Size = New System.Drawing.Size(533, 35)
+        Me.txtNo_id.TabIndex = 263
+        '
+        'txtheader1
+        '
+        Me.txtheader1.BackColor = System.Drawing.Color.FromArgb(CType(CType(192, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer))
+        Me.txtheader1.Font = New System.Drawing.Font("Saysettha OT", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.txtheader1.Location = New System.Drawing.Point(731, 73)
+        Me.txtheader1.Margin = New System.Windows.Forms.Padding(3, 2, 3, 2)
+        Me.txtheader1.Name = "txtheader1"
+        Me.txtheader1.Size = New System.Drawing.Size(533, 35)
+        Me.txtheader1.TabIndex = 262
+        Me.txtheader1.Text = "ປື້ມບັນຊີໃຫຍ່ແຍກປະເພດ ແບບ 2"
+        '
+        'txtplace
+        '
+        Me.txtplace.BackColor = System.Drawing.Color.FromArgb(CType(CType(192, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer))
+        Me.txtplace.Font = New System.Drawing.Font("Saysettha OT", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.txtplace.Location = New System.Drawing.Point(731, 290)
+        Me.txtplace.Margin = New System.Windows.Forms.Padding(3, 2, 3, 2)
+        Me.txtplace.Name = "txtplace"
+        Me.txtplace.Size = New System.Drawing.Size(533, 35)
+        Me.txtplace.TabIndex = 261
+        Me.txtplace.Text = "ວຽງຈັນ ວັນທີ:.............................."
+        '
+        'Label9
+        '
+        Me.Label9.Font = New System.Drawing.Font("Saysettha OT", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label9.Location = New System.Drawing.Point(595, 292)
+        Me.Label9.Name = "Label9"
+        Me.Label9.Size = New System.Drawing.Size(134, 24)
+        Me.Label9.TabIndex = 274
+        Me.Label9.Tag = "2033"
+        Me.Label9.Text = "ສະຖານທີ່:"
+        Me.Label9.TextAlign = System.Drawing.ContentAlignment.MiddleRight
+        '
+        'FG_Plaid
+        '
+        Me.FG_Plaid.DataSource = Nothing
+        Me.FG_Plaid.Location = New System.Drawing.Point(1082, 347)
+        Me.FG_Plaid.Name = "FG_Plaid"
+        Me.FG_Plaid.OcxState = CType(resources.GetObject("FG_Plaid.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.FG_Plaid.Size = New System.Drawing.Size(192, 192)
+        Me.FG_Plaid.TabIndex = 275
+        Me.FG_Plaid.Visible = False
+        '
+        'FG
+        '
+        Me.FG.DataSource = Nothing
+        Me.FG.Location = New System.Drawing.Point(654, 447)
+        Me.FG.Name = "FG"
+        Me.FG.OcxState = CType(resources.GetObject("FG.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.FG.Size = New System.Drawing.Size(295, 69)
+        Me.FG.TabIndex = 276
+        Me.FG.Visible = False
+        '
+        'TextBox1
+        '
+        Me.TextBox1.Location = New System.Drawing.Point(620, 2)
+        Me.TextBox1.Multiline = True
+        Me.TextBox1.Name = "TextBox1"
+        Me.TextBox1.Size = New System.Drawing.Size(92, 33)
+        Me.TextBox1.TabIndex = 260
+        Me.TextBox1.Visible = False
+        '
+        'GroupBox6
+        '
+        Me.GroupBox6.Controls.Add(Me.RadioButton4)
+        Me.GroupBox6.Controls.Add(Me.RadioButton5)
+        Me.GroupBox6.Font = New System.Drawing.Font("Saysettha OT", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.GroupBox6.Location = New System.Drawing.Point(870, 8)
+        Me.GroupBox6.Name = "GroupBox6"
+        Me.GroupBox6.Size = New System.Drawing.Size(59, 40)
+        Me.GroupBox6.TabIndex = 258
+        Me.GroupBox6.TabStop = False
+        Me.GroupBox6.Visible = False
+        '
+        'RadioButton4
+        '
+        Me.RadioButton4.AutoSize = True
+        Me.RadioButton4.Location = New System.Drawing.Point(232, 16)
+        Me.RadioButton4.Name = "RadioButton4"
+        Me.RadioButton4.Size = New System.Drawing.Size(103, 28)
+        Me.RadioButton4.TabIndex = 256
+        Me.RadioButton4.Text = "ແບບລະອຽດ"
+        Me.RadioButton4.UseVisualStyleBackColor = True
+        '
+        'RadioButton5
+        '
+        Me.RadioButton5.AutoSize = True
+        Me.RadioButton5.Checked = True
+        Me.RadioButton5.Location = New System.Drawing.Point(21, 16)
+        Me.RadioButton5.Name = "RadioButton5"
+        Me.RadioButton5.Size = New System.Drawing.Size(106, 28)
+        Me.RadioButton5.TabIndex = 256
+        Me.RadioButton5.TabStop = True
+        Me.RadioButton5.Text = "ແບບສັງລວມ"
+        Me.RadioButton5.UseVisualStyleBackColor = True
+        '
+        'txtST_id
+        '
+        Me.txtST_id.BackColor = System.Drawing.Color.White
+        Me.txtST_id.Location = New System.Drawing.Point(1395, 360)
+        Me.txtST_id.Name = "txtST_id"
+        Me.txtST_id.ReadOnly = True
+        Me.txtST_id.Size = New System.Drawing.Size(28, 30)
+        Me.txtST_id.TabIndex = 279
+        Me.txtST_id.Visible = False
+        '
+        'txtST_nm
+        '
+        Me.txtST_nm.FormattingEnabled = True
+        Me.txtST_nm.Location = New System.Drawing.Point(1227, 360)
+        Me.txtST_nm.Name = "txtST_nm"
+        Me.txtST_nm.Size = New System.Drawing.Size(276, 29)
+        Me.txtST_nm.TabIndex = 278
+        Me.txtST_nm.Visible = False
+        '
+        'CheckBox2
+        '
+        Me.CheckBox2.AutoSize = True
+        Me.CheckBox2.Font = New System.Drawing.Font("Saysettha OT", 12.0!)
+        Me.CheckBox2.Location = New System.Drawing.Point(1082, 360)
+        Me.CheckBox2.Name = "CheckBox2"
+        Me.CheckBox2.Size = New System.Drawing.Size(127, 28)
+        Me.CheckBox2.TabIndex = 280
+        Me.CheckBox2.Text = "ສາງສິນຄ້າຫຼັກ :"
+        Me.CheckBox2.UseVisualStyleBackColor = True
+        Me.CheckBox2.Visible = False
+        '
+        'Label1
+        '
+        Me.Label1.Font = New System.Drawing.Font("Saysettha OT", 18.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label1.ForeColor = System.Drawing.Color.Blue
+        Me.Label1.Location = New System.Drawing.Point(240, 4)
+        Me.Label1.Margin = New System.Windows.Forms.Padding(4, 0, 4, 0)
+        Me.Label1.Name = "Label1"
+        Me.Label1.Size = New System.Drawing.Size(656, 45)
+        Me.Label1.TabIndex = 420
+        Me.Label1.Tag = "2052"
+        Me.Label1.Text = "ປື້ມບັນຊີໃຫຍ່ແຍກປະເພດ ແບບ 2"
+        Me.Label1.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        '
+        'Panel3
+        '
+        Me.Panel3.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
+        Me.Panel3.Controls.Add(Me.CheckBox5)
+        Me.Panel3.Controls.Add(Me.Rdo_acc_all)
+        Me.Panel3.Controls.Add(Me.Rdo_acc_one)
+        Me.Panel3.Controls.Add(Me.txtacc_to)
+        Me.Panel3.Controls.Add(Me.txtacc_from)
+        Me.Panel3.Controls.Add(Me.Label3)
+        Me.Panel3.Location = New System.Drawing.Point(11, 235)
+        Me.Panel3.Name = "Panel3"
+        Me.Panel3.Size = New System.Drawing.Size(496, 87)
+        Me.Panel3.TabIndex = 421
+        Me.Panel3.Tag = "9008"
+        '
+        'CheckBox5
+        '
+        Me.CheckBox5.AutoSize = True
+        Me.CheckBox5.Font = New System.Drawing.Font("Saysettha OT", 12.0!)
+        Me.CheckBox5.Location = New System.Drawing.Point(182, 3)
+        Me.CheckBox5.Name = "CheckBox5"
+        Me.CheckBox5.Size = New System.Drawing.Size(104, 28)
+        Me.CheckBox5.TabIndex = 45932
+        Me.CheckBox5.Tag = "9127"
+        Me.CheckBox5.Text = "ສະແດງຜູ້ໃຊ້"
+        Me.CheckBox5.UseVisualStyleBackColor = True
+        '
+        'Rdo_acc_all
+        '
+        Me.Rdo_acc_all.AutoSize = True
+        Me.Rdo_acc_all.Font = New System.Drawing.Font("Saysettha OT", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Rdo_acc_all.Location = New System.Drawing.Point(11, 6)
+        Me.Rdo_acc_all.Margin = New System.Windows.Forms.Padding(3, 2, 3, 2)
+        Me.Rdo_acc_all.Name = "Rdo_acc_all"
+        Me.Rdo_acc_all.Size = New System.Drawing.Size(128, 28)
+        Me.Rdo_acc_all.TabIndex = 18
+        Me.Rdo_acc_all.Tag = "2053"
+        Me.Rdo_acc_all.Text = "ເບິງໝົດທຸກບັນຊີ"
+        Me.Rdo_acc_all.UseVisualStyleBackColor = True
+        '
+        'Rdo_acc_one
+        '
+        Me.Rdo_acc_one.AutoSize = True
+        Me.Rdo_acc_one.Font = New System.Drawing.Font("Saysettha OT", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Rdo_acc_one.Location = New System.Drawing.Point(11, 39)
+        Me.Rdo_acc_one.Margin = New System.Windows.Forms.Padding(3, 2, 3, 2)
+        Me.Rdo_acc_one.Name = "Rdo_acc_one"
+        Me.Rdo_acc_one.Size = New System.Drawing.Size(134, 28)
+        Me.Rdo_acc_one.TabIndex = 17
+        Me.Rdo_acc_one.Tag = "2054"
+        Me.Rdo_acc_one.Text = "ເບິ່ງສະເພາະບັນຊີ"
+        Me.Rdo_acc_one.UseVisualStyleBackColor = True
+        '
+        'txtacc_to
+        '
+        Me.txtacc_to.BackColor = System.Drawing.Color.FromArgb(CType(CType(192, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer))
+        Me.txtacc_to.Font = New System.Drawing.Font("Saysettha OT", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.txtacc_to.Location = New System.Drawing.Point(314, 35)
+        Me.txtacc_to.Margin = New System.Windows.Forms.Padding(3, 2, 3, 2)
+        Me.txtacc_to.Name = "txtacc_to"
+        Me.txtacc_to.Size = New System.Drawing.Size(136, 35)
+        Me.txtacc_to.TabIndex = 423
+        '
+        'txtacc_from
+        '
+        Me.txtacc_from.BackColor = System.Drawing.Color.FromArgb(CType(CType(192, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer))
+        Me.txtacc_from.Font = New System.Drawing.Font("Saysettha OT", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.txtacc_from.Location = New System.Drawing.Point(182, 35)
+        Me.txtacc_from.Margin = New System.Windows.Forms.Padding(3, 2, 3, 2)
+        Me.txtacc_from.Name = "txtacc_from"
+        Me.txtacc_from.Size = New System.Drawing.Size(92, 35)
+        Me.txtacc_from.TabIndex = 267
+        '
+        'Label3
+        '
+        Me.Label3.Font = New System.Drawing.Font("Saysettha OT", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label3.Location = New System.Drawing.Point(277, 40)
+        Me.Label3.Name = "Label3"
+        Me.Label3.Size = New System.Drawing.Size(37, 24)
+        Me.Label3.TabIndex = 422
+        Me.Label3.Tag = "2013"
+        Me.Label3.Text = "ເຖິງ"
+        Me.Label3.TextAlign = System.Drawing.ContentAlignment.MiddleRight
+        '
+        'Chk_ac_new
+        '
+        Me.Chk_ac_new.AutoSize = True
+        Me.Chk_ac_new.Font = New System.Drawing.Font("Saysettha OT", 12.0!)
+        Me.Chk_ac_new.Location = New System.Drawing.Point(268, 96)
+        Me.Chk_ac_new.Name = "Chk_ac_new"
+        Me.Chk_ac_new.Size = New System.Drawing.Size(150, 28)
+        Me.Chk_ac_new.TabIndex = 45931
+        Me.Chk_ac_new.Text = "ເລກບັນຊີງົບປະມານ"
+        Me.Chk_ac_new.UseVisualStyleBackColor = True
+        Me.Chk_ac_new.Visible = False
+        '
+        'DT_date1
+        '
+        Me.DT_date1.CustomFormat = "dd/MM/yyyy"
+        Me.DT_date1.Font = New System.Drawing.Font("Saysettha OT", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.DT_date1.Format = System.Windows.Forms.DateTimePickerFormat.Custom
+        Me.DT_date1.Location = New System.Drawing.Point(407, 130)
+        Me.DT_date1.Name = "DT_date1"
+        Me.DT_date1.ShowUpDown = True
+        Me.DT_date1.Size = New System.Drawing.Size(100, 35)
+        Me.DT_date1.TabIndex = 422
+        Me.DT_date1.Visible = False
+        '
+        'DT_date2
+        '
+        Me.DT_date2.CustomFormat = "dd/MM/yyyy"
+        Me.DT_date2.Font = New System.Drawing.Font("Saysettha OT", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.DT_date2.Format = System.Windows.Forms.DateTimePickerFormat.Custom
+        Me.DT_date2.Location = New System.Drawing.Point(423, 4)
+        Me.DT_date2.Name = "DT_date2"
+        Me.DT_date2.ShowUpDown = True
+        Me.DT_date2.Size = New System.Drawing.Size(100, 35)
+        Me.DT_date2.TabIndex = 423
+        Me.DT_date2.Visible = False
+        '
+        'Panel4
+        '
+        Me.Panel4.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
+        Me.Panel4.Controls.Add(Me.Rdo_kip)
+        Me.Panel4.Controls.Add(Me.Rdo_USD)
+        Me.Panel4.Controls.Add(Me.Rdo_All_cur)
+        Me.Panel4.Location = New System.Drawing.Point(446, 52)
+        Me.Panel4.Name = "Panel4"
+        Me.Panel4.Size = New System.Drawing.Size(49, 48)
+        Me.Panel4.TabIndex = 45910
+        Me.Panel4.Visible = False
+        '
+        'Rdo_kip
+        '
+        Me.Rdo_kip.AutoSize = True
+        Me.Rdo_kip.Font = New System.Drawing.Font("Saysettha OT", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Rdo_kip.Location = New System.Drawing.Point(18, 4)
+        Me.Rdo_kip.Margin = New System.Windows.Forms.Padding(3, 2, 3, 2)
+        Me.Rdo_kip.Name = "Rdo_kip"
+        Me.Rdo_kip.Size = New System.Drawing.Size(129, 28)
+        Me.Rdo_kip.TabIndex = 45928
+        Me.Rdo_kip.Tag = "2055"
+        Me.Rdo_kip.Text = "ສະກຸນເງິນ (ກີບ)"
+        Me.Rdo_kip.UseVisualStyleBackColor = True
+        '
+        'Rdo_USD
+        '
+        Me.Rdo_USD.AutoSize = True
+        Me.Rdo_USD.Font = New System.Drawing.Font("Saysettha OT", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Rdo_USD.Location = New System.Drawing.Point(18, 36)
+        Me.Rdo_USD.Margin = New System.Windows.Forms.Padding(3, 2, 3, 2)
+        Me.Rdo_USD.Name = "Rdo_USD"
+        Me.Rdo_USD.Size = New System.Drawing.Size(146, 28)
+        Me.Rdo_USD.TabIndex = 45929
+        Me.Rdo_USD.Tag = "2056"
+        Me.Rdo_USD.Text = "ສະກຸນເງິນ (ໂດລາ)"
+        Me.Rdo_USD.UseVisualStyleBackColor = True
+        '
+        'Rdo_All_cur
+        '
+        Me.Rdo_All_cur.AutoSize = True
+        Me.Rdo_All_cur.Font = New System.Drawing.Font("Saysettha OT", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Rdo_All_cur.Location = New System.Drawing.Point(18, 68)
+        Me.Rdo_All_cur.Margin = New System.Windows.Forms.Padding(3, 2, 3, 2)
+        Me.Rdo_All_cur.Name = "Rdo_All_cur"
+        Me.Rdo_All_cur.Size = New System.Drawing.Size(138, 28)
+        Me.Rdo_All_cur.TabIndex = 45930
+        Me.Rdo_All_cur.Tag = "2057"
+        Me.Rdo_All_cur.Text = "ທັງສອງສະກຸນເງິນ"
+        Me.Rdo_All_cur.UseVisualStyleBackColor = True
+        '
+        'Panel5
+        '
+        Me.Panel5.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
+        Me.Panel5.Controls.Add(Me.txt_Cat_id)
+        Me.Panel5.Controls.Add(Me.cmb_Cat)
+        Me.Panel5.Controls.Add(Me.Label12)
+        Me.Panel5.Controls.Add(Me.Rdo_by_Cat)
+        Me.Panel5.Controls.Add(Me.Rdo_by_Ac)
+        Me.Panel5.Controls.Add(Me.dpYear)
+        Me.Panel5.Controls.Add(Me.DTmonth_from)
+        Me.Panel5.Controls.Add(Me.dpAllYear)
+        Me.Panel5.Controls.Add(Me.DT_date2)
+        Me.Panel5.Controls.Add(Me.txtSearch_cus_name)
+        Me.Panel5.Controls.Add(Me.TextBox1)
+        Me.Panel5.Controls.Add(Me.txtcus_ID)
+        Me.Panel5.Location = New System.Drawing.Point(969, 464)
+        Me.Panel5.Name = "Panel5"
+        Me.Panel5.Size = New System.Drawing.Size(112, 47)
+        Me.Panel5.TabIndex = 45911
+        Me.Panel5.Visible = False
+        '
+        'txt_Cat_id
+        '
+        Me.txt_Cat_id.Font = New System.Drawing.Font("Saysettha OT", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.txt_Cat_id.Location = New System.Drawing.Point(725, 39)
+        Me.txt_Cat_id.Margin = New System.Windows.Forms.Padding(3, 2, 3, 2)
+        Me.txt_Cat_id.Name = "txt_Cat_id"
+        Me.txt_Cat_id.Size = New System.Drawing.Size(101, 35)
+        Me.txt_Cat_id.TabIndex = 45935
+        '
+        'cmb_Cat
+        '
+        Me.cmb_Cat.Font = New System.Drawing.Font("Saysettha OT", 11.25!)
+        Me.cmb_Cat.FormattingEnabled = True
+        Me.cmb_Cat.Location = New System.Drawing.Point(175, 40)
+        Me.cmb_Cat.Name = "cmb_Cat"
+        Me.cmb_Cat.Size = New System.Drawing.Size(537, 32)
+        Me.cmb_Cat.TabIndex = 45933
+        '
+        'Label12
+        '
+        Me.Label12.Font = New System.Drawing.Font("Saysettha OT", 11.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label12.Location = New System.Drawing.Point(43, 43)
+        Me.Label12.Name = "Label12"
+        Me.Label12.Size = New System.Drawing.Size(126, 24)
+        Me.Label12.TabIndex = 45934
+        Me.Label12.Text = "ປະເພດລາຍຈ່າຍ:"
+        Me.Label12.TextAlign = System.Drawing.ContentAlignment.MiddleRight
+        '
+        'Rdo_by_Cat
+        '
+        Me.Rdo_by_Cat.AutoSize = True
+        Me.Rdo_by_Cat.Font = New System.Drawing.Font("Saysettha OT", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Rdo_by_Cat.Location = New System.Drawing.Point(175, 2)
+        Me.Rdo_by_Cat.Margin = New System.Windows.Forms.Padding(3, 2, 3, 2)
+        Me.Rdo_by_Cat.Name = "Rdo_by_Cat"
+        Me.Rdo_by_Cat.Size = New System.Drawing.Size(146, 28)
+        Me.Rdo_by_Cat.TabIndex = 45932
+        Me.Rdo_by_Cat.Text = "Sort by Cat ID "
+        Me.Rdo_by_Cat.UseVisualStyleBackColor = True
+        '
+        'Rdo_by_Ac
+        '
+        Me.Rdo_by_Ac.AutoSize = True
+        Me.Rdo_by_Ac.Font = New System.Drawing.Font("Saysettha OT", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Rdo_by_Ac.Location = New System.Drawing.Point(11, 2)
+        Me.Rdo_by_Ac.Margin = New System.Windows.Forms.Padding(3, 2, 3, 2)
+        Me.Rdo_by_Ac.Name = "Rdo_by_Ac"
+        Me.Rdo_by_Ac.Size = New System.Drawing.Size(150, 28)
+        Me.Rdo_by_Ac.TabIndex = 45931
+        Me.Rdo_by_Ac.Text = "Sort by Ac code"
+        Me.Rdo_by_Ac.UseVisualStyleBackColor = True
+        '
+        'Button2
+        '
+        Me.Button2.BackColor = System.Drawing.Color.FromArgb(CType(CType(192, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer))
+        Me.Button2.FlatStyle = System.Windows.Forms.FlatStyle.Popup
+        Me.Button2.Font = New System.Drawing.Font("Saysettha OT", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Button2.Image = CType(resources.GetObject("Button2.Image"), System.Drawing.Image)
+        Me.Button2.ImageAlign = System.Drawing.ContentAlignment.MiddleLeft
+        Me.Button2.Location = New System.Drawing.Point(70, 10)
+        Me.Button2.Margin = New System.Windows.Forms.Padding(3, 2, 3, 2)
+        Me.Button2.Name = "Button2"
+        Me.Button2.Size = New System.Drawing.Size(116, 35)
+        Me.Button2.TabIndex = 45957
+        Me.Button2.Tag = "3010"
+        Me.Button2.Text = "ເບິ່ງ/ວິວ"
+        Me.Button2.TextAlign = System.Drawing.ContentAlignment.MiddleRight
+        Me.Button2.UseVisualStyleBackColor = False
+        '
+        'Panel8
+        '
+        Me.Panel8.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
+        Me.Panel8.Controls.Add(Me.Rdo_LAO_EN)
+        Me.Panel8.Controls.Add(Me.Rdo_EN)
+        Me.Panel8.Controls.Add(Me.Rdo_LAO)
+        Me.Panel8.Location = New System.Drawing.Point(11, 328)
+        Me.Panel8.Name = "Panel8"
+        Me.Panel8.Size = New System.Drawing.Size(612, 36)
+        Me.Panel8.TabIndex = 45959
+        '
+        'Rdo_LAO_EN
+        '
+        Me.Rdo_LAO_EN.AutoSize = True
+        Me.Rdo_LAO_EN.Font = New System.Drawing.Font("Saysettha OT", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Rdo_LAO_EN.Location = New System.Drawing.Point(433, 2)
+        Me.Rdo_LAO_EN.Margin = New System.Windows.Forms.Padding(3, 2, 3, 2)
+        Me.Rdo_LAO_EN.Name = "Rdo_LAO_EN"
+        Me.Rdo_LAO_EN.Size = New System.Drawing.Size(111, 28)
+        Me.Rdo_LAO_EN.TabIndex = 4
+        Me.Rdo_LAO_EN.Tag = "9076"
+        Me.Rdo_LAO_EN.Text = "ທັງສອງພາສາ"
+        Me.Rdo_LAO_EN.UseVisualStyleBackColor = True
+        Me.Rdo_LAO_EN.Visible = False
+        '
+        'Rdo_EN
+        '
+        Me.Rdo_EN.AutoSize = True
+        Me.Rdo_EN.Font = New System.Drawing.Font("Saysettha OT", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Rdo_EN.Location = New System.Drawing.Point(236, 2)
+        Me.Rdo_EN.Margin = New System.Windows.Forms.Padding(3, 2, 3, 2)
+        Me.Rdo_EN.Name = "Rdo_EN"
+        Me.Rdo_EN.Size = New System.Drawing.Size(102, 28)
+        Me.Rdo_EN.TabIndex = 3
+        Me.Rdo_EN.Tag = "9075"
+        Me.Rdo_EN.Text = "ພາສາອັງກິດ"
+        Me.Rdo_EN.UseVisualStyleBackColor = True
+        '
+        'Rdo_LAO
+        '
+        Me.Rdo_LAO.AutoSize = True
+        Me.Rdo_LAO.Font = New System.Drawing.Font("Saysettha OT", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Rdo_LAO.Location = New System.Drawing.Point(31, 3)
+        Me.Rdo_LAO.Margin = New System.Windows.Forms.Padding(3, 2, 3, 2)
+        Me.Rdo_LAO.Name = "Rdo_LAO"
+        Me.Rdo_LAO.Size = New System.Drawing.Size(92, 28)
+        Me.Rdo_LAO.TabIndex = 2
+        Me.Rdo_LAO.Tag = "9074"
+        Me.Rdo_LAO.Text = "ພາສາລາວ"
+        Me.Rdo_LAO.UseVisualStyleBackColor = True
+        '
+        'FrmRpt_posted_ledgers_Form2
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(8.0!, 21.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.BackColor = System.Drawing.Color.FromArgb(CType(CType(187, Byte), Integer), CType(CType(211, Byte), Integer), CType(CType(249, Byte), Integer))
+        Me.ClientSize = New System.Drawing.Size(1276, 523)
+        Me.Controls.Add(Me.GroupBox8)
+        Me.Controls.Add(Me.Chk_ac_new)
+        Me.Controls.Add(Me.Panel8)
+        Me.Controls.Add(Me.GroupBox3)
+        Me.Controls.Add(Me.lblToDate)
+        Me.Controls.Add(Me.lblFromDate)
+        Me.Controls.Add(Me.M2)
+        Me.Controls.Add(Me.DTgrpYR)
+        Me.Controls.Add(Me.Button2)
+        Me.Controls.Add(Me.Panel3)
+        Me.Controls.Add(Me.L5)
+        Me.Controls.Add(Me.GroupBox5)
+        Me.Controls.Add(Me.Panel5)
+        Me.Controls.Add(Me.Lb)
+        Me.Controls.Add(Me.Panel2)
+        Me.Controls.Add(Me.M1)
+        Me.Controls.Add(Me.Panel4)
+        Me.Controls.Add(Me.Hyy)
+        Me.Controls.Add(Me.DT_date1)
+        Me.Controls.Add(Me.OptMonth_to_month)
+        Me.Controls.Add(Me.FG)
+        Me.Controls.Add(Me.Cmb_donner)
+        Me.Controls.Add(Me.Label1)
+        Me.Controls.Add(Me.txtdonner_ID)
+        Me.Controls.Add(Me.txtST_id)
+        Me.Controls.Add(Me.DT6month2)
+        Me.Controls.Add(Me.txtST_nm)
+        Me.Controls.Add(Me.Label11)
+        Me.Controls.Add(Me.GroupBox6)
+        Me.Controls.Add(Me.DT6month)
+        Me.Controls.Add(Me.DateTimePicker1)
+        Me.Controls.Add(Me.DateTimePicker2)
+        Me.Controls.Add(Me.FG_Plaid)
+        Me.Controls.Add(Me.DateTimePicker3)
+        Me.Controls.Add(Me.OptGrp)
+        Me.Controls.Add(Me.Label8)
+        Me.Controls.Add(Me.DT_year2)
+        Me.Controls.Add(Me.Label7)
+        Me.Controls.Add(Me.Cmbgrp)
+        Me.Controls.Add(Me.Label6)
+        Me.Controls.Add(Me.Label10)
+        Me.Controls.Add(Me.Label5)
+        Me.Controls.Add(Me.Opt6month)
+        Me.Controls.Add(Me.Label4)
+        Me.Controls.Add(Me.DT_year1)
+        Me.Controls.Add(Me.txtSig4)
+        Me.Controls.Add(Me.dpMonth)
+        Me.Controls.Add(Me.Label2)
+        Me.Controls.Add(Me.dpToDate)
+        Me.Controls.Add(Me.txtSig3)
+        Me.Controls.Add(Me.OptYear)
+        Me.Controls.Add(Me.txtSig2)
+        Me.Controls.Add(Me.dpFromDate)
+        Me.Controls.Add(Me.Cmb6month)
+        Me.Controls.Add(Me.txtSig1)
+        Me.Controls.Add(Me.OptMonth)
+        Me.Controls.Add(Me.txtNo_id)
+        Me.Controls.Add(Me.OptDuring)
+        Me.Controls.Add(Me.txtheader1)
+        Me.Controls.Add(Me.txtplace)
+        Me.Controls.Add(Me.Label9)
+        Me.Controls.Add(Me.Panel1)
+        Me.Controls.Add(Me.GroupBox1)
+        Me.Controls.Add(Me.GroupBox2)
+        Me.Controls.Add(Me.FG_SEARCH)
+        Me.Controls.Add(Me.CheckBox2)
+        Me.Controls.Add(Me.Label13)
+        Me.Controls.Add(Me.Label14)
+        Me.Font = New System.Drawing.Font("Saysettha OT", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.Fixed3D
+        Me.Margin = New System.Windows.Forms.Padding(4, 6, 4, 6)
+        Me.MaximizeBox = False
+        Me.MinimizeBox = False
+        Me.Name = "FrmRpt_posted_ledgers_Form2"
+        Me.ShowIcon = False
+        Me.ShowInTaskbar = False
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
+        Me.Text = "Report customers owing"
+        CType(Me.FG_SEARCH, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.Panel1.ResumeLayout(False)
+        Me.GroupBox1.ResumeLayout(False)
+        Me.GroupBox1.PerformLayout()
+        Me.GroupBox2.ResumeLayout(False)
+        Me.GroupBox2.PerformLayout()
+        Me.GroupBox4.ResumeLayout(False)
+        Me.GroupBox4.PerformLayout()
+        Me.Panel2.ResumeLayout(False)
+        Me.Panel2.PerformLayout()
+        CType(Me.FG1, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.GroupBox8.ResumeLayout(False)
+        Me.GroupBox8.PerformLayout()
+        Me.GroupBox3.ResumeLayout(False)
+        Me.GroupBox3.PerformLayout()
+        CType(Me.FG2, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.FG_Plaid, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.FG, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.GroupBox6.ResumeLayout(False)
+        Me.GroupBox6.PerformLayout()
+        Me.Panel3.ResumeLayout(False)
+        Me.Panel3.PerformLayout()
+        Me.Panel4.ResumeLayout(False)
+        Me.Panel4.PerformLayout()
+        Me.Panel5.ResumeLayout(False)
+        Me.Panel5.PerformLayout()
+        Me.Panel8.ResumeLayout(False)
+        Me.Panel8.PerformLayout()
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+
+    End Sub
+End Class

@@ -1,0 +1,274 @@
+Imports ADODB
+Partial Public Class FrmRpt_posted_ledgers_Form2_Original
+    Inherits System.Windows.Forms.Form
+
+    Private Sub Check_ALL_CUS()
+        Dim I As Integer
+        If CheckBox1.Checked = True Then
+            I = 0
+            Do Until I = FG2.Rows
+                FG2.set_TextMatrix(I, 0, "1")
+                I = I + 1
+            Loop
+            ch_cmb = 0
+        ElseIf CheckBox1.Checked = False Then
+            If ch_cmb = 0 Then
+                I = 0
+                Do Until I = FG2.Rows
+                    FG2.set_TextMatrix(I, 0, "0")
+                    I = I + 1
+                Loop
+            Else
+                ch_cmb = 1
+            End If
+        End If
+    End Sub
+
+    Private Sub FG_SEARCH_SelChange(ByVal sender As Object, ByVal e As System.EventArgs) Handles FG_SEARCH.SelChange
+
+    End Sub
+
+    Private Sub rdo_By_Cus_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdo_By_Cus.CheckedChanged
+        Dim i, Y As Integer
+        If rdo_All_Cus.Checked = True Then
+            For i = 0 To FG1.Rows - 1
+                FG1.set_TextMatrix(i, 0, 1)
+            Next
+            Panel2.Enabled = False
+        Else
+            For Y = 0 To FG1.Rows - 1
+                FG1.set_TextMatrix(Y, 0, 0)
+            Next
+            Panel2.Enabled = True
+        End If
+    End Sub
+
+    Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        SQLQUERY = "  "
+        Inst()
+        Call ADD_Header()
+        Call Load_data_To_Report1()
+    End Sub
+    Private Sub load_data_to_print_report()
+        Dim strsql As String = ""
+        If rdo_All_Cus.Checked = True Then
+            strsql = "   "
+        ElseIf rdo_By_Cus.Checked = True Then
+            strsql = "  WHERE   (Later<>'' AND Bill_ID IS NULL)    " & txtcus_ID.Text & ""
+        End If
+        rs = New ADODB.Recordset
+        With rs
+            LoadRs("SELECT     dbo.AP_Airline_Rpt_Owing.Bill_ID, dbo.AP_Airline_Rpt_Owing.Date_Bill, dbo.AP_Airline_Rpt_Owing.Total_Price, dbo.AP_Airline_Rpt_Owing.Total_Price_U,   dbo.AP_Airline_Rpt_Owing.Plaid_price, dbo.AP_Airline_Rpt_Owing.Plaid_price_U, dbo.AP_Airline_Rpt_Owing.No_plaid, dbo.AP_Airline_Rpt_Owing.No_plaid_U,   dbo.AP_Airline_Rpt_Owing.Bill_Plaid, dbo.AP_Airline_Rpt_Owing.Date_plaid, dbo.AP_Airline_info.com_in, dbo.AP_Airline_info.com_name, dbo.AP_Airline_info.Sec,   dbo.AP_Airline_info.com_st, dbo.AP_Airline_info.com_tel, dbo.AP_Airline_info.com_fax, dbo.AP_Airline_info.com_post, dbo.AP_Airline_info.Account_K,  dbo.AP_Airline_info.Account_USD, dbo.AP_Airline_info.Na_Account_K,dbo.AP_Airline_Rpt_Owing.Cus_ID, dbo.AP_Airline_Rpt_Owing.Cust_nmL,dbo.AP_Airline_Rpt_Owing.Later,dbo.AP_Airline_Rpt_Owing.Last_Unplaid,  dbo.AP_Airline_Rpt_Owing.Last_Unplaid_U, dbo.AP_Airline_Rpt_Header.Header_name, dbo.AP_Airline_Rpt_Header.Bill_no,   dbo.AP_Airline_Rpt_Header.Signatur_1, dbo.AP_Airline_Rpt_Header.Signatur_2, dbo.AP_Airline_Rpt_Header.Signatur_3, dbo.AP_Airline_Rpt_Header.Signatur_4,Locate_Bill,   " & _
+            " (SELECT SUM(Total_Price) FROM AP_Airline_Rpt_Owing WHERE Plaid_Num='1' OR  Plaid_Num='0') + (SELECT SUM(Last_Unplaid)  FROM AP_Airline_Rpt_Owing WHERE Plaid_Num='5' ) AS Real_Price,(SELECT SUM(No_Plaid) FROM AP_Airline_Rpt_Owing WHERE Plaid_Num='2' OR  Plaid_Num='0') AS Real_Unplaid,  " & _
+            " (SELECT SUM(Total_Price_U) FROM AP_Airline_Rpt_Owing WHERE Plaid_Num='1' OR  Plaid_Num='0') AS Real_Price_U,(SELECT SUM(No_Plaid_U) FROM AP_Airline_Rpt_Owing WHERE Plaid_Num='2' OR  Plaid_Num='0') AS Real_Unplaid_U  " & _
+            " FROM         dbo.AP_Airline_Rpt_Owing CROSS JOIN  dbo.AP_Airline_info  CROSS JOIN    dbo.AP_Airline_Rpt_Header   ORDER BY  dbo.AP_Airline_Rpt_Owing.Bill_ID ASC", rs)
+            If .RecordCount <= 0 Then
+                MsgBox("Data empty", MsgBoxStyle.Information, "Check")
+            End If
+        End With
+    End Sub
+    Private Sub load_data_to_Export_report()
+        Dim strsql As String = ""
+        If rdo_All_Cus.Checked = True Then
+            strsql = "   "
+        ElseIf rdo_By_Cus.Checked = True Then
+            strsql = "  WHERE   (Later<>'' AND Bill_ID IS NULL)    " & txtcus_ID.Text & ""
+        End If
+        rs = New ADODB.Recordset
+        With rs
+            LoadRs("SELECT     dbo.AP_Airline_Rpt_Owing.Bill_ID, dbo.AP_Airline_Rpt_Owing.Date_Bill, dbo.AP_Airline_Rpt_Owing.Total_Price, dbo.AP_Airline_Rpt_Owing.Total_Price_U,   dbo.AP_Airline_Rpt_Owing.Plaid_price, dbo.AP_Airline_Rpt_Owing.Plaid_price_U, dbo.AP_Airline_Rpt_Owing.No_plaid, dbo.AP_Airline_Rpt_Owing.No_plaid_U,   dbo.AP_Airline_Rpt_Owing.Bill_Plaid, dbo.AP_Airline_Rpt_Owing.Date_plaid, dbo.AP_Airline_info.com_in, dbo.AP_Airline_info.com_name, dbo.AP_Airline_info.Sec,   dbo.AP_Airline_info.com_st, dbo.AP_Airline_info.com_tel, dbo.AP_Airline_info.com_fax, dbo.AP_Airline_info.com_post, dbo.AP_Airline_info.Account_K,  dbo.AP_Airline_info.Account_USD, dbo.AP_Airline_info.Na_Account_K,dbo.AP_Airline_Rpt_Owing.Cus_ID, dbo.AP_Airline_Rpt_Owing.Cust_nmL,dbo.AP_Airline_Rpt_Owing.Later,dbo.AP_Airline_Rpt_Owing.Last_Unplaid,  dbo.AP_Airline_Rpt_Owing.Last_Unplaid_U, dbo.AP_Airline_Rpt_Header.Header_name, dbo.AP_Airline_Rpt_Header.Bill_no,   dbo.AP_Airline_Rpt_Header.Signatur_1, dbo.AP_Airline_Rpt_Header.Signatur_2, dbo.AP_Airline_Rpt_Header.Signatur_3, dbo.AP_Airline_Rpt_Header.Signatur_4,Locate_Bill,   " & _
+            " (SELECT SUM(Total_Price) FROM AP_Airline_Rpt_Owing WHERE Plaid_Num='1' OR  Plaid_Num='0') + (SELECT SUM(Last_Unplaid)  FROM AP_Airline_Rpt_Owing WHERE Plaid_Num='5' ) AS Real_Price,(SELECT SUM(No_Plaid) FROM AP_Airline_Rpt_Owing WHERE Plaid_Num='2' OR  Plaid_Num='0') AS Real_Unplaid,  " & _
+            " (SELECT SUM(Total_Price_U) FROM AP_Airline_Rpt_Owing WHERE Plaid_Num='1' OR  Plaid_Num='0') AS Real_Price_U,(SELECT SUM(No_Plaid_U) FROM AP_Airline_Rpt_Owing WHERE Plaid_Num='2' OR  Plaid_Num='0') AS Real_Unplaid_U  " & _
+            " FROM         dbo.AP_Airline_Rpt_Owing CROSS JOIN  dbo.AP_Airline_info  CROSS JOIN    dbo.AP_Airline_Rpt_Header   ORDER BY  dbo.AP_Airline_Rpt_Owing.Bill_ID ASC", rs)
+            If .RecordCount <= 0 Then
+                MsgBox("Data empty", MsgBoxStyle.Information, "Check")
+            End If
+        End With
+    End Sub
+    Private Sub Button5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        With rs
+            If rdo_All_Cus.Checked = True Then
+                SQLQUERY = "  "
+                Call ADD_Header()
+                Call Load_BILL_ID()
+                Call UPDATE_Bill_Plaid_ID()
+                Call load_data_to_Export_report()
+
+            ElseIf rdo_By_Cus.Checked = True Then
+                Dim i, ch_chk As Integer
+                ch_chk = 0
+                i = 0
+                Do Until i = FG2.Rows
+                    If FG2.get_TextMatrix(i, 0) <> "0" Then
+                        ch_chk = ch_chk + 1
+                    End If
+                    i = i + 1
+                Loop
+                If ch_chk = 0 And txtcus_ID.Text = "" Then
+                    MsgBox("ກະລຸນາເລຶອກລູກຄ້າທີ່ທ່ານຕ້ອງການຈະເບິ່ງກ່ອນ !")
+                    Exit Sub
+                ElseIf ch_chk <> 0 And txtcus_ID.Text = "" Then
+                    MsgBox("Data empty !!")
+                    Exit Sub
+                End If
+
+                If OptDuring.Checked = True Then
+                    LoadRs("SELECT Date_Bill FROM AP_Airline_Bill WHERE  Date_Bill BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' AND '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'  " & txtcus_ID.Text & "  ", rs)
+                    SQLQUERY = " WHERE    Date_Bill BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'AND '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'  "
+                ElseIf OptMonth.Checked = True Then
+                    LoadRs("SELECT Date_Bill FROM AP_Airline_Bill WHERE   MONTH(Date_Bill) BETWEEN  '" & dpMonth.Text & "' AND '" & DTmonth_from.Text & "' AND  YEAR(Date_Bill)='" & dpYear.Text & "'   " & txtcus_ID.Text & "  ", rs)
+                    SQLQUERY = "  WHERE   MONTH(Date_Bill) BETWEEN '" & dpMonth.Text & "' AND '" & DTmonth_from.Text & "' AND  YEAR(Date_Bill)='" & dpYear.Text & "' "
+                ElseIf OptGrp.Checked = True Then
+                    LoadRs("SELECT Date_Bill FROM AP_Airline_Bill WHERE   Date_Bill BETWEEN '" & Format(CDate(lblFromDate.Text), "yyyy-MM-dd") & "' AND '" & Format(CDate(lblToDate.Text), "yyyy-MM-dd") & "'     " & txtcus_ID.Text & "   ", rs)
+                    SQLQUERY = "  WHERE  Date_Bill  BETWEEN '" & Format(CDate(lblFromDate.Text), "yyyy-MM-dd") & "' AND '" & Format(CDate(lblToDate.Text), "yyyy-MM-dd") & "'"
+                ElseIf Opt6month.Checked = True Then
+                    LoadRs("SELECT Date_Bill FROM AP_Airline_Bill WHERE   Date_Bill BETWEEN '" & Format(CDate(lblFromDate.Text), "yyyy-MM-dd") & "' AND '" & Format(CDate(lblToDate.Text), "yyyy-MM-dd") & "'    " & txtcus_ID.Text & "   ", rs)
+                    SQLQUERY = "  WHERE  Date_Bill  BETWEEN '" & Format(CDate(lblFromDate.Text), "yyyy-MM-dd") & "' AND '" & Format(CDate(lblToDate.Text), "yyyy-MM-dd") & "'"
+                ElseIf OptYear.Checked = True Then
+                    LoadRs("SELECT Date_Bill FROM AP_Airline_Bill WHERE   YEAR(Date_Bill)='" & dpAllYear.Text & "' " & txtcus_ID.Text & "  ", rs)
+                    SQLQUERY = "  WHERE   YEAR(Date_Bill)='" & dpAllYear.Text & "'"
+                End If
+                If .RecordCount > 0 Then
+                    Call ADD_Header()
+                    Call Load_BILL_ID()
+                    Call UPDATE_Bill_Plaid_ID()
+                    Call load_data_to_Export_report()
+                ElseIf .RecordCount <= 0 Then
+                    MsgBox("Data empty !!")
+                    Exit Sub
+                End If
+            End If
+        End With
+    End Sub
+
+    Private Sub dpAllYear_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dpAllYear.ValueChanged
+        Dim UDDay As Date = Now()
+        UDDay = Format(Date.Now, "dd/MM/" & dpAllYear.Text - 1 & " hh:mm:ss tt")
+
+        dpYear.Value = UDDay
+        dpFromDate.Value = CDate("1/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy"))
+        DTmonth_from.Value = dpMonth.Value
+        dpToDate.Value = DateAdd("d", -1, DateAdd("m", DateDiff("m", DTmonth_from.Value, DTmonth_from.Value, Microsoft.VisualBasic.FirstDayOfWeek.Sunday, Microsoft.VisualBasic.FirstWeekOfYear.Jan1) + 1, CDate(Month(DTmonth_from.Value) & "/" & Year(dpAllYear.Value))))
+    End Sub
+
+    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+
+        Dim X As Integer
+        For X = 0 To FG1.Rows - 1
+            FG1.set_TextMatrix(X, 0, -1)
+        Next
+    End Sub
+
+    Private Sub rdo_All_Cus_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles rdo_All_Cus.MouseClick
+        Dim i As Integer
+        For i = 0 To FG1.Rows - 1
+            FG1.set_TextMatrix(i, 0, -1)
+        Next
+    End Sub
+
+    Private Sub TextBox3_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+
+    End Sub
+
+    Private Sub Button2_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs)
+
+    End Sub
+
+    Private Sub CrystalReportViewer1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+
+    End Sub
+
+    Private Sub dpMonth_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles dpMonth.ValueChanged
+        Dim NowMonth As Integer
+        Dim NowYear As Integer
+        Dim DT1 As Date
+        Dim DT2 As Date
+        dpMonth.Value = CDate("01/" & Month(dpMonth.Value) & "/" & Year(dpMonth.Value))
+        If dpMonth.Text = "10" Then
+            dpFromDate.Value = CDate("1/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy"))
+            DTmonth_from.Value = dpMonth.Value
+        ElseIf dpMonth.Text = "11" Then
+            dpFromDate.Value = CDate("1/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy"))
+            DTmonth_from.Value = dpMonth.Value
+        ElseIf dpMonth.Text = "12" Then
+            dpFromDate.Value = CDate("1/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy"))
+            DTmonth_from.Value = dpMonth.Value
+        Else
+
+            dpFromDate.Value = CDate("1/" & Format(dpMonth.Value, "MM") & "/" & Format(dpMonth.Value, "yyyy"))
+            DTmonth_from.Value = dpFromDate.Value
+            dpToDate.Value = DateAdd("d", -1, DateAdd("m", DateDiff("m", DTmonth_from.Value, DTmonth_from.Value, Microsoft.VisualBasic.FirstDayOfWeek.Sunday, Microsoft.VisualBasic.FirstWeekOfYear.Jan1) + 1, CDate(Month(DTmonth_from.Value) & "/" & Year(dpMonth.Value))))
+
+        End If
+        NowYear = Today.Year
+        NowYear = Format(dpMonth.Value, "yyyy")
+        NowMonth = Format(dpMonth.Value, "MM")
+        MdStartDate = Format(CDate("01/" & NowMonth & "/" & Year(dpMonth.Value)), "dd-MM-yyyy")
+        MdToDate = Format(CDate("31/07/" & Year(dpMonth.Value)), "dd-MM-yyyy")
+        If NowMonth < "10" Then
+            DT_date1.Value = Format(CDate("1/10/" & NowYear - 1), "dd/MM/yyyy")
+            DT1 = MdStartDate
+            DT1 = DateAdd("d", -1, MdStartDate)
+
+            DT_date2.Value = DT1
+        ElseIf NowMonth = "10" Then
+            DT_date1.Value = "1/10/" & NowYear
+            DT_date2.Value = "30/10/" & NowYear
+        Else
+            DT_date1.Value = "1/10/" & NowYear
+            DT2 = MdStartDate
+            DT2 = DateAdd("d", -1, MdStartDate)
+            DT_date2.Value = DT2
+        End If
+        txtNo_id.Text = "ປະຈໍາເດືອນ " & Format(dpMonth.Value, "MM/yyyy")
+    End Sub
+
+    Private Sub DTmonth_from_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles DTmonth_from.ValueChanged
+
+    End Sub
+
+    Private Sub dpYear_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles dpYear.ValueChanged
+
+        Dim UDDay As Date = Now()
+        UDDay = Format(Date.Now, "dd/MM/" & dpYear.Text + 1 & " hh:mm:ss tt")
+        dpAllYear.Value = UDDay
+        dpFromDate.Value = CDate("1/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy"))
+        DTmonth_from.Value = dpMonth.Value
+
+    End Sub
+
+    Private Sub dpFromDate_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles dpFromDate.ValueChanged
+        Dim NowMonth As Integer
+        Dim NowYear As Integer
+        Dim DT1 As Date
+        Dim DT2 As Date
+        txtNo_id.Text = "ປະຈໍາວັນທີ " & dpFromDate.Value & " - " & dpToDate.Value
+
+        If OptDuring.Checked = True Then
+            NowYear = Today.Year
+            NowYear = Format(dpFromDate.Value, "yyyy")
+            NowMonth = Format(dpFromDate.Value, "MM")
+            MdStartDate = Format(CDate("01/" & NowMonth & "/" & Year(dpFromDate.Value)), "dd-MM-yyyy")
+            MdToDate = Format(CDate("31/07/" & Year(dpToDate.Value)), "dd-MM-yyyy")
+            If NowMonth < "10" Then
+                DT_date1.Value = Format(CDate("1/10/" & NowYear - 1), "dd/MM/yyyy")
+                DT1 = MdStartDate
+                DT1 = DateAdd("d", -1, MdStartDate)
+                DT_date2.Value = dpToDate.Value
+            ElseIf NowMonth = "10" Then
+                DT_date1.Value = "1/10/" & NowYear
+                DT_date2.Value = "30/10/" & NowYear
+            Else
+                DT_date1.Value = "1/10/" & NowYear
+                DT2 = MdStartDate
+                DT2 = DateAdd("d", -1, MdStartDate)
+                DT_date2.Value = DT2
+            End If
+        End If
+    End Sub
+
+    Private Sub DTgrpYR_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DTgrpYR.ValueChanged
+        Call Cmbgrp_SelectedIndexChanged(sender, e)
+    End Sub
+
+End Class
