@@ -48,4 +48,18 @@ Partial Public Class FrmAP_Main
     Dim Sql, Fn As String
     'Paths
     Dim StrFIlePath, StrFilename As String
+
+    ''' <summary>
+    ''' Shows the picture whose path the TblImage row '00001' holds, as the picture menu item
+    ''' stores it. Without that row the window keeps its plain background.
+    ''' </summary>
+    Private Sub LoadBackground()
+        Dim rs As New ADODB.Recordset
+        MDConnection.LoadRs("select * from TblImage where BackID='00001'", rs)
+        Do While rs.EOF = False
+            Me.BackgroundImage = Image.FromFile(rs.Fields("FileAddress").Value.ToString())
+            Me.BackgroundImageLayout = ImageLayout.Stretch
+            rs.MoveNext()
+        Loop
+    End Sub
 End Class

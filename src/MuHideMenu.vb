@@ -1,0 +1,27 @@
+''' <summary>
+''' Hides the main window's menu items the signed-in user may not use.
+''' </summary>
+Module MuHideMenu
+    ''' <summary>
+    ''' Each Ap_Section_Item row of the user with Ints = 0 names one menu item of FrmAP_Main
+    ''' (Menu_Nm is the item's Name), which is hidden. User "a" keeps every item, as
+    ''' FrmAP_Main.load_hiden_Bt does.
+    ''' </summary>
+    Sub HideMenu()
+        If AllUser.MUserID = "a" Then Exit Sub
+        Dim rs As ADODB.Recordset = MDConnection.Query("select Menu_Nm from Ap_Section_Item where Ints = 0 and Usr_Id = ?", AllUser.MUserID)
+        Do While Not rs.EOF
+            HideItem(FrmAP_Main.MenuStrip1.Items, rs.Fields("Menu_Nm").Value.ToString)
+            HideItem(FrmAP_Main.MenuStrip2.Items, rs.Fields("Menu_Nm").Value.ToString)
+            rs.MoveNext()
+        Loop
+    End Sub
+
+    ' Searches the items and their drop-downs by name.
+    Private Sub HideItem(ByVal items As ToolStripItemCollection, ByVal name As String)
+        For Each item As ToolStripItem In items
+            If item.Name = name Then item.Visible = False
+            If TypeOf item Is ToolStripDropDownItem Then HideItem(CType(item, ToolStripDropDownItem).DropDownItems, name)
+        Next
+    End Sub
+End Module
