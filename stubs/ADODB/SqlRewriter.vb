@@ -90,7 +90,7 @@ Namespace ADODB
         Private Sub Replace(ByVal f As TSqlFragment, ByVal s As String)
             For i As Integer = f.FirstTokenIndex To f.LastTokenIndex
                 Rep(i) = ""
-                After.Remove(i)
+                If i < f.LastTokenIndex Then After.Remove(i)
             Next
             Rep(f.FirstTokenIndex) = s
         End Sub
@@ -104,6 +104,11 @@ Namespace ADODB
                           Replace(top, " ")
                           After(node.LastTokenIndex) = If(After.ContainsKey(node.LastTokenIndex), After(node.LastTokenIndex), "") & " LIMIT " & n
                       End Sub)
+        End Sub
+
+        ' SQL Server sorts NULLs below every value, PostgreSQL above.
+        Public Overrides Sub Visit(ByVal node As ExpressionWithSortOrder)
+            After(node.LastTokenIndex) = If(node.SortOrder = SortOrder.Descending, " NULLS LAST", " NULLS FIRST")
         End Sub
 
         ' isnull(a, b) -> coalesce(a, b); the other built-ins come from sqlserver.sql.
