@@ -60,4 +60,20 @@ Partial Public Class Frm_Acc_Gen
         Rs = Nothing
         Conn.Execute("delete gen_jn WHERE ac_code='' ")
     End Sub
+    Private Sub SaveItems_E()
+        ' The voucher's lines also go to AP_ACC_Gen_Item (as the adjustment form keeps its own
+        ' item table); Load_Delete has removed this voucher's earlier lines.
+        For r As Integer = 1 To FG.Rows - 1
+            If FG.get_TextMatrix(r, 1) & FG.get_TextMatrix(r, 2) <> "" Then
+                MDConnection.Query("INSERT INTO AP_ACC_Gen_Item (date_work, don_id, Com_id, book, certify, cheque_no, descrip, descripe, amount, curr, rate, net_amt, code_dr, code_cr, ac_code, ac_name, amount_dr, amount_cr, Activity_id, cate_id, Curr_i, Rate_i, amt_dr, amt_cr, amt_USD_dr, amt_USD_cr, certis, my_lock, office_id, Referno_Item, last_update, Create_user, last_user, pc_nm) " & _
+                    "VALUES (?, '01', ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, 0, 0, ?, ?, Getdate(), ?, ?, ?)", _
+                    Format(txt_dt.Value, "yyyy-MM-dd"), txt_Component_id2.Text, CMBBK_ID.Text, txtBill_no.Text, txt_cheque.Text, txt_descrip.Text, txt_descripE.Text, _
+                    CStr(CDbl(txtAmount.Text)), txt_Curr.Text, CStr(CDbl(txtRate.Text)), CStr(CDbl(txtAmount_Lak.Text)), _
+                    FG.get_TextMatrix(r, 1), FG.get_TextMatrix(r, 2), FG.get_TextMatrix(r, 1) & FG.get_TextMatrix(r, 2), FG.get_TextMatrix(r, 3), _
+                    CStr(CDbl(FG.get_TextMatrix(r, 4))), CStr(CDbl(FG.get_TextMatrix(r, 5))), FG.get_TextMatrix(r, 6), FG.get_TextMatrix(r, 7), FG.get_TextMatrix(r, 8), _
+                    CStr(CDbl(FG.get_TextMatrix(r, 9))), CStr(CDbl(FG.get_TextMatrix(r, 10))), CStr(CDbl(FG.get_TextMatrix(r, 11))), CStr(CDbl(FG.get_TextMatrix(r, 12))), CStr(CDbl(FG.get_TextMatrix(r, 13))), _
+                    AllUser.Off_Id, FG.get_TextMatrix(r, 14), AllUser.MUserName, AllUser.MUserName, AllUser.COMPUTER_NM)
+            End If
+        Next
+    End Sub
 End Class

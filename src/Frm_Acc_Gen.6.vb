@@ -71,7 +71,7 @@ Partial Public Class Frm_Acc_Gen
     End Sub
 
     Private Sub Cmb_Component_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cmb_Component.SelectedIndexChanged
-        Dim str_Sql As String, S As String, Acc As String
+        Dim str_Sql As String, S As String, Acc As String, sa As String
         Dim RS As ADODB.Recordset
         ' While an existing voucher is being edited, changing the office neither renumbers nor
         ' reloads signatories.
@@ -201,6 +201,56 @@ Partial Public Class Frm_Acc_Gen
     End Sub
 
     Private Sub txt_cheque_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txt_cheque.TextChanged
+
+    End Sub
+    Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
+        Call Load_Calculate()
+    End Sub
+
+    Private Sub Button5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button5.Click
+        Call Addnew()
+        Call Load_fg()
+    End Sub
+
+    Private Sub Button8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button8.Click
+        ' An empty Contract_id leaves txt_descripE as it was.
+        If Contract_id = "" Then
+            txt_descripE.Focus()
+        Else
+            txt_descripE.Text = Contract_id
+        End If
+    End Sub
+
+    Private Sub Button9_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button9.Click
+        ' The checks of the adjustment form's save, in its order; nothing is written unless all
+        ' pass. laod_Save draws a new number for a new voucher whose number is taken.
+        If CDbl(txtSumTotalAmountDr.Text) <> CDbl(txtSumTotalAmountCr.Text) Then
+            MsgBox("ບັນຊີນີ້ບໍ່ທັນບໍ່ທັນດູນດ່ຽງ ບໍ່ສາມາດບັນທຶກໄດ້!")
+        ElseIf txt_Component_id.Text = "" Then
+            MsgBox("ກະລຸນາເລືອກ ໜ່ວຍງານ ກ່ອນ!")
+        ElseIf CDbl(txtSumAmountCr.Text) = 0 Then
+            MsgBox("ການລົງບັນຊີເງິນບໍ່ຖຶກຕ້ອງ ບໍ່ສາມາດບັນທຶກໄດ້!")
+        ElseIf FG.Rows = 1 Then
+            MsgBox("ທ່ານຍັງບໍ່ທັນໄດ້ເລືອກລາຍການສິນຄ້າ")
+        Else
+            If Txt_Referno.Text = "" Then
+                Txt_Referno.Text = txtBill_no.Text
+            End If
+            If MD_STUSER = "Visitor" Then Exit Sub
+            Call laod_Save()
+            Call chek_print()
+            MsgBox("ບັນທຶກສຳເລັດ", MsgBoxStyle.OkOnly)
+        End If
+    End Sub
+
+    Private Sub Txt_Referno_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Txt_Referno.KeyDown
+        Select Case e.KeyCode
+            Case Keys.Enter
+                Call txt_cheque.Focus()
+        End Select
+    End Sub
+
+    Private Sub Txt_Referno_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Txt_Referno.TextChanged
 
     End Sub
 End Class
