@@ -20,29 +20,8 @@ Namespace ADODB
         adCmdText = 1
     End Enum
 
-    Public Enum CursorTypeEnum
-        adOpenForwardOnly = 0
-        adOpenKeyset = 1
-        adOpenDynamic = 2
-        adOpenStatic = 3
-    End Enum
-
-    Public Enum LockTypeEnum
-        adLockReadOnly = 1
-        adLockPessimistic = 2
-        adLockOptimistic = 3
-        adLockBatchOptimistic = 4
-    End Enum
-
-    Public Enum CursorLocationEnum
-        adUseServer = 2
-        adUseClient = 3
-    End Enum
-
     Public Class Connection
         Public Property ConnectionString As String = ""
-        Public Property CommandTimeout As Integer = 30
-        Public Property CursorLocation As CursorLocationEnum = CursorLocationEnum.adUseClient
         Private Db As NpgsqlConnection
         Private Tx As NpgsqlTransaction
 
@@ -86,9 +65,10 @@ Namespace ADODB
             Tx = Nothing
         End Sub
 
-        Public Function Execute(ByVal CommandText As String, Optional ByRef RecordsAffected As Object = Nothing, Optional ByVal Options As Integer = -1) As Recordset
+        ''' The rows of the batch's first row-returning statement; a closed Recordset when there are none.
+        Public Function Execute(ByVal CommandText As String) As Recordset
             Dim rs As New Recordset()
-            RecordsAffected = Run(CommandText, Nothing, rs)
+            Run(CommandText, Nothing, rs)
             Return rs
         End Function
 
@@ -108,15 +88,12 @@ Namespace ADODB
         End Sub
 
         ''' Runs each statement of the rewritten batch; the first one that returns rows fills rs.
-        ''' Returns the number of rows the other statements touched.
-        Friend Function Run(ByVal sql As String, ByVal params As List(Of Parameter), ByVal rs As Recordset) As Integer
-            Dim affected As Integer = 0
+        Friend Sub Run(ByVal sql As String, ByVal params As List(Of Parameter), ByVal rs As Recordset)
             rs.Clear()
             If params IsNot Nothing AndAlso params.Count > 0 Then sql = SqlRewriter.NameMarkers(sql)
             For Each stmt As String In SqlRewriter.Translate(sql)
                 Try
                     Using c As New NpgsqlCommand(stmt, Db, Tx)
-                        c.CommandTimeout = CommandTimeout
                         If params IsNot Nothing Then
                             For i As Integer = 0 To params.Count - 1
                                 Dim v As Object = If(params(i).Value, DBNull.Value)
@@ -127,20 +104,14 @@ Namespace ADODB
                             Next
                         End If
                         Using r As NpgsqlDataReader = c.ExecuteReader()
-                            If r.FieldCount > 0 AndAlso rs.State = 0 Then
-                                rs.Load(r)
-                            Else
-                                Do While r.Read() : Loop
-                                If r.RecordsAffected > 0 Then affected += r.RecordsAffected
-                            End If
+                            If r.FieldCount > 0 AndAlso rs.State = 0 Then rs.Load(r)
                         End Using
                     End Using
                 Catch ex As NpgsqlException
                     Throw New Exception(ex.Message & vbCrLf & "SQL: " & stmt, ex)
                 End Try
             Next
-            Return affected
-        End Function
+        End Sub
     End Class
 
     Public Class Recordset
@@ -149,15 +120,12 @@ Namespace ADODB
         Private Pos As Integer
         Private Opened As Boolean
         Private FieldList As Fields
-        Public Property CursorLocation As CursorLocationEnum = CursorLocationEnum.adUseClient
-        Public Property CursorType As CursorTypeEnum = CursorTypeEnum.adOpenStatic
-        Public Property LockType As LockTypeEnum = LockTypeEnum.adLockOptimistic
-        Public Property ActiveConnection As Connection
+        Private Conn As Connection
 
         ''' Runs Source on the connection and loads every row into this same object, dropping what it held.
-        Public Sub Open(ByVal Source As Object, Optional ByVal ActiveConnection As Object = Nothing, Optional ByVal CursorType As CursorTypeEnum = CursorTypeEnum.adOpenStatic, Optional ByVal LockType As LockTypeEnum = LockTypeEnum.adLockOptimistic, Optional ByVal Options As Integer = -1)
-            If ActiveConnection IsNot Nothing Then Me.ActiveConnection = DirectCast(ActiveConnection, Connection)
-            Me.ActiveConnection.Run(CStr(Source), Nothing, Me)
+        Public Sub Open(ByVal Source As Object, Optional ByVal ActiveConnection As Object = Nothing, Optional ByVal CursorType As Integer = -1, Optional ByVal LockType As Integer = -1, Optional ByVal Options As Integer = -1)
+            If ActiveConnection IsNot Nothing Then Conn = DirectCast(ActiveConnection, Connection)
+            Conn.Run(CStr(Source), Nothing, Me)
         End Sub
 
         Friend Sub Clear()
@@ -446,11 +414,9 @@ Namespace ADODB
         End Function
     End Class
 
+    ''' Bound by position; the type and size are left to the server, as for the untyped text it is sent as.
     Public Class Parameter
         Public Property Name As String
-        Public Property Type As DataTypeEnum
-        Public Property Direction As ParameterDirectionEnum
-        Public Property Size As Integer
         Public Property Value As Object
     End Class
 
@@ -469,7 +435,7 @@ Namespace ADODB
         Public ReadOnly Property Parameters As New Parameters
 
         Public Function CreateParameter(Optional ByVal Name As String = "", Optional ByVal Type As DataTypeEnum = DataTypeEnum.adVarWChar, Optional ByVal Direction As ParameterDirectionEnum = ParameterDirectionEnum.adParamInput, Optional ByVal Size As Integer = 0, Optional ByVal Value As Object = Nothing) As Parameter
-            Return New Parameter With {.Name = Name, .Type = Type, .Direction = Direction, .Size = Size, .Value = Value}
+            Return New Parameter With {.Name = Name, .Value = Value}
         End Function
 
         ''' Runs CommandText with the "?" markers bound to Parameters by position.

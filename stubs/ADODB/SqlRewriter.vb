@@ -55,17 +55,15 @@ Namespace ADODB
             Return result
         End Function
 
-        ' N'x' -> 'x'; [name] -> name; dbo.name -> name (search_path finds the dbo schema).
+        ' N'x' -> 'x'; [Name] -> "name"; dbo.name -> name (search_path finds the dbo schema).
         Private Sub TokenEdit(ByVal i As Integer)
             Dim t As TSqlParserToken = Toks(i)
             Select Case t.TokenType
                 Case TSqlTokenType.UnicodeStringLiteral
                     Rep(i) = t.Text.Substring(1)
                 Case TSqlTokenType.QuotedIdentifier
-                    If t.Text.StartsWith("[") Then
-                        Dim name As String = t.Text.Substring(1, t.Text.Length - 2)
-                        Rep(i) = If(System.Text.RegularExpressions.Regex.IsMatch(name, "^[A-Za-z_]\w*$"), name, """" & name.ToLowerInvariant() & """")
-                    End If
+                    ' Lower case, as PostgreSQL folds the plain names of the schema.
+                    If t.Text.StartsWith("[") Then Rep(i) = """" & t.Text.Substring(1, t.Text.Length - 2).ToLowerInvariant() & """"
                 Case TSqlTokenType.Identifier
                     If t.Text.Equals("dbo", StringComparison.OrdinalIgnoreCase) AndAlso i + 1 < Toks.Count AndAlso Toks(i + 1).TokenType = TSqlTokenType.Dot Then
                         Rep(i) = ""
@@ -117,7 +115,7 @@ Namespace ADODB
         End Sub
 
         ' convert(type, x [, style]) and cast(x as type) -> CAST(x AS pgtype). The styles the program
-        ' passes (102, 120) are ISO forms that PostgreSQL reads without one.
+        ' passes (102) are ISO forms that PostgreSQL reads without one.
         Public Overrides Sub Visit(ByVal node As ConvertCall)
             Later.Add(Sub() Replace(node, "CAST(" & Text(node.Parameter) & " AS " & PgType(node.DataType) & ")"))
         End Sub
@@ -160,6 +158,15 @@ Namespace ADODB
 
         Private Sub QuoteNumber(ByVal e As ScalarExpression)
             If TypeOf e Is IntegerLiteral Then Rep(e.FirstTokenIndex) = "'" & Toks(e.FirstTokenIndex).Text & "'"
+        End Sub
+
+        ' LIKE ignores case, as under SQL Server's usual collation.
+        Public Overrides Sub Visit(ByVal node As LikePredicate)
+            Dim i As Integer = node.FirstExpression.LastTokenIndex
+            Do
+                i += 1
+            Loop Until Toks(i).TokenType = TSqlTokenType.Like
+            Rep(i) = "ILIKE"
         End Sub
 
         ' INSERT t (...) -> INSERT INTO t (...)
