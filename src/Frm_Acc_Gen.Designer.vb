@@ -102,8 +102,7 @@ Partial Public Class Frm_Acc_Gen
         Me.txt_dt.Location = New System.Drawing.Point(380, 10)
         Me.txt_dt.Size = New System.Drawing.Size(130, 24)
         Me.txt_dt.Name = "txt_dt"
-        Me.txt_dt.Format = System.Windows.Forms.DateTimePickerFormat.Custom
-        Me.txt_dt.CustomFormat = "dd/MM/yyyy"
+        Me.txt_dt.Format = System.Windows.Forms.DateTimePickerFormat.Short
         Me.Controls.Add(Me.txt_dt)
         Me.Label22.Location = New System.Drawing.Point(520, 12)
         Me.Label22.Size = New System.Drawing.Size(50, 22)

@@ -303,30 +303,17 @@ Partial Public Class Frm_Acc_Gen_List
                     & "    AP_Office ON AP_ACC_Gen.Com_id = AP_Office.off_id where 1=1   " & Me.Sql & " " & sql2 & " " & AllUser.shr_cuntry & " " & S_code & "  ORDER BY  AP_ACC_Gen.date_work,dbo.AP_ACC_Gen.certify "
 
                     LoadRs(Sql, AllUser.RSC)
-                    ' The recordset is used only to stop on an empty result; the rows written to
-                    ' the sheet come from the second run of the same query through SqlDataAdapter.
+                    ' The rows written to the sheet are this recordset's, read through the
+                    ' program's connection.
                     If .RecordCount = 0 Then
                         MsgBox("Data empty", MsgBoxStyle.Information, "Check")
                         Exit Sub
                     End If
 
-                    Dim SqlConn As New SqlConnection
                     Dim missVal As Object = System.Reflection.Missing.Value
                     Dim excel_x As New Microsoft.Office.Interop.Excel.ApplicationClass
                     Dim workbook As Microsoft.Office.Interop.Excel.Workbook = excel_x.Workbooks.Add(missVal)
                     Dim worksheet As Microsoft.Office.Interop.Excel.Worksheet = workbook.Sheets("sheet1")
-                    Dim DAS As New SqlDataAdapter(Sql, SqlConn)
-                    Dim ds As New DataSet
-                    With SqlConn
-                        If .State = ConnectionState.Open Then
-                            .Close()
-                        End If
-                        .ConnectionString = "Data Source=" & AllUser.MDServerName _
-                     & ";Initial Catalog=" & AllUser.MDDatabaName & ";User ID= " & AllUser.MDServerUser _
-                     & ";Password=" & AllUser.MDServerPassword & ";"
-                        .Open()
-                    End With
-                    DAS.Fill(ds)
 
                     worksheet.Cells(1, 1).Value = "ວັນທີ                   "
                     worksheet.Cells(1, 2).Value = "ເລກທີ                 "
@@ -347,11 +334,12 @@ Partial Public Class Frm_Acc_Gen_List
                     worksheet.Cells(1, 17).Value = "office Name"
                     worksheet.Cells(1, 18).Value = "ຜູ້ໃຊ້                 "
 
-                    For i = 0 To ds.Tables(0).Rows.Count - 1
-                        For j = 0 To ds.Tables(0).Columns.Count - 1
+                    For i = 0 To .RecordCount - 1
+                        For j = 0 To .Fields.Count - 1
                             ' Data starts on row 3, so row 2 stays blank under the headings.
-                            worksheet.Cells(i + 3, j + 1) = ds.Tables(0).Rows(i)(j)
+                            worksheet.Cells(i + 3, j + 1) = .Fields(j).Value
                         Next
+                        .MoveNext()
                     Next
 
 

@@ -126,8 +126,7 @@ Partial Public Class Frm_Acc_Gen_List
         Me.txtFdate.Location = New System.Drawing.Point(10, 40)
         Me.txtFdate.Size = New System.Drawing.Size(120, 24)
         Me.txtFdate.Name = "txtFdate"
-        Me.txtFdate.Format = System.Windows.Forms.DateTimePickerFormat.Custom
-        Me.txtFdate.CustomFormat = "dd/MM/yyyy"
+        Me.txtFdate.Format = System.Windows.Forms.DateTimePickerFormat.Short
         Me.Controls.Add(Me.txtFdate)
         Me.Label2.Location = New System.Drawing.Point(133, 42)
         Me.Label2.Size = New System.Drawing.Size(40, 22)
@@ -137,8 +136,7 @@ Partial Public Class Frm_Acc_Gen_List
         Me.txtTdate.Location = New System.Drawing.Point(175, 40)
         Me.txtTdate.Size = New System.Drawing.Size(120, 24)
         Me.txtTdate.Name = "txtTdate"
-        Me.txtTdate.Format = System.Windows.Forms.DateTimePickerFormat.Custom
-        Me.txtTdate.CustomFormat = "dd/MM/yyyy"
+        Me.txtTdate.Format = System.Windows.Forms.DateTimePickerFormat.Short
         Me.Controls.Add(Me.txtTdate)
         Me.Button9.Location = New System.Drawing.Point(300, 38)
         Me.Button9.Size = New System.Drawing.Size(90, 28)

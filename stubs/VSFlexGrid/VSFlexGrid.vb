@@ -10,7 +10,7 @@ Namespace VSFlex8
     Public Class VSFlexGrid
         Inherits UserControl
 
-        Private WithEvents mGrid As New DataGridView
+        Private WithEvents mGrid As New Cells
         Private mFixed As Integer = 1
         Private mRow As Integer = 1, mCol As Integer = 1
         Private mQuiet As Integer
@@ -367,6 +367,20 @@ Namespace VSFlex8
                                       If(ValueMatrix(e.RowIndex, e.ColumnIndex) <> 0, ButtonState.Checked, ButtonState.Normal))
             e.Handled = True
         End Sub
+
+        ' Enter ends an edit but leaves the current cell where it is, as in VSFlexGrid; the forms
+        ' move the cursor themselves in their key handlers.
+        Private Class Cells
+            Inherits DataGridView
+            Protected Overrides Function ProcessDialogKey(ByVal keyData As Keys) As Boolean
+                If (keyData And Keys.KeyCode) = Keys.Enter Then Return EndEdit() OrElse True
+                Return MyBase.ProcessDialogKey(keyData)
+            End Function
+            Protected Overrides Function ProcessDataGridViewKey(ByVal e As KeyEventArgs) As Boolean
+                If e.KeyCode = Keys.Enter Then Return True
+                Return MyBase.ProcessDataGridViewKey(e)
+            End Function
+        End Class
 
     End Class
 
