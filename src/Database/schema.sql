@@ -25,6 +25,7 @@ CREATE TABLE dbo.gen_jn (
     AC_CODE2 varchar(50));
 CREATE TABLE dbo.gen_jn_ED (LIKE dbo.gen_jn, last_update_Del timestamp,
     last_user_Del varchar(100), pc_nm_Del varchar(100));
+ALTER TABLE dbo.gen_jn_ED ALTER COLUMN cnt DROP NOT NULL;
 CREATE TABLE dbo.AP_ACC_Gen_Item (
     date_work timestamp, don_id varchar(20), Com_id varchar(20), book varchar(20), certify varchar(50),
     cheque_no varchar(100), descrip varchar(1000), descripe varchar(1000), amount numeric(20,2) DEFAULT 0,
