@@ -90,7 +90,6 @@ Partial Public Class Frm_General_Jurnal_List
         Me.txt_Component_id = New System.Windows.Forms.TextBox()
         Me.Label7 = New System.Windows.Forms.Label()
         Me.txtac_code = New System.Windows.Forms.TextBox()
-        Me.Button16 = New System.Windows.Forms.Button()
         Me.cmb_acc_type = New System.Windows.Forms.ComboBox()
         Me.chk_department = New System.Windows.Forms.CheckBox()
         Me.Cmb_Depart = New System.Windows.Forms.ComboBox()
@@ -108,6 +107,7 @@ Partial Public Class Frm_General_Jurnal_List
         Me.Button12 = New System.Windows.Forms.Button()
         Me.Button13 = New System.Windows.Forms.Button()
         Me.Button15 = New System.Windows.Forms.Button()
+        Me.Button16 = New System.Windows.Forms.Button()
         CType(Me.Fg1, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.Fg2, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
@@ -311,10 +311,10 @@ Partial Public Class Frm_General_Jurnal_List
         Me.Button1.Name = "Button1"
         Me.Button1.Text = "ອອກ"
         Me.Controls.Add(Me.Button1)
-        Me.Label1.Location = New System.Drawing.Point(630, 42)
-        Me.Label1.Size = New System.Drawing.Size(70, 22)
+        Me.Label1.Location = New System.Drawing.Point(660, 42)
+        Me.Label1.Size = New System.Drawing.Size(40, 22)
         Me.Label1.Name = "Label1"
-        Me.Label1.Text = "ແຫລ່ງທຶນ:"
+        Me.Label1.Text = "ທຶນ:"
         Me.Controls.Add(Me.Label1)
         Me.Cmb_donner.Location = New System.Drawing.Point(700, 40)
         Me.Cmb_donner.Size = New System.Drawing.Size(160, 24)
@@ -346,11 +346,6 @@ Partial Public Class Frm_General_Jurnal_List
         Me.txtac_code.Size = New System.Drawing.Size(110, 24)
         Me.txtac_code.Name = "txtac_code"
         Me.Controls.Add(Me.txtac_code)
-        Me.Button16.Location = New System.Drawing.Point(192, 69)
-        Me.Button16.Size = New System.Drawing.Size(26, 26)
-        Me.Button16.Name = "Button16"
-        Me.Button16.Text = "..."
-        Me.Controls.Add(Me.Button16)
         Me.cmb_acc_type.Location = New System.Drawing.Point(225, 70)
         Me.cmb_acc_type.Size = New System.Drawing.Size(160, 24)
         Me.cmb_acc_type.Name = "cmb_acc_type"
@@ -408,26 +403,31 @@ Partial Public Class Frm_General_Jurnal_List
         Me.Fg2.Name = "Fg2"
         Me.Fg2.Visible = False
         Me.Controls.Add(Me.Fg2)
-        Me.Button11.Location = New System.Drawing.Point(0, 0)
-        Me.Button11.Size = New System.Drawing.Size(10, 10)
+        Me.Button11.Location = New System.Drawing.Point(628, 38)
+        Me.Button11.Size = New System.Drawing.Size(26, 28)
         Me.Button11.Name = "Button11"
-        Me.Button11.Visible = False
+        Me.Button11.Text = "..."
         Me.Controls.Add(Me.Button11)
         Me.Button12.Location = New System.Drawing.Point(760, 640)
         Me.Button12.Size = New System.Drawing.Size(100, 32)
         Me.Button12.Name = "Button12"
-        Me.Button12.Text = "ພິມ"
+        Me.Button12.Text = "USD"
         Me.Controls.Add(Me.Button12)
         Me.Button13.Location = New System.Drawing.Point(865, 640)
         Me.Button13.Size = New System.Drawing.Size(100, 32)
         Me.Button13.Name = "Button13"
-        Me.Button13.Text = "Excel"
+        Me.Button13.Text = "ມູນຄ່າເດີມ"
         Me.Controls.Add(Me.Button13)
         Me.Button15.Location = New System.Drawing.Point(970, 640)
         Me.Button15.Size = New System.Drawing.Size(100, 32)
         Me.Button15.Name = "Button15"
-        Me.Button15.Text = "ເບິ່ງໃບຢັ້ງຢືນ"
+        Me.Button15.Text = "ເປີດໃບຢັ້ງຢືນ"
         Me.Controls.Add(Me.Button15)
+        Me.Button16.Location = New System.Drawing.Point(1075, 640)
+        Me.Button16.Size = New System.Drawing.Size(100, 32)
+        Me.Button16.Name = "Button16"
+        Me.Button16.Text = "ພິມໃບຢັ້ງຢືນ"
+        Me.Controls.Add(Me.Button16)
         Me.ClientSize = New System.Drawing.Size(1280, 680)
         Me.Name = "Frm_General_Jurnal_List"
         Me.Text = "ລາຍການປຶ້ມບັນຊີປະຈໍາວັນ"

@@ -102,6 +102,28 @@ Public Class VoucherTests
         Return 0
     End Function
 
+    ''' <summary>Runs steps once the modal dialog f is up (it is opened by the next click).</summary>
+    Private Shared Sub InDialog(ByVal f As Form, ByVal steps As Action)
+        Dim h As EventHandler = Nothing
+        h = Sub(s, e)
+                If Not f.Visible Then Return
+                RemoveHandler f.VisibleChanged, h
+                f.BeginInvoke(steps)
+            End Sub
+        AddHandler f.VisibleChanged, h
+    End Sub
+
+    ''' <summary>The report the newest preview window shows.</summary>
+    Private Shared Function Preview() As CrystalDecisions.CrystalReports.Engine.ReportDocument
+        Dim last As FrmPreview = Nothing
+        For Each f As Form In Application.OpenForms
+            If TypeOf f Is FrmPreview Then last = CType(f, FrmPreview)
+        Next
+        Dim report = CType(last.ReportViewer.ReportSource, CrystalDecisions.CrystalReports.Engine.ReportDocument)
+        last.Close()
+        Return report
+    End Function
+
     ''' <summary>Signs in and opens the voucher entry as the main window's menu does.</summary>
     Private Shared Function OpenEntry() As Frm_Acc_Gen
         StartTests.SignIn("admin", "admin")
@@ -217,6 +239,129 @@ Public Class VoucherTests
                 Assert.Equal(2, N("SELECT count(*) FROM gen_jn_ED WHERE certify = ?", certify))
                 Assert.Equal(0, Pick(f, certify))
                 f.Close()
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub SavingWithPrintAndPreviewShowsTheSavedVoucher()
+        Run(Sub()
+                Dim f = OpenEntry()
+                f.Chk_Print.Checked = True
+                f.Chk_Preview.Checked = True
+                Dim certify = EnterVoucher(f, "1200")
+                Dim report = Preview()
+                Assert.Equal("CrystalReport_ACC_GEN", report.GetType().Name)
+                Assert.Equal(2, report.Rows.Rows.Count)
+                Assert.Equal(certify, report.Rows.Rows(0)("certify").ToString)
+                Assert.Equal(1200, CDbl(report.Rows.Rows(1)("amt_cr")))
+                f.Close()
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AnUnbalancedVoucherIsNotSaved()
+        Run(Sub()
+                Dim f = OpenEntry()
+                Dim before = N("SELECT count(*) FROM AP_ACC_Gen")
+                Type(f.FG, 1, 1, "1111")
+                Type(f.FG, 1, 4, "500")
+                Press(f.FG, Keys.Enter)
+                Type(f.FG, 2, 2, "4111")
+                Type(f.FG, 2, 5, "300")
+                Press(f.FG, Keys.Enter)
+                Ui.Shown.Clear()
+                f.Button9.PerformClick()
+                Assert.Contains("ບໍ່ສາມາດບັນທຶກໄດ້", String.Join("|", Ui.Shown))
+                Assert.Equal(before, N("SELECT count(*) FROM AP_ACC_Gen"))
+                f.Close()
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ChangingTheNumberMovesHeaderAndLinesButRefusesAnEmptyOrTakenNumber()
+        Run(Sub()
+                Dim taken = EnterVoucher(OpenEntry(), "310")
+                DRAVOTRA.My.MyProject.Forms.Frm_Acc_Gen.Close()
+                Dim certify = EnterVoucher(OpenEntry(), "320")
+                DRAVOTRA.My.MyProject.Forms.Frm_Acc_Gen.Close()
+                Dim list = OpenList()
+                Pick(list, certify)
+                Dim d = DRAVOTRA.My.MyProject.Forms.Frm_Chang_Certify
+                Dim renamed = "GV" & certify.Substring(2)
+                Ui.Shown.Clear()
+                InDialog(d, Sub()
+                                Assert.Equal(certify, d.txtcertify_old.Text)
+                                d.Button2.PerformClick()
+                                d.txtcertify_New.Text = taken
+                                d.Button2.PerformClick()
+                                d.txtcertify_New.Text = renamed
+                                d.Button2.PerformClick()
+                                d.Button1.PerformClick()
+                            End Sub)
+                list.Button15.PerformClick()
+                d.Dispose()
+                Assert.Equal(3, Ui.Shown.Count)
+                Assert.Equal(0, N("SELECT count(*) FROM gen_jn WHERE certify = ?", certify))
+                Assert.Equal(1, N("SELECT count(*) FROM AP_ACC_Gen WHERE certify = ?", renamed))
+                Assert.Equal(2, N("SELECT count(*) FROM gen_jn WHERE certify = ?", renamed))
+                Assert.Equal(2, N("SELECT count(*) FROM AP_ACC_Gen_Item WHERE certify = ?", renamed))
+                Assert.Equal(2, N("SELECT count(*) FROM gen_jn WHERE certify = ?", taken))
+                Assert.NotEqual(0, Pick(list, renamed))
+                list.Close()
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ChangingTheCompanyRenumbersTheVoucherInTheNewOffice()
+        Run(Sub()
+                Dim certify = EnterVoucher(OpenEntry(), "410")
+                DRAVOTRA.My.MyProject.Forms.Frm_Acc_Gen.Close()
+                Dim list = OpenList()
+                Pick(list, certify)
+                Dim d = DRAVOTRA.My.MyProject.Forms.Frm_Chang_Com
+                Dim renamed As String = ""
+                InDialog(d, Sub()
+                                For i As Integer = 0 To d.Cmb_Component_New.Items.Count - 1
+                                    If d.Cmb_Component_New.Items(i).ToString.StartsWith("010204") Then d.Cmb_Component_New.SelectedIndex = i
+                                Next
+                                renamed = d.txtcertify_New.Text
+                                d.Button2.PerformClick()
+                                d.Button1.PerformClick()
+                            End Sub)
+                list.Button16.PerformClick()
+                d.Dispose()
+                Assert.StartsWith("GL-2026-010204-", renamed)
+                Assert.Equal("010204", Q("SELECT Com_id FROM AP_ACC_Gen WHERE certify = ?", renamed).Fields(0).Value.ToString)
+                Assert.Equal(2, N("SELECT count(*) FROM gen_jn WHERE certify = ? AND Com_id = '010204'", renamed))
+                Assert.Equal(0, N("SELECT count(*) FROM gen_jn WHERE certify = ?", certify))
+                list.Close()
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ALockedVoucherCanNeitherBeEditedNorDeletedUntilUnlocked()
+        Run(Sub()
+                Dim certify = EnterVoucher(OpenEntry(), "510")
+                DRAVOTRA.My.MyProject.Forms.Frm_Acc_Gen.Close()
+                Dim list = OpenList()
+                Pick(list, certify)
+                Assert.True(list.Button11.Enabled)
+                Dim lk = DRAVOTRA.My.MyProject.Forms.FrmLock
+                InDialog(lk, Sub() lk.Button1.PerformClick())
+                list.Button11.PerformClick()
+                Assert.Equal(2, N("SELECT count(*) FROM gen_jn WHERE certify = ? AND my_lock = 1", certify))
+                Pick(list, certify)
+                Assert.False(list.Button11.Enabled)
+                Ui.Shown.Clear()
+                list.BtnEdit.PerformClick()
+                list.BtnDel.PerformClick()
+                Assert.Equal(2, Ui.Shown.Count)
+                Assert.Equal(2, N("SELECT count(*) FROM gen_jn WHERE certify = ?", certify))
+                Dim ul = DRAVOTRA.My.MyProject.Forms.FrmUnLock
+                InDialog(ul, Sub() ul.Button1.PerformClick())
+                list.ToolStripMenuItem38.PerformClick()
+                Assert.Equal(0, N("SELECT count(*) FROM gen_jn WHERE certify = ? AND my_lock = 1", certify))
+                list.Close()
             End Sub)
     End Sub
 End Class
