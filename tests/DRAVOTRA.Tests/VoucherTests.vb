@@ -1,4 +1,5 @@
 Imports System.Reflection
+Imports System.Linq
 Imports DRAVOTRA
 
 ''' <summary>Journal vouchers: entry, print, list and search, edit, delete, number and company change,
@@ -362,6 +363,100 @@ Public Class VoucherTests
                 list.ToolStripMenuItem38.PerformClick()
                 Assert.Equal(0, N("SELECT count(*) FROM gen_jn WHERE certify = ? AND my_lock = 1", certify))
                 list.Close()
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ExportingTheListWritesTheLinesOfThePeriodToTheChosenFolder()
+        Run(Sub()
+                Dim certify = EnterVoucher(OpenEntry(), "1300")
+                DRAVOTRA.My.MyProject.Forms.Frm_Acc_Gen.Close()
+                Dim list = OpenList()
+                Dim folder = IO.Path.Combine(IO.Path.GetTempPath(), "gl-export-" & Guid.NewGuid().ToString("N"))
+                IO.Directory.CreateDirectory(folder)
+                list.FolderBrowserDialog1.SelectedPath = folder
+                ' The folder dialog is answered OK, on the folder chosen before.
+                Dim t As New Timer With {.Interval = 200}
+                AddHandler t.Tick, Sub()
+                                       For Each f As Form In Application.OpenForms
+                                           If f.Modal AndAlso f.GetType().Name <> "MessageBoxForm" Then
+                                               f.AcceptButton.PerformClick()
+                                               t.Stop()
+                                               Return
+                                           End If
+                                       Next
+                                   End Sub
+                t.Start()
+                list.Button14.PerformClick()
+                t.Dispose()
+                Dim file = IO.Path.Combine(folder, "GL01-03-2026 to 31-03-2026.xlsx")
+                Assert.True(IO.File.Exists(file), String.Join(",", IO.Directory.GetFiles(folder)))
+                Dim lines = IO.File.ReadAllLines(file)
+                Assert.StartsWith("ວັນທີ", lines(0))
+                Assert.Contains(lines, Function(l) l.Contains(certify) AndAlso l.Contains("1111"))
+                Assert.Contains(lines, Function(l) l.Contains(certify) AndAlso l.Contains("4111"))
+                list.Close()
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub TheGeneralJournalListShowsEachLineFindsAnAccountAndPrints()
+        Run(Sub()
+                Dim certify = EnterVoucher(OpenEntry(), "1400")
+                DRAVOTRA.My.MyProject.Forms.Frm_Acc_Gen.Close()
+                Q("DELETE FROM AP_Donnor WHERE Don_ID = '01'")
+                Q("INSERT INTO AP_Donnor (Don_ID, Don_Sym, don_nm_L, Don_nm_E) VALUES ('01', 'GOV', ?, 'Government')", "ລັດ")
+                Dim f = DRAVOTRA.My.MyProject.Forms.Frm_General_Jurnal_List
+                f.MdiParent = DRAVOTRA.My.MyProject.Forms.FrmAP_Main
+                f.Show()
+                f.txtFdate.Value = New Date(2026, 3, 1)
+                f.txtTdate.Value = New Date(2026, 3, 31)
+                f.Button9.PerformClick()
+                Dim mine = Function() Enumerable.Range(1, f.Fg1.Rows - 1).Where(Function(r) f.Fg1.TextMatrix(r, 2) = certify).ToList()
+                Assert.Equal(2, mine().Count)
+                Dim debit = mine().Single(Function(r) f.Fg1.TextMatrix(r, 3) = "1111")
+                Assert.Equal("ເງິນສົດ", f.Fg1.TextMatrix(debit, 5))
+                Assert.Equal("1,400.00", f.Fg1.TextMatrix(debit, 6))
+                f.txtac_code.Text = "4111"
+                Enter(f.txtac_code)
+                Assert.Equal(1, mine().Count)
+                Assert.Equal("1,400.00", f.Fg1.TextMatrix(mine()(0), 7))
+                f.Button3.PerformClick()
+                Dim report = Preview()
+                Assert.Equal("CrystalReport_General_Jurnal_List", report.GetType().Name)
+                Assert.True(report.Rows.Select("certify = '" & certify & "'").Length = 1)
+                Assert.Equal("ລາຍງານແຕ່ວັນທີ: 01/03/2026 ເຖິງ 31/03/2026", report.ReportDefinition.ReportObjects("Text14").Text)
+                f.Close()
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub TheUsageLogListsTheMonthsActionsByUserAndPrintsThem()
+        Run(Sub()
+                Dim certify = EnterVoucher(OpenEntry(), "1600")
+                DRAVOTRA.My.MyProject.Forms.Frm_Acc_Gen.Close()
+                AllUser.MWorkSetting = ""
+                AllUser.EditActive = False
+                Dim f = DRAVOTRA.My.MyProject.Forms.Frm_Log_List
+                f.MdiParent = DRAVOTRA.My.MyProject.Forms.FrmAP_Main
+                f.WindowState = FormWindowState.Maximized
+                f.Show()
+                Dim row = Function() Enumerable.Range(1, f.Fg2.Rows - 1).FirstOrDefault(Function(r) f.Fg2.TextMatrix(r, 5) = certify)
+                Assert.NotEqual(0, row())
+                Assert.Equal("admin", f.Fg2.TextMatrix(row(), 3))
+                Assert.Equal("Insert GENERAL JOURNAL", f.Fg2.TextMatrix(row(), 6))
+                Assert.Equal("1,600.00", f.Fg2.TextMatrix(row(), 7))
+                f.txtIn_no.Text = "nobody"
+                Enter(f.txtIn_no)
+                Assert.Equal(0, row())
+                f.txtIn_no.Text = "admin"
+                Enter(f.txtIn_no)
+                Assert.NotEqual(0, row())
+                f.Button3.PerformClick()
+                Dim report = Preview()
+                Assert.Equal("CrystalReport_Log_List", report.GetType().Name)
+                Assert.Equal(1, report.Rows.Select("certify = '" & certify & "'").Length)
+                f.Close()
             End Sub)
     End Sub
 End Class
