@@ -50,4 +50,46 @@ Public Class StartTests
                    Assert.Equal(before + 1, count())
                End Sub)
     End Sub
+
+    ''' <summary>Closes the main window if a test left it open, so the next sign-in loads it anew.</summary>
+    Friend Shared Sub CloseMain()
+        For Each f As Form In Application.OpenForms
+            If f.Name = "FrmAP_Main" Then
+                f.Close()
+                Exit For
+            End If
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub AUserSeesNeitherTheMenusTheirSectionRowsForbidNorTheAdminItems()
+        Ui.Run(Sub()
+                   CloseMain()
+                   MDConnection.Conn.Execute("delete from AP_Users where Usr_id='clerk' delete from Ap_Section_Item where Usr_Id='clerk' " &
+                       "insert into AP_Users (Usr_id, Usr_nm, Usr_pwd, Usr_status, Permiss, Off_id, Depart_id, Company, Section, Usr_write, Usr_edit, Usr_delete) values ('clerk', N'ພະນັກງານ', 'pw', 'User', 'User', '01', '1', '01', '', 1, 0, 0) " &
+                       "insert into Ap_Section_Item (Usr_Id, Menu_Nm, Ints) values ('clerk', 'ToolStripMenuItem14', 0)")
+                   SignIn("clerk", "pw")
+                   Dim main = DRAVOTRA.My.MyProject.Forms.FrmAP_Main
+                   Assert.False(main.ToolStripMenuItem14.Available)
+                   Assert.True(main.ToolStripMenuItem15.Available)
+                   Assert.False(main.tlsUser.Available)
+                   Assert.False(main.ToolStripMenuItem12.Enabled)
+                   Assert.Equal(0, AllUser.MDEdit)
+                   CloseMain()
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub SigningInShowsTheNoticeOfTheDayForTheOffice()
+        Ui.Run(Sub()
+                   CloseMain()
+                   MDConnection.Conn.Execute("delete from Notifications where certify='N-TODAY' delete from Notifications_Item where certify='N-TODAY' " &
+                       "insert into Notifications (certify, from_date, to_date) values ('N-TODAY', '" & Format(Today.AddDays(-1), "yyyy-MM-dd") & "', '" & Format(Today.AddDays(1), "yyyy-MM-dd") & "') " &
+                       "insert into Notifications_Item (certify, off_id) values ('N-TODAY', '01')")
+                   SignIn("admin", "admin")
+                   Assert.Equal("N-TODAY", AllUser.SaleID)
+                   Assert.True(DRAVOTRA.My.MyProject.Forms.Frm_notifications_Show.Visible)
+                   MDConnection.Conn.Execute("delete from Notifications where certify='N-TODAY' delete from Notifications_Item where certify='N-TODAY'")
+               End Sub)
+    End Sub
 End Class

@@ -22,7 +22,12 @@ Public NotInheritable Class Ui
                                 AddHandler tm.Tick, AddressOf AnswerBoxes
                                 tm.Start()
                                 ready.Set()
-                                Application.Run()
+                                ' A loop of its own, so the program's Application.Exit (leaving the main
+                                ' window) does not end this thread.
+                                Do
+                                    Application.DoEvents()
+                                    Thread.Sleep(5)
+                                Loop
                             End Sub)
         t.SetApartmentState(ApartmentState.STA)
         t.IsBackground = True
