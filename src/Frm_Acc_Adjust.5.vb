@@ -122,8 +122,8 @@ Partial Public Class Frm_Acc_Adjust
 
                 Call LoadRs(SSR, rs)
                 If rs.RecordCount = 0 Then
-                    ssql1 = "INSERT INTO AP_ACC_Adjust_Item ( date_work, book, certify, cheque_no, descrip, descripe, amount, curr, rate, net_amt, code_dr, code_cr, ac_code, ac_name, ac_namee, ac_typee, amount_dr,  amount_cr,Activity_id,cate_id,Curr_i,Rate_i, amt_dr, amt_cr,amt_USD_dr,amt_USD_cr, certis, my_lock, company,office_id,Referno_Item,last_update,Create_user, last_user,pc_nm) "
-                    ssql1 = ssql1 & " VALUES ( '" & Format(txt_dt.Value, "yyyy-MM-dd") & "', "
+                    ssql1 = "INSERT INTO AP_ACC_Adjust_Item ( date_work, don_id, Com_id, book, certify, cheque_no, descrip, descripe, amount, curr, rate, net_amt, code_dr, code_cr, ac_code, ac_name, ac_namee, ac_typee, amount_dr,  amount_cr,Activity_id,Cat_ID,Curr_i,Rate_i, amt_dr, amt_cr,amt_USD_dr,amt_USD_cr, certis, my_lock, company,office_id,Referno_Item,last_update,Create_user, last_user,pc_nm) "
+                    ssql1 = ssql1 & " VALUES ( '" & Format(txt_dt.Value, "yyyy-MM-dd") & "', N'" & Apostrophe(txtdonnor_id.Text) & "', N'" & Apostrophe(txt_Component_id.Text) & "', "
 
                     ssql1 = ssql1 & " N'" & Apostrophe(CMBBK_ID.Text) & "', "
                     ssql1 = ssql1 & " N'" & Apostrophe(txtBill_no.Text) & "', "

@@ -83,7 +83,7 @@ Partial Class Frm_Acc_Adjust
         '
         Put(Me.Label20, Me, 5, 8, 95, "ເລກທີ :") : Put(Me.txtBill_no, Me, 105, 5, 150)
         Put(Me.Label21, Me, 260, 8, 60, "ວັນທີ :") : Put(Me.txt_dt, Me, 325, 5, 130)
-        Me.txt_dt.Format = System.Windows.Forms.DateTimePickerFormat.Custom : Me.txt_dt.CustomFormat = "dd/MM/yyyy"
+        Me.txt_dt.Format = System.Windows.Forms.DateTimePickerFormat.Short
         Put(Me.Label22, Me, 460, 8, 80, "ປຶ້ມບັນຊີ :") : Put(Me.CMBBK_ID, Me, 545, 5, 70) : Put(Me.txtBook_nm, Me, 620, 5, 200)
         Me.txtBook_nm.ReadOnly = True
         Put(Me.Label3, Me, 5, 40, 95, "ເລກອ້າງອີງ :") : Put(Me.Txt_Referno, Me, 105, 37, 150)
@@ -101,6 +101,7 @@ Partial Class Frm_Acc_Adjust
         '
         'Amount, currency and rate
         '
+        Put(Me.Label35, Me, 550, 136, 90, "ອັດຕາແລກ :") : Put(Me.txtRate, Me, 645, 133, 100, "1.00")
         Put(Me.Label10, Me, 5, 136, 95, "ຈໍານວນເງິນ :") : Put(Me.txtAmount, Me, 105, 133, 150, "0.00")
         Put(Me.CMB_Curr, Me, 260, 133, 70, "LAK")
         Me.CMB_Curr.Items.AddRange(New Object() {"LAK", "THB", "USD"})
@@ -108,7 +109,6 @@ Partial Class Frm_Acc_Adjust
         Put(Me.RadioButton1, Me, 390, 133, 40, "K") : Put(Me.RadioButton2, Me, 430, 133, 40, "B")
         Put(Me.RadioButton3, Me, 470, 133, 40, "$") : Put(Me.RadioButton4, Me, 510, 133, 40, "E")
         Me.RadioButton1.Checked = True
-        Put(Me.Label35, Me, 550, 136, 90, "ອັດຕາແລກ :") : Put(Me.txtRate, Me, 645, 133, 100, "1.00")
         Put(Me.txtAmount_Lak, Me, 750, 133, 130, "0.00") : Put(Me.txtAmount_USD, Me, 885, 133, 110, "0.00")
         Put(Me.txtUSD_Rate, Me, 1000, 133, 80)
         Put(Me.txtAmount_Later, Me, 105, 165, 775)

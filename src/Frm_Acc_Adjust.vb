@@ -138,9 +138,9 @@ Partial Public Class Frm_Acc_Adjust
         ' The recordset is closed before it is reused for the journal query.
         If rssearch.State = 1 Then rssearch.Close()
         FG.Rows = 1
-        ' Journal lines are picked by the same certify number and year as the header.
-        MDConnection.LoadRs("  SELECT * from gen_jn WHERE gen_jn.certify='" & Replace(SaleID, "'", "''") & _
-                     "' and year(gen_jn.date_work)='" & Format(CType(OPDate, Date), "yyyy") & "'  ", rssearch)
+        ' The voucher's lines are picked by the same certify number and year as the header.
+        MDConnection.LoadRs("  SELECT * from AP_ACC_Adjust_Item WHERE AP_ACC_Adjust_Item.certify='" & Replace(SaleID, "'", "''") & _
+                     "' and year(AP_ACC_Adjust_Item.date_work)='" & Format(CType(OPDate, Date), "yyyy") & "'  ", rssearch)
         With rssearch
             If .RecordCount > 0 Then
                 While Not .EOF

@@ -153,10 +153,12 @@ Namespace VSFlex8
             End Set
         End Property
 
+        ''' <summary>A cell never written reads as Nothing (the ActiveX grid hands back a null string),
+        ''' which the code's CDbl and comparisons take as 0 and "".</summary>
         Public Property TextMatrix(ByVal row As Integer, ByVal col As Integer) As String
             Get
                 Dim v As Object = mGrid.Rows(row).Cells(col).Value
-                Return If(v Is Nothing, "", v.ToString())
+                Return If(v Is Nothing, Nothing, v.ToString())
             End Get
             Set(ByVal value As String)
                 mGrid.Rows(row).Cells(col).Value = value
@@ -166,7 +168,7 @@ Namespace VSFlex8
         ''' <summary>The cell's number: 0 when empty or not a number, -1 for "True".</summary>
         Public ReadOnly Property ValueMatrix(ByVal row As Integer, ByVal col As Integer) As Double
             Get
-                Dim s As String = TextMatrix(row, col).Trim(), d As Double
+                Dim s As String = Trim(TextMatrix(row, col)), d As Double
                 If s.Equals("True", StringComparison.OrdinalIgnoreCase) Then Return -1
                 If Double.TryParse(s, NumberStyles.Any, CultureInfo.CurrentCulture, d) Then Return d
                 Return 0
