@@ -379,4 +379,79 @@ Partial Public Class FrmRpt_Gen_jurnal
             RowCount = RowCount + 1
         Loop
     End Sub
+
+    Private Sub Check_ALL_CUS()
+        ' Ticks or clears every supplier in FG2 as CheckBox1 says; after a grid click (ch_cmb = 1)
+        ' the other ticks stay.
+        If CheckBox1.Checked = True Then
+            For i As Integer = 0 To FG2.Rows - 1
+                FG2.TextMatrix(i, 0) = "1"
+            Next
+            ch_cmb = 0
+        ElseIf ch_cmb = 0 Then
+            For i As Integer = 0 To FG2.Rows - 1
+                FG2.TextMatrix(i, 0) = "0"
+            Next
+        End If
+    End Sub
+
+    Private Sub SET_SQL_SEARCH_CUS_NAME()
+        ' The first ticked name opens the clause with WHERE and each later one adds OR.
+        Dim ch As Integer = 1
+        txtSearch_cus_name.Text = ""
+        For i As Integer = 0 To FG2.Rows - 1
+            If FG2.TextMatrix(i, 0) <> "0" Then
+                If ch = 0 Then
+                    txtSearch_cus_name.Text &= "    OR  AP_Suppliers.Supp_nmL=N'" & Replace(FG2.TextMatrix(i, 1), "'", "''") & "'   "
+                Else
+                    txtSearch_cus_name.Text &= "    WHERE   AP_Suppliers.Supp_nmL=N'" & Replace(FG2.TextMatrix(i, 1), "'", "''") & "' "
+                    ch = 0
+                End If
+            ElseIf ch_cmb = 1 Then
+                CheckBox1.Checked = False
+            End If
+        Next
+    End Sub
+
+    Private Sub CheckBox1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBox1.CheckedChanged
+        Check_ALL_CUS()
+        SET_SQL_SEARCH_CUS_NAME()
+    End Sub
+
+    Private Sub FG2_KeyUpEvent(ByVal sender As Object, ByVal e As AxVSFlex8U._IVSFlexGridEvents_KeyUpEvent) Handles FG2.KeyUpEvent
+        ch_cmb = 1
+        SET_SQL_SEARCH_CUS_NAME()
+    End Sub
+
+    Private Sub FG2_MouseUpEvent(ByVal sender As Object, ByVal e As AxVSFlex8U._IVSFlexGridEvents_MouseUpEvent) Handles FG2.MouseUpEvent
+        ch_cmb = 1
+        SET_SQL_SEARCH_CUS_NAME()
+    End Sub
+
+    Private Sub FG2_SelChange(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FG2.SelChange
+        ' Only the tick column can be edited.
+        If FG2.Col = 0 Then
+            FG2.Editable = VSFlex8U.EditableSettings.flexEDKbdMouse
+        Else
+            FG2.Editable = VSFlex8U.EditableSettings.flexEDNone
+        End If
+    End Sub
+
+    Private Sub FG_SEARCH_SelChange(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FG_SEARCH.SelChange
+
+    End Sub
+
+    Private Sub rdo_All_Cus_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles rdo_All_Cus.MouseClick
+        For i As Integer = 0 To FG1.Rows - 1
+            FG1.TextMatrix(i, 0) = -1
+        Next
+    End Sub
+
+    Private Sub rdo_By_Cus_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdo_By_Cus.CheckedChanged
+        ' All offices ticked and the picker panel locked, or none ticked and the panel open.
+        For i As Integer = 0 To FG1.Rows - 1
+            FG1.TextMatrix(i, 0) = IIf(rdo_All_Cus.Checked, 1, 0)
+        Next
+        Panel2.Enabled = Not rdo_All_Cus.Checked
+    End Sub
 End Class

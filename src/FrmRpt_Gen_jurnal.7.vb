@@ -418,4 +418,17 @@ Partial Public Class FrmRpt_Gen_jurnal
             shr_cuntry = " AND AP_Donnor.Don_ID = N'" & Replace(txtdonner_ID.Text, "'", "''") & "' "
         End If
     End Sub
+
+    Private Sub dpAllYear_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dpAllYear.ValueChanged
+        ' dpAllYear is the fiscal year's end year; dpYear, its start, is one year before.
+        dpYear.Value = DateAdd(DateInterval.Year, -1, dpAllYear.Value)
+        DTmonth_from.Value = dpMonth.Value
+    End Sub
+
+    Private Sub dpMonth_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dpMonth.ValueChanged
+        ' The chosen month, first to last day.
+        dpFromDate.Value = New Date(Year(dpMonth.Value), Month(dpMonth.Value), 1)
+        dpToDate.Value = DateAdd(DateInterval.Day, -1, DateAdd(DateInterval.Month, 1, dpFromDate.Value))
+        txtNo_id.Text = "ປະຈໍາເດືອນ " & Format(dpMonth.Value, "MM/yyyy")
+    End Sub
 End Class
