@@ -469,4 +469,48 @@ Partial Public Class FrmRpt_posted_ledgers_Form2_Original
     Private Sub Hyy_ValueChanged(sender As Object, e As EventArgs) Handles Hyy.ValueChanged
 
     End Sub
+
+    ''' <summary>
+    ''' Index 0 of M1 and M2 is month 1. The end date is the first of M2's month plus one month
+    ''' minus one day, so M2 = 2 gives the last day of month 2 (28 or 29).
+    ''' </summary>
+    Private Sub LoadHalfYear()
+        Dim MM1 As Double
+        Dim MM2 As Double
+        Dim Md As Date
+        Dim Md2 As Date
+        If M1.SelectedIndex < M2.SelectedIndex Then
+            MM1 = M1.SelectedIndex + 1
+            MM2 = M2.SelectedIndex + 1
+
+            MdStartDate = Format(CDate("01" & "/" & CStr(MM1) & "/" & Year(Hyy.Value)), "dd-MM-yyyy")
+            MdToDate = Format(CDate("01" & "/" & CStr(MM2) & "/" & Year(Hyy.Value)), "dd-MM-yyyy")
+            Md2 = DateAdd("M", 1, MdToDate)
+
+            Md = DateAdd("d", -1, Md2)
+
+            MdToDate = Format(Md, "dd-MM-yyyy")
+            Lb.Text = "ປະຈຳເດືອນ " & M1.Text & " ຫາ " & M2.Text & "/" & Hyy.Text
+
+        Else
+            MM1 = M1.SelectedIndex + 1
+            MM2 = M2.SelectedIndex + 1
+
+            MdStartDate = Format(CDate("01" & "/" & CStr(MM1) & "/" & Year(Hyy.Value)), "dd-MM-yyyy")
+            MdToDate = Format(CDate("01" & "/" & CStr(MM2) & "/" & Year(Hyy.Value)), "dd-MM-yyyy")
+            Md2 = DateAdd("M", 1, MdToDate)
+
+            Md = DateAdd("d", -1, Md2)
+
+            MdToDate = Format(Md, "dd-MM-yyyy")
+            Lb.Text = "ປະຈຳເດືອນ " & M1.Text & "/" & Hyy.Text
+
+        End If
+
+        Me.dpFromDate.Value = MdStartDate
+        Me.dpToDate.Value = MdToDate
+        L5.Text = MdStartDate & " => " & MdToDate
+
+        txtNo_id.Text = Lb.Text
+    End Sub
 End Class

@@ -1,0 +1,34 @@
+Public Class CrystalReport_posted_ledgers_Form2_E
+   Inherits CrystalDecisions.CrystalReports.Engine.ReportClass
+
+   Public Sub New()
+      MyBase.New()
+   End Sub
+
+   Public Overrides Property ResourceName() As String
+      Get
+         Return "CrystalReport_posted_ledgers_Form2_E.rpt"
+      End Get
+      Set(ByVal value As String)
+         ' Do nothing
+      End Set
+   End Property
+
+   Public Overrides Property NewGenerator() As Boolean
+      Get
+         Return True
+      End Get
+      Set(ByVal value As Boolean)
+         ' Do nothing
+      End Set
+   End Property
+
+   Public Overrides Property FullResourceName() As String
+      Get
+         Return "DRAVOTRA.CrystalReport_posted_ledgers_Form2_E.rpt"
+      End Get
+      Set(ByVal value As String)
+         ' Do nothing
+      End Set
+   End Property
+End Class
