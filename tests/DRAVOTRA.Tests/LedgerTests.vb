@@ -1,0 +1,90 @@
+Imports DRAVOTRA
+Imports CrystalDecisions.CrystalReports.Engine
+
+''' <summary>General journal report, ledgers and trial balances, on journal lines made here.</summary>
+Public Class LedgerTests
+    ' Each test keeps to its own year and account codes, so rows other tests make stay out.
+    Private Shared Sub Journal(ByVal day As Date, ByVal certify As String, ByVal ParamArray lines() As Object)
+        ' lines: account, debit, credit, ...
+        MDConnection.Query("DELETE FROM gen_jn WHERE certify = ?", certify)
+        For i As Integer = 0 To lines.Length - 1 Step 3
+            MDConnection.Query("INSERT INTO gen_jn (certify, date_work, book, com_id, don_id, ac_code, ac_name, descrip, amt_dr, amt_cr, amount, curr, rate) VALUES (?, ?, 'GJ', '01', 'T5', ?, ?, ?, ?, ?, ?, 'LAK', 1)",
+                               certify, Format(day, "yyyy-MM-dd"), lines(i), "ac " & lines(i), "line " & certify, lines(i + 1), lines(i + 2), lines(i + 1) + lines(i + 2))
+        Next
+    End Sub
+
+    Private Shared Sub Accounts(ByVal ParamArray codes() As String)
+        If CInt(MDConnection.Query("SELECT count(*) AS n FROM AP_Donnor WHERE Don_ID = 'T5'").Fields("n").Value) = 0 Then
+            MDConnection.Query("INSERT INTO AP_Donnor (Don_ID, Don_Sym, Don_Nm_L, Don_Nm_E) VALUES ('T5', 'T5', 'ທຶນ T5', 'Fund T5')")
+            MDConnection.Query("INSERT INTO books (bookid, bookname) VALUES ('GJ', 'ປຶ້ມລາຍວັນ')")
+        End If
+        For Each c In codes
+            MDConnection.Query("DELETE FROM ACC_CODE WHERE AC_CODE = ?", c)
+            MDConnection.Query("INSERT INTO ACC_CODE (AC_CODE, AC_CODE2, Name_L, Name_E, H1) VALUES (?, ?, ?, ?, ?)", c, c, "ບັນຊີ " & c, "Account " & c, Left(c, 2))
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Runs the steps under the day-first regional settings (as in Laos) the program was written for: its forms build
+    ''' dates as day/month/year text.
+    ''' </summary>
+    Private Shared Sub Run(ByVal steps As Action)
+        Ui.Run(Sub()
+                   Dim before = Threading.Thread.CurrentThread.CurrentCulture
+                   Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-GB")
+                   Try
+                       StartTests.SignIn("admin", "admin")
+                       steps()
+                   Finally
+                       Threading.Thread.CurrentThread.CurrentCulture = before
+                   End Try
+               End Sub)
+    End Sub
+
+    ''' <summary>Opens a report form the way FrmAP_Main's menu does.</summary>
+    Private Shared Function Open(Of T As Form)(ByVal f As T) As T
+        f.MdiParent = DRAVOTRA.My.MyProject.Forms.FrmAP_Main
+        f.WindowState = FormWindowState.Maximized
+        f.Show()
+        Return f
+    End Function
+
+    ''' <summary>The report the last preview window shows.</summary>
+    Private Shared Function Previewed() As ReportDocument
+        Dim last As FrmPreview = Nothing
+        For Each f As Form In Application.OpenForms
+            If TypeOf f Is FrmPreview Then last = f
+        Next
+        Return If(last Is Nothing, Nothing, CType(last.ReportViewer.ReportSource, ReportDocument))
+    End Function
+
+    Private Shared Function Total(ByVal rpt As ReportDocument, ByVal column As String) As Decimal
+        Dim t As Decimal = 0
+        For Each r As System.Data.DataRow In rpt.Rows.Rows
+            If Not IsDBNull(r(column)) Then t += CDec(r(column))
+        Next
+        Return t
+    End Function
+
+    <Fact>
+    Public Sub GeneralJournalListsThePeriodsLinesInThePreview()
+        Run(Sub()
+                   Accounts("5110101", "5710101")
+                   Journal(#3/5/2031#, "GJ-31-1", "5110101", 700, 0, "5710101", 0, 700)
+                   Journal(#3/9/2031#, "GJ-31-2", "5710101", 250, 0, "5110101", 0, 250)
+                   Journal(#4/1/2031#, "GJ-31-3", "5110101", 99, 0, "5710101", 0, 99)
+                   Dim f = Open(DRAVOTRA.My.MyProject.Forms.FrmRpt_Gen_jurnal)
+                   f.OptDuring.Checked = True
+                   f.dpFromDate.Value = #3/1/2031#
+                   f.dpToDate.Value = #3/31/2031#
+                   f.Button3.PerformClick()
+                   Dim rpt = Previewed()
+                   Assert.IsType(Of CrystalReport_General_Jurnal_List)(rpt)
+                   Assert.Equal(4, rpt.Rows.Rows.Count)
+                   Assert.Equal(950D, Total(rpt, "amt_dr"))
+                   Assert.Equal(950D, Total(rpt, "amt_cr"))
+                   Assert.Equal(f.txtNo_id.Text, rpt.ReportDefinition.ReportObjects("Text14").Text)
+                   f.Close()
+               End Sub)
+    End Sub
+End Class
