@@ -66,6 +66,32 @@ Public Class LedgerTests
         Return t
     End Function
 
+    Private Shared Sub Opening(ByVal day As Date, ByVal ParamArray lines() As Object)
+        MDConnection.Query("DELETE FROM Opening WHERE date_work = ?", Format(day, "yyyy-MM-dd"))
+        For i As Integer = 0 To lines.Length - 1 Step 3
+            MDConnection.Query("INSERT INTO Opening (com_id, off_id, don_id, acc_code, date_work, amt_dr, amt_cr) VALUES ('01', '01', 'T5', ?, ?, ?, ?)",
+                               lines(i), Format(day, "yyyy-MM-dd"), lines(i + 1), lines(i + 2))
+        Next
+    End Sub
+
+    ''' <summary>One trial balance row of the last run: opening, period and closing debit and credit.</summary>
+    Private Shared Function Balance(ByVal account As String) As String
+        Dim rs = MDConnection.Query("SELECT * FROM RPT_Barande WHERE ac_code = ?", account)
+        Dim cols = {"open_amt_dr", "open_amt_cr", "amt_dr", "amt_cr", "close_amt_dr", "close_amt_cr"}
+        Return String.Join(" ", Array.ConvertAll(cols, Function(c) CDec(rs.Fields(c).Value).ToString("0")))
+    End Function
+
+    ''' <summary>
+    ''' Opening 1000 cash against capital; in the year, expense 300 paid in cash and revenue 500
+    ''' received in cash. By hand: cash closes 1200 dr, capital 1000 cr, expense 300 dr, revenue 500 cr.
+    ''' </summary>
+    Private Shared Sub Ledger(ByVal y As Integer)
+        Accounts("1110" & y, "3110" & y, "6110" & y, "7110" & y)
+        Opening(New Date(y, 1, 1), "1110" & y, 1000, 0, "3110" & y, 0, 1000)
+        Journal(New Date(y, 2, 10), "TB-" & y & "-1", "6110" & y, 300, 0, "1110" & y, 0, 300)
+        Journal(New Date(y, 6, 20), "TB-" & y & "-2", "1110" & y, 500, 0, "7110" & y, 0, 500)
+    End Sub
+
     <Fact>
     Public Sub GeneralJournalListsThePeriodsLinesInThePreview()
         Run(Sub()
@@ -86,5 +112,29 @@ Public Class LedgerTests
                    Assert.Equal(f.txtNo_id.Text, rpt.ReportDefinition.ReportObjects("Text14").Text)
                    f.Close()
                End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub YearlyTrialBalanceBalancesAndSavesItsHeader()
+        Run(Sub()
+                Ledger(2032)
+                Dim f = Open(DRAVOTRA.My.MyProject.Forms.FrmRpt_Barnce_Yearly)
+                f.DT_Yearly.Value = #7/1/2032#
+                f.txtSig1.Text = "ນາງ ກ"
+                f.txtplace.Text = "ວຽງຈັນ"
+                f.Button3.PerformClick()
+                Assert.Equal("1000 0 500 300 1200 0", Balance("11102032"))
+                Assert.Equal("0 1000 0 0 0 1000", Balance("31102032"))
+                Assert.Equal("0 0 300 0 300 0", Balance("61102032"))
+                Assert.Equal("0 0 0 500 0 500", Balance("71102032"))
+                Dim rpt = Previewed()
+                Assert.IsType(Of CrystalReport_Barance_Yearly)(rpt)
+                Assert.Equal(Total(rpt, "close_amt_dr"), Total(rpt, "close_amt_cr"))
+                Assert.Equal("ນາງ ກ", rpt.ReportDefinition.ReportObjects("Text45").Text)
+                Dim h = MDConnection.Query("SELECT Signatur_1, Locate_Bill FROM Header WHERE ID = '20' AND off_id = '01'")
+                Assert.Equal("ນາງ ກ", h.Fields("Signatur_1").Value.ToString)
+                Assert.Equal("ວຽງຈັນ", h.Fields("Locate_Bill").Value.ToString)
+                f.Close()
+            End Sub)
     End Sub
 End Class
