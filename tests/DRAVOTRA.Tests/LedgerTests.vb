@@ -137,4 +137,24 @@ Public Class LedgerTests
                 f.Close()
             End Sub)
     End Sub
+
+    <Fact>
+    Public Sub TrialBalanceForAPeriodTakesOpeningAndJournal()
+        Run(Sub()
+                Ledger(2033)
+                Dim f = Open(New FrmRpt_Barnce2)
+                f.OptDuring.Checked = True
+                f.dpFromDate.Value = #1/1/2033#
+                f.dpToDate.Value = #12/31/2033#
+                f.ComboBox1.SelectedIndex = 0
+                f.Button3.PerformClick()
+                Assert.Equal("1000 0 500 300 1200 0", Balance("11102033"))
+                Assert.Equal("0 1000 0 0 0 1000", Balance("31102033"))
+                Assert.Equal("0 0 0 500 0 500", Balance("71102033"))
+                Dim rpt = Previewed()
+                Assert.IsType(Of CrystalReport_Barance)(rpt)
+                Assert.Equal(Total(rpt, "close_amt_dr"), Total(rpt, "close_amt_cr"))
+                f.Close()
+            End Sub)
+    End Sub
 End Class
