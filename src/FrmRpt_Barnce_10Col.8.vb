@@ -339,26 +339,39 @@ Partial Public Class FrmRpt_Barnce_10Col
     End Sub
 
     Private Sub Load_Main_CUS()
-        Rs = New Recordset
-        FG1.ColDataType(0) = VSFlex8U.DataTypeSettings.flexDTBoolean
-        FG2.ColDataType(0) = VSFlex8U.DataTypeSettings.flexDTBoolean
-        FG2.Rows = 0
-        FG2.FormatString = "    |<                          "
-        FG1.FormatString = "    |<                          "
-        ' Rows is cleared after FormatString, so row 0 is the first supplier and FG_SEARCH's row
-        ' indexes match FG1 rows.
-        FG1.Rows = 0
-        With Rs
-            ' sa and Sql2 are appended after "where 1=1", so each must be empty or begin with AND.
-            Call LoadRs("SELECT   Supp_nmL  FROM   AP_Suppliers where 1=1 " & sa & " " & Sql2 & " ORDER BY Supp_id", Rs)
+        If Off_Id = "00" Then
+            ' Head office "00" lists only the two-character offices, leaving itself out.
+            Office_code = "  and  len(AP_Office.off_id)=2 and  AP_Office.off_id <>'" & Off_Id & "'  "
+        ElseIf Len(Off_Id) = 6 Or Len(Off_Id) = 8 Or Len(Off_Id) = 10 Then
+            ' For ids of length 6, 8 or 10, the >= and <= on the same prefix act as an equality
+            ' test. That matches the office itself and every office whose id starts with it.
+            Office_code = "  and  left(AP_Office.off_id,'" & Len(Off_Id) & "')>='" & Off_Id & "' and  left(AP_Office.off_id,'" & Len(Off_Id) & "')<='" & Off_Id & "'       "
+        Else
+            ' Any other length lists only the direct children, whose ids are two characters
+            ' longer, without the office itself. For example, "0102" matches "010201" but not
+            ' "0102" or "01020101".
+            Office_code = "  and  left(AP_Office.off_id,'" & Len(Off_Id) & "')>='" & Off_Id & "' and  left(AP_Office.off_id,'" & Len(Off_Id) & "')<='" & Off_Id & "'  and  AP_Office.off_id <>'" & Off_Id & "'   and  len(AP_Office.off_id)='" & Len(Off_Id) + 2 & "'  "
+        End If
+
+
+        rs = New ADODB.Recordset
+        With Me.FG1
+            ' Column 0 holds the per-office tick box; new rows start unticked ("0").
+            .set_ColDataType(0, VSFlex8U.DataTypeSettings.flexDTBoolean)
+            .FormatString = "    |<              |<                          "
+            .Rows = 0
+        End With
+        With rs
+            LoadRs("SELECT   *  FROM   AP_Office where 1=1  " & Office_code & "  ORDER BY off_id", rs)
             If .RecordCount > 0 Then
-                Do Until .EOF
-                    ' Column 0 is the check box, and "0" means unchecked.
-                    FG1.AddItem("0" & vbTab & .Fields("Supp_nmL").Value.ToString)
+                Do While Not .EOF
+                    Me.FG1.AddItem("0" & vbTab & .Fields("off_id").Value.ToString & vbTab & _
+                   .Fields("off_nm").Value.ToString)
                     .MoveNext()
                 Loop
             Else
-                FG1.Rows = 1
+                ' One row is kept so the grid is not left empty when no office matches.
+                Me.FG1.Rows = 1
             End If
         End With
     End Sub

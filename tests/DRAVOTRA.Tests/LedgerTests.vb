@@ -157,4 +157,44 @@ Public Class LedgerTests
                 f.Close()
             End Sub)
     End Sub
+
+    <Fact>
+    Public Sub DailyTrialBalanceCarriesTheYearsEarlierLinesIntoOpening()
+        Run(Sub()
+                Ledger(2035)
+                Dim f = Open(DRAVOTRA.My.MyProject.Forms.FrmRpt_Barnce)
+                f.OptDuring.Checked = True
+                f.dpFromDate.Value = #6/1/2035#
+                f.dpToDate.Value = #6/30/2035#
+                f.ComboBox1.SelectedIndex = 0
+                f.Button3.PerformClick()
+                Assert.Equal("700 0 500 0 1200 0", Balance("11102035"))
+                Assert.Equal("300 0 0 0 300 0", Balance("61102035"))
+                Assert.Equal("0 0 0 500 0 500", Balance("71102035"))
+                Dim rpt = Previewed()
+                Assert.IsType(Of CrystalReport_Barance)(rpt)
+                Assert.Equal(Total(rpt, "close_amt_dr"), Total(rpt, "close_amt_cr"))
+                f.Close()
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub TenColumnTrialBalanceSplitsEarlierMonthsFromThePeriod()
+        Run(Sub()
+                Ledger(2034)
+                Dim f = Open(DRAVOTRA.My.MyProject.Forms.FrmRpt_Barnce_10Col)
+                f.OptDuring.Checked = True
+                f.dpFromDate.Value = #6/1/2034#
+                f.dpToDate.Value = #6/30/2034#
+                f.ComboBox1.SelectedIndex = 0
+                f.Button3.PerformClick()
+                Dim rs = MDConnection.Query("SELECT * FROM RPT_Barande_10Col WHERE ac_code = '11102034'")
+                Dim cols = {"open_amt_dr", "Pream_dr", "Pream_cr", "amt_dr", "amt_cr", "Ftot_dr", "Ftot_cr", "close_amt_dr", "close_amt_cr"}
+                Assert.Equal("1000 0 300 500 0 500 300 1200 0", String.Join(" ", Array.ConvertAll(cols, Function(c) CDec(rs.Fields(c).Value).ToString("0"))))
+                Dim rpt = Previewed()
+                Assert.IsType(Of CrystalReport_Barance_10Col)(rpt)
+                Assert.Equal(Total(rpt, "close_amt_dr"), Total(rpt, "close_amt_cr"))
+                f.Close()
+            End Sub)
+    End Sub
 End Class
