@@ -5,8 +5,6 @@ Imports CrystalDecisions.CrystalReports.Engine
 Partial Public Class FrmRpt_Income_by_detail
     Inherits System.Windows.Forms.Form
 
-    Dim SQLQUERY As String
-    Dim SQL_Query_sub_Cus As String
     Private Sub Load_SUB_CUS()
         rs = New ADODB.Recordset
         ' FG2 is emptied once, then collects matches for every FG_SEARCH row.

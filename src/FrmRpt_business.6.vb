@@ -7,7 +7,6 @@ Partial Public Class FrmRpt_business
     Inherits System.Windows.Forms.Form
 
 #Region "ประกาศ Variable"
-    Dim SQLQUERY As String
 #End Region
 
 #Region "Sub_Load_Data"
