@@ -1,0 +1,87 @@
+Imports DRAVOTRA
+
+''' <summary>The financial statement, the analysis tables and the other period reports.</summary>
+Public Class FinancialTests
+    ''' <summary>
+    ''' Signs in as a user of office 0101, whose report forms list its offices 010101 and 010102,
+    ''' and opens a report form as the main window's menu does.
+    ''' </summary>
+    Private Shared Function Open(Of T As Form)(ByVal f As T) As T
+        Exec("DELETE FROM AP_Office WHERE off_id LIKE '0101%'")
+        Exec("INSERT INTO AP_Office (off_id, off_nm) VALUES ('0101', 'ສາຂາ'), ('010101', 'ໜ່ວຍ 1'), ('010102', 'ໜ່ວຍ 2')")
+        Exec("DELETE FROM AP_Users WHERE usr_id = 'fin'")
+        Exec("INSERT INTO AP_Users (usr_id, usr_nm, usr_pwd, usr_status, off_id, depart_id, usr_write, usr_edit, usr_delete) VALUES ('fin', 'ບັນຊີ', 'fin', 'Admin', '0101', '01', 1, 1, 1)")
+        StartTests.SignIn("fin", "fin")
+        f.MdiParent = DRAVOTRA.My.MyProject.Forms.FrmAP_Main
+        f.WindowState = FormWindowState.Maximized
+        f.Show()
+        Return f
+    End Function
+
+    Private Shared Sub Exec(ByVal sql As String, ByVal ParamArray values() As String)
+        MDConnection.Query(sql, values)
+    End Sub
+
+    Private Shared Function Scalar(ByVal sql As String, ByVal ParamArray values() As String) As Object
+        Return MDConnection.Query(sql, values).Fields(0).Value
+    End Function
+
+    ''' <summary>Moves a grid's current cell as the user's click does.</summary>
+    Private Shared Sub Pick(ByVal grid As Control, ByVal row As Integer, ByVal col As Integer)
+        Dim g = CType(grid.Controls(0), DataGridView)
+        g.CurrentCell = g.Rows(row).Cells(col)
+        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(g, {EventArgs.Empty})
+    End Sub
+
+    ''' <summary>
+    ''' Journal lines on the given day: cash 1101 and capital 4101 of offices 010101 (1000) and
+    ''' 010102 (500), and 9999 at office 0101, which the report is not run for.
+    ''' </summary>
+    Private Shared Sub Journal(ByVal day As Date)
+        Exec("DELETE FROM gen_jn") : Exec("DELETE FROM Opening") : Exec("DELETE FROM Acc_code WHERE ac_code IN ('1101','4101')")
+        Exec("INSERT INTO Acc_code (ac_code, Name_L, Name_E) VALUES ('1101', 'ເງິນສົດ', 'Cash'), ('4101', 'ທຶນ', 'Capital')")
+        Dim d = Format(day, "yyyy-MM-dd")
+        Exec("INSERT INTO gen_jn (ac_code, date_work, com_id, amt_dr, amt_cr) VALUES " &
+             "('1101', ?, '010101', 1000, 0), ('4101', ?, '010101', 0, 1000), ('1101', ?, '010102', 500, 0), ('4101', ?, '010102', 0, 500), ('1101', ?, '0101', 9999, 0)", d, d, d, d, d)
+    End Sub
+
+    Private Shared Function Preview() As CrystalDecisions.Windows.Forms.CrystalReportViewer
+        Dim fm = Application.OpenForms.OfType(Of FrmPreview)().Last()
+        Return fm.ReportViewer
+    End Function
+
+    <Fact>
+    Public Sub FinancialStatementTotalsTheLinesAccountsForTheTickedOffices()
+        Ui.Run(Sub()
+                   Dim f = Open(New FrmRpt_Financial_statment)
+                   Journal(f.dpFromDate.Value.AddDays(35))
+                   ' Lines I and II, then account 1101 (debit) under I and 4101 (credit) under II.
+                   f.BtnEdit.PerformClick()
+                   f.FG_AC_Book.Rows = 1
+                   f.FG_AC_Book.AddItem("1" & vbTab & "I" & vbTab & "1" & vbTab & "ຊັບສິນ" & vbTab & "Assets" & vbTab & "")
+                   f.FG_AC_Book.AddItem("2" & vbTab & "II" & vbTab & "2" & vbTab & "ທຶນ" & vbTab & "Capital" & vbTab & "")
+                   f.BtnSave.PerformClick()
+                   For Each line In {New String() {"1", "1101", "DR"}, New String() {"2", "4101", "CR"}}
+                       Pick(f.FG_AC_Book, CInt(line(0)), 1)
+                       f.FG_AC.Rows = 2
+                       Pick(f.FG_AC, 1, 4)
+                       f.FG_AC.TextMatrix(1, 2) = line(1)
+                       f.cmb_chek.Text = line(2) : f.cmb_chek.SelectedIndex = f.cmb_chek.FindStringExact(line(2))
+                       f.cmb_list.SelectedIndex = 1 : f.cmb_list.SelectedIndex = 0
+                       f.Button6.PerformClick()
+                   Next
+                   Assert.Equal("CR", Scalar("SELECT chk FROM Financ_Item WHERE SF_id = 'II' AND AC_code = '4101'"))
+                   f.cmbMain_Cus_all.Checked = True
+                   f.txtheader1.Text = "ງົບການເງິນ"
+                   Ui.Shown.Clear()
+                   f.Button3.PerformClick()
+                   Assert.Equal(1500D, CDec(Scalar("SELECT amt FROM RPT_BLS_liability WHERE SF_id = 'I'")))
+                   Assert.Equal(1500D, CDec(Scalar("SELECT amt FROM RPT_BLS_liability WHERE SF_id = 'II'")))
+                   Assert.Equal("ງົບການເງິນ", Scalar("SELECT Header_name FROM Header WHERE ID = '34' AND off_id = '0101'"))
+                   Dim v = Preview()
+                   Assert.Contains("CrystalReport_Financ", v.Text)
+                   Assert.Contains("Text24: ງົບການເງິນ", v.Text)
+                   Assert.Equal(2, v.Grid.Rows.Count)
+               End Sub)
+    End Sub
+End Class
