@@ -12,10 +12,10 @@ Partial Public Class FrmRpt_CVM
             ' Adding 6 months and stepping back one day gives the half-year end: 1 Jan gives 30
             ' Jun, 1 Jul gives 31 Dec. Assigning dpToDate raises dpToDate_ValueChanged when the
             ' value changes, which also reloads the data.
-            dpToDate.Text = DateAdd("d", -1, DateAdd("m", "6", CDate("01/" & "01" & "/" & Year(DT6month.Value))))
+            dpToDate.Text = DateAdd("d", -1, DateAdd("m", 6, CDate("01/" & "01" & "/" & Year(DT6month.Value))))
         Else
             dpFromDate.Text = CDate("01/" & "07" & "/" & Year(DT6month.Value))
-            dpToDate.Text = DateAdd("d", -1, DateAdd("m", "6", CDate("01/" & "07" & "/" & Year(DT6month.Value))))
+            dpToDate.Text = DateAdd("d", -1, DateAdd("m", 6, CDate("01/" & "07" & "/" & Year(DT6month.Value))))
         End If
         txtNo_id.Text = "6 ເດືອນ" & Cmb6month.Text & "  ສົກປິ " & Format(DT6month.Value, "yyyy")
         LoadData_WT()
@@ -215,7 +215,7 @@ Partial Public Class FrmRpt_CVM
     Private Sub DT_year1_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DT_year1.ValueChanged
         dpFromDate.Text = CDate("01/" & "01" & "/" & Year(DT_year1.Value))
         ' 1 January plus 12 months minus one day gives 31 December of the same year.
-        dpToDate.Text = DateAdd("d", -1, DateAdd("m", "12", CDate("01/" & "01" & "/" & Year(DT_year1.Value))))
+        dpToDate.Text = DateAdd("d", -1, DateAdd("m", 12, CDate("01/" & "01" & "/" & Year(DT_year1.Value))))
         txtNo_id.Text = "ປະຈໍາປີ " & Year(dpFromDate.Value)
     End Sub
 
@@ -238,16 +238,16 @@ Partial Public Class FrmRpt_CVM
         ' dates unchanged but still reloads.
         If Cmbgrp.SelectedIndex = 0 Then
             dpFromDate.Text = CDate("01/" & "01" & "/" & Year(DateTimePicker1.Value))
-            dpToDate.Text = DateAdd("d", -1, DateAdd("m", "3", CDate("01/" & "01" & "/" & Year(DateTimePicker1.Value))))
+            dpToDate.Text = DateAdd("d", -1, DateAdd("m", 3, CDate("01/" & "01" & "/" & Year(DateTimePicker1.Value))))
         ElseIf Cmbgrp.SelectedIndex = 1 Then
             dpFromDate.Text = CDate("01/" & "04" & "/" & Year(DateTimePicker1.Value))
-            dpToDate.Text = DateAdd("d", -1, DateAdd("m", "3", CDate("01/" & "04" & "/" & Year(DateTimePicker1.Value))))
+            dpToDate.Text = DateAdd("d", -1, DateAdd("m", 3, CDate("01/" & "04" & "/" & Year(DateTimePicker1.Value))))
         ElseIf Cmbgrp.SelectedIndex = 2 Then
             dpFromDate.Text = CDate("01/" & "07" & "/" & Year(DateTimePicker1.Value))
-            dpToDate.Text = DateAdd("d", -1, DateAdd("m", "3", CDate("01/" & "07" & "/" & Year(DateTimePicker1.Value))))
+            dpToDate.Text = DateAdd("d", -1, DateAdd("m", 3, CDate("01/" & "07" & "/" & Year(DateTimePicker1.Value))))
         ElseIf Cmbgrp.SelectedIndex = 3 Then
             dpFromDate.Text = CDate("01/" & "10" & "/" & Year(DateTimePicker1.Value))
-            dpToDate.Text = DateAdd("d", -1, DateAdd("m", "3", CDate("01/" & "10" & "/" & Year(DateTimePicker1.Value))))
+            dpToDate.Text = DateAdd("d", -1, DateAdd("m", 3, CDate("01/" & "10" & "/" & Year(DateTimePicker1.Value))))
         End If
         LoadData_WT()
     End Sub
@@ -285,10 +285,10 @@ Partial Public Class FrmRpt_CVM
         ' 2024 to 30 Sep 2024.
         If Cmb6month.SelectedIndex = 0 Then
             dpFromDate.Text = CDate("01/" & "10" & "/" & Year(DT6month.Value))
-            dpToDate.Text = DateAdd("d", -1, DateAdd("m", "6", CDate("01/" & "10" & "/" & Year(DT6month.Value))))
+            dpToDate.Text = DateAdd("d", -1, DateAdd("m", 6, CDate("01/" & "10" & "/" & Year(DT6month.Value))))
         Else
             dpFromDate.Text = CDate("01/" & "04" & "/" & Year(DT6month2.Value))
-            dpToDate.Text = DateAdd("d", -1, DateAdd("m", "6", CDate("01/" & "04" & "/" & Year(DT6month2.Value))))
+            dpToDate.Text = DateAdd("d", -1, DateAdd("m", 6, CDate("01/" & "04" & "/" & Year(DT6month2.Value))))
         End If
 
         txtNo_id.Text = "6 ເດືອນ" & Cmb6month.Text & "  ສົກປິ " & Format(DT6month.Value, "yyyy") & " - " & Format(DT6month2.Value, "yyyy")

@@ -11,7 +11,7 @@ Partial Public Class FrmRpt_Fixacc
         strSQL = " select Ac_code,Name_L, left(Ac_code,1)as Ac  from Acc_code " _
         & " where  left(Ac_code,'" & Len(txtac_code_P.Text) & "') ='" & Replace(txtac_code_P.Text, "'", "''") & "'" _
         & "     order by Ac_code   "
-        Call FindRs(strSQL, rs)
+        Call LoadRs(strSQL, rs)
         If rs.RecordCount > 0 Then
             Do While Not rs.EOF
                 ' The shared Acc_Code is overwritten for each row, so afterwards it holds the last

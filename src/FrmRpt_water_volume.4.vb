@@ -1,5 +1,4 @@
 Imports System.Data.SqlClient
-Imports ADODB.DataTypeEnum
 Imports CrystalDecisions.CrystalReports.Engine
 Partial Public Class FrmRpt_water_volume
     Inherits Form

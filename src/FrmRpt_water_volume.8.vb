@@ -4,7 +4,7 @@ Imports System.Data.SqlClient
 Partial Public Class FrmRpt_water_volume
     Inherits System.Windows.Forms.Form
 
-    Private Sub Button6_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button6_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
 
         ' Every saved item for this SF_id is deleted first. A save therefore replaces the whole
         ' set with the grid rows and does not merge with what was stored.
@@ -57,7 +57,7 @@ Partial Public Class FrmRpt_water_volume
         MsgBox("Save complete!")
     End Sub
 
-    Private Sub BtnSearch_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub BtnSearch_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnSearch.Click
         Frm_Acccode_items2.ShowDialog()
         ' An empty Acc_Code means nothing was picked, and the current row is left unchanged.
         If AllUser.Acc_Code = "" Then Exit Sub
@@ -68,23 +68,23 @@ Partial Public Class FrmRpt_water_volume
     End Sub
 
 
-    Private Sub BtnEdit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub BtnEdit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnEdit.Click
         Panel4.Visible = True
         LoadData()
         LoadData_WT()
 
     End Sub
 
-    Private Sub Button2_Click_3(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button2_Click_3(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
         Panel4.Visible = False
     End Sub
 
 
-    Private Sub cmb_chek_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmb_chek_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmb_chek.SelectedIndexChanged
         FG_AC.TextMatrix(FG_AC.Row, 4) = cmb_chek.Text
     End Sub
 
-    Private Sub cmb_list_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmb_list_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmb_list.SelectedIndexChanged
         FG_AC.TextMatrix(FG_AC.Row, 7) = cmb_list.Text
 
         ' List_id is 0 only for the first entry. Any other index gives 1, including -1 when
@@ -98,12 +98,12 @@ Partial Public Class FrmRpt_water_volume
 
     End Sub
 
-    Private Sub OptMonth_to_month_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OptMonth_to_month_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OptMonth_to_month.CheckedChanged
         Enable_Search_Data()
         Hyy.Value = AllUser.MWorkSetting
         LoadData_WT()
     End Sub
-    Private Sub M1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub M1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles M1.SelectedIndexChanged
         ' Keeps the start month no later than the end month.
         If M2.SelectedIndex < M1.SelectedIndex Then M2.SelectedIndex = M1.SelectedIndex
 
@@ -112,7 +112,7 @@ Partial Public Class FrmRpt_water_volume
 
     End Sub
 
-    Private Sub M2_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub M2_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles M2.SelectedIndexChanged
         ' This mirrors the M1 rule by pulling the start month back to the end month.
         If M2.SelectedIndex < M1.SelectedIndex Then M1.SelectedIndex = M2.SelectedIndex
         Call LoadHalfYear()
@@ -162,11 +162,11 @@ Partial Public Class FrmRpt_water_volume
         Me.txtNo_id.Text = Lb.Text
 
     End Sub
-    Private Sub Hyy_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Hyy_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Hyy.ValueChanged
         LoadData_WT()
     End Sub
 
-    Private Sub CheckBox5_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub CheckBox5_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBox5.CheckedChanged
         ' When checked, a detail suffix is added to the header. When unchecked, the base title is
         ' used.
         If CheckBox5.Checked = True Then

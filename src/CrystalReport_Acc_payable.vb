@@ -1,0 +1,17 @@
+Imports CrystalDecisions.CrystalReports.Engine
+
+''' <summary>
+''' Typed wrapper over one report layout; the layout itself is located through the resource name below.
+''' </summary>
+Public Class CrystalReport_Acc_payable
+    Inherits ReportClass
+
+    Public Overrides Property ResourceName() As String
+        Get
+            Return "CrystalReport_Acc_payable.rpt"
+        End Get
+        Set(ByVal value As String)
+            'Do nothing
+        End Set
+    End Property
+End Class
