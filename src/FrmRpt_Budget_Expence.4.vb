@@ -26,7 +26,7 @@ Partial Public Class FrmRpt_Budget_Expence
                    " insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr)  " & _
                    "    SELECT  acc_code,amt_dr,amt_cr  from  Opening    INNER JOIN AP_Office on Opening .com_ID = AP_Office .off_id " & _
                    "   where  AP_Office.ck ='1'  and  " & _
-                     "  year(Opening.date_work) ='" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'" & _
+                     "  year(Opening.date_work) ='" & Format(dpFromDate.Value, "yyyy") & "'" & _
                      shr_Department & "  " & Shr_Donnor & "   " & Open_code & " "
                 Conn.Execute(StrQuery)
             End If

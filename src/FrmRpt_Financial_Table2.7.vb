@@ -317,7 +317,6 @@ Partial Public Class FrmRpt_Financial_Table2
         Else
             FG1.Rows = 1
         End If
-        rs = Nothing
     End Sub
 
     ''' <summary>
