@@ -2333,8 +2333,6 @@ CREATE TABLE water_volume_item (
     pc_nm varchar
 );
 
--- The rows the program needs before anyone can sign in: the office, a department for the
--- sign-in list (it leaves out department 00), the administrator (password admin) and the
 -- Journal vouchers: header, lines, lines archived on delete, line items, signatories per office.
 CREATE TABLE dbo.AP_ACC_Gen (
     certify varchar(50), don_id varchar(20), Com_id varchar(20), Hder_no varchar(255),
@@ -2378,6 +2376,8 @@ CREATE TABLE dbo.gen_sig (
     Sig4 varchar(255), Loacation varchar(255), last_update timestamp, Create_user varchar(100),
     last_user varchar(100), pc_nm varchar(100));
 
+-- The rows the program needs before anyone can sign in: the office, a department for the
+-- sign-in list (it leaves out department 00), the administrator (password admin) and the
 -- current exchange rates that MDRateSetting.RateSetting reads (the row with status 1).
 INSERT INTO AP_Office (off_id, off_nm, off_nmE) VALUES ('01', 'ສຳນັກງານໃຫຍ່', 'Head office');
 INSERT INTO Depart (Depart_id, Depart_nm) VALUES (1, 'ພະແນກບັນຊີ');

@@ -5,19 +5,6 @@ Imports DRAVOTRA
 ''' <summary>Journal vouchers: entry, print, list and search, edit, delete, number and company change,
 ''' export, lock, the general journal list and the usage log.</summary>
 Public Class VoucherTests
-    ''' <summary>Runs the steps under the day-first dates the program starts with (Start.Main).</summary>
-    Private Shared Sub Run(ByVal steps As Action)
-        Ui.Run(Sub()
-                   Dim before = Threading.Thread.CurrentThread.CurrentCulture
-                   Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-GB")
-                   Try
-                       steps()
-                   Finally
-                       Threading.Thread.CurrentThread.CurrentCulture = before
-                   End Try
-               End Sub)
-    End Sub
-
     Private Shared Function Q(ByVal sql As String, ByVal ParamArray values() As String) As ADODB.Recordset
         Return MDConnection.Query(sql, values)
     End Function
@@ -128,6 +115,8 @@ Public Class VoucherTests
     ''' <summary>Signs in and opens the voucher entry as the main window's menu does.</summary>
     Private Shared Function OpenEntry() As Frm_Acc_Gen
         StartTests.SignIn("admin", "admin")
+        ' Day-first dates, as the first sign-in sets them (each step runs in the test's own context).
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-GB")
         Reference()
         AllUser.MWorkSetting = "2026-03-25"
         AllUser.EditActive = False
@@ -156,7 +145,7 @@ Public Class VoucherTests
 
     <Fact>
     Public Sub EnteringABalancedVoucherSavesItsHeaderAndLines()
-        Run(Sub()
+        Ui.Run(Sub()
                    Dim f = OpenEntry()
                    Dim certify = EnterVoucher(f, "1500")
                    Assert.StartsWith("GL-2026-", certify)
@@ -177,7 +166,7 @@ Public Class VoucherTests
 
     <Fact>
     Public Sub TheListShowsThePeriodsVouchersAndFindsOneByNumberWithItsLines()
-        Run(Sub()
+        Ui.Run(Sub()
                 Dim certify = EnterVoucher(OpenEntry(), "700")
                 DRAVOTRA.My.MyProject.Forms.Frm_Acc_Gen.Close()
                 Dim other = EnterVoucher(OpenEntry(), "800")
@@ -201,7 +190,7 @@ Public Class VoucherTests
 
     <Fact>
     Public Sub EditingAVoucherFromTheListReplacesItsLines()
-        Run(Sub()
+        Ui.Run(Sub()
                 Dim certify = EnterVoucher(OpenEntry(), "900")
                 DRAVOTRA.My.MyProject.Forms.Frm_Acc_Gen.Close()
                 Dim list = OpenList()
@@ -227,7 +216,7 @@ Public Class VoucherTests
 
     <Fact>
     Public Sub DeletingAVoucherArchivesItsLinesAndRemovesItsRows()
-        Run(Sub()
+        Ui.Run(Sub()
                 Dim certify = EnterVoucher(OpenEntry(), "600")
                 DRAVOTRA.My.MyProject.Forms.Frm_Acc_Gen.Close()
                 Dim f = OpenList()
@@ -245,7 +234,7 @@ Public Class VoucherTests
 
     <Fact>
     Public Sub SavingWithPrintAndPreviewShowsTheSavedVoucher()
-        Run(Sub()
+        Ui.Run(Sub()
                 Dim f = OpenEntry()
                 f.Chk_Print.Checked = True
                 f.Chk_Preview.Checked = True
@@ -261,7 +250,7 @@ Public Class VoucherTests
 
     <Fact>
     Public Sub AnUnbalancedVoucherIsNotSaved()
-        Run(Sub()
+        Ui.Run(Sub()
                 Dim f = OpenEntry()
                 Dim before = N("SELECT count(*) FROM AP_ACC_Gen")
                 Type(f.FG, 1, 1, "1111")
@@ -280,7 +269,7 @@ Public Class VoucherTests
 
     <Fact>
     Public Sub ChangingTheNumberMovesHeaderAndLinesButRefusesAnEmptyOrTakenNumber()
-        Run(Sub()
+        Ui.Run(Sub()
                 Dim taken = EnterVoucher(OpenEntry(), "310")
                 DRAVOTRA.My.MyProject.Forms.Frm_Acc_Gen.Close()
                 Dim certify = EnterVoucher(OpenEntry(), "320")
@@ -314,7 +303,7 @@ Public Class VoucherTests
 
     <Fact>
     Public Sub ChangingTheCompanyRenumbersTheVoucherInTheNewOffice()
-        Run(Sub()
+        Ui.Run(Sub()
                 Dim certify = EnterVoucher(OpenEntry(), "410")
                 DRAVOTRA.My.MyProject.Forms.Frm_Acc_Gen.Close()
                 Dim list = OpenList()
@@ -341,7 +330,7 @@ Public Class VoucherTests
 
     <Fact>
     Public Sub ALockedVoucherCanNeitherBeEditedNorDeletedUntilUnlocked()
-        Run(Sub()
+        Ui.Run(Sub()
                 Dim certify = EnterVoucher(OpenEntry(), "510")
                 DRAVOTRA.My.MyProject.Forms.Frm_Acc_Gen.Close()
                 Dim list = OpenList()
@@ -368,7 +357,7 @@ Public Class VoucherTests
 
     <Fact>
     Public Sub ExportingTheListWritesTheLinesOfThePeriodToTheChosenFolder()
-        Run(Sub()
+        Ui.Run(Sub()
                 Dim certify = EnterVoucher(OpenEntry(), "1300")
                 DRAVOTRA.My.MyProject.Forms.Frm_Acc_Gen.Close()
                 Dim list = OpenList()
@@ -401,7 +390,7 @@ Public Class VoucherTests
 
     <Fact>
     Public Sub TheGeneralJournalListShowsEachLineFindsAnAccountAndPrints()
-        Run(Sub()
+        Ui.Run(Sub()
                 Dim certify = EnterVoucher(OpenEntry(), "1400")
                 DRAVOTRA.My.MyProject.Forms.Frm_Acc_Gen.Close()
                 Q("DELETE FROM AP_Donnor WHERE Don_ID = '01'")
@@ -432,7 +421,7 @@ Public Class VoucherTests
 
     <Fact>
     Public Sub TheUsageLogListsTheMonthsActionsByUserAndPrintsThem()
-        Run(Sub()
+        Ui.Run(Sub()
                 Dim certify = EnterVoucher(OpenEntry(), "1600")
                 DRAVOTRA.My.MyProject.Forms.Frm_Acc_Gen.Close()
                 AllUser.MWorkSetting = ""
