@@ -212,6 +212,28 @@ Partial Public Class Frm_Acc_Gen
         Call Load_fg()
     End Sub
 
+    Private Sub Button7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button7.Click
+        Call Frm_Donnor_item.ShowDialog()
+        ' An empty KIDP after the dialog leaves the donor fields as they were.
+        If KIDP = "" Then
+            txtdonnor_id.Focus()
+        Else
+            txtdonnor_id.Text = KIDP
+            txtdonnor_nm.Text = KNMP
+        End If
+    End Sub
+
+    Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click
+        Call Frm_Of_component_Item.ShowDialog()
+        ' An empty Cat_id after the dialog leaves the office fields as they were.
+        If Cat_id = "" Then
+            txt_Component_id.Focus()
+        Else
+            txt_Component_id.Text = Cat_id
+            txt_Component_nm.Text = Cat_nm
+        End If
+    End Sub
+
     Private Sub Button8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button8.Click
         ' An empty Contract_id leaves txt_descripE as it was.
         If Contract_id = "" Then
