@@ -13,8 +13,9 @@ Public Class AdjustmentTests
 
     ' The unit, donor, book and accounts the vouchers are booked on.
     Private Shared Sub MakeData()
-        For Each s As String In {"DELETE FROM AP_Office WHERE off_id = '010101'", "DELETE FROM AP_Donnor", "DELETE FROM books", "DELETE FROM Acc_Code WHERE AC_CODE IN ('1111', '2222', '6111')",
-                         "INSERT INTO AP_Office (off_id, off_nm, ck) VALUES ('010101', 'ໜ່ວຍງານ ທົດລອງ', 1)",
+        For Each s As String In {"DELETE FROM AP_Office WHERE off_id IN ('010101', '010102')", "DELETE FROM AP_List_of_Category", "DELETE FROM AP_Donnor", "DELETE FROM books", "DELETE FROM Acc_Code WHERE AC_CODE IN ('1111', '2222', '6111')",
+                         "INSERT INTO AP_Office (off_id, off_nm, ck) VALUES ('010101', 'ໜ່ວຍງານ ທົດລອງ', 1), ('010102', 'ໜ່ວຍງານ ສອງ', 1)",
+                         "INSERT INTO AP_List_of_Category (cat_id, cat_nm_L) VALUES ('I.1', 'ທົ່ວໄປ')",
                          "INSERT INTO AP_Donnor (Don_ID, Don_Nm_L, Don_Sym) VALUES ('01', 'ລັດ', 'GOV')",
                          "INSERT INTO books (bookid, bookname) VALUES ('GL', 'ປຶ້ມບັນຊີທົ່ວໄປ')",
                          "INSERT INTO Acc_Code (AC_CODE, Name_L) VALUES ('1111', 'ເງິນສົດ'), ('2222', 'ໜີ້ຕ້ອງສົ່ງ'), ('6111', 'ຄ່າໃຊ້ຈ່າຍ')"}
@@ -42,6 +43,26 @@ Public Class AdjustmentTests
             dgv.EndEdit()
         End If
         Raise(g, "mGrid_KeyUp", New KeyEventArgs(Keys.Enter))
+    End Sub
+
+    ' A key pressed in a box, and steps taken while a dialog the next step opens is up.
+    Private Shared Sub Press(ByVal c As Control, ByVal k As Keys)
+        GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {New KeyEventArgs(k)})
+    End Sub
+
+    Private Shared Sub Modal(Of T As Form)(ByVal opens As Action, ByVal steps As Action(Of T))
+        Dim err As Exception = Nothing
+        Forms.FrmAP_Main.BeginInvoke(New MethodInvoker(Sub()
+                                                           Dim d = Application.OpenForms.OfType(Of T)().FirstOrDefault()
+                                                           Try
+                                                               steps(d)
+                                                           Catch ex As Exception
+                                                               err = ex
+                                                           End Try
+                                                           If d IsNot Nothing Then d.Close()
+                                                       End Sub))
+        opens()
+        If err IsNot Nothing Then Throw New Exception(err.ToString(), err)
     End Sub
 
     Private Shared Function Rows(ByVal sql As String, ParamArray values() As String) As ADODB.Recordset
@@ -116,6 +137,90 @@ Public Class AdjustmentTests
                    Assert.Equal(2, CInt(Rows("SELECT count(*) AS n FROM AP_ACC_Adjust_Item WHERE certify = ?", bill).Fields("n").Value))
                    Assert.Equal(1, CInt(Rows("SELECT count(*) AS n FROM AP_ACC_Adjust WHERE certify = ?", bill).Fields("n").Value))
                    f.Close()
+                   list.Close()
+               End Sub)
+    End Sub
+
+    ' The list as the menu opens it, on the working year.
+    Private Shared Function OpeningList() As Frm_Opening_List
+        Dim list = Forms.Frm_Opening_List
+        list.MdiParent = Forms.FrmAP_Main
+        list.WindowState = FormWindowState.Maximized
+        list.Show()
+        Return list
+    End Function
+
+    ' A new opening balance through the list's New button: account, debit, Enter, Enter.
+    Private Shared Sub EnterOpening(ByVal list As Frm_Opening_List, ByVal code As String, ByVal dr As String)
+        list.BtnAddNew.PerformClick()
+        Dim f = Forms.FrmOpening
+        f.Cmb_Component.SelectedIndex = f.Cmb_Component.FindString("010101")
+        f.txtAcc_code.Text = code
+        f.txtAcc_nm.Text = "ບັນຊີ " & code
+        f.txtamt_Dr.Text = dr
+        Press(f.txtamt_Dr, Keys.Enter)
+        Press(f.txtamt_Cr, Keys.Enter)
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub OpeningBalancesAreEnteredListedAndEdited()
+        Ui.Run(Sub()
+                   StartTests.SignIn("admin", "admin")
+                   MakeData()
+                   MDConnection.Conn.Execute("DELETE FROM Opening WHERE com_ID IN ('010101', '010102')")
+                   Dim list = OpeningList()
+                   EnterOpening(list, "1111", "5000")
+                   EnterOpening(list, "2222", "0")
+                   Dim y = CStr(Year(CDate(AllUser.MWorkSetting)))
+                   Dim row = Rows("SELECT * FROM Opening WHERE com_ID = '010101' AND acc_code = '1111'")
+                   Assert.Equal(1, row.RecordCount)
+                   Assert.Equal(New Date(CInt(y), 1, 1), CDate(row.Fields("date_work").Value))
+                   Assert.Equal(5000.0, CDbl(row.Fields("amt_dr").Value))
+                   ' The list shows both, with their totals.
+                   list.Cmb_Component.SelectedIndex = list.Cmb_Component.FindString("010101")
+                   Assert.Equal(3, list.Fg1.Rows)
+                   Assert.Equal("1111", list.Fg1.TextMatrix(1, 3))
+                   Assert.Equal("5,000.00", list.txtDr.Text)
+                   ' Edit: the row opens in the form, a new amount is saved over it.
+                   Click(list.Fg1, 1, 3)
+                   Raise(list.Fg1, "mGrid_MouseUp", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
+                   list.BtnEdit.PerformClick()
+                   Dim f = Forms.FrmOpening
+                   Assert.Equal("1111", f.txtAcc_code.Text)
+                   Assert.Equal("5,000.00", f.txtamt_Dr.Text)
+                   f.txtamt_Dr.Text = "7000"
+                   Press(f.txtamt_Dr, Keys.Enter)
+                   Press(f.txtamt_Cr, Keys.Enter)
+                   f.Close()
+                   row = Rows("SELECT * FROM Opening WHERE com_ID = '010101' AND acc_code = '1111'")
+                   Assert.Equal(1, row.RecordCount)
+                   Assert.Equal(7000.0, CDbl(row.Fields("amt_dr").Value))
+                   list.Close()
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AnOpeningBalanceMovesToAnotherUnit()
+        Ui.Run(Sub()
+                   StartTests.SignIn("admin", "admin")
+                   MakeData()
+                   MDConnection.Conn.Execute("DELETE FROM Opening WHERE com_ID IN ('010101', '010102')")
+                   Dim list = OpeningList()
+                   EnterOpening(list, "1111", "900")
+                   list.Cmb_Component.SelectedIndex = list.Cmb_Component.FindString("010101")
+                   Click(list.Fg1, 1, 3)
+                   Raise(list.Fg1, "mGrid_MouseUp", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
+                   Dim bill = list.Fg1.TextMatrix(1, 1)
+                   Ui.Shown.Clear()
+                   Modal(Sub() list.Button16.PerformClick(),
+                         Sub(d As Frm_Chang_Com_Open)
+                             Assert.Equal("010101", d.txt_Component_id.Text)
+                             d.Cmb_Component_New.SelectedIndex = d.Cmb_Component_New.FindString("010102")
+                             d.Button2.PerformClick()
+                         End Sub)
+                   Assert.Equal(1, Ui.Shown.Count)
+                   Assert.Equal("010102", Rows("SELECT com_ID FROM Opening WHERE Bill_Auto = ?", bill).Fields("com_ID").Value.ToString)
                    list.Close()
                End Sub)
     End Sub
