@@ -224,4 +224,39 @@ Public Class AdjustmentTests
                    list.Close()
                End Sub)
     End Sub
+
+    <Fact>
+    Public Sub ClosingTheYearCarriesTheBalancesForward()
+        Ui.Run(Sub()
+                   StartTests.SignIn("admin", "admin")
+                   MakeData()
+                   Dim y = Year(CDate(AllUser.MWorkSetting))
+                   For Each s As String In {"DELETE FROM Opening WHERE com_ID = '010101' OR year(date_work) > " & y, "DELETE FROM gen_jn WHERE com_id = '010101'", "DELETE FROM AP_ACC_Adjust_Item WHERE com_id = '010101'",
+                                            "INSERT INTO Opening (Bill_Auto, date_work, com_ID, acc_code, acc_name, amount_dr, amount_cr, amt_dr, amt_cr, Curr_i, Rate_i) VALUES ('99999999999', '" & y & "-01-01', '010101', '1111', 'ເງິນສົດ', 5000, 0, 5000, 0, 'LAK', 1)",
+                                            "INSERT INTO gen_jn (certify, date_work, com_id, ac_code, amt_dr, amt_cr, curr) VALUES ('T1', '" & y & "-03-01', '010101', '6111', 300, 0, 'LAK'), ('T1', '" & y & "-03-01', '010101', '1111', 0, 300, 'LAK')",
+                                            "INSERT INTO AP_ACC_Adjust_Item (certify, date_work, com_id, ac_code, amt_dr, amt_cr, curr) VALUES ('T2', '" & y & "-12-31', '010101', '6111', 200, 0, 'LAK')"}
+                       MDConnection.Conn.Execute(s)
+                   Next
+                   Ui.Shown.Clear()
+                   Dim close = Sub() Modal(Sub() Forms.Frm_Close_Acct.ShowDialog(),
+                                           Sub(d As Frm_Close_Acct)
+                                               d.Cmb_Component.SelectedIndex = d.Cmb_Component.FindString("010101")
+                                               d.BtnSearch.PerformClick()
+                                           End Sub)
+                   close()
+                   Dim next1 = Rows("SELECT acc_code, amt_dr, amt_cr FROM Opening WHERE com_ID = '010101' AND year(date_work) = " & y + 1 & " ORDER BY acc_code")
+                   Assert.Equal(2, next1.RecordCount)
+                   Assert.Equal("1111", next1.Fields("acc_code").Value.ToString)
+                   Assert.Equal(4700.0, CDbl(next1.Fields("amt_dr").Value))
+                   next1.MoveNext()
+                   ' The loss of the journal and the adjustments (300 + 200) goes to 129.
+                   Assert.Equal("129", next1.Fields("acc_code").Value.ToString)
+                   Assert.Equal(500.0, CDbl(next1.Fields("amt_dr").Value))
+                   Assert.Equal(1, CInt(Rows("SELECT my_lock FROM gen_jn WHERE certify = 'T1' LIMIT 1").Fields("my_lock").Value))
+                   ' A second close of the same year is refused.
+                   close()
+                   Assert.Equal(2, CInt(Rows("SELECT count(*) AS n FROM Opening WHERE com_ID = '010101' AND year(date_work) = " & y + 1).Fields("n").Value))
+                   Assert.Contains("ໄດ້ປິດບັນຊີແລ້ວ", Ui.Shown.Last())
+               End Sub)
+    End Sub
 End Class
