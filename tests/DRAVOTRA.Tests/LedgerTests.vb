@@ -1,0 +1,200 @@
+Imports DRAVOTRA
+Imports CrystalDecisions.CrystalReports.Engine
+
+''' <summary>General journal report, ledgers and trial balances, on journal lines made here.</summary>
+Public Class LedgerTests
+    ' Each test keeps to its own year and account codes, so rows other tests make stay out.
+    Private Shared Sub Journal(ByVal day As Date, ByVal certify As String, ByVal ParamArray lines() As Object)
+        ' lines: account, debit, credit, ...
+        MDConnection.Query("DELETE FROM gen_jn WHERE certify = ?", certify)
+        For i As Integer = 0 To lines.Length - 1 Step 3
+            MDConnection.Query("INSERT INTO gen_jn (certify, date_work, book, com_id, don_id, ac_code, ac_name, descrip, amt_dr, amt_cr, amount, curr, rate) VALUES (?, ?, 'GJ', '01', 'T5', ?, ?, ?, ?, ?, ?, 'LAK', 1)",
+                               certify, Format(day, "yyyy-MM-dd"), lines(i), "ac " & lines(i), "line " & certify, lines(i + 1), lines(i + 2), lines(i + 1) + lines(i + 2))
+        Next
+    End Sub
+
+    Private Shared Sub Accounts(ByVal ParamArray codes() As String)
+        If CInt(MDConnection.Query("SELECT count(*) AS n FROM AP_Donnor WHERE Don_ID = 'T5'").Fields("n").Value) = 0 Then
+            MDConnection.Query("INSERT INTO AP_Donnor (Don_ID, Don_Sym, Don_Nm_L, Don_Nm_E) VALUES ('T5', 'T5', 'ທຶນ T5', 'Fund T5')")
+            MDConnection.Query("INSERT INTO books (bookid, bookname) VALUES ('GJ', 'ປຶ້ມລາຍວັນ')")
+        End If
+        For Each c In codes
+            MDConnection.Query("DELETE FROM ACC_CODE WHERE AC_CODE = ?", c)
+            MDConnection.Query("INSERT INTO ACC_CODE (AC_CODE, AC_CODE2, Name_L, Name_E, H1) VALUES (?, ?, ?, ?, ?)", c, c, "ບັນຊີ " & c, "Account " & c, Left(c, 2))
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Runs the steps under the day-first regional settings (as in Laos) the program was written for: its forms build
+    ''' dates as day/month/year text.
+    ''' </summary>
+    Private Shared Sub Run(ByVal steps As Action)
+        Ui.Run(Sub()
+                   Dim before = Threading.Thread.CurrentThread.CurrentCulture
+                   Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-GB")
+                   Try
+                       StartTests.SignIn("admin", "admin")
+                       steps()
+                   Finally
+                       Threading.Thread.CurrentThread.CurrentCulture = before
+                   End Try
+               End Sub)
+    End Sub
+
+    ''' <summary>Opens a report form the way FrmAP_Main's menu does.</summary>
+    Private Shared Function Open(Of T As Form)(ByVal f As T) As T
+        f.MdiParent = DRAVOTRA.My.MyProject.Forms.FrmAP_Main
+        f.WindowState = FormWindowState.Maximized
+        f.Show()
+        Return f
+    End Function
+
+    ''' <summary>The report the last preview window shows.</summary>
+    Private Shared Function Previewed() As ReportDocument
+        Dim last As FrmPreview = Nothing
+        For Each f As Form In Application.OpenForms
+            If TypeOf f Is FrmPreview Then last = f
+        Next
+        Return If(last Is Nothing, Nothing, CType(last.ReportViewer.ReportSource, ReportDocument))
+    End Function
+
+    Private Shared Function Total(ByVal rpt As ReportDocument, ByVal column As String) As Decimal
+        Dim t As Decimal = 0
+        For Each r As System.Data.DataRow In rpt.Rows.Rows
+            If Not IsDBNull(r(column)) Then t += CDec(r(column))
+        Next
+        Return t
+    End Function
+
+    Private Shared Sub Opening(ByVal day As Date, ByVal ParamArray lines() As Object)
+        MDConnection.Query("DELETE FROM Opening WHERE date_work = ?", Format(day, "yyyy-MM-dd"))
+        For i As Integer = 0 To lines.Length - 1 Step 3
+            MDConnection.Query("INSERT INTO Opening (com_id, off_id, don_id, acc_code, date_work, amt_dr, amt_cr) VALUES ('01', '01', 'T5', ?, ?, ?, ?)",
+                               lines(i), Format(day, "yyyy-MM-dd"), lines(i + 1), lines(i + 2))
+        Next
+    End Sub
+
+    ''' <summary>One trial balance row of the last run: opening, period and closing debit and credit.</summary>
+    Private Shared Function Balance(ByVal account As String) As String
+        Dim rs = MDConnection.Query("SELECT * FROM RPT_Barande WHERE ac_code = ?", account)
+        Dim cols = {"open_amt_dr", "open_amt_cr", "amt_dr", "amt_cr", "close_amt_dr", "close_amt_cr"}
+        Return String.Join(" ", Array.ConvertAll(cols, Function(c) CDec(rs.Fields(c).Value).ToString("0")))
+    End Function
+
+    ''' <summary>
+    ''' Opening 1000 cash against capital; in the year, expense 300 paid in cash and revenue 500
+    ''' received in cash. By hand: cash closes 1200 dr, capital 1000 cr, expense 300 dr, revenue 500 cr.
+    ''' </summary>
+    Private Shared Sub Ledger(ByVal y As Integer)
+        Accounts("1110" & y, "3110" & y, "6110" & y, "7110" & y)
+        Opening(New Date(y, 1, 1), "1110" & y, 1000, 0, "3110" & y, 0, 1000)
+        Journal(New Date(y, 2, 10), "TB-" & y & "-1", "6110" & y, 300, 0, "1110" & y, 0, 300)
+        Journal(New Date(y, 6, 20), "TB-" & y & "-2", "1110" & y, 500, 0, "7110" & y, 0, 500)
+    End Sub
+
+    <Fact>
+    Public Sub GeneralJournalListsThePeriodsLinesInThePreview()
+        Run(Sub()
+                   Accounts("5110101", "5710101")
+                   Journal(#3/5/2031#, "GJ-31-1", "5110101", 700, 0, "5710101", 0, 700)
+                   Journal(#3/9/2031#, "GJ-31-2", "5710101", 250, 0, "5110101", 0, 250)
+                   Journal(#4/1/2031#, "GJ-31-3", "5110101", 99, 0, "5710101", 0, 99)
+                   Dim f = Open(DRAVOTRA.My.MyProject.Forms.FrmRpt_Gen_jurnal)
+                   f.OptDuring.Checked = True
+                   f.dpFromDate.Value = #3/1/2031#
+                   f.dpToDate.Value = #3/31/2031#
+                   f.Button3.PerformClick()
+                   Dim rpt = Previewed()
+                   Assert.IsType(Of CrystalReport_General_Jurnal_List)(rpt)
+                   Assert.Equal(4, rpt.Rows.Rows.Count)
+                   Assert.Equal(950D, Total(rpt, "amt_dr"))
+                   Assert.Equal(950D, Total(rpt, "amt_cr"))
+                   Assert.Equal(f.txtNo_id.Text, rpt.ReportDefinition.ReportObjects("Text14").Text)
+                   f.Close()
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub YearlyTrialBalanceBalancesAndSavesItsHeader()
+        Run(Sub()
+                Ledger(2032)
+                Dim f = Open(DRAVOTRA.My.MyProject.Forms.FrmRpt_Barnce_Yearly)
+                f.DT_Yearly.Value = #7/1/2032#
+                f.txtSig1.Text = "ນາງ ກ"
+                f.txtplace.Text = "ວຽງຈັນ"
+                f.Button3.PerformClick()
+                Assert.Equal("1000 0 500 300 1200 0", Balance("11102032"))
+                Assert.Equal("0 1000 0 0 0 1000", Balance("31102032"))
+                Assert.Equal("0 0 300 0 300 0", Balance("61102032"))
+                Assert.Equal("0 0 0 500 0 500", Balance("71102032"))
+                Dim rpt = Previewed()
+                Assert.IsType(Of CrystalReport_Barance_Yearly)(rpt)
+                Assert.Equal(Total(rpt, "close_amt_dr"), Total(rpt, "close_amt_cr"))
+                Assert.Equal("ນາງ ກ", rpt.ReportDefinition.ReportObjects("Text45").Text)
+                Dim h = MDConnection.Query("SELECT Signatur_1, Locate_Bill FROM Header WHERE ID = '20' AND off_id = '01'")
+                Assert.Equal("ນາງ ກ", h.Fields("Signatur_1").Value.ToString)
+                Assert.Equal("ວຽງຈັນ", h.Fields("Locate_Bill").Value.ToString)
+                f.Close()
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub TrialBalanceForAPeriodTakesOpeningAndJournal()
+        Run(Sub()
+                Ledger(2033)
+                Dim f = Open(New FrmRpt_Barnce2)
+                f.OptDuring.Checked = True
+                f.dpFromDate.Value = #1/1/2033#
+                f.dpToDate.Value = #12/31/2033#
+                f.ComboBox1.SelectedIndex = 0
+                f.Button3.PerformClick()
+                Assert.Equal("1000 0 500 300 1200 0", Balance("11102033"))
+                Assert.Equal("0 1000 0 0 0 1000", Balance("31102033"))
+                Assert.Equal("0 0 0 500 0 500", Balance("71102033"))
+                Dim rpt = Previewed()
+                Assert.IsType(Of CrystalReport_Barance)(rpt)
+                Assert.Equal(Total(rpt, "close_amt_dr"), Total(rpt, "close_amt_cr"))
+                f.Close()
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub DailyTrialBalanceCarriesTheYearsEarlierLinesIntoOpening()
+        Run(Sub()
+                Ledger(2035)
+                Dim f = Open(DRAVOTRA.My.MyProject.Forms.FrmRpt_Barnce)
+                f.OptDuring.Checked = True
+                f.dpFromDate.Value = #6/1/2035#
+                f.dpToDate.Value = #6/30/2035#
+                f.ComboBox1.SelectedIndex = 0
+                f.Button3.PerformClick()
+                Assert.Equal("700 0 500 0 1200 0", Balance("11102035"))
+                Assert.Equal("300 0 0 0 300 0", Balance("61102035"))
+                Assert.Equal("0 0 0 500 0 500", Balance("71102035"))
+                Dim rpt = Previewed()
+                Assert.IsType(Of CrystalReport_Barance)(rpt)
+                Assert.Equal(Total(rpt, "close_amt_dr"), Total(rpt, "close_amt_cr"))
+                f.Close()
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub TenColumnTrialBalanceSplitsEarlierMonthsFromThePeriod()
+        Run(Sub()
+                Ledger(2034)
+                Dim f = Open(DRAVOTRA.My.MyProject.Forms.FrmRpt_Barnce_10Col)
+                f.OptDuring.Checked = True
+                f.dpFromDate.Value = #6/1/2034#
+                f.dpToDate.Value = #6/30/2034#
+                f.ComboBox1.SelectedIndex = 0
+                f.Button3.PerformClick()
+                Dim rs = MDConnection.Query("SELECT * FROM RPT_Barande_10Col WHERE ac_code = '11102034'")
+                Dim cols = {"open_amt_dr", "Pream_dr", "Pream_cr", "amt_dr", "amt_cr", "Ftot_dr", "Ftot_cr", "close_amt_dr", "close_amt_cr"}
+                Assert.Equal("1000 0 300 500 0 500 300 1200 0", String.Join(" ", Array.ConvertAll(cols, Function(c) CDec(rs.Fields(c).Value).ToString("0"))))
+                Dim rpt = Previewed()
+                Assert.IsType(Of CrystalReport_Barance_10Col)(rpt)
+                Assert.Equal(Total(rpt, "close_amt_dr"), Total(rpt, "close_amt_cr"))
+                f.Close()
+            End Sub)
+    End Sub
+End Class
