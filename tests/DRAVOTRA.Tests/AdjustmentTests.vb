@@ -51,9 +51,9 @@ Public Class AdjustmentTests
     End Sub
 
     Private Shared Sub Modal(Of T As Form)(ByVal opens As Action, ByVal steps As Action(Of T))
-        Dim err As Exception = Nothing
+        Dim err As Exception = Nothing, d As T = Nothing
         Forms.FrmAP_Main.BeginInvoke(New MethodInvoker(Sub()
-                                                           Dim d = Application.OpenForms.OfType(Of T)().FirstOrDefault()
+                                                           d = Application.OpenForms.OfType(Of T)().FirstOrDefault()
                                                            Try
                                                                steps(d)
                                                            Catch ex As Exception
@@ -62,6 +62,8 @@ Public Class AdjustmentTests
                                                            If d IsNot Nothing Then d.Close()
                                                        End Sub))
         opens()
+        ' A dialog is only hidden when it closes; it is let go here, as the program's next call makes it anew.
+        If d IsNot Nothing Then d.Dispose()
         If err IsNot Nothing Then Throw New Exception(err.ToString(), err)
     End Sub
 

@@ -8,6 +8,7 @@ Imports System.Collections.Generic
 ''' </summary>
 Public NotInheritable Class Ui
     Private Shared host As Control
+    Private Shared culture As Globalization.CultureInfo = Globalization.CultureInfo.CurrentCulture
     Public Shared Answer As String = "Yes"
     Public Shared ReadOnly Shown As New List(Of String)
 
@@ -38,12 +39,16 @@ Public NotInheritable Class Ui
     Public Shared Sub Run(ByVal action As Action)
         Start()
         Dim err As Exception = Nothing
+        ' Invoke hands the caller's culture to the steps; the program's one thread keeps its own
+        ' from one step to the next (FrmLogin sets it once), so each run starts with it again.
         host.Invoke(New MethodInvoker(Sub()
+                                          Thread.CurrentThread.CurrentCulture = culture
                                           Try
                                               action()
                                           Catch ex As Exception
                                               err = ex
                                           End Try
+                                          culture = Thread.CurrentThread.CurrentCulture
                                       End Sub))
         If err IsNot Nothing Then Throw New Exception(err.ToString(), err)
     End Sub
