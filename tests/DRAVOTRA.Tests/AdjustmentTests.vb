@@ -96,7 +96,7 @@ Public Class AdjustmentTests
                    Ui.Shown.Clear()
                    Dim f = EnterVoucher("1000", "6111", "1111")
                    Assert.Equal(1, Ui.Shown.Count)
-                   Dim bill = Rows("SELECT certify FROM AP_ACC_Adjust ORDER BY last_update DESC LIMIT 1").Fields("certify").Value.ToString
+                   Dim bill = Rows("SELECT certify FROM AP_ACC_Adjust ORDER BY last_update DESC NULLS LAST LIMIT 1").Fields("certify").Value.ToString
                    Assert.Matches("^AJ-\d{4}-\d{5}$", bill)
                    Dim head = Rows("SELECT * FROM AP_ACC_Adjust WHERE certify = ?", bill)
                    Assert.Equal("010101", head.Fields("Com_id").Value.ToString)
@@ -119,7 +119,7 @@ Public Class AdjustmentTests
                    StartTests.SignIn("admin", "admin")
                    MakeData()
                    EnterVoucher("250", "6111", "2222").Close()
-                   Dim bill = Rows("SELECT certify FROM AP_ACC_Adjust ORDER BY last_update DESC LIMIT 1").Fields("certify").Value.ToString
+                   Dim bill = Rows("SELECT certify FROM AP_ACC_Adjust ORDER BY last_update DESC NULLS LAST LIMIT 1").Fields("certify").Value.ToString
                    Dim list = Forms.Frm_Acc_Adjust_List
                    list.MdiParent = Forms.FrmAP_Main
                    list.WindowState = FormWindowState.Maximized
@@ -259,6 +259,76 @@ Public Class AdjustmentTests
                    close()
                    Assert.Equal(2, CInt(Rows("SELECT count(*) AS n FROM Opening WHERE com_ID = '010101' AND year(date_work) = " & y + 1).Fields("n").Value))
                    Assert.Contains("ໄດ້ປິດບັນຊີແລ້ວ", Ui.Shown.Last())
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub DeleteAllRemovesTheAdjustmentsOfTheChosenUnitInThePeriod()
+        Ui.Run(Sub()
+                   StartTests.SignIn("admin", "admin")
+                   MakeData()
+                   Dim d0 = Format(CDate(AllUser.MWorkSetting), "yyyy-MM-dd"), a = "AJ-" & Left(d0, 4) & "-90001", b = "AJ-" & Left(d0, 4) & "-90002"
+                   For Each s As String In {"DELETE FROM AP_ACC_Adjust", "DELETE FROM AP_ACC_Adjust_Item",
+                                            "INSERT INTO AP_ACC_Adjust (certify, date_work, com_id, Rate) VALUES ('" & a & "', '" & d0 & "', '010101', 1), ('" & b & "', '" & d0 & "', '010102', 1)",
+                                            "INSERT INTO AP_ACC_Adjust_Item (certify, date_work, com_id, ac_code) VALUES ('" & a & "', '" & d0 & "', '010101', '1111'), ('" & b & "', '" & d0 & "', '010102', '1111')"}
+                       MDConnection.Conn.Execute(s)
+                   Next
+                   Modal(Sub() Forms.Frm_Delete_ALL.ShowDialog(),
+                         Sub(d As Frm_Delete_ALL)
+                             d.OptAj.Checked = True
+                             d.Cmb_Component.SelectedIndex = d.Cmb_Component.FindString("010101")
+                             d.BtnDel.PerformClick()
+                         End Sub)
+                   Assert.Equal(b, Rows("SELECT string_agg(certify, ',') AS c FROM AP_ACC_Adjust").Fields("c").Value.ToString)
+                   Assert.Equal(b, Rows("SELECT string_agg(certify, ',') AS c FROM AP_ACC_Adjust_Item").Fields("c").Value.ToString)
+               End Sub)
+    End Sub
+
+    ' A report group and one account line of it, typed into a set-up form (its edit button, grids,
+    ' cell lists and save buttons) and saved.
+    Private Shared Sub GroupWithOneLine(ByVal f As Form, ByVal edit As Button, ByVal book As AxVSFlexGrid, ByVal lines As AxVSFlexGrid, ByVal status As ComboBox,
+                                        ByVal chek As ComboBox, ByVal list As ComboBox, ByVal saveGroups As Button, ByVal saveLines As Button)
+        f.MdiParent = Forms.FrmAP_Main
+        f.WindowState = FormWindowState.Maximized
+        f.Show()
+        edit.PerformClick()
+        Type(book, 1, 1, "T9")
+        Type(book, 1, 2, "ທົດລອງ")
+        Click(book, 1, 4)
+        status.SelectedIndex = 1
+        saveGroups.PerformClick()
+        Click(book, 1, 1)
+        Type(lines, 1, 1, "1")
+        Type(lines, 1, 2, "2222")
+        Type(lines, 1, 3, "ໜີ້ຕ້ອງສົ່ງ")
+        Click(lines, 1, 4)
+        chek.SelectedIndex = 1
+        Click(lines, 1, 7)
+        list.SelectedIndex = 1
+        saveLines.PerformClick()
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub TheDecliningProvisionAndThePayablesKeepTheirGroupsAndLines()
+        Ui.Run(Sub()
+                   StartTests.SignIn("admin", "admin")
+                   MakeData()
+                   For Each t As String In {"Declining_provision", "Acc_payable"}
+                       MDConnection.Conn.Execute("DELETE FROM " & t) : MDConnection.Conn.Execute("DELETE FROM " & t & "_Item")
+                   Next
+                   Dim d = Forms.Frm_Declining_Porvision
+                   GroupWithOneLine(d, d.Button31, d.FG_AC_Book, d.FG_AC, d.Cmb_Status, d.cmb_chek, d.cmb_list, d.Button25, d.Button28)
+                   Dim p = Forms.Frm_Acount_payable_Receivable
+                   GroupWithOneLine(p, p.BtnEdit, p.FG_AC_Book, p.FG_AC, p.Cmb_Status, p.cmb_chek, p.cmb_list, p.Button25, p.Button28)
+                   For Each t As String In {"Declining_provision", "Acc_payable"}
+                       Dim g = Rows("SELECT * FROM " & t)
+                       Assert.Equal(1, g.RecordCount)
+                       Assert.Equal("T9|ທົດລອງ|Grp", g.Fields("SF_id").Value.ToString & "|" & g.Fields("SF_nm").Value.ToString & "|" & g.Fields("grp").Value.ToString)
+                       Dim l = Rows("SELECT * FROM " & t & "_Item")
+                       Assert.Equal(1, l.RecordCount)
+                       Assert.Equal("T9|2222|CR|ເຄື່ອນໄຫວ|1|0", String.Join("|", {"SF_id", "AC_code", "chk", "List", "List_id", "kong"}.Select(Function(c) l.Fields(c).Value.ToString)))
+                   Next
                End Sub)
     End Sub
 End Class
