@@ -269,7 +269,7 @@ Public Class AdjustmentTests
                    MakeData()
                    Dim d0 = Format(CDate(AllUser.MWorkSetting), "yyyy-MM-dd"), a = "AJ-" & Left(d0, 4) & "-90001", b = "AJ-" & Left(d0, 4) & "-90002"
                    For Each s As String In {"DELETE FROM AP_ACC_Adjust", "DELETE FROM AP_ACC_Adjust_Item",
-                                            "INSERT INTO AP_ACC_Adjust (certify, date_work, com_id, Rate) VALUES ('" & a & "', '" & d0 & "', '010101', 1), ('" & b & "', '" & d0 & "', '010102', 1)",
+                                            "INSERT INTO AP_ACC_Adjust (certify, date_work, com_id, Rate, amount, net_amt) VALUES ('" & a & "', '" & d0 & "', '010101', 1, 5, 5), ('" & b & "', '" & d0 & "', '010102', 1, 5, 5)",
                                             "INSERT INTO AP_ACC_Adjust_Item (certify, date_work, com_id, ac_code) VALUES ('" & a & "', '" & d0 & "', '010101', '1111'), ('" & b & "', '" & d0 & "', '010102', '1111')"}
                        MDConnection.Conn.Execute(s)
                    Next
