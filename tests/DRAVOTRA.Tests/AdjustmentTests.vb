@@ -134,6 +134,12 @@ Public Class AdjustmentTests
                    Assert.Equal("6111", f.FG.TextMatrix(1, 1))
                    Assert.Equal("2222", f.FG.TextMatrix(2, 2))
                    Assert.Equal("250.00", f.FG.TextMatrix(2, 11))
+                   ' Its preview shows both lines.
+                   f.Button1.PerformClick()
+                   Dim pv = Application.OpenForms.OfType(Of FrmPreview)().Last()
+                   Dim shown = CType(pv.ReportViewer.ReportSource, CrystalDecisions.CrystalReports.Engine.ReportDocument).Rows
+                   Assert.Equal("6111,2222", String.Join(",", shown.Rows.Cast(Of DataRow)().Select(Function(x) x("ac_code").ToString)))
+                   pv.Dispose()
                    ' Saved again, the voucher keeps its number and its two lines.
                    f.Button9.PerformClick()
                    Assert.Equal(2, CInt(Rows("SELECT count(*) AS n FROM AP_ACC_Adjust_Item WHERE certify = ?", bill).Fields("n").Value))
@@ -184,6 +190,11 @@ Public Class AdjustmentTests
                    Assert.Equal(3, list.Fg1.Rows)
                    Assert.Equal("1111", list.Fg1.TextMatrix(1, 3))
                    Assert.Equal("5,000.00", list.txtDr.Text)
+                   list.Button3.PerformClick()
+                   Dim pv = Application.OpenForms.OfType(Of FrmPreview)().Last()
+                   Assert.Equal(2, CType(pv.ReportViewer.ReportSource, CrystalDecisions.CrystalReports.Engine.ReportDocument).Rows.Rows.Count)
+                   Assert.Contains("Text5: " & list.Cmb_Component.Text, pv.ReportViewer.Text)
+                   pv.Dispose()
                    ' Edit: the row opens in the form, a new amount is saved over it.
                    Click(list.Fg1, 1, 3)
                    Raise(list.Fg1, "mGrid_MouseUp", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
@@ -329,6 +340,52 @@ Public Class AdjustmentTests
                        Assert.Equal(1, l.RecordCount)
                        Assert.Equal("T9|2222|CR|ເຄື່ອນໄຫວ|1|0", String.Join("|", {"SF_id", "AC_code", "chk", "List", "List_id", "kong"}.Select(Function(c) l.Fields(c).Value.ToString)))
                    Next
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AnUnbalancedOrUnitlessVoucherIsRefusedAndNothingIsWritten()
+        Ui.Run(Sub()
+                   StartTests.SignIn("admin", "admin")
+                   MakeData()
+                   AllUser.EditActive = False
+                   Dim f = Forms.Frm_Acc_Adjust
+                   f.MdiParent = Forms.FrmAP_Main
+                   f.Show()
+                   f.txtAmount.Text = "500"
+                   Type(f.FG, 1, 1, "6111")
+                   Type(f.FG, 1, 4, Nothing)
+                   Dim count = Function() CInt(Rows("SELECT count(*) AS n FROM AP_ACC_Adjust WHERE certify = ?", f.txtBill_no.Text).Fields("n").Value)
+                   Ui.Shown.Clear()
+                   f.Button9.PerformClick()
+                   Assert.Contains("ດູນດ່ຽງ", Ui.Shown.Single())
+                   Type(f.FG, 2, 2, "1111")
+                   Assert.Equal("500.00", f.txtSumTotalAmountCr.Text)
+                   f.txt_Component_id.Text = ""
+                   f.Button9.PerformClick()
+                   Assert.Equal("ກະລຸນາເລືອກ ໜ່ວຍງານ ກ່ອນ!", Ui.Shown.Last())
+                   Assert.Equal(0, count())
+                   f.Close()
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AnOpeningIsKeptOnceAUnitAccountAndYearAndNeedsItsAccount()
+        Ui.Run(Sub()
+                   StartTests.SignIn("admin", "admin")
+                   MakeData()
+                   MDConnection.Conn.Execute("DELETE FROM Opening WHERE com_ID = '010101'")
+                   Dim list = OpeningList()
+                   EnterOpening(list, "1111", "100")
+                   EnterOpening(list, "1111", "300")
+                   Dim row = Rows("SELECT amt_dr FROM Opening WHERE com_ID = '010101' AND acc_code = '1111'")
+                   Assert.Equal(1, row.RecordCount)
+                   Assert.Equal(300.0, CDbl(row.Fields("amt_dr").Value))
+                   Ui.Shown.Clear()
+                   EnterOpening(list, "", "50")
+                   Assert.Equal("ກະລຸນາເລືອກເລກບັນຊີກ່ອນ !", Ui.Shown.First())
+                   Assert.Equal(1, CInt(Rows("SELECT count(*) AS n FROM Opening WHERE com_ID = '010101'").Fields("n").Value))
+                   list.Close()
                End Sub)
     End Sub
 End Class
