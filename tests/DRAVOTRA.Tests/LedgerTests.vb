@@ -36,6 +36,9 @@ Public Class LedgerTests
                        StartTests.SignIn("admin", "admin")
                        steps()
                    Finally
+                       For Each p In Application.OpenForms.OfType(Of FrmPreview).ToList()
+                           p.Close()
+                       Next
                        Threading.Thread.CurrentThread.CurrentCulture = before
                    End Try
                End Sub)
@@ -194,6 +197,29 @@ Public Class LedgerTests
                 Dim rpt = Previewed()
                 Assert.IsType(Of CrystalReport_Barance_10Col)(rpt)
                 Assert.Equal(Total(rpt, "close_amt_dr"), Total(rpt, "close_amt_cr"))
+                f.Close()
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub LedgerRunsEachAccountsBalanceOnFromItsOpening()
+        Run(Sub()
+                Ledger(2036)
+                Dim f = Open(DRAVOTRA.My.MyProject.Forms.FrmRpt_posted_ledgers)
+                f.OptDuring.Checked = True
+                f.dpFromDate.Value = #6/1/2036#
+                f.dpToDate.Value = #6/30/2036#
+                f.Rdo_kip.Checked = True
+                f.Rdo_acc_all.Checked = True
+                f.Button2.PerformClick()
+                Dim rs = MDConnection.Query("SELECT opening, amt_dr, amt_cr, rem FROM RPT_Ledgers WHERE ac_code = '11102036' ORDER BY cnt")
+                Assert.Equal(1, rs.RecordCount)
+                Assert.Equal("700 500 0 1200", String.Join(" ", Array.ConvertAll({"opening", "amt_dr", "amt_cr", "rem"}, Function(c) CDec(rs.Fields(c).Value).ToString("0"))))
+                rs = MDConnection.Query("SELECT opening, amt_dr, rem FROM RPT_Ledgers WHERE ac_code = '61102036'")
+                Assert.Equal("300 0 300", String.Join(" ", Array.ConvertAll({"opening", "amt_dr", "rem"}, Function(c) CDec(rs.Fields(c).Value).ToString("0"))))
+                Dim rpt = Previewed()
+                Assert.IsType(Of CrystalReport_posted_ledgers)(rpt)
+                Assert.Equal(f.txtheader1.Text, rpt.ReportDefinition.ReportObjects("Text2").Text)
                 f.Close()
             End Sub)
     End Sub
