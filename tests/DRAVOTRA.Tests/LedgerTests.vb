@@ -223,4 +223,23 @@ Public Class LedgerTests
                 f.Close()
             End Sub)
     End Sub
+
+    <Fact>
+    Public Sub LedgerFormTwoInEnglishNamesTheAccountsInEnglish()
+        Run(Sub()
+                Ledger(2037)
+                Dim f = Open(DRAVOTRA.My.MyProject.Forms.FrmRpt_posted_ledgers_Form2)
+                f.OptDuring.Checked = True
+                f.dpFromDate.Value = #6/1/2037#
+                f.dpToDate.Value = #6/30/2037#
+                f.Rdo_All_cur.Checked = True
+                f.Rdo_acc_all.Checked = True
+                f.Rdo_EN.Checked = True
+                f.Button2.PerformClick()
+                Dim rs = MDConnection.Query("SELECT ac_nm, opening, amt_dr, rem FROM RPT_Ledgers WHERE ac_code = '11102037'")
+                Assert.Equal("Account 11102037 700 500 1200", rs.Fields("ac_nm").Value.ToString & " " & String.Join(" ", Array.ConvertAll({"opening", "amt_dr", "rem"}, Function(c) CDec(rs.Fields(c).Value).ToString("0"))))
+                Assert.IsType(Of CrystalReport_posted_ledgers_Form2_E)(Previewed())
+                f.Close()
+            End Sub)
+    End Sub
 End Class
