@@ -242,4 +242,47 @@ Public Class LedgerTests
                 f.Close()
             End Sub)
     End Sub
+
+    <Fact>
+    Public Sub CurrencyLedgerPreviewsTheLinesOfEveryAccount()
+        Run(Sub()
+                Ledger(2038)
+                Dim f = Open(DRAVOTRA.My.MyProject.Forms.FrmRpt_posted_ledgers_Curr)
+                f.OptDuring.Checked = True
+                f.dpFromDate.Value = #6/1/2038#
+                f.dpToDate.Value = #6/30/2038#
+                f.Rdo_kip.Checked = True
+                f.Rdo_acc_all.Checked = True
+                f.Rdo_LAO.Checked = True
+                f.Button2.PerformClick()
+                Dim rpt = Previewed()
+                Assert.IsType(Of CrystalReport_posted_ledgers_Curr)(rpt)
+                Dim cash = rpt.Rows.Select("ac_code = '11102038'")
+                Assert.Equal(1, cash.Length)
+                Assert.Equal("700 500 1200", String.Join(" ", Array.ConvertAll({"opening", "amt_dr", "rem"}, Function(c) CDec(cash(0)(c)).ToString("0"))))
+                f.Close()
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub OriginalLedgerFormKeepsToTheAccountRange()
+        Run(Sub()
+                Ledger(2039)
+                Dim f = Open(DRAVOTRA.My.MyProject.Forms.FrmRpt_posted_ledgers_Form2_Original)
+                f.OptDuring.Checked = True
+                f.dpFromDate.Value = #6/1/2039#
+                f.dpToDate.Value = #6/30/2039#
+                f.Rdo_kip.Checked = True
+                f.Rdo_acc_one.Checked = True
+                f.txtacc_from.Text = "11102039"
+                f.txtacc_to.Text = "11102039"
+                f.Rdo_LAO.Checked = True
+                f.Button2.PerformClick()
+                Dim rpt = Previewed()
+                Assert.IsType(Of CrystalReport_posted_ledgers_Form2)(rpt)
+                Assert.Equal(1, rpt.Rows.Rows.Count)
+                Assert.Equal("700 500", String.Join(" ", Array.ConvertAll({"opening", "amt_dr"}, Function(c) CDec(rpt.Rows.Rows(0)(c)).ToString("0"))))
+                f.Close()
+            End Sub)
+    End Sub
 End Class
