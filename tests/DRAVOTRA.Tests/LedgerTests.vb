@@ -285,4 +285,41 @@ Public Class LedgerTests
                 f.Close()
             End Sub)
     End Sub
+
+    <Fact>
+    Public Sub TrialBalanceKindsTakeAdjustmentsAloneOrWithTheJournal()
+        Run(Sub()
+                Ledger(2040)
+                MDConnection.Query("DELETE FROM AP_ACC_adjust_Item WHERE certify = 'AJ-2040'")
+                MDConnection.Query("INSERT INTO AP_ACC_adjust_Item (certify, date_work, com_id, don_id, ac_code, amt_dr, amt_cr) VALUES ('AJ-2040', '2040-12-31', '01', 'T5', '11102040', 50, 0), ('AJ-2040', '2040-12-31', '01', 'T5', '71102040', 0, 50)")
+                Dim f = Open(New FrmRpt_Barnce2)
+                f.OptDuring.Checked = True
+                f.dpFromDate.Value = #1/1/2040#
+                f.dpToDate.Value = #12/31/2040#
+                f.ComboBox1.SelectedIndex = 1
+                f.Button3.PerformClick()
+                Assert.Equal("0 0 50 0 50 0", Balance("11102040"))
+                Assert.Equal("0 0 0 50 0 50", Balance("71102040"))
+                f.ComboBox1.SelectedIndex = 2
+                f.Button3.PerformClick()
+                Assert.Equal("1000 0 550 300 1250 0", Balance("11102040"))
+                Assert.Equal("0 0 0 550 0 550", Balance("71102040"))
+                f.Close()
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub JournalReportOfAnEmptyPeriodSaysSoAndOpensNoPreview()
+        Run(Sub()
+                Dim f = Open(DRAVOTRA.My.MyProject.Forms.FrmRpt_Gen_jurnal)
+                f.OptDuring.Checked = True
+                f.dpFromDate.Value = #1/1/2041#
+                f.dpToDate.Value = #1/31/2041#
+                Ui.Shown.Clear()
+                f.Button3.PerformClick()
+                Assert.Equal({"Data empty"}, Ui.Shown.ToArray())
+                Assert.Null(Previewed())
+                f.Close()
+            End Sub)
+    End Sub
 End Class
