@@ -322,4 +322,31 @@ Public Class LedgerTests
                 f.Close()
             End Sub)
     End Sub
+
+    <Fact>
+    Public Sub OnlyTheTickedOfficesLinesEnterTheTrialBalance()
+        Run(Sub()
+                Accounts("11102042", "61102042")
+                MDConnection.Query("DELETE FROM AP_Office WHERE off_id IN ('0198', '0199')")
+                MDConnection.Query("INSERT INTO AP_Office (off_id, off_nm) VALUES ('0198', 'ສາຂາ 98'), ('0199', 'ສາຂາ 99')")
+                Try
+                    Journal(#3/1/2042#, "OF-98", "61102042", 40, 0, "11102042", 0, 40)
+                    Journal(#3/2/2042#, "OF-99", "61102042", 60, 0, "11102042", 0, 60)
+                    MDConnection.Query("UPDATE gen_jn SET com_id = '01' || right(certify, 2) WHERE certify IN ('OF-98', 'OF-99')")
+                    Dim f = Open(DRAVOTRA.My.MyProject.Forms.FrmRpt_Barnce_Yearly)
+                    f.DT_Yearly.Value = #3/1/2042#
+                    f.rdo_By_Cus.Checked = True
+                    For r As Integer = 0 To f.FG1.Rows - 1
+                        If f.FG1.TextMatrix(r, 1) = "0199" Then f.FG1.TextMatrix(r, 0) = "1"
+                    Next
+                    f.Button3.PerformClick()
+                    Assert.Equal("0 0 60 0 60 0", Balance("61102042"))
+                    Assert.Equal("0 0 0 60 0 60", Balance("11102042"))
+                    f.Close()
+                Finally
+                    MDConnection.Query("DELETE FROM gen_jn WHERE certify IN ('OF-98', 'OF-99')")
+                    MDConnection.Query("DELETE FROM AP_Office WHERE off_id IN ('0198', '0199')")
+                End Try
+            End Sub)
+    End Sub
 End Class
