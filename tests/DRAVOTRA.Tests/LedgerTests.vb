@@ -220,6 +220,11 @@ Public Class LedgerTests
                 Dim rpt = Previewed()
                 Assert.IsType(Of CrystalReport_posted_ledgers)(rpt)
                 Assert.Equal(f.txtheader1.Text, rpt.ReportDefinition.ReportObjects("Text2").Text)
+                f.Rdo_acc_one.Checked = True
+                f.txtacc_from.Text = "61102036"
+                f.txtacc_to.Text = "61102036"
+                f.Button2.PerformClick()
+                Assert.Equal({"61102036"}, Array.ConvertAll(Previewed().Rows.Select(), Function(r) r("ac_code").ToString))
                 f.Close()
             End Sub)
     End Sub
