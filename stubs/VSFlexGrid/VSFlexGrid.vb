@@ -10,7 +10,7 @@ Namespace VSFlex8
     Public Class VSFlexGrid
         Inherits UserControl
 
-        Private WithEvents mGrid As New DataGridView
+        Private WithEvents mGrid As New Cells
         Private mFixed As Integer = 1
         Private mRow As Integer = 1, mCol As Integer = 1
         Private mQuiet As Integer
@@ -153,10 +153,12 @@ Namespace VSFlex8
             End Set
         End Property
 
+        ''' <summary>A cell never written reads as Nothing (the ActiveX grid hands back a null string),
+        ''' which the code's CDbl and comparisons take as 0 and "".</summary>
         Public Property TextMatrix(ByVal row As Integer, ByVal col As Integer) As String
             Get
                 Dim v As Object = mGrid.Rows(row).Cells(col).Value
-                Return If(v Is Nothing, "", v.ToString())
+                Return If(v Is Nothing, Nothing, v.ToString())
             End Get
             Set(ByVal value As String)
                 mGrid.Rows(row).Cells(col).Value = value
@@ -166,7 +168,7 @@ Namespace VSFlex8
         ''' <summary>The cell's number: 0 when empty or not a number, -1 for "True".</summary>
         Public ReadOnly Property ValueMatrix(ByVal row As Integer, ByVal col As Integer) As Double
             Get
-                Dim s As String = TextMatrix(row, col).Trim(), d As Double
+                Dim s As String = Trim(TextMatrix(row, col)), d As Double
                 If s.Equals("True", StringComparison.OrdinalIgnoreCase) Then Return -1
                 If Double.TryParse(s, NumberStyles.Any, CultureInfo.CurrentCulture, d) Then Return d
                 Return 0
@@ -367,6 +369,20 @@ Namespace VSFlex8
                                       If(ValueMatrix(e.RowIndex, e.ColumnIndex) <> 0, ButtonState.Checked, ButtonState.Normal))
             e.Handled = True
         End Sub
+
+        ' Enter ends an edit but leaves the current cell where it is, as in VSFlexGrid; the forms
+        ' move the cursor themselves in their key handlers.
+        Private Class Cells
+            Inherits DataGridView
+            Protected Overrides Function ProcessDialogKey(ByVal keyData As Keys) As Boolean
+                If (keyData And Keys.KeyCode) = Keys.Enter Then Return EndEdit() OrElse True
+                Return MyBase.ProcessDialogKey(keyData)
+            End Function
+            Protected Overrides Function ProcessDataGridViewKey(ByVal e As KeyEventArgs) As Boolean
+                If e.KeyCode = Keys.Enter Then Return True
+                Return MyBase.ProcessDataGridViewKey(e)
+            End Function
+        End Class
 
     End Class
 
