@@ -24,22 +24,19 @@ Public Class LedgerTests
         Next
     End Sub
 
-    ''' <summary>
-    ''' Runs the steps under the day-first regional settings (as in Laos) the program was written for: its forms build
-    ''' dates as day/month/year text.
-    ''' </summary>
+    ''' <summary>Signs in, runs the steps and closes the previews they opened.</summary>
     Private Shared Sub Run(ByVal steps As Action)
         Ui.Run(Sub()
-                   Dim before = Threading.Thread.CurrentThread.CurrentCulture
-                   Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-GB")
                    Try
                        StartTests.SignIn("admin", "admin")
+                       ' Each call on the program's thread runs under the test thread's culture,
+                       ' so the day-first culture that sign-in sets is set again here.
+                       Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-GB")
                        steps()
                    Finally
                        For Each p In Application.OpenForms.OfType(Of FrmPreview).ToList()
                            p.Close()
                        Next
-                       Threading.Thread.CurrentThread.CurrentCulture = before
                    End Try
                End Sub)
     End Sub
