@@ -95,22 +95,22 @@ Public Class LedgerTests
     <Fact>
     Public Sub GeneralJournalListsThePeriodsLinesInThePreview()
         Run(Sub()
-                   Accounts("5110101", "5710101")
-                   Journal(#3/5/2031#, "GJ-31-1", "5110101", 700, 0, "5710101", 0, 700)
-                   Journal(#3/9/2031#, "GJ-31-2", "5710101", 250, 0, "5110101", 0, 250)
-                   Journal(#4/1/2031#, "GJ-31-3", "5110101", 99, 0, "5710101", 0, 99)
-                   Dim f = Open(DRAVOTRA.My.MyProject.Forms.FrmRpt_Gen_jurnal)
-                   f.OptDuring.Checked = True
-                   f.dpFromDate.Value = #3/1/2031#
-                   f.dpToDate.Value = #3/31/2031#
-                   f.Button3.PerformClick()
-                   Dim rpt = Previewed()
-                   Assert.IsType(Of CrystalReport_General_Jurnal_List)(rpt)
-                   Assert.Equal(4, rpt.Rows.Rows.Count)
-                   Assert.Equal(950D, Total(rpt, "amt_dr"))
-                   Assert.Equal(950D, Total(rpt, "amt_cr"))
-                   Assert.Equal(f.txtNo_id.Text, rpt.ReportDefinition.ReportObjects("Text14").Text)
-                   f.Close()
+                Accounts("5110101", "5710101")
+                Journal(#3/5/2031#, "GJ-31-1", "5110101", 700, 0, "5710101", 0, 700)
+                Journal(#3/9/2031#, "GJ-31-2", "5710101", 250, 0, "5110101", 0, 250)
+                Journal(#4/1/2031#, "GJ-31-3", "5110101", 99, 0, "5710101", 0, 99)
+                Dim f = Open(DRAVOTRA.My.MyProject.Forms.FrmRpt_Gen_jurnal)
+                f.OptDuring.Checked = True
+                f.dpFromDate.Value = #3/1/2031#
+                f.dpToDate.Value = #3/31/2031#
+                f.Button3.PerformClick()
+                Dim rpt = Previewed()
+                Assert.IsType(Of CrystalReport_General_Jurnal_List)(rpt)
+                Assert.Equal(4, rpt.Rows.Rows.Count)
+                Assert.Equal(950D, Total(rpt, "amt_dr"))
+                Assert.Equal(950D, Total(rpt, "amt_cr"))
+                Assert.Equal(f.txtNo_id.Text, rpt.ReportDefinition.ReportObjects("Text14").Text)
+                f.Close()
                End Sub)
     End Sub
 
