@@ -24,19 +24,19 @@ Public Class LedgerTests
         Next
     End Sub
 
-    ''' <summary>
-    ''' Runs the steps under the day-first regional settings (as in Laos) the program was written for: its forms build
-    ''' dates as day/month/year text.
-    ''' </summary>
+    ''' <summary>Signs in, runs the steps and closes the previews they opened.</summary>
     Private Shared Sub Run(ByVal steps As Action)
         Ui.Run(Sub()
-                   Dim before = Threading.Thread.CurrentThread.CurrentCulture
-                   Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-GB")
                    Try
                        StartTests.SignIn("admin", "admin")
+                       ' Each call on the program's thread runs under the test thread's culture,
+                       ' so the day-first culture that sign-in sets is set again here.
+                       Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-GB")
                        steps()
                    Finally
-                       Threading.Thread.CurrentThread.CurrentCulture = before
+                       For Each p In Application.OpenForms.OfType(Of FrmPreview).ToList()
+                           p.Close()
+                       Next
                    End Try
                End Sub)
     End Sub
@@ -95,22 +95,22 @@ Public Class LedgerTests
     <Fact>
     Public Sub GeneralJournalListsThePeriodsLinesInThePreview()
         Run(Sub()
-                   Accounts("5110101", "5710101")
-                   Journal(#3/5/2031#, "GJ-31-1", "5110101", 700, 0, "5710101", 0, 700)
-                   Journal(#3/9/2031#, "GJ-31-2", "5710101", 250, 0, "5110101", 0, 250)
-                   Journal(#4/1/2031#, "GJ-31-3", "5110101", 99, 0, "5710101", 0, 99)
-                   Dim f = Open(DRAVOTRA.My.MyProject.Forms.FrmRpt_Gen_jurnal)
-                   f.OptDuring.Checked = True
-                   f.dpFromDate.Value = #3/1/2031#
-                   f.dpToDate.Value = #3/31/2031#
-                   f.Button3.PerformClick()
-                   Dim rpt = Previewed()
-                   Assert.IsType(Of CrystalReport_General_Jurnal_List)(rpt)
-                   Assert.Equal(4, rpt.Rows.Rows.Count)
-                   Assert.Equal(950D, Total(rpt, "amt_dr"))
-                   Assert.Equal(950D, Total(rpt, "amt_cr"))
-                   Assert.Equal(f.txtNo_id.Text, rpt.ReportDefinition.ReportObjects("Text14").Text)
-                   f.Close()
+                Accounts("5110101", "5710101")
+                Journal(#3/5/2031#, "GJ-31-1", "5110101", 700, 0, "5710101", 0, 700)
+                Journal(#3/9/2031#, "GJ-31-2", "5710101", 250, 0, "5110101", 0, 250)
+                Journal(#4/1/2031#, "GJ-31-3", "5110101", 99, 0, "5710101", 0, 99)
+                Dim f = Open(DRAVOTRA.My.MyProject.Forms.FrmRpt_Gen_jurnal)
+                f.OptDuring.Checked = True
+                f.dpFromDate.Value = #3/1/2031#
+                f.dpToDate.Value = #3/31/2031#
+                f.Button3.PerformClick()
+                Dim rpt = Previewed()
+                Assert.IsType(Of CrystalReport_General_Jurnal_List)(rpt)
+                Assert.Equal(4, rpt.Rows.Rows.Count)
+                Assert.Equal(950D, Total(rpt, "amt_dr"))
+                Assert.Equal(950D, Total(rpt, "amt_cr"))
+                Assert.Equal(f.txtNo_id.Text, rpt.ReportDefinition.ReportObjects("Text14").Text)
+                f.Close()
                End Sub)
     End Sub
 
@@ -195,6 +195,160 @@ Public Class LedgerTests
                 Assert.IsType(Of CrystalReport_Barance_10Col)(rpt)
                 Assert.Equal(Total(rpt, "close_amt_dr"), Total(rpt, "close_amt_cr"))
                 f.Close()
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub LedgerRunsEachAccountsBalanceOnFromItsOpening()
+        Run(Sub()
+                Ledger(2036)
+                Dim f = Open(DRAVOTRA.My.MyProject.Forms.FrmRpt_posted_ledgers)
+                f.OptDuring.Checked = True
+                f.dpFromDate.Value = #6/1/2036#
+                f.dpToDate.Value = #6/30/2036#
+                f.Rdo_kip.Checked = True
+                f.Rdo_acc_all.Checked = True
+                f.Button2.PerformClick()
+                Dim rs = MDConnection.Query("SELECT opening, amt_dr, amt_cr, rem FROM RPT_Ledgers WHERE ac_code = '11102036' ORDER BY cnt")
+                Assert.Equal(1, rs.RecordCount)
+                Assert.Equal("700 500 0 1200", String.Join(" ", Array.ConvertAll({"opening", "amt_dr", "amt_cr", "rem"}, Function(c) CDec(rs.Fields(c).Value).ToString("0"))))
+                rs = MDConnection.Query("SELECT opening, amt_dr, rem FROM RPT_Ledgers WHERE ac_code = '61102036'")
+                Assert.Equal("300 0 300", String.Join(" ", Array.ConvertAll({"opening", "amt_dr", "rem"}, Function(c) CDec(rs.Fields(c).Value).ToString("0"))))
+                Dim rpt = Previewed()
+                Assert.IsType(Of CrystalReport_posted_ledgers)(rpt)
+                Assert.Equal(f.txtheader1.Text, rpt.ReportDefinition.ReportObjects("Text2").Text)
+                f.Rdo_acc_one.Checked = True
+                f.txtacc_from.Text = "61102036"
+                f.txtacc_to.Text = "61102036"
+                f.Button2.PerformClick()
+                Assert.Equal({"61102036"}, Array.ConvertAll(Previewed().Rows.Select(), Function(r) r("ac_code").ToString))
+                f.Close()
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub LedgerFormTwoInEnglishNamesTheAccountsInEnglish()
+        Run(Sub()
+                Ledger(2037)
+                Dim f = Open(DRAVOTRA.My.MyProject.Forms.FrmRpt_posted_ledgers_Form2)
+                f.OptDuring.Checked = True
+                f.dpFromDate.Value = #6/1/2037#
+                f.dpToDate.Value = #6/30/2037#
+                f.Rdo_All_cur.Checked = True
+                f.Rdo_acc_all.Checked = True
+                f.Rdo_EN.Checked = True
+                f.Button2.PerformClick()
+                Dim rs = MDConnection.Query("SELECT ac_nm, opening, amt_dr, rem FROM RPT_Ledgers WHERE ac_code = '11102037'")
+                Assert.Equal("Account 11102037 700 500 1200", rs.Fields("ac_nm").Value.ToString & " " & String.Join(" ", Array.ConvertAll({"opening", "amt_dr", "rem"}, Function(c) CDec(rs.Fields(c).Value).ToString("0"))))
+                Assert.IsType(Of CrystalReport_posted_ledgers_Form2_E)(Previewed())
+                f.Close()
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub CurrencyLedgerPreviewsTheLinesOfEveryAccount()
+        Run(Sub()
+                Ledger(2038)
+                Dim f = Open(DRAVOTRA.My.MyProject.Forms.FrmRpt_posted_ledgers_Curr)
+                f.OptDuring.Checked = True
+                f.dpFromDate.Value = #6/1/2038#
+                f.dpToDate.Value = #6/30/2038#
+                f.Rdo_kip.Checked = True
+                f.Rdo_acc_all.Checked = True
+                f.Rdo_LAO.Checked = True
+                f.Button2.PerformClick()
+                Dim rpt = Previewed()
+                Assert.IsType(Of CrystalReport_posted_ledgers_Curr)(rpt)
+                Dim cash = rpt.Rows.Select("ac_code = '11102038'")
+                Assert.Equal(1, cash.Length)
+                Assert.Equal("700 500 1200", String.Join(" ", Array.ConvertAll({"opening", "amt_dr", "rem"}, Function(c) CDec(cash(0)(c)).ToString("0"))))
+                f.Close()
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub OriginalLedgerFormKeepsToTheAccountRange()
+        Run(Sub()
+                Ledger(2039)
+                Dim f = Open(DRAVOTRA.My.MyProject.Forms.FrmRpt_posted_ledgers_Form2_Original)
+                f.OptDuring.Checked = True
+                f.dpFromDate.Value = #6/1/2039#
+                f.dpToDate.Value = #6/30/2039#
+                f.Rdo_kip.Checked = True
+                f.Rdo_acc_one.Checked = True
+                f.txtacc_from.Text = "11102039"
+                f.txtacc_to.Text = "11102039"
+                f.Rdo_LAO.Checked = True
+                f.Button2.PerformClick()
+                Dim rpt = Previewed()
+                Assert.IsType(Of CrystalReport_posted_ledgers_Form2)(rpt)
+                Assert.Equal(1, rpt.Rows.Rows.Count)
+                Assert.Equal("700 500", String.Join(" ", Array.ConvertAll({"opening", "amt_dr"}, Function(c) CDec(rpt.Rows.Rows(0)(c)).ToString("0"))))
+                f.Close()
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub TrialBalanceKindsTakeAdjustmentsAloneOrWithTheJournal()
+        Run(Sub()
+                Ledger(2040)
+                MDConnection.Query("DELETE FROM AP_ACC_adjust_Item WHERE certify = 'AJ-2040'")
+                MDConnection.Query("INSERT INTO AP_ACC_adjust_Item (certify, date_work, com_id, don_id, ac_code, amt_dr, amt_cr) VALUES ('AJ-2040', '2040-12-31', '01', 'T5', '11102040', 50, 0), ('AJ-2040', '2040-12-31', '01', 'T5', '71102040', 0, 50)")
+                Dim f = Open(New FrmRpt_Barnce2)
+                f.OptDuring.Checked = True
+                f.dpFromDate.Value = #1/1/2040#
+                f.dpToDate.Value = #12/31/2040#
+                f.ComboBox1.SelectedIndex = 1
+                f.Button3.PerformClick()
+                Assert.Equal("0 0 50 0 50 0", Balance("11102040"))
+                Assert.Equal("0 0 0 50 0 50", Balance("71102040"))
+                f.ComboBox1.SelectedIndex = 2
+                f.Button3.PerformClick()
+                Assert.Equal("1000 0 550 300 1250 0", Balance("11102040"))
+                Assert.Equal("0 0 0 550 0 550", Balance("71102040"))
+                f.Close()
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub JournalReportOfAnEmptyPeriodSaysSoAndOpensNoPreview()
+        Run(Sub()
+                Dim f = Open(DRAVOTRA.My.MyProject.Forms.FrmRpt_Gen_jurnal)
+                f.OptDuring.Checked = True
+                f.dpFromDate.Value = #1/1/2041#
+                f.dpToDate.Value = #1/31/2041#
+                Ui.Shown.Clear()
+                f.Button3.PerformClick()
+                Assert.Equal({"Data empty"}, Ui.Shown.ToArray())
+                Assert.Null(Previewed())
+                f.Close()
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub OnlyTheTickedOfficesLinesEnterTheTrialBalance()
+        Run(Sub()
+                Accounts("11102042", "61102042")
+                MDConnection.Query("DELETE FROM AP_Office WHERE off_id IN ('0198', '0199')")
+                MDConnection.Query("INSERT INTO AP_Office (off_id, off_nm) VALUES ('0198', 'ສາຂາ 98'), ('0199', 'ສາຂາ 99')")
+                Try
+                    Journal(#3/1/2042#, "OF-98", "61102042", 40, 0, "11102042", 0, 40)
+                    Journal(#3/2/2042#, "OF-99", "61102042", 60, 0, "11102042", 0, 60)
+                    MDConnection.Query("UPDATE gen_jn SET com_id = '01' || right(certify, 2) WHERE certify IN ('OF-98', 'OF-99')")
+                    Dim f = Open(DRAVOTRA.My.MyProject.Forms.FrmRpt_Barnce_Yearly)
+                    f.DT_Yearly.Value = #3/1/2042#
+                    f.rdo_By_Cus.Checked = True
+                    For r As Integer = 0 To f.FG1.Rows - 1
+                        If f.FG1.TextMatrix(r, 1) = "0199" Then f.FG1.TextMatrix(r, 0) = "1"
+                    Next
+                    f.Button3.PerformClick()
+                    Assert.Equal("0 0 60 0 60 0", Balance("61102042"))
+                    Assert.Equal("0 0 0 60 0 60", Balance("11102042"))
+                    f.Close()
+                Finally
+                    MDConnection.Query("DELETE FROM gen_jn WHERE certify IN ('OF-98', 'OF-99')")
+                    MDConnection.Query("DELETE FROM AP_Office WHERE off_id IN ('0198', '0199')")
+                End Try
             End Sub)
     End Sub
 End Class
