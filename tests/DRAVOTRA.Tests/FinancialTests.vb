@@ -18,6 +18,10 @@ Public Class FinancialTests
         Return f
     End Function
 
+    Private Shared Function Open(ByVal name As String) As Form
+        Return Open(CType(Activator.CreateInstance(GetType(FrmLogin).Assembly.GetType("DRAVOTRA." & name)), Form))
+    End Function
+
     Private Shared Sub Exec(ByVal sql As String, ByVal ParamArray values() As String)
         MDConnection.Query(sql, values)
     End Sub
@@ -26,7 +30,12 @@ Public Class FinancialTests
         Return MDConnection.Query(sql, values).Fields(0).Value
     End Function
 
-    ''' <summary>Moves a grid's current cell as the user's click does.</summary>
+    ''' <summary>A control of a form reached by name, for the forms the tests take by name.</summary>
+    Private Shared Function C(ByVal f As Form, ByVal name As String) As Object
+        Return f.GetType().GetProperty(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)
+    End Function
+
+    ''' <summary>Moves a grid's current cell and clicks it, as the user does.</summary>
     Private Shared Sub Pick(ByVal grid As Control, ByVal row As Integer, ByVal col As Integer)
         Dim g = CType(grid.Controls(0), DataGridView)
         g.CurrentCell = g.Rows(row).Cells(col)
@@ -35,7 +44,7 @@ Public Class FinancialTests
 
     ''' <summary>
     ''' Journal lines on the given day: cash 1101 and capital 4101 of offices 010101 (1000) and
-    ''' 010102 (500), and 9999 at office 0101, which the report is not run for.
+    ''' 010102 (500), and cash 9999 at office 0101, which is not ticked.
     ''' </summary>
     Private Shared Sub Journal(ByVal day As Date)
         Exec("DELETE FROM gen_jn") : Exec("DELETE FROM Opening") : Exec("DELETE FROM Acc_code WHERE ac_code IN ('1101','4101')")
@@ -45,9 +54,35 @@ Public Class FinancialTests
              "('1101', ?, '010101', 1000, 0), ('4101', ?, '010101', 0, 1000), ('1101', ?, '010102', 500, 0), ('4101', ?, '010102', 0, 500), ('1101', ?, '0101', 9999, 0)", d, d, d, d, d)
     End Sub
 
+    ''' <summary>
+    ''' Through the form's edit panel: saves lines I and II, then under line I account 1101 taken
+    ''' on the debit side and under line II account 4101 on the credit side (closing balances),
+    ''' picking the line in column bookCol; then ticks every office and runs the report.
+    ''' </summary>
+    Private Shared Sub SetUpAndRun(ByVal f As Form, Optional ByVal bookCol As Integer = 1)
+        C(f, "BtnEdit").PerformClick()
+        Dim book = C(f, "FG_AC_Book"), items = C(f, "FG_AC")
+        book.Rows = 1
+        book.AddItem("1" & vbTab & "I" & vbTab & "1" & vbTab & "ຊັບສິນ" & vbTab & "Assets" & vbTab & "")
+        book.AddItem("2" & vbTab & "II" & vbTab & "2" & vbTab & "ທຶນ" & vbTab & "Capital" & vbTab & "")
+        C(f, "BtnSave").PerformClick()
+        For Each line In {New String() {"1", "1101", "DR"}, New String() {"2", "4101", "CR"}}
+            Pick(book, CInt(line(0)), bookCol)
+            items.Rows = 2
+            Pick(items, 1, 4)
+            items.TextMatrix(1, 2) = line(1)
+            C(f, "cmb_chek").SelectedIndex = C(f, "cmb_chek").FindStringExact(line(2))
+            C(f, "cmb_list").SelectedIndex = 1 : C(f, "cmb_list").SelectedIndex = 0
+            C(f, "Button6").PerformClick()
+        Next
+        C(f, "cmbMain_Cus_all").Checked = True
+        C(f, "txtheader1").Text = "ຫົວ " & f.Name
+        Ui.Shown.Clear()
+        C(f, "Button3").PerformClick()
+    End Sub
+
     Private Shared Function Preview() As CrystalDecisions.Windows.Forms.CrystalReportViewer
-        Dim fm = Application.OpenForms.OfType(Of FrmPreview)().Last()
-        Return fm.ReportViewer
+        Return Application.OpenForms.OfType(Of FrmPreview)().Last().ReportViewer
     End Function
 
     <Fact>
@@ -55,32 +90,35 @@ Public Class FinancialTests
         Ui.Run(Sub()
                    Dim f = Open(New FrmRpt_Financial_statment)
                    Journal(f.dpFromDate.Value.AddDays(35))
-                   ' Lines I and II, then account 1101 (debit) under I and 4101 (credit) under II.
-                   f.BtnEdit.PerformClick()
-                   f.FG_AC_Book.Rows = 1
-                   f.FG_AC_Book.AddItem("1" & vbTab & "I" & vbTab & "1" & vbTab & "ຊັບສິນ" & vbTab & "Assets" & vbTab & "")
-                   f.FG_AC_Book.AddItem("2" & vbTab & "II" & vbTab & "2" & vbTab & "ທຶນ" & vbTab & "Capital" & vbTab & "")
-                   f.BtnSave.PerformClick()
-                   For Each line In {New String() {"1", "1101", "DR"}, New String() {"2", "4101", "CR"}}
-                       Pick(f.FG_AC_Book, CInt(line(0)), 1)
-                       f.FG_AC.Rows = 2
-                       Pick(f.FG_AC, 1, 4)
-                       f.FG_AC.TextMatrix(1, 2) = line(1)
-                       f.cmb_chek.Text = line(2) : f.cmb_chek.SelectedIndex = f.cmb_chek.FindStringExact(line(2))
-                       f.cmb_list.SelectedIndex = 1 : f.cmb_list.SelectedIndex = 0
-                       f.Button6.PerformClick()
-                   Next
+                   SetUpAndRun(f)
                    Assert.Equal("CR", Scalar("SELECT chk FROM Financ_Item WHERE SF_id = 'II' AND AC_code = '4101'"))
-                   f.cmbMain_Cus_all.Checked = True
-                   f.txtheader1.Text = "ງົບການເງິນ"
-                   Ui.Shown.Clear()
-                   f.Button3.PerformClick()
                    Assert.Equal(1500D, CDec(Scalar("SELECT amt FROM RPT_BLS_liability WHERE SF_id = 'I'")))
                    Assert.Equal(1500D, CDec(Scalar("SELECT amt FROM RPT_BLS_liability WHERE SF_id = 'II'")))
-                   Assert.Equal("ງົບການເງິນ", Scalar("SELECT Header_name FROM Header WHERE ID = '34' AND off_id = '0101'"))
+                   Assert.Equal("ຫົວ FrmRpt_Financial_statment", Scalar("SELECT Header_name FROM Header WHERE ID = '34' AND off_id = '0101'"))
                    Dim v = Preview()
                    Assert.Contains("CrystalReport_Financ", v.Text)
-                   Assert.Contains("Text24: ງົບການເງິນ", v.Text)
+                   Assert.Contains("Text24: ຫົວ FrmRpt_Financial_statment", v.Text)
+                   Assert.Equal(2, v.Grid.Rows.Count)
+               End Sub)
+    End Sub
+
+    <Theory>
+    <InlineData("FrmRpt_Financial_Table1", "CrystalReport_Financial_Table1")>
+    <InlineData("FrmRpt_Financial_Table2", "CrystalReport_Financial_Table2")>
+    <InlineData("FrmRpt_Financial_Table3", "CrystalReport_Financial_Table3")>
+    <InlineData("FrmRpt_Fixacc", "CrystalReport_Fixacc")>
+    <InlineData("FrmRpt_Declining", "CrystalReport_Declining")>
+    <InlineData("FrmRpt_Acc_payable", "CrystalReport_Acc_payable")>
+    Public Sub AnalysisTableTotalsEachLineForTheTickedOffices(ByVal form As String, ByVal report As String)
+        Ui.Run(Sub()
+                   Dim f = Open(form)
+                   Journal(C(f, "dpFromDate").Value.AddDays(5))
+                   SetUpAndRun(f)
+                   Assert.Equal(1500D, CDec(Scalar("SELECT amt FROM RPT_In_come_by_cat WHERE SF_id = 'I'")))
+                   Assert.Equal(1500D, CDec(Scalar("SELECT amt FROM RPT_In_come_by_cat WHERE SF_id = 'II'")))
+                   Assert.Equal(1, CInt(Scalar("SELECT count(*) FROM Header WHERE Header_name = ?", "ຫົວ " & form)))
+                   Dim v = Preview()
+                   Assert.Contains(report, v.Text)
                    Assert.Equal(2, v.Grid.Rows.Count)
                End Sub)
     End Sub
