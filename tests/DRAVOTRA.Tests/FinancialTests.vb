@@ -55,16 +55,17 @@ Public Class FinancialTests
     End Sub
 
     ''' <summary>
-    ''' Through the form's edit panel: saves lines I and II, then under line I account 1101 taken
-    ''' on the debit side and under line II account 4101 on the credit side (closing balances),
-    ''' picking the line in column bookCol; then ticks every office and runs the report.
+    ''' Through the form's edit panel: saves two lines (ids "I" and "II" unless given; numbered
+    ''' forms have a "no" column), then under the first line account 1101 on the debit side and
+    ''' under the second 4101 on the credit side (closing balances), picking each line in column
+    ''' bookCol.
     ''' </summary>
-    Private Shared Sub SetUpAndRun(ByVal f As Form, Optional ByVal bookCol As Integer = 1)
+    Private Shared Sub SetUp(ByVal f As Form, Optional ByVal ids As String = "I,II", Optional ByVal numbered As Boolean = True, Optional ByVal bookCol As Integer = 1)
         C(f, "BtnEdit").PerformClick()
-        Dim book = C(f, "FG_AC_Book"), items = C(f, "FG_AC")
+        Dim book = C(f, "FG_AC_Book"), items = C(f, "FG_AC"), id = ids.Split(","c)
         book.Rows = 1
-        book.AddItem("1" & vbTab & "I" & vbTab & "1" & vbTab & "ຊັບສິນ" & vbTab & "Assets" & vbTab & "")
-        book.AddItem("2" & vbTab & "II" & vbTab & "2" & vbTab & "ທຶນ" & vbTab & "Capital" & vbTab & "")
+        book.AddItem("1" & vbTab & id(0) & vbTab & If(numbered, "1" & vbTab, "") & "ຊັບສິນ" & vbTab & "Assets" & vbTab & "")
+        book.AddItem("2" & vbTab & id(1) & vbTab & If(numbered, "2" & vbTab, "") & "ທຶນ" & vbTab & "Capital" & vbTab & "")
         C(f, "BtnSave").PerformClick()
         For Each line In {New String() {"1", "1101", "DR"}, New String() {"2", "4101", "CR"}}
             Pick(book, CInt(line(0)), bookCol)
@@ -75,6 +76,10 @@ Public Class FinancialTests
             C(f, "cmb_list").SelectedIndex = 1 : C(f, "cmb_list").SelectedIndex = 0
             C(f, "Button6").PerformClick()
         Next
+    End Sub
+
+    ''' <summary>Ticks every office, gives the report a heading and runs it.</summary>
+    Private Shared Sub Run(ByVal f As Form)
         C(f, "cmbMain_Cus_all").Checked = True
         C(f, "txtheader1").Text = "ຫົວ " & f.Name
         Ui.Shown.Clear()
@@ -90,7 +95,7 @@ Public Class FinancialTests
         Ui.Run(Sub()
                    Dim f = Open(New FrmRpt_Financial_statment)
                    Journal(f.dpFromDate.Value.AddDays(35))
-                   SetUpAndRun(f)
+                   SetUp(f) : Run(f)
                    Assert.Equal("CR", Scalar("SELECT chk FROM Financ_Item WHERE SF_id = 'II' AND AC_code = '4101'"))
                    Assert.Equal(1500D, CDec(Scalar("SELECT amt FROM RPT_BLS_liability WHERE SF_id = 'I'")))
                    Assert.Equal(1500D, CDec(Scalar("SELECT amt FROM RPT_BLS_liability WHERE SF_id = 'II'")))
@@ -113,13 +118,30 @@ Public Class FinancialTests
         Ui.Run(Sub()
                    Dim f = Open(form)
                    Journal(C(f, "dpFromDate").Value.AddDays(5))
-                   SetUpAndRun(f)
+                   SetUp(f) : Run(f)
                    Assert.Equal(1500D, CDec(Scalar("SELECT amt FROM RPT_In_come_by_cat WHERE SF_id = 'I'")))
                    Assert.Equal(1500D, CDec(Scalar("SELECT amt FROM RPT_In_come_by_cat WHERE SF_id = 'II'")))
                    Assert.Equal(1, CInt(Scalar("SELECT count(*) FROM Header WHERE Header_name = ?", "ຫົວ " & form)))
                    Dim v = Preview()
                    Assert.Contains(report, v.Text)
                    Assert.Equal(2, v.Grid.Rows.Count)
+               End Sub)
+    End Sub
+    <Theory>
+    <InlineData("FrmRpt_water_install", "txtQty", "01.2", "CrystalReport_water_instll")>
+    <InlineData("FrmRpt_water_volume", "txtQty_lit", "01.01", "CrystalReport_water_volume")>
+    Public Sub WaterReportDividesEachLineByTheQuantity(ByVal form As String, ByVal qtyBox As String, ByVal qtyLine As String, ByVal report As String)
+        Ui.Run(Sub()
+                   Dim f = Open(form), table = "RPT_" & form.Substring(7)
+                   Journal(C(f, "dpFromDate").Value.AddDays(5))
+                   SetUp(f, "01.1," & qtyLine, False)
+                   C(f, qtyBox).Text = "10"
+                   Run(f)
+                   ' These reports take the lines of every office: 1000 + 500 + 9999.
+                   Assert.Equal(11499D, CDec(Scalar("SELECT amt FROM " & table & " WHERE SF_id = '01.1'")))
+                   Assert.Equal(10D, CDec(Scalar("SELECT amt FROM " & table & " WHERE SF_id = ?", qtyLine)))
+                   Assert.Equal(1149.9D, CDec(Scalar("SELECT amt2 FROM " & table & " WHERE SF_id = '01.1'")))
+                   Assert.Contains(report, Preview().Text)
                End Sub)
     End Sub
 End Class
