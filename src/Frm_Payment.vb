@@ -122,7 +122,7 @@ Public Class Frm_Payment
 " dbo.AP_Staffs ON dbo.AP_Payment.Stff_Id = dbo.AP_Staffs.Stff_Id INNER JOIN " & _
 " dbo.AP_Bank_Account ON dbo.AP_Payment.Account_id = dbo.AP_Bank_Account.Account_id INNER JOIN " & _
 " dbo.AP_K ON dbo.AP_Payment.K_id = dbo.AP_K.K_id INNER JOIN " & _
-" dbo.AP_Unit ON dbo.AP_K.K_id = dbo.AP_Unit.K_id " & _
+" dbo.AP_Unit ON dbo.AP_Payment.Unit_id = dbo.AP_Unit.Unit_id " & _
 " WHERE dbo.AP_Payment.Bill_ID=N'" & SqlStr(AllUser.SaleID) & "' "
             Call MDConnection.LoadRs(strQ, RsQ)
 

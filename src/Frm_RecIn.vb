@@ -127,7 +127,7 @@ Public Class Frm_RecIn
                 " dbo.AP_Staffs ON dbo.AP_Rein.Stff_Id = dbo.AP_Staffs.Stff_Id INNER JOIN " & _
                 " dbo.AP_Bank_Account ON dbo.AP_Rein.Account_id = dbo.AP_Bank_Account.Account_id INNER JOIN " & _
                 " dbo.AP_K ON dbo.AP_Rein.K_id = dbo.AP_K.K_id INNER JOIN " & _
-                " dbo.AP_Unit ON dbo.AP_K.K_id = dbo.AP_Unit.K_id  WHERE dbo.AP_Rein.Bill_ID=N'" & SqlText(SaleID) & "' ", rs)
+                " dbo.AP_Unit ON dbo.AP_Rein.Unit_id = dbo.AP_Unit.Unit_id  WHERE dbo.AP_Rein.Bill_ID=N'" & SqlText(SaleID) & "' ", rs)
         If rs.RecordCount > 0 Then
             ' Disabling the number box marks the receipt as loaded. BtnSave_Click rejects a
             ' filled, enabled number as a duplicate, so a loaded receipt must keep this False to

@@ -15,6 +15,7 @@ Public NotInheritable Class Ui
         If host IsNot Nothing Then Return
         Dim ready As New ManualResetEvent(False)
         Dim t As New Thread(Sub()
+                                DRAVOTRA.Start.UseDayFirstDates()
                                 host = New Control()
                                 host.CreateControl()
                                 Dim h = host.Handle
@@ -35,6 +36,8 @@ Public NotInheritable Class Ui
         Dim err As Exception = Nothing
         host.Invoke(New MethodInvoker(Sub()
                                           Try
+                                              ' The caller's culture comes along with the call; the windows run under the program's.
+                                              DRAVOTRA.Start.UseDayFirstDates()
                                               action()
                                           Catch ex As Exception
                                               err = ex
