@@ -16,6 +16,7 @@ Public NotInheritable Class Ui
         If host IsNot Nothing Then Return
         Dim ready As New ManualResetEvent(False)
         Dim t As New Thread(Sub()
+                                DRAVOTRA.Start.UseDayFirstDates()
                                 host = New Control()
                                 host.CreateControl()
                                 Dim h = host.Handle
@@ -44,6 +45,8 @@ Public NotInheritable Class Ui
         host.Invoke(New MethodInvoker(Sub()
                                           Thread.CurrentThread.CurrentCulture = culture
                                           Try
+                                              ' The caller's culture comes along with the call; the windows run under the program's.
+                                              DRAVOTRA.Start.UseDayFirstDates()
                                               action()
                                           Catch ex As Exception
                                               err = ex
