@@ -64,10 +64,6 @@ Public Class FrmLogin
     End Sub
 
     Private Sub FrmLogin_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        ' The forms write and read dates as day/month/year text (CDate("30/09/2027")), as on the
-        ' users' machines, whose regional setting reads the day first.
-        System.Globalization.CultureInfo.DefaultThreadCurrentCulture = New System.Globalization.CultureInfo("en-GB")
-        System.Threading.Thread.CurrentThread.CurrentCulture = System.Globalization.CultureInfo.DefaultThreadCurrentCulture
         Cmb_Depart.Items.Clear()
         Functions.load_Cmb("select Depart_nm from Depart where Depart_id<>00 ", "Depart_nm", Cmb_Depart)
         If Cmb_Depart.Items.Count > 0 Then Cmb_Depart.SelectedIndex = 0

@@ -8,7 +8,6 @@ Imports System.Collections.Generic
 ''' </summary>
 Public NotInheritable Class Ui
     Private Shared host As Control
-    Private Shared culture As Globalization.CultureInfo = Globalization.CultureInfo.CurrentCulture
     Public Shared Answer As String = "Yes"
     Public Shared ReadOnly Shown As New List(Of String)
 
@@ -16,7 +15,6 @@ Public NotInheritable Class Ui
         If host IsNot Nothing Then Return
         Dim ready As New ManualResetEvent(False)
         Dim t As New Thread(Sub()
-                                DRAVOTRA.Start.UseDayFirstDates()
                                 host = New Control()
                                 host.CreateControl()
                                 Dim h = host.Handle
@@ -40,18 +38,14 @@ Public NotInheritable Class Ui
     Public Shared Sub Run(ByVal action As Action)
         Start()
         Dim err As Exception = Nothing
-        ' Invoke hands the caller's culture to the steps; the program's one thread keeps its own
-        ' from one step to the next (FrmLogin sets it once), so each run starts with it again.
         host.Invoke(New MethodInvoker(Sub()
-                                          Thread.CurrentThread.CurrentCulture = culture
                                           Try
-                                              ' The caller's culture comes along with the call; the windows run under the program's.
+                                              ' Invoke brings the caller's culture along; the windows run under the program's.
                                               DRAVOTRA.Start.UseDayFirstDates()
                                               action()
                                           Catch ex As Exception
                                               err = ex
                                           End Try
-                                          culture = Thread.CurrentThread.CurrentCulture
                                       End Sub))
         If err IsNot Nothing Then Throw New Exception(err.ToString(), err)
     End Sub
