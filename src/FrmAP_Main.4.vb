@@ -5,7 +5,7 @@ Partial Public Class FrmAP_Main
     ''' Switches to Lao: this form first, then each listed form's own Lao routine. The routine names
     ''' differ from form to form and are called as each form defines them.
     ''' </summary>
-    Private Sub ToolStripMenuItem39_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ToolStripMenuItem39_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tlslang_lao.Click
         Call LangLao()
 
         Call FrmOffice.LngLao()
@@ -20,7 +20,7 @@ Partial Public Class FrmAP_Main
     ''' English counterpart of the Lao handler. FrmUser is given LoadLang here rather than a method
     ''' named like the others.
     ''' </summary>
-    Private Sub ToolStripMenuItem40_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ToolStripMenuItem40_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tlslang_en.Click
 
         Call LangEng()
 
@@ -31,18 +31,18 @@ Partial Public Class FrmAP_Main
         Call FrmUser.LoadLang()
     End Sub
 
-    Private Sub ToolStripMenuItem46_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ToolStripMenuItem46_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem72.Click
         ' ShowDialog blocks until the printer dialog closes.
         FrmSet_as_default_printer.ShowDialog()
     End Sub
 
-    Private Sub ToolStripMenuItem47_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem47.Click
+    Private Sub ToolStripMenuItem47_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem47.Click, ToolStripMenuItem73.Click
         ' Shell starts the calculator and returns at once without waiting for it. It throws if
         ' calc.exe cannot be found.
         Shell("calc.exe", vbNormalFocus)
     End Sub
 
-    Private Sub ToolStripMenuItem48_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem48.Click
+    Private Sub ToolStripMenuItem48_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem48.Click, ToolStripMenuItem74.Click
         ' The dialog result is not checked. A cancel leaves FileName as it was, so the test below
         ' decides whether anything happens.
         OpenFileDialog1.ShowDialog()
@@ -56,10 +56,10 @@ Partial Public Class FrmAP_Main
             ' Single quotes in the path are doubled so a name like it's.jpg stays inside the SQL
             ' string literal. The row with BackID '00001' must already exist: UPDATE adds no row,
             ' and the reload then finds nothing to show.
-            CNN.Execute("UPDATE TblImage SET FileAddress ='" & Replace(StrFIlePath, "'", "''") & "' , FileNmae='" & Replace(StrFIlePath, "'", "''") & "'  WHERE BackID='00001' ")
+            Conn.Execute("UPDATE TblImage SET FileAddress ='" & Replace(StrFIlePath, "'", "''") & "' , FileNmae='" & Replace(StrFIlePath, "'", "''") & "'  WHERE BackID='00001' ")
             ' The image is taken from the stored row rather than straight from the dialog, so what
             ' appears is what the table now holds.
-            LoadData("select * from TblImage where BackID='00001'", rs)
+            LoadRs("select * from TblImage where BackID='00001'", rs)
             ' ADO can report RecordCount as -1 when the cursor cannot count. That still passes
             ' this test, and the EOF loop remains the guard.
             If rs.RecordCount <> 0 Then
@@ -80,15 +80,15 @@ Partial Public Class FrmAP_Main
         End If
     End Sub
 
-    Private Sub ToolStripMenuItem53_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem53.Click
+    Private Sub ToolStripMenuItem53_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem53.Click, ToolStripMenuItem80.Click
         FrmData_server.ShowDialog()
     End Sub
 
-    Private Sub ToolStripMenuItem54_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem54.Click
+    Private Sub ToolStripMenuItem54_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem54.Click, ToolStripMenuItem81.Click
         FrmAbount_Program.ShowDialog()
     End Sub
 
-    Private Sub ToolStripMenuItem5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem5.Click
+    Private Sub ToolStripMenuItem5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem5.Click, tlsRate.Click
         ' ShowDialog blocks, so the panel is hidden only after the rate dialog closes.
         Rate_setting.ShowDialog()
         Panel2.Visible = False
@@ -99,7 +99,7 @@ Partial Public Class FrmAP_Main
     ''' this form the MDI parent, maximize, then Show. MdiParent is set before Show so the child
     ''' first appears inside this window.
     ''' </summary>
-    Private Sub ລາຍການພາກສວນToolStripMenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ລາຍການພາກສວນToolStripMenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tlsSec.Click
         Panel2.Visible = False
         Apimage = False
         FrmSectors.MdiParent = Me
@@ -112,7 +112,7 @@ Partial Public Class FrmAP_Main
 
     End Sub
 
-    Private Sub ລາຍການຜສະໜອງToolStripMenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ລາຍການຜສະໜອງToolStripMenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tlsSup.Click, tlsCus.Click
         Panel2.Visible = False
         Apimage = False
         FrmSuppliers.MdiParent = Me
@@ -127,7 +127,7 @@ Partial Public Class FrmAP_Main
     ''' The shared flags are assigned before Show. The child's Load runs during its first Show, and
     ''' any Load code that reads them would otherwise see the old values.
     ''' </summary>
-    Private Sub ToolStripMenuItem12_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem12.Click
+    Private Sub ToolStripMenuItem12_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem12.Click, tlsUser.Click
         Panel2.Visible = False
         EditActive = False
         Apimage = False
@@ -157,7 +157,7 @@ Partial Public Class FrmAP_Main
     End Sub
 
 
-    Private Sub Button13_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button13.Click
+    Private Sub Button13_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button13.Click, ToolStripMenuItem18.Click, tlsExit.Click, ອອກຈາກໂປຣແກຣມToolStripMenuItem.Click
         ' Closing the MDI parent also closes every child open inside it.
         Me.Close()
     End Sub
@@ -418,7 +418,7 @@ Partial Public Class FrmAP_Main
         FrmRpt_posted_ledgers_Form2.Show()
     End Sub
 
-    Private Sub ລາຍການຍອກຍກປະຈໍາເດອນToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ລາຍການຍອກຍກປະຈໍາເດອນToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ລາຍການຍອກຍກປະຈໍາເດອນToolStripMenuItem.Click, tlsOpenBalance.Click
         Panel2.Visible = False
 
         EditActive = False
@@ -543,7 +543,7 @@ Partial Public Class FrmAP_Main
         FrmRpt_BLS_liability.Show()
     End Sub
 
-    Private Sub Button10_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button10.Click
+    Private Sub Button10_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button10.Click, ToolStripMenuItem4.Click, tlsdate.Click
         ' Modal: the working-date dialog must close before this window responds again.
         Set_date_working.ShowDialog()
     End Sub
@@ -597,7 +597,7 @@ Partial Public Class FrmAP_Main
 
     End Sub
 
-    Private Sub ປດບນຊປະຈໍາເດອນToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ປດບນຊປະຈໍາເດອນToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ປດບນຊປະຈໍາເດອນToolStripMenuItem.Click, tlsCloseMonth.Click
         ' Frm_Close_Acct opens modal, so this window waits until it closes.
         Frm_Close_Acct.ShowDialog()
     End Sub

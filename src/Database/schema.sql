@@ -388,7 +388,7 @@ CREATE TABLE AP_Office (
     Fax varchar,
     off_nmE varchar,
     off_StrtE varchar,
-    com_logo varchar,
+    com_logo bytea,
     off_NoE varchar,
     ISO_logo varchar,
     off_VillageE varchar,

@@ -10,6 +10,7 @@ Namespace ADODB
     Public Enum DataTypeEnum
         adVarChar = 200
         adVarWChar = 202
+        adVarBinary = 204
     End Enum
 
     Public Enum ParameterDirectionEnum
