@@ -62,4 +62,12 @@ Partial Public Class FrmAP_Main
             rs.MoveNext()
         Loop
     End Sub
+
+    ''' <summary>
+    ''' Signed in again to change the user (FrmLogin), the open window takes the new user as at
+    ''' its start: status bar, admin items and the menus the user may not use.
+    ''' </summary>
+    Friend Sub ShowUser()
+        APCashier_Load(Me, EventArgs.Empty)
+    End Sub
 End Class

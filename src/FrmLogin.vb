@@ -96,7 +96,7 @@ Public Class FrmLogin
         txtdp.Text = rs.Fields("off_nm").Value.ToString
         txtPassword.Text = ""
         Me.Hide()
-        FrmAP_Main.Show()
+        If FrmAP_Main.Visible Then FrmAP_Main.ShowUser() Else FrmAP_Main.Show()
     End Sub
 
     Private Sub BtnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnCancel.Click
