@@ -85,6 +85,7 @@ Partial Public Class Frm_Acc_Gen
         Me.Button6 = New System.Windows.Forms.Button()
         CType(Me.FG, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
+        Me.ClientSize = New System.Drawing.Size(1280, 690)
         Me.Label20.Location = New System.Drawing.Point(10, 12)
         Me.Label20.Size = New System.Drawing.Size(80, 22)
         Me.Label20.Name = "Label20"
@@ -299,6 +300,7 @@ Partial Public Class Frm_Acc_Gen
         Me.FG.Location = New System.Drawing.Point(10, 160)
         Me.FG.Size = New System.Drawing.Size(1260, 400)
         Me.FG.Name = "FG"
+        Me.FG.Anchor = CType(System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left Or System.Windows.Forms.AnchorStyles.Right Or System.Windows.Forms.AnchorStyles.Bottom, System.Windows.Forms.AnchorStyles)
         Me.Controls.Add(Me.FG)
         Me.BtnSearch.Location = New System.Drawing.Point(10, 160)
         Me.BtnSearch.Size = New System.Drawing.Size(22, 22)
@@ -310,6 +312,7 @@ Partial Public Class Frm_Acc_Gen
         Me.Label30.Size = New System.Drawing.Size(80, 22)
         Me.Label30.Name = "Label30"
         Me.Label30.Text = "ລວມ:"
+        Me.Label30.Anchor = CType(System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left, System.Windows.Forms.AnchorStyles)
         Me.Controls.Add(Me.Label30)
         Me.txtSumAmountDr.Location = New System.Drawing.Point(690, 565)
         Me.txtSumAmountDr.Size = New System.Drawing.Size(130, 24)
@@ -317,6 +320,7 @@ Partial Public Class Frm_Acc_Gen
         Me.txtSumAmountDr.Text = "0.00"
         Me.txtSumAmountDr.ReadOnly = True
         Me.txtSumAmountDr.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
+        Me.txtSumAmountDr.Anchor = CType(System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right, System.Windows.Forms.AnchorStyles)
         Me.Controls.Add(Me.txtSumAmountDr)
         Me.txtSumAmountCr.Location = New System.Drawing.Point(825, 565)
         Me.txtSumAmountCr.Size = New System.Drawing.Size(130, 24)
@@ -324,6 +328,7 @@ Partial Public Class Frm_Acc_Gen
         Me.txtSumAmountCr.Text = "0.00"
         Me.txtSumAmountCr.ReadOnly = True
         Me.txtSumAmountCr.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
+        Me.txtSumAmountCr.Anchor = CType(System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right, System.Windows.Forms.AnchorStyles)
         Me.Controls.Add(Me.txtSumAmountCr)
         Me.txtSumTotalAmountDr.Location = New System.Drawing.Point(960, 565)
         Me.txtSumTotalAmountDr.Size = New System.Drawing.Size(150, 24)
@@ -331,6 +336,7 @@ Partial Public Class Frm_Acc_Gen
         Me.txtSumTotalAmountDr.Text = "0.00"
         Me.txtSumTotalAmountDr.ReadOnly = True
         Me.txtSumTotalAmountDr.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
+        Me.txtSumTotalAmountDr.Anchor = CType(System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right, System.Windows.Forms.AnchorStyles)
         Me.Controls.Add(Me.txtSumTotalAmountDr)
         Me.txtSumTotalAmountCr.Location = New System.Drawing.Point(1115, 565)
         Me.txtSumTotalAmountCr.Size = New System.Drawing.Size(150, 24)
@@ -338,6 +344,7 @@ Partial Public Class Frm_Acc_Gen
         Me.txtSumTotalAmountCr.Text = "0.00"
         Me.txtSumTotalAmountCr.ReadOnly = True
         Me.txtSumTotalAmountCr.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
+        Me.txtSumTotalAmountCr.Anchor = CType(System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right, System.Windows.Forms.AnchorStyles)
         Me.Controls.Add(Me.txtSumTotalAmountCr)
         Me.Dr.Location = New System.Drawing.Point(690, 593)
         Me.Dr.Size = New System.Drawing.Size(130, 24)
@@ -345,6 +352,7 @@ Partial Public Class Frm_Acc_Gen
         Me.Dr.Text = "0.00"
         Me.Dr.ReadOnly = True
         Me.Dr.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
+        Me.Dr.Anchor = CType(System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right, System.Windows.Forms.AnchorStyles)
         Me.Controls.Add(Me.Dr)
         Me.Cr.Location = New System.Drawing.Point(825, 593)
         Me.Cr.Size = New System.Drawing.Size(130, 24)
@@ -352,6 +360,7 @@ Partial Public Class Frm_Acc_Gen
         Me.Cr.Text = "0.00"
         Me.Cr.ReadOnly = True
         Me.Cr.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
+        Me.Cr.Anchor = CType(System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right, System.Windows.Forms.AnchorStyles)
         Me.Controls.Add(Me.Cr)
         Me.DDR.Location = New System.Drawing.Point(960, 593)
         Me.DDR.Size = New System.Drawing.Size(150, 24)
@@ -359,6 +368,7 @@ Partial Public Class Frm_Acc_Gen
         Me.DDR.Text = "0.00"
         Me.DDR.ReadOnly = True
         Me.DDR.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
+        Me.DDR.Anchor = CType(System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right, System.Windows.Forms.AnchorStyles)
         Me.Controls.Add(Me.DDR)
         Me.CCR.Location = New System.Drawing.Point(1115, 593)
         Me.CCR.Size = New System.Drawing.Size(150, 24)
@@ -366,28 +376,30 @@ Partial Public Class Frm_Acc_Gen
         Me.CCR.Text = "0.00"
         Me.CCR.ReadOnly = True
         Me.CCR.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
+        Me.CCR.Anchor = CType(System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right, System.Windows.Forms.AnchorStyles)
         Me.Controls.Add(Me.CCR)
         Me.GroupBox2.Location = New System.Drawing.Point(10, 595)
-        Me.GroupBox2.Size = New System.Drawing.Size(670, 90)
+        Me.GroupBox2.Size = New System.Drawing.Size(480, 90)
         Me.GroupBox2.Name = "GroupBox2"
         Me.GroupBox2.Text = "ຜູ້ເຊັນ"
+        Me.GroupBox2.Anchor = CType(System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left, System.Windows.Forms.AnchorStyles)
         Me.Controls.Add(Me.GroupBox2)
         Me.Label31.Location = New System.Drawing.Point(8, 20)
-        Me.Label31.Size = New System.Drawing.Size(60, 22)
+        Me.Label31.Size = New System.Drawing.Size(40, 22)
         Me.Label31.Name = "Label31"
         Me.Label31.Text = "ຫົວ:"
         Me.GroupBox2.Controls.Add(Me.Label31)
-        Me.txt_Hder_no.Location = New System.Drawing.Point(70, 18)
-        Me.txt_Hder_no.Size = New System.Drawing.Size(260, 24)
+        Me.txt_Hder_no.Location = New System.Drawing.Point(50, 18)
+        Me.txt_Hder_no.Size = New System.Drawing.Size(180, 24)
         Me.txt_Hder_no.Name = "txt_Hder_no"
         Me.GroupBox2.Controls.Add(Me.txt_Hder_no)
-        Me.Label32.Location = New System.Drawing.Point(340, 20)
-        Me.Label32.Size = New System.Drawing.Size(60, 22)
+        Me.Label32.Location = New System.Drawing.Point(235, 20)
+        Me.Label32.Size = New System.Drawing.Size(65, 22)
         Me.Label32.Name = "Label32"
         Me.Label32.Text = "ສະຖານທີ່:"
         Me.GroupBox2.Controls.Add(Me.Label32)
-        Me.txtplace.Location = New System.Drawing.Point(400, 18)
-        Me.txtplace.Size = New System.Drawing.Size(260, 24)
+        Me.txtplace.Location = New System.Drawing.Point(300, 18)
+        Me.txtplace.Size = New System.Drawing.Size(170, 24)
         Me.txtplace.Name = "txtplace"
         Me.GroupBox2.Controls.Add(Me.txtplace)
         Me.Label33.Location = New System.Drawing.Point(8, 52)
@@ -396,58 +408,63 @@ Partial Public Class Frm_Acc_Gen
         Me.Label33.Text = "1"
         Me.GroupBox2.Controls.Add(Me.Label33)
         Me.txtSig1.Location = New System.Drawing.Point(30, 50)
-        Me.txtSig1.Size = New System.Drawing.Size(130, 24)
+        Me.txtSig1.Size = New System.Drawing.Size(95, 24)
         Me.txtSig1.Name = "txtSig1"
         Me.GroupBox2.Controls.Add(Me.txtSig1)
-        Me.txtSig2.Location = New System.Drawing.Point(190, 50)
-        Me.txtSig2.Size = New System.Drawing.Size(130, 24)
+        Me.txtSig2.Location = New System.Drawing.Point(145, 50)
+        Me.txtSig2.Size = New System.Drawing.Size(100, 24)
         Me.txtSig2.Name = "txtSig2"
         Me.GroupBox2.Controls.Add(Me.txtSig2)
-        Me.Label34.Location = New System.Drawing.Point(162, 52)
-        Me.Label34.Size = New System.Drawing.Size(26, 22)
+        Me.Label34.Location = New System.Drawing.Point(127, 52)
+        Me.Label34.Size = New System.Drawing.Size(16, 22)
         Me.Label34.Name = "Label34"
         Me.Label34.Text = "2"
         Me.GroupBox2.Controls.Add(Me.Label34)
-        Me.txtSig3.Location = New System.Drawing.Point(350, 50)
-        Me.txtSig3.Size = New System.Drawing.Size(130, 24)
+        Me.txtSig3.Location = New System.Drawing.Point(255, 50)
+        Me.txtSig3.Size = New System.Drawing.Size(100, 24)
         Me.txtSig3.Name = "txtSig3"
         Me.GroupBox2.Controls.Add(Me.txtSig3)
-        Me.txtSig4.Location = New System.Drawing.Point(510, 50)
-        Me.txtSig4.Size = New System.Drawing.Size(130, 24)
+        Me.txtSig4.Location = New System.Drawing.Point(365, 50)
+        Me.txtSig4.Size = New System.Drawing.Size(105, 24)
         Me.txtSig4.Name = "txtSig4"
         Me.GroupBox2.Controls.Add(Me.txtSig4)
         Me.Button5.Location = New System.Drawing.Point(690, 630)
         Me.Button5.Size = New System.Drawing.Size(110, 36)
         Me.Button5.Name = "Button5"
         Me.Button5.Text = "ເພີ່ມໃໝ່"
+        Me.Button5.Anchor = CType(System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right, System.Windows.Forms.AnchorStyles)
         Me.Controls.Add(Me.Button5)
         Me.Button9.Location = New System.Drawing.Point(805, 630)
         Me.Button9.Size = New System.Drawing.Size(110, 36)
         Me.Button9.Name = "Button9"
         Me.Button9.Text = "ບັນທຶກ"
+        Me.Button9.Anchor = CType(System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right, System.Windows.Forms.AnchorStyles)
         Me.Controls.Add(Me.Button9)
         Me.BtnSave.Location = New System.Drawing.Point(805, 630)
         Me.BtnSave.Size = New System.Drawing.Size(110, 36)
         Me.BtnSave.Name = "BtnSave"
         Me.BtnSave.Text = "ບັນທຶກ"
         Me.BtnSave.Visible = False
+        Me.BtnSave.Anchor = CType(System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right, System.Windows.Forms.AnchorStyles)
         Me.Controls.Add(Me.BtnSave)
         Me.Button10.Location = New System.Drawing.Point(920, 630)
         Me.Button10.Size = New System.Drawing.Size(110, 36)
         Me.Button10.Name = "Button10"
         Me.Button10.Text = "ເບິ່ງຂໍ້ມູນ"
+        Me.Button10.Anchor = CType(System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right, System.Windows.Forms.AnchorStyles)
         Me.Controls.Add(Me.Button10)
         Me.Button3.Location = New System.Drawing.Point(1035, 630)
         Me.Button3.Size = New System.Drawing.Size(110, 36)
         Me.Button3.Name = "Button3"
         Me.Button3.Text = "ຄິດໄລ່"
+        Me.Button3.Anchor = CType(System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right, System.Windows.Forms.AnchorStyles)
         Me.Controls.Add(Me.Button3)
         Me.Button6.Location = New System.Drawing.Point(1150, 630)
         Me.Button6.Size = New System.Drawing.Size(110, 36)
         Me.Button6.Name = "Button6"
         Me.Button6.Text = "ອອກ"
+        Me.Button6.Anchor = CType(System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right, System.Windows.Forms.AnchorStyles)
         Me.Controls.Add(Me.Button6)
-        Me.ClientSize = New System.Drawing.Size(1280, 690)
         Me.Name = "Frm_Acc_Gen"
         Me.Text = "ລົງບັນຊີທົ່ວໄປ"
         CType(Me.FG, System.ComponentModel.ISupportInitialize).EndInit()

@@ -111,6 +111,7 @@ Partial Public Class Frm_General_Jurnal_List
         CType(Me.Fg1, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.Fg2, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
+        Me.ClientSize = New System.Drawing.Size(1280, 680)
         Me.Label15.Location = New System.Drawing.Point(10, 8)
         Me.Label15.Size = New System.Drawing.Size(500, 26)
         Me.Label15.Name = "Label15"
@@ -237,64 +238,75 @@ Partial Public Class Frm_General_Jurnal_List
         Me.ComboBox1.Visible = False
         Me.ComboBox1.Items.Add("ທັງໝົດ")
         Me.GroupBox1.Controls.Add(Me.ComboBox1)
-        Me.txt_Hder.Location = New System.Drawing.Point(900, 8)
-        Me.txt_Hder.Size = New System.Drawing.Size(370, 24)
+        Me.txt_Hder.Location = New System.Drawing.Point(560, 8)
+        Me.txt_Hder.Size = New System.Drawing.Size(400, 24)
         Me.txt_Hder.Name = "txt_Hder"
         Me.txt_Hder.ReadOnly = True
         Me.Controls.Add(Me.txt_Hder)
         Me.BtnAddNew.Location = New System.Drawing.Point(10, 640)
-        Me.BtnAddNew.Size = New System.Drawing.Size(90, 32)
+        Me.BtnAddNew.Size = New System.Drawing.Size(80, 32)
         Me.BtnAddNew.Name = "BtnAddNew"
         Me.BtnAddNew.Text = "ເພີ່ມໃໝ່"
+        Me.BtnAddNew.Anchor = CType(System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left, System.Windows.Forms.AnchorStyles)
         Me.Controls.Add(Me.BtnAddNew)
-        Me.BtnEdit.Location = New System.Drawing.Point(105, 640)
-        Me.BtnEdit.Size = New System.Drawing.Size(90, 32)
+        Me.BtnEdit.Location = New System.Drawing.Point(95, 640)
+        Me.BtnEdit.Size = New System.Drawing.Size(80, 32)
         Me.BtnEdit.Name = "BtnEdit"
         Me.BtnEdit.Text = "ແກ້ໄຂ"
+        Me.BtnEdit.Anchor = CType(System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left, System.Windows.Forms.AnchorStyles)
         Me.Controls.Add(Me.BtnEdit)
-        Me.BtnDel.Location = New System.Drawing.Point(200, 640)
-        Me.BtnDel.Size = New System.Drawing.Size(90, 32)
+        Me.BtnDel.Location = New System.Drawing.Point(180, 640)
+        Me.BtnDel.Size = New System.Drawing.Size(80, 32)
         Me.BtnDel.Name = "BtnDel"
         Me.BtnDel.Text = "ລຶບ"
+        Me.BtnDel.Anchor = CType(System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left, System.Windows.Forms.AnchorStyles)
         Me.Controls.Add(Me.BtnDel)
-        Me.Button2.Location = New System.Drawing.Point(295, 640)
-        Me.Button2.Size = New System.Drawing.Size(90, 32)
+        Me.Button2.Location = New System.Drawing.Point(265, 640)
+        Me.Button2.Size = New System.Drawing.Size(80, 32)
         Me.Button2.Name = "Button2"
         Me.Button2.Text = "ເອີ້ນຄືນ"
+        Me.Button2.Anchor = CType(System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left, System.Windows.Forms.AnchorStyles)
         Me.Controls.Add(Me.Button2)
-        Me.Button3.Location = New System.Drawing.Point(390, 640)
-        Me.Button3.Size = New System.Drawing.Size(90, 32)
+        Me.Button3.Location = New System.Drawing.Point(350, 640)
+        Me.Button3.Size = New System.Drawing.Size(80, 32)
         Me.Button3.Name = "Button3"
         Me.Button3.Text = "ເບິ່ງຂໍ້ມູນ"
+        Me.Button3.Anchor = CType(System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left, System.Windows.Forms.AnchorStyles)
         Me.Controls.Add(Me.Button3)
-        Me.Button4.Location = New System.Drawing.Point(485, 640)
-        Me.Button4.Size = New System.Drawing.Size(40, 32)
+        Me.Button4.Location = New System.Drawing.Point(435, 640)
+        Me.Button4.Size = New System.Drawing.Size(36, 32)
         Me.Button4.Name = "Button4"
         Me.Button4.Text = "<<"
+        Me.Button4.Anchor = CType(System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left, System.Windows.Forms.AnchorStyles)
         Me.Controls.Add(Me.Button4)
-        Me.Button6.Location = New System.Drawing.Point(527, 640)
-        Me.Button6.Size = New System.Drawing.Size(40, 32)
+        Me.Button6.Location = New System.Drawing.Point(473, 640)
+        Me.Button6.Size = New System.Drawing.Size(36, 32)
         Me.Button6.Name = "Button6"
         Me.Button6.Text = "<"
+        Me.Button6.Anchor = CType(System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left, System.Windows.Forms.AnchorStyles)
         Me.Controls.Add(Me.Button6)
         Me.lblpage_total.Location = New System.Drawing.Point(569, 644)
         Me.lblpage_total.Size = New System.Drawing.Size(60, 24)
         Me.lblpage_total.Name = "lblpage_total"
         Me.lblpage_total.ReadOnly = True
+        Me.lblpage_total.Anchor = CType(System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left, System.Windows.Forms.AnchorStyles)
         Me.Controls.Add(Me.lblpage_total)
-        Me.Button7.Location = New System.Drawing.Point(631, 640)
-        Me.Button7.Size = New System.Drawing.Size(40, 32)
+        Me.Button7.Location = New System.Drawing.Point(569, 640)
+        Me.Button7.Size = New System.Drawing.Size(36, 32)
         Me.Button7.Name = "Button7"
         Me.Button7.Text = ">"
+        Me.Button7.Anchor = CType(System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left, System.Windows.Forms.AnchorStyles)
         Me.Controls.Add(Me.Button7)
-        Me.Button8.Location = New System.Drawing.Point(673, 640)
-        Me.Button8.Size = New System.Drawing.Size(40, 32)
+        Me.Button8.Location = New System.Drawing.Point(607, 640)
+        Me.Button8.Size = New System.Drawing.Size(36, 32)
         Me.Button8.Name = "Button8"
         Me.Button8.Text = ">>"
+        Me.Button8.Anchor = CType(System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left, System.Windows.Forms.AnchorStyles)
         Me.Controls.Add(Me.Button8)
-        Me.LbTotal.Location = New System.Drawing.Point(720, 646)
+        Me.LbTotal.Location = New System.Drawing.Point(1040, 646)
         Me.LbTotal.Size = New System.Drawing.Size(150, 22)
         Me.LbTotal.Name = "LbTotal"
+        Me.LbTotal.Anchor = CType(System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left, System.Windows.Forms.AnchorStyles)
         Me.Controls.Add(Me.LbTotal)
         Me.Button5.Location = New System.Drawing.Point(0, 0)
         Me.Button5.Size = New System.Drawing.Size(10, 10)
@@ -306,10 +318,11 @@ Partial Public Class Frm_General_Jurnal_List
         Me.Button10.Name = "Button10"
         Me.Button10.Visible = False
         Me.Controls.Add(Me.Button10)
-        Me.Button1.Location = New System.Drawing.Point(1180, 640)
-        Me.Button1.Size = New System.Drawing.Size(90, 32)
+        Me.Button1.Location = New System.Drawing.Point(1190, 4)
+        Me.Button1.Size = New System.Drawing.Size(80, 28)
         Me.Button1.Name = "Button1"
         Me.Button1.Text = "ອອກ"
+        Me.Button1.Anchor = CType(System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right, System.Windows.Forms.AnchorStyles)
         Me.Controls.Add(Me.Button1)
         Me.Label1.Location = New System.Drawing.Point(660, 42)
         Me.Label1.Size = New System.Drawing.Size(40, 22)
@@ -397,38 +410,43 @@ Partial Public Class Frm_General_Jurnal_List
         Me.Fg1.Location = New System.Drawing.Point(10, 100)
         Me.Fg1.Size = New System.Drawing.Size(1260, 430)
         Me.Fg1.Name = "Fg1"
+        Me.Fg1.Anchor = CType(System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left Or System.Windows.Forms.AnchorStyles.Right Or System.Windows.Forms.AnchorStyles.Bottom, System.Windows.Forms.AnchorStyles)
         Me.Controls.Add(Me.Fg1)
         Me.Fg2.Location = New System.Drawing.Point(10, 535)
         Me.Fg2.Size = New System.Drawing.Size(1260, 100)
         Me.Fg2.Name = "Fg2"
         Me.Fg2.Visible = False
+        Me.Fg2.Anchor = CType(System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left Or System.Windows.Forms.AnchorStyles.Right, System.Windows.Forms.AnchorStyles)
         Me.Controls.Add(Me.Fg2)
         Me.Button11.Location = New System.Drawing.Point(628, 38)
         Me.Button11.Size = New System.Drawing.Size(26, 28)
         Me.Button11.Name = "Button11"
         Me.Button11.Text = "..."
         Me.Controls.Add(Me.Button11)
-        Me.Button12.Location = New System.Drawing.Point(760, 640)
-        Me.Button12.Size = New System.Drawing.Size(100, 32)
+        Me.Button12.Location = New System.Drawing.Point(650, 640)
+        Me.Button12.Size = New System.Drawing.Size(80, 32)
         Me.Button12.Name = "Button12"
         Me.Button12.Text = "USD"
+        Me.Button12.Anchor = CType(System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left, System.Windows.Forms.AnchorStyles)
         Me.Controls.Add(Me.Button12)
-        Me.Button13.Location = New System.Drawing.Point(865, 640)
-        Me.Button13.Size = New System.Drawing.Size(100, 32)
+        Me.Button13.Location = New System.Drawing.Point(735, 640)
+        Me.Button13.Size = New System.Drawing.Size(90, 32)
         Me.Button13.Name = "Button13"
         Me.Button13.Text = "ມູນຄ່າເດີມ"
+        Me.Button13.Anchor = CType(System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left, System.Windows.Forms.AnchorStyles)
         Me.Controls.Add(Me.Button13)
-        Me.Button15.Location = New System.Drawing.Point(970, 640)
+        Me.Button15.Location = New System.Drawing.Point(830, 640)
         Me.Button15.Size = New System.Drawing.Size(100, 32)
         Me.Button15.Name = "Button15"
         Me.Button15.Text = "ເປີດໃບຢັ້ງຢືນ"
+        Me.Button15.Anchor = CType(System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left, System.Windows.Forms.AnchorStyles)
         Me.Controls.Add(Me.Button15)
-        Me.Button16.Location = New System.Drawing.Point(1075, 640)
+        Me.Button16.Location = New System.Drawing.Point(935, 640)
         Me.Button16.Size = New System.Drawing.Size(100, 32)
         Me.Button16.Name = "Button16"
         Me.Button16.Text = "ພິມໃບຢັ້ງຢືນ"
+        Me.Button16.Anchor = CType(System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left, System.Windows.Forms.AnchorStyles)
         Me.Controls.Add(Me.Button16)
-        Me.ClientSize = New System.Drawing.Size(1280, 680)
         Me.Name = "Frm_General_Jurnal_List"
         Me.Text = "ລາຍການປຶ້ມບັນຊີປະຈໍາວັນ"
         CType(Me.Fg1, System.ComponentModel.ISupportInitialize).EndInit()
