@@ -142,7 +142,7 @@ Partial Public Class Frm_Acc_Gen_List
             BtnAddNew.Enabled = True
         End If
         If MDEdit = 0 Then
-            BtnEdit.Enabled = True
+            BtnEdit.Enabled = False
         Else
             BtnEdit.Enabled = True
         End If

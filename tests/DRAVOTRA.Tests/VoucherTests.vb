@@ -448,4 +448,21 @@ Public Class VoucherTests
                 f.Close()
             End Sub)
     End Sub
+
+    <Fact>
+    Public Sub TheListGivesAUserOnlyTheButtonsOfTheirRights()
+        Ui.Run(Sub()
+                   StartTests.CloseMain()
+                   Q("DELETE FROM AP_Users WHERE Usr_id = 'clerk2'")
+                   Q("INSERT INTO AP_Users (Usr_id, Usr_nm, Usr_pwd, Usr_status, Permiss, Off_id, Depart_id, Company, Section, Usr_write, Usr_edit, Usr_delete) VALUES ('clerk2', ?, 'pw', 'User', 'User', '01', '1', '01', '', 1, 0, 0)", "ພະນັກງານ")
+                   StartTests.SignIn("clerk2", "pw")
+                   Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-GB")
+                   Dim f = OpenList()
+                   Assert.True(f.BtnAddNew.Enabled)
+                   Assert.False(f.BtnEdit.Enabled)
+                   Assert.False(f.BtnDel.Enabled)
+                   f.Close()
+                   StartTests.CloseMain()
+               End Sub)
+    End Sub
 End Class
