@@ -251,12 +251,16 @@ Public Class AdjustmentTests
                        MDConnection.Conn.Execute(s)
                    Next
                    Ui.Shown.Clear()
-                   Dim close = Sub() Modal(Sub() Forms.Frm_Close_Acct.ShowDialog(),
-                                           Sub(d As Frm_Close_Acct)
-                                               d.Cmb_Component.SelectedIndex = d.Cmb_Component.FindString("010101")
-                                               d.BtnSearch.PerformClick()
-                                           End Sub)
-                   close()
+                   Dim close = Sub(unit As String) Modal(Sub() Forms.Frm_Close_Acct.ShowDialog(),
+                                                         Sub(d As Frm_Close_Acct)
+                                                             d.Cmb_Component.SelectedIndex = Math.Max(0, d.Cmb_Component.FindString(unit))
+                                                             d.BtnSearch.PerformClick()
+                                                         End Sub)
+                   ' "All units" is refused: a close is made for one unit.
+                   close("")
+                   Assert.Equal("ເລືອກສາຂາກ່ອນ", Ui.Shown.Single())
+                   Assert.Equal(0, CInt(Rows("SELECT count(*) AS n FROM Opening WHERE year(date_work) = " & y + 1).Fields("n").Value))
+                   close("010101")
                    Dim next1 = Rows("SELECT acc_code, amt_dr, amt_cr FROM Opening WHERE com_ID = '010101' AND year(date_work) = " & y + 1 & " ORDER BY acc_code")
                    Assert.Equal(2, next1.RecordCount)
                    Assert.Equal("1111", next1.Fields("acc_code").Value.ToString)
@@ -267,7 +271,7 @@ Public Class AdjustmentTests
                    Assert.Equal(500.0, CDbl(next1.Fields("amt_dr").Value))
                    Assert.Equal(1, CInt(Rows("SELECT my_lock FROM gen_jn WHERE certify = 'T1' LIMIT 1").Fields("my_lock").Value))
                    ' A second close of the same year is refused.
-                   close()
+                   close("010101")
                    Assert.Equal(2, CInt(Rows("SELECT count(*) AS n FROM Opening WHERE com_ID = '010101' AND year(date_work) = " & y + 1).Fields("n").Value))
                    Assert.Contains("ໄດ້ປິດບັນຊີແລ້ວ", Ui.Shown.Last())
                End Sub)
@@ -284,12 +288,21 @@ Public Class AdjustmentTests
                                             "INSERT INTO AP_ACC_Adjust_Item (certify, date_work, com_id, ac_code) VALUES ('" & a & "', '" & d0 & "', '010101', '1111'), ('" & b & "', '" & d0 & "', '010102', '1111')"}
                        MDConnection.Conn.Execute(s)
                    Next
-                   Modal(Sub() Forms.Frm_Delete_ALL.ShowDialog(),
-                         Sub(d As Frm_Delete_ALL)
-                             d.OptAj.Checked = True
-                             d.Cmb_Component.SelectedIndex = d.Cmb_Component.FindString("010101")
-                             d.BtnDel.PerformClick()
-                         End Sub)
+                   Dim delete = Sub() Modal(Sub() Forms.Frm_Delete_ALL.ShowDialog(),
+                                            Sub(d As Frm_Delete_ALL)
+                                                d.OptAj.Checked = True
+                                                d.Cmb_Component.SelectedIndex = d.Cmb_Component.FindString("010101")
+                                                d.BtnDel.PerformClick()
+                                            End Sub)
+                   ' Answered No, the question leaves everything in place.
+                   Ui.Answer = "No"
+                   Try
+                       delete()
+                   Finally
+                       Ui.Answer = "Yes"
+                   End Try
+                   Assert.Equal(2, CInt(Rows("SELECT count(*) AS n FROM AP_ACC_Adjust").Fields("n").Value))
+                   delete()
                    Assert.Equal(b, Rows("SELECT string_agg(certify, ',') AS c FROM AP_ACC_Adjust").Fields("c").Value.ToString)
                    Assert.Equal(b, Rows("SELECT string_agg(certify, ',') AS c FROM AP_ACC_Adjust_Item").Fields("c").Value.ToString)
                End Sub)
@@ -386,6 +399,38 @@ Public Class AdjustmentTests
                    Assert.Equal("ກະລຸນາເລືອກເລກບັນຊີກ່ອນ !", Ui.Shown.First())
                    Assert.Equal(1, CInt(Rows("SELECT count(*) AS n FROM Opening WHERE com_ID = '010101'").Fields("n").Value))
                    list.Close()
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub TheUnitAndDonorPickersHandTheirChoiceToTheVoucher()
+        Ui.Run(Sub()
+                   StartTests.SignIn("admin", "admin")
+                   MakeData()
+                   MDConnection.Conn.Execute("INSERT INTO AP_Donnor (Don_ID, Don_Nm_L, Don_Sym) VALUES ('02', 'ທະນາຄານໂລກ', 'WB')")
+                   AllUser.EditActive = False
+                   Dim f = Forms.Frm_Acc_Adjust
+                   f.MdiParent = Forms.FrmAP_Main
+                   f.Show()
+                   Modal(Sub() f.Button4.PerformClick(),
+                         Sub(d As Frm_Of_component_Item)
+                             d.txtSearch.Text = "ສອງ"
+                             Assert.Equal(2, d.Fg.Rows)
+                             Click(d.Fg, 1, 1)
+                             Raise(d.Fg, "mGrid_DoubleClick", EventArgs.Empty)
+                         End Sub)
+                   Assert.Equal("010102", f.txt_Component_id.Text)
+                   Assert.Equal("ໜ່ວຍງານ ສອງ", f.txt_Component_nm.Text)
+                   Modal(Sub() f.Button7.PerformClick(),
+                         Sub(d As Frm_Donnor_item)
+                             Click(d.Fg, 2, 1)
+                             Raise(d.Fg, "mGrid_DoubleClick", EventArgs.Empty)
+                         End Sub)
+                   Assert.Equal("02", f.txtdonnor_id.Text)
+                   ' Closed without a choice, a picker leaves the voucher as it was.
+                   Modal(Sub() f.Button7.PerformClick(), Sub(d As Frm_Donnor_item) d.Close())
+                   Assert.Equal("ທະນາຄານໂລກ", f.txtdonnor_nm.Text)
+                   f.Close()
                End Sub)
     End Sub
 End Class
