@@ -125,6 +125,7 @@ Partial Public Class Frm_Acc_Adjust
 
                 txt_Component_id.Text = Format(.Fields("Com_id").Value.ToString)
                 txt_Component_nm.Text = .Fields("off_nm").Value.ToString
+                txtdonnor_id.Text = .Fields("don_id").Value.ToString
 
                 txt_Hder_no.Text = .Fields("Hder_no").Value.ToString
                 txtSig1.Text = .Fields("Sig1").Value.ToString

@@ -131,6 +131,7 @@ Public Class AdjustmentTests
                    Dim f = Forms.Frm_Acc_Adjust
                    Assert.Equal(bill, f.txtBill_no.Text)
                    Assert.False(f.txtBill_no.Enabled)
+                   Assert.Equal("01", f.txtdonnor_id.Text)
                    Assert.Equal("6111", f.FG.TextMatrix(1, 1))
                    Assert.Equal("2222", f.FG.TextMatrix(2, 2))
                    Assert.Equal("250.00", f.FG.TextMatrix(2, 11))
