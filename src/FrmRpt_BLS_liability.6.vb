@@ -113,9 +113,10 @@ Partial Public Class FrmRpt_BLS_liability
                 ' The net credit of all accounts whose code starts with 6 or 7 is taken from
                 ' closing balances and added to the item for account 145. Example: closing credit
                 ' 1,000 and closing debit 400 across those accounts add 600. An aggregate without
-                ' GROUP BY returns one row even when no account matches, and then amt is null.
+                ' GROUP BY returns one row even when no account matches; its amt is then null and
+                ' nothing is added.
                 MDConnection.LoadRs("select SUM(close_amt_cr-close_amt_dr ) as amt from  RPT_Barande where LEFT (ac_code,1)='7' or  LEFT (ac_code,1)='6'   ", RSC)
-                If RSC.RecordCount > 0 Then
+                If RSC.RecordCount > 0 AndAlso Not IsDBNull(RSC.Fields("amt").Value) Then
 
                     ' This must come after the zeroing above, so that Total_amt + amount starts
                     ' from a number and not from null.
@@ -127,7 +128,7 @@ Partial Public Class FrmRpt_BLS_liability
 
                     ' This makes the same adjustment to Total_amt2, using opening balances.
                     MDConnection.LoadRs("select SUM(open_amt_cr-open_amt_dr ) as amt from  RPT_Barande where LEFT (ac_code,1)='7' or  LEFT (ac_code,1)='6'   ", RSC)
-                    If RSC.RecordCount > 0 Then
+                    If RSC.RecordCount > 0 AndAlso Not IsDBNull(RSC.Fields("amt").Value) Then
 
                         StrSql = "  update RPT_BLS_liability_item set Total_amt2 = Total_amt2 + " & RSC.Fields("amt").Value & " where ac_code='145'   "
                         MDConnection.Conn.Execute(StrSql)
@@ -220,7 +221,7 @@ Partial Public Class FrmRpt_BLS_liability
 
 
                 MDConnection.LoadRs("select SUM(close_amt_cr-close_amt_dr ) as amt from  RPT_Barande where LEFT (ac_code,1)='7' or  LEFT (ac_code,1)='6'   ", RSC)
-                If RSC.RecordCount > 0 Then
+                If RSC.RecordCount > 0 AndAlso Not IsDBNull(RSC.Fields("amt").Value) Then
 
                     StrSql = "  update RPT_BLS_liability_item set Total_amt = Total_amt + " & RSC.Fields("amt").Value & " where ac_code='145'   "
                     MDConnection.Conn.Execute(StrSql)
@@ -230,7 +231,7 @@ Partial Public Class FrmRpt_BLS_liability
                 End If
 
                 MDConnection.LoadRs("select SUM(open_amt_cr-open_amt_dr ) as amt from  RPT_Barande where LEFT (ac_code,1)='7' or  LEFT (ac_code,1)='6'   ", RSC)
-                If RSC.RecordCount > 0 Then
+                If RSC.RecordCount > 0 AndAlso Not IsDBNull(RSC.Fields("amt").Value) Then
 
                     StrSql = "  update RPT_BLS_liability_item set Total_amt2 = Total_amt2 + " & RSC.Fields("amt").Value & " where ac_code='145'   "
                     MDConnection.Conn.Execute(StrSql)
