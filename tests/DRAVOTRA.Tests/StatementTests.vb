@@ -3,19 +3,32 @@ Imports DRAVOTRA
 ''' <summary>Balance sheets, income statements and cash flows.</summary>
 Public Class StatementTests
     ''' <summary>
-    ''' Offices 0106 (branch) with units 010601 and 010602, and 0107 with unit 010701. The
-    ''' administrator (office 01) sees the branches in the form's office list.
+    ''' Offices 0106 (branch) with units 010601 and 010602, and 0107 with unit 010701. Signs in as
+    ''' the administrator (office 01, whose report forms list the branches) and opens the form as
+    ''' the main window's menu does.
     ''' </summary>
-    Private Shared Function Open(Of T As Form)(ByVal f As T) As T
+    Private Shared Function Open(ByVal name As String) As Form
         Exec("DELETE FROM AP_Office WHERE off_id LIKE '0106%' OR off_id LIKE '0107%'")
         Exec("INSERT INTO AP_Office (off_id, off_nm) VALUES ('0106', 'ສາຂາ 6'), ('010601', 'ໜ່ວຍ 1'), ('010602', 'ໜ່ວຍ 2'), ('0107', 'ສາຂາ 7'), ('010701', 'ໜ່ວຍ 3')")
         StartTests.SignIn("admin", "admin")
+        ' The sign-in sets day-first dates on the UI thread, but each Ui.Run step starts again in
+        ' the runner's culture once FrmLogin has loaded in an earlier step.
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-GB")
         AllUser.Lang = False
+        Dim f As Form = Activator.CreateInstance(GetType(FrmLogin).Assembly.GetType("DRAVOTRA." & name))
         f.MdiParent = DRAVOTRA.My.MyProject.Forms.FrmAP_Main
         f.WindowState = FormWindowState.Maximized
         f.Show()
         Return f
     End Function
+
+    Private Shared Function C(ByVal f As Form, ByVal name As String) As Object
+        Return f.Controls.Find(name, True)(0)
+    End Function
+
+    Private Shared Sub Click(ByVal f As Form, ByVal button As String)
+        CType(C(f, button), Button).PerformClick()
+    End Sub
 
     Private Shared Sub Exec(ByVal sql As String, ByVal ParamArray values() As String)
         MDConnection.Query(sql, values)
@@ -32,64 +45,191 @@ Public Class StatementTests
         GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(g, {EventArgs.Empty})
     End Sub
 
-    ''' <summary>Chooses "by office" and ticks the office of the office list (FG1) whose id is given.</summary>
-    Private Shared Sub Tick(ByVal f As Form, ByVal offId As String)
-        CType(f.Controls.Find("rdo_By_Cus", True)(0), RadioButton).Checked = True
-        Dim fg1 As Object = f.Controls.Find("FG1", True)(0)
-        For i As Integer = 0 To fg1.Rows - 1
-            If fg1.TextMatrix(i, 1) = offId Then fg1.TextMatrix(i, 0) = "1"
+    ''' <summary>
+    ''' On the form's first day: openings of 200 (cash 1191 against capital 4191) at unit 010601;
+    ''' 35 days on, cash 1191 against capital 4191 at units 010601 (1000) and 010602 (500), and
+    ''' 9999 at unit 010701, which the office ticks leave out; more lines as "code,dr,cr".
+    ''' </summary>
+    Private Shared Sub Journal(ByVal f As Form, ByVal ParamArray more() As String)
+        Dim first As Date = CType(C(f, "dpFromDate"), DateTimePicker).Value
+        Dim d0 = Format(first, "yyyy-MM-dd"), d = Format(first.AddDays(35), "yyyy-MM-dd")
+        Dim codes = "('1191', '1191.01', '4191', '6191', '7191')"
+        Exec("DELETE FROM gen_jn WHERE ac_code IN " & codes) : Exec("DELETE FROM Opening WHERE acc_code IN " & codes)
+        Exec("DELETE FROM Acc_code WHERE ac_code IN " & codes)
+        Exec("INSERT INTO Acc_code (ac_code, Name_L, Name_E) VALUES ('1191', 'ເງິນສົດ', 'Cash'), ('1191.01', 'ເງິນສົດ 1', 'Cash 1'), ('4191', 'ທຶນ', 'Capital')")
+        Exec("INSERT INTO Opening (acc_code, date_work, com_id, amt_dr, amt_cr) VALUES ('1191', ?, '010601', 200, 0), ('4191', ?, '010601', 0, 200)", d0, d0)
+        Exec("INSERT INTO gen_jn (ac_code, date_work, com_id, amt_dr, amt_cr) VALUES " &
+             "('1191', ?, '010601', 1000, 0), ('4191', ?, '010601', 0, 1000), ('1191', ?, '010602', 500, 0), ('4191', ?, '010602', 0, 500), ('1191', ?, '010701', 9999, 0)", d, d, d, d, d)
+        For Each m In more
+            Dim p = m.Split(","c)
+            Exec("INSERT INTO gen_jn (ac_code, date_work, com_id, amt_dr, amt_cr) VALUES (?, ?, '010601', " & p(1) & ", " & p(2) & ")", p(0), d)
         Next
     End Sub
 
     ''' <summary>
-    ''' Journal lines on the given day: cash 1191 against capital 4191 at units 010601 (1000)
-    ''' and 010602 (500), and 9999 at unit 010701, which the report is not run for.
+    ''' Sets up the report's lines through its setup panel: each line is its grid cells from the
+    ''' code on ("|" between), followed by ";" and its accounts as "code chk" (a "+" after chk
+    ''' ticks the direct-flow box). The old lines' accounts are cleared first.
     ''' </summary>
-    Private Shared Sub Journal(ByVal day As Date)
-        Exec("DELETE FROM gen_jn WHERE ac_code IN ('1191', '4191')")
-        Exec("DELETE FROM Acc_code WHERE ac_code IN ('1191', '4191')")
-        Exec("INSERT INTO Acc_code (ac_code, Name_L, Name_E) VALUES ('1191', 'ເງິນສົດ', 'Cash'), ('4191', 'ທຶນ', 'Capital')")
-        Dim d = Format(day, "yyyy-MM-dd")
-        Exec("INSERT INTO gen_jn (ac_code, date_work, com_id, amt_dr, amt_cr) VALUES " &
-             "('1191', ?, '010601', 1000, 0), ('4191', ?, '010601', 0, 1000), ('1191', ?, '010602', 500, 0), ('4191', ?, '010602', 0, 500), ('1191', ?, '010701', 9999, 0)", d, d, d, d, d)
+    Private Shared Sub Lines(ByVal f As Form, ByVal itemTable As String, ByVal ParamArray lines() As String)
+        Exec("DELETE FROM " & itemTable)
+        Click(f, "BtnEdit")
+        Dim book = C(f, "FG_AC_Book"), fgac = C(f, "FG_AC")
+        Dim chk As ComboBox = C(f, "cmb_chek"), lst As ComboBox = C(f, "cmb_list")
+        book.Rows = 1
+        For Each line In lines
+            Click(f, "Button4")
+            Dim cells = line.Split(";"c)(0).Split("|"c)
+            For j = 0 To cells.Length - 1 : book.TextMatrix(book.Rows - 1, j + 1) = cells(j) : Next
+        Next
+        Click(f, "BtnSave")
+        For i = 1 To lines.Length
+            Pick(book, i, 1)
+            Dim accounts = lines(i - 1).Split(";"c)(1).Split(","c)
+            fgac.Rows = 1
+            For Each a In accounts
+                Click(f, "Button5")
+                Dim r As Integer = fgac.Rows - 1, p = a.Split(" "c)
+                Pick(fgac, r, 4)
+                fgac.TextMatrix(r, 2) = p(0)
+                chk.SelectedIndex = chk.FindStringExact(p(1).TrimEnd("+"c))
+                lst.SelectedIndex = 1 : lst.SelectedIndex = 0
+                If p(1).EndsWith("+") Then fgac.TextMatrix(r, 5) = "True"
+            Next
+            Click(f, "Button6")
+        Next
     End Sub
 
-    Private Shared Function Preview() As CrystalDecisions.Windows.Forms.CrystalReportViewer
+    ''' <summary>Chooses "by office", ticks branch 0106 in the office list and runs the report.</summary>
+    Private Shared Function Run(ByVal f As Form, ByVal header As String) As CrystalDecisions.Windows.Forms.CrystalReportViewer
+        CType(C(f, "rdo_By_Cus"), RadioButton).Checked = True
+        Dim fg1 = C(f, "FG1")
+        For i As Integer = 0 To fg1.Rows - 1
+            If fg1.TextMatrix(i, 1) = "0106" Then fg1.TextMatrix(i, 0) = "1"
+        Next
+        CType(C(f, "txtheader1"), TextBox).Text = header
+        Ui.Shown.Clear()
+        Dim before = Application.OpenForms.OfType(Of FrmPreview)().Count
+        Click(f, "Button3")
+        If Application.OpenForms.OfType(Of FrmPreview)().Count = before Then Return Nothing
         Return Application.OpenForms.OfType(Of FrmPreview)().Last().ReportViewer
+    End Function
+
+    Private Shared Function Cell(ByVal v As CrystalDecisions.Windows.Forms.CrystalReportViewer, ByVal row As Integer, ByVal col As String) As Object
+        Return v.Grid.Rows(row).Cells(col).Value
     End Function
 
     <Fact>
     Public Sub BalanceSheetTotalsTheLinesAccountsForTheTickedOffices()
         Ui.Run(Sub()
-                   Dim f = Open(New FrmRpt_BLS)
-                   Journal(f.dpFromDate.Value.AddDays(35))
-                   ' Lines 01 (assets) and 02 (capital), then 1191 (debit) under 01 and 4191 (credit) under 02.
-                   f.BtnEdit.PerformClick()
-                   f.FG_AC_Book.Rows = 1
-                   f.Button4.PerformClick() : f.Button4.PerformClick()
-                   For Each c In {New String() {"1", "01", "1", "ຊັບສິນ", "Assets"}, New String() {"2", "02", "2", "ທຶນ", "Capital"}}
-                       For j = 1 To 4 : f.FG_AC_Book.TextMatrix(CInt(c(0)), j) = c(j) : Next
-                   Next
-                   f.BtnSave.PerformClick()
-                   For Each line In {New String() {"1", "1191", "DR"}, New String() {"2", "4191", "CR"}}
-                       Pick(f.FG_AC_Book, CInt(line(0)), 1)
-                       Pick(f.FG_AC, 1, 4)
-                       f.FG_AC.TextMatrix(1, 2) = line(1)
-                       f.cmb_chek.SelectedIndex = f.cmb_chek.FindStringExact(line(2))
-                       f.cmb_list.SelectedIndex = 1 : f.cmb_list.SelectedIndex = 0
-                       f.Button6.PerformClick()
-                   Next
-                   Assert.Equal("CR", Scalar("SELECT chk FROM BLS_Item WHERE SF_id = '02' AND AC_code = '4191'"))
-                   Tick(f, "0106")
-                   f.txtheader1.Text = "ໃບສະຫຼຸບຊັບສົມບັດ"
-                   Ui.Shown.Clear()
-                   f.Button3.PerformClick()
-                   Assert.Equal(1500D, CDec(Scalar("SELECT amt FROM RPT_BLS WHERE SF_id = '01'")))
-                   Assert.Equal(1500D, CDec(Scalar("SELECT amt FROM RPT_BLS WHERE SF_id = '02'")))
+                   Dim f = Open("FrmRpt_BLS")
+                   Journal(f)
+                   Lines(f, "BLS_Item", "12|1|ຊັບສິນ|Assets|;1191 DR", "13|2|ທຶນ|Capital|;4191 CR")
+                   Assert.Equal("CR", Scalar("SELECT chk FROM BLS_Item WHERE SF_id = '13' AND AC_code = '4191'"))
+                   Dim v = Run(f, "ໃບສະຫຼຸບຊັບສົມບັດ")
+                   ' Opening 200 plus 1000 and 500 of the ticked branch's units; 9999 of 010701 left out.
+                   Assert.Equal(1700D, CDec(Scalar("SELECT amt FROM RPT_BLS WHERE SF_id = '12'")))
+                   Assert.Equal(1700D, CDec(Scalar("SELECT amt FROM RPT_BLS WHERE SF_id = '13'")))
                    Assert.Equal("ໃບສະຫຼຸບຊັບສົມບັດ", Scalar("SELECT Header_name FROM Header WHERE ID = '18' AND off_id = '01'"))
-                   Dim v = Preview()
-                   Assert.Contains("CrystalReport_BLS", v.Text)
+                   Assert.Contains("CrystalReport_BLS" & vbCrLf, v.Text)
                    Assert.Contains("Text24: ໃບສະຫຼຸບຊັບສົມບັດ", v.Text)
+                   Assert.Equal(2, v.Grid.Rows.Count)
+                   Assert.Equal("ທຶນ", Cell(v, 1, "sf_nm"))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub BalanceSheetInEnglishItemisedListsEachAccountOfTheLines()
+        Ui.Run(Sub()
+                   Dim f = Open("FrmRpt_BLS")
+                   Journal(f)
+                   Lines(f, "BLS_Item", "12|1|ຊັບສິນ|Assets|;1191 DR", "13|2|ທຶນ|Capital|;4191 CR")
+                   AllUser.Lang = True
+                   CType(C(f, "CheckBox5"), CheckBox).Checked = True
+                   Dim v = Run(f, "Balance sheet")
+                   Assert.Contains("CrystalReport_BLS_Item_E", v.Text)
+                   Assert.Contains("Text15: This Year:", v.Text)
+                   Assert.Equal(2, v.Grid.Rows.Count)
+                   Assert.Equal("1191", Cell(v, 0, "AC_code_item"))
+                   Assert.Equal("Assets", Cell(v, 0, "sf_nm"))
+                   Assert.Equal(1700D, CDec(Cell(v, 0, "Total_amt")))
+                   Assert.Equal(200D, CDec(Cell(v, 0, "Total_amt2")))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AStatementWithoutLinesSaysDataEmptyAndShowsNoPreview()
+        Ui.Run(Sub()
+                   Dim f = Open("FrmRpt_BLS")
+                   Lines(f, "BLS_Item")
+                   Assert.Equal(0, CInt(Scalar("SELECT count(*) FROM BLS")))
+                   Assert.Null(Run(f, "ໃບສະຫຼຸບຊັບສົມບັດ"))
+                   Assert.Contains("Data empty", Ui.Shown)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub DeletingAnAccountOfALineRemovesItAndItsSubAccounts()
+        Ui.Run(Sub()
+                   Dim f = Open("FrmRpt_BLS")
+                   Journal(f)
+                   Lines(f, "BLS_Item", "12|1|ຊັບສິນ|Assets|;1191 DR,1191.01 DR,4191 CR")
+                   Pick(C(f, "FG_AC"), 2, 2)
+                   Ui.Answer = "Yes"
+                   Click(f, "BtnDel")
+                   Assert.Equal("4191", Scalar("SELECT string_agg(AC_code, ',') FROM BLS_Item WHERE SF_id = '12'"))
+                   Assert.Equal(2, CType(C(f, "FG_AC"), Object).Rows)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub LiabilitySheetAddsTheYearsResultOfAccounts6And7ToAccount145()
+        Ui.Run(Sub()
+                   Dim f = Open("FrmRpt_BLS_liability")
+                   ' Sales of 700 (7191) less costs of 250 (6191) leave 450 for retained earnings (145).
+                   Journal(f, "7191,0,700", "6191,250,0", "1191,450,0")
+                   Lines(f, "BLS_liability_Item", "12|1|ທຶນ|Capital|;4191 CR", "13|2|ຜົນໄດ້ຮັບ|Result|;145 CR")
+                   Dim v = Run(f, "ໃບສະຫຼຸບຊັບສົມບັດ (ໜີ້ສິນ)")
+                   Assert.Equal(1700D, CDec(Scalar("SELECT amt FROM RPT_BLS_liability WHERE SF_id = '12'")))
+                   Assert.Equal(450D, CDec(Scalar("SELECT amt FROM RPT_BLS_liability WHERE SF_id = '13'")))
+                   Assert.Equal("ໃບສະຫຼຸບຊັບສົມບັດ (ໜີ້ສິນ)", Scalar("SELECT Header_name FROM Header WHERE ID = '31' AND off_id = '01'"))
+                   Assert.Contains("CrystalReport_BLS_liability" & vbCrLf, v.Text)
+                   Assert.Equal(2, v.Grid.Rows.Count)
+               End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' Each income statement and cash flow: its lines and accounts, run in Lao and in English, the
+    ''' amounts of its lines (the office ticks apply where the form marks the offices; the others
+    ''' take every office's lines), the saved header and the preview.
+    ''' </summary>
+    <Theory>
+    <InlineData("FrmRpt_Income_by_detail", "In_come_by_detail", "{0}|{1}|{2}|{3}|", "21", 1700, "CrystalReport_Income_by_detail", "CrystalReport_Income_by_detail_E", "")>
+    <InlineData("FrmRpt_Income_by_Cat", "In_come_by_cat", "{0}|{1}|{2}|{3}|", "25", 1700, "CrystalReport_Income_by_cat", "", "")>
+    <InlineData("FrmRpt_In_come_budget", "In_come_by_Budget", "{0}|{2}|{3}|", "24", 11699, "CrystalReport_Income_by_Budget", "CrystalReport_Income_by_Budget_E", "")>
+    <InlineData("FrmRpt_In_come_Core_in", "In_come_by_Core_in", "{0}|{2}|{3}|", "32", 11699, "CrystalReport_Income_Core_in", "CrystalReport_Income_by_Budget_E", "")>
+    <InlineData("FrmRpt_In_come_Core_Out", "In_come_by_Core_out", "{0}|{2}|{3}|", "33", 11699, "CrystalReport_Income_Core_out", "CrystalReport_Income_by_Budget_E", "")>
+    <InlineData("FrmRpt_business", "business", "{0}|{2}|{3}|", "27", 11699, "CrystalReport_business", "CrystalReport_business_E", "")>
+    <InlineData("FrmRpt_Statement_of_cash_flows1", "Cash_flow", "{0}|{2}|{3}", "16", 11699, "CrystalReport_Cash_flow", "", "+")>
+    <InlineData("FrmRpt_flows_kong", "Cash_flow", "{0}|{2}|{3}|", "16", 11699, "CrystalReport_Cash_flow", "CrystalReport_Cash_flow_E", "")>
+    <InlineData("FrmRpt_flows_aom", "Cash_flow_aom", "{0}|{2}|{3}|", "17", 11699, "CrystalReport_Cash_flow_aom", "CrystalReport_Cash_flow_aom_E", "")>
+    Public Sub EachStatementTotalsItsLinesAccounts(ByVal form As String, ByVal table As String, ByVal cells As String, ByVal headerId As String, ByVal cash As Integer, ByVal report As String, ByVal englishReport As String, ByVal direct As String)
+        Ui.Run(Sub()
+                   Dim f = Open(form)
+                   Journal(f)
+                   Exec("DELETE FROM Header WHERE ID = ? AND off_id = '01'", headerId)
+                   Exec("INSERT INTO Header (ID, off_id, Header_name) VALUES (?, '01', '')", headerId)
+                   Lines(f, table & "_Item", String.Format(cells, "12", "1", "ເງິນສົດ", "Cash") & ";1191 DR" & direct, String.Format(cells, "13", "2", "ທຶນ", "Capital") & ";4191 CR" & direct)
+                   Dim v = Run(f, "ໃບລາຍງານ")
+                   Assert.Equal(CDec(cash), CDec(Scalar("SELECT amt FROM RPT_" & table & " WHERE SF_id = '12'")))
+                   Assert.Equal(1700D, CDec(Scalar("SELECT amt FROM RPT_" & table & " WHERE SF_id = '13'")))
+                   Assert.Equal("ໃບລາຍງານ", Scalar("SELECT Header_name FROM Header WHERE ID = ? AND off_id = '01'", headerId))
+                   Assert.Contains(report & vbCrLf, v.Text)
+                   Assert.Equal(2, v.Grid.Rows.Count)
+                   If englishReport = "" Then Return
+                   AllUser.Lang = True
+                   v = Run(f, "Report")
+                   Assert.Contains(englishReport & vbCrLf, v.Text)
                    Assert.Equal(2, v.Grid.Rows.Count)
                End Sub)
     End Sub
