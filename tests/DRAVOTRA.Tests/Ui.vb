@@ -40,6 +40,8 @@ Public NotInheritable Class Ui
         Dim err As Exception = Nothing
         host.Invoke(New MethodInvoker(Sub()
                                           Try
+                                              ' Invoke brings the caller's culture along; the windows run under the program's.
+                                              DRAVOTRA.Start.UseDayFirstDates()
                                               action()
                                           Catch ex As Exception
                                               err = ex

@@ -1,22 +1,10 @@
 Imports System.Reflection
+Imports System.Linq
 Imports DRAVOTRA
 
 ''' <summary>Journal vouchers: entry, print, list and search, edit, delete, number and company change,
 ''' export, lock, the general journal list and the usage log.</summary>
 Public Class VoucherTests
-    ''' <summary>Runs the steps under the day-first dates the program starts with (Start.Main).</summary>
-    Private Shared Sub Run(ByVal steps As Action)
-        Ui.Run(Sub()
-                   Dim before = Threading.Thread.CurrentThread.CurrentCulture
-                   Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-GB")
-                   Try
-                       steps()
-                   Finally
-                       Threading.Thread.CurrentThread.CurrentCulture = before
-                   End Try
-               End Sub)
-    End Sub
-
     Private Shared Function Q(ByVal sql As String, ByVal ParamArray values() As String) As ADODB.Recordset
         Return MDConnection.Query(sql, values)
     End Function
@@ -102,9 +90,33 @@ Public Class VoucherTests
         Return 0
     End Function
 
+    ''' <summary>Runs steps once the modal dialog f is up (it is opened by the next click).</summary>
+    Private Shared Sub InDialog(ByVal f As Form, ByVal steps As Action)
+        Dim h As EventHandler = Nothing
+        h = Sub(s, e)
+                If Not f.Visible Then Return
+                RemoveHandler f.VisibleChanged, h
+                f.BeginInvoke(steps)
+            End Sub
+        AddHandler f.VisibleChanged, h
+    End Sub
+
+    ''' <summary>The report the newest preview window shows.</summary>
+    Private Shared Function Preview() As CrystalDecisions.CrystalReports.Engine.ReportDocument
+        Dim last As FrmPreview = Nothing
+        For Each f As Form In Application.OpenForms
+            If TypeOf f Is FrmPreview Then last = CType(f, FrmPreview)
+        Next
+        Dim report = CType(last.ReportViewer.ReportSource, CrystalDecisions.CrystalReports.Engine.ReportDocument)
+        last.Close()
+        Return report
+    End Function
+
     ''' <summary>Signs in and opens the voucher entry as the main window's menu does.</summary>
     Private Shared Function OpenEntry() As Frm_Acc_Gen
         StartTests.SignIn("admin", "admin")
+        ' Day-first dates, as the first sign-in sets them (each step runs in the test's own context).
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-GB")
         Reference()
         AllUser.MWorkSetting = "2026-03-25"
         AllUser.EditActive = False
@@ -133,7 +145,7 @@ Public Class VoucherTests
 
     <Fact>
     Public Sub EnteringABalancedVoucherSavesItsHeaderAndLines()
-        Run(Sub()
+        Ui.Run(Sub()
                    Dim f = OpenEntry()
                    Dim certify = EnterVoucher(f, "1500")
                    Assert.StartsWith("GL-2026-", certify)
@@ -154,7 +166,7 @@ Public Class VoucherTests
 
     <Fact>
     Public Sub TheListShowsThePeriodsVouchersAndFindsOneByNumberWithItsLines()
-        Run(Sub()
+        Ui.Run(Sub()
                 Dim certify = EnterVoucher(OpenEntry(), "700")
                 DRAVOTRA.My.MyProject.Forms.Frm_Acc_Gen.Close()
                 Dim other = EnterVoucher(OpenEntry(), "800")
@@ -178,7 +190,7 @@ Public Class VoucherTests
 
     <Fact>
     Public Sub EditingAVoucherFromTheListReplacesItsLines()
-        Run(Sub()
+        Ui.Run(Sub()
                 Dim certify = EnterVoucher(OpenEntry(), "900")
                 DRAVOTRA.My.MyProject.Forms.Frm_Acc_Gen.Close()
                 Dim list = OpenList()
@@ -204,7 +216,7 @@ Public Class VoucherTests
 
     <Fact>
     Public Sub DeletingAVoucherArchivesItsLinesAndRemovesItsRows()
-        Run(Sub()
+        Ui.Run(Sub()
                 Dim certify = EnterVoucher(OpenEntry(), "600")
                 DRAVOTRA.My.MyProject.Forms.Frm_Acc_Gen.Close()
                 Dim f = OpenList()
@@ -216,6 +228,223 @@ Public Class VoucherTests
                 Next
                 Assert.Equal(2, N("SELECT count(*) FROM gen_jn_ED WHERE certify = ?", certify))
                 Assert.Equal(0, Pick(f, certify))
+                f.Close()
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub SavingWithPrintAndPreviewShowsTheSavedVoucher()
+        Ui.Run(Sub()
+                Dim f = OpenEntry()
+                f.Chk_Print.Checked = True
+                f.Chk_Preview.Checked = True
+                Dim certify = EnterVoucher(f, "1200")
+                Dim report = Preview()
+                Assert.Equal("CrystalReport_ACC_GEN", report.GetType().Name)
+                Assert.Equal(2, report.Rows.Rows.Count)
+                Assert.Equal(certify, report.Rows.Rows(0)("certify").ToString)
+                Assert.Equal(1200, CDbl(report.Rows.Rows(1)("amt_cr")))
+                f.Close()
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AnUnbalancedVoucherIsNotSaved()
+        Ui.Run(Sub()
+                Dim f = OpenEntry()
+                Dim before = N("SELECT count(*) FROM AP_ACC_Gen")
+                Type(f.FG, 1, 1, "1111")
+                Type(f.FG, 1, 4, "500")
+                Press(f.FG, Keys.Enter)
+                Type(f.FG, 2, 2, "4111")
+                Type(f.FG, 2, 5, "300")
+                Press(f.FG, Keys.Enter)
+                Ui.Shown.Clear()
+                f.Button9.PerformClick()
+                Assert.Contains("ບໍ່ສາມາດບັນທຶກໄດ້", String.Join("|", Ui.Shown))
+                Assert.Equal(before, N("SELECT count(*) FROM AP_ACC_Gen"))
+                f.Close()
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ChangingTheNumberMovesHeaderAndLinesButRefusesAnEmptyOrTakenNumber()
+        Ui.Run(Sub()
+                Dim taken = EnterVoucher(OpenEntry(), "310")
+                DRAVOTRA.My.MyProject.Forms.Frm_Acc_Gen.Close()
+                Dim certify = EnterVoucher(OpenEntry(), "320")
+                DRAVOTRA.My.MyProject.Forms.Frm_Acc_Gen.Close()
+                Dim list = OpenList()
+                Pick(list, certify)
+                Dim d = DRAVOTRA.My.MyProject.Forms.Frm_Chang_Certify
+                Dim renamed = "GV" & certify.Substring(2)
+                Ui.Shown.Clear()
+                InDialog(d, Sub()
+                                Assert.Equal(certify, d.txtcertify_old.Text)
+                                d.Button2.PerformClick()
+                                d.txtcertify_New.Text = taken
+                                d.Button2.PerformClick()
+                                d.txtcertify_New.Text = renamed
+                                d.Button2.PerformClick()
+                                d.Button1.PerformClick()
+                            End Sub)
+                list.Button15.PerformClick()
+                d.Dispose()
+                Assert.Equal(3, Ui.Shown.Count)
+                Assert.Equal(0, N("SELECT count(*) FROM gen_jn WHERE certify = ?", certify))
+                Assert.Equal(1, N("SELECT count(*) FROM AP_ACC_Gen WHERE certify = ?", renamed))
+                Assert.Equal(2, N("SELECT count(*) FROM gen_jn WHERE certify = ?", renamed))
+                Assert.Equal(2, N("SELECT count(*) FROM AP_ACC_Gen_Item WHERE certify = ?", renamed))
+                Assert.Equal(2, N("SELECT count(*) FROM gen_jn WHERE certify = ?", taken))
+                Assert.NotEqual(0, Pick(list, renamed))
+                list.Close()
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ChangingTheCompanyRenumbersTheVoucherInTheNewOffice()
+        Ui.Run(Sub()
+                Dim certify = EnterVoucher(OpenEntry(), "410")
+                DRAVOTRA.My.MyProject.Forms.Frm_Acc_Gen.Close()
+                Dim list = OpenList()
+                Pick(list, certify)
+                Dim d = DRAVOTRA.My.MyProject.Forms.Frm_Chang_Com
+                Dim renamed As String = ""
+                InDialog(d, Sub()
+                                For i As Integer = 0 To d.Cmb_Component_New.Items.Count - 1
+                                    If d.Cmb_Component_New.Items(i).ToString.StartsWith("010204") Then d.Cmb_Component_New.SelectedIndex = i
+                                Next
+                                renamed = d.txtcertify_New.Text
+                                d.Button2.PerformClick()
+                                d.Button1.PerformClick()
+                            End Sub)
+                list.Button16.PerformClick()
+                d.Dispose()
+                Assert.StartsWith("GL-2026-010204-", renamed)
+                Assert.Equal("010204", Q("SELECT Com_id FROM AP_ACC_Gen WHERE certify = ?", renamed).Fields(0).Value.ToString)
+                Assert.Equal(2, N("SELECT count(*) FROM gen_jn WHERE certify = ? AND Com_id = '010204'", renamed))
+                Assert.Equal(0, N("SELECT count(*) FROM gen_jn WHERE certify = ?", certify))
+                list.Close()
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ALockedVoucherCanNeitherBeEditedNorDeletedUntilUnlocked()
+        Ui.Run(Sub()
+                Dim certify = EnterVoucher(OpenEntry(), "510")
+                DRAVOTRA.My.MyProject.Forms.Frm_Acc_Gen.Close()
+                Dim list = OpenList()
+                Pick(list, certify)
+                Assert.True(list.Button11.Enabled)
+                Dim lk = DRAVOTRA.My.MyProject.Forms.FrmLock
+                InDialog(lk, Sub() lk.Button1.PerformClick())
+                list.Button11.PerformClick()
+                Assert.Equal(2, N("SELECT count(*) FROM gen_jn WHERE certify = ? AND my_lock = 1", certify))
+                Pick(list, certify)
+                Assert.False(list.Button11.Enabled)
+                Ui.Shown.Clear()
+                list.BtnEdit.PerformClick()
+                list.BtnDel.PerformClick()
+                Assert.Equal(2, Ui.Shown.Count)
+                Assert.Equal(2, N("SELECT count(*) FROM gen_jn WHERE certify = ?", certify))
+                Dim ul = DRAVOTRA.My.MyProject.Forms.FrmUnLock
+                InDialog(ul, Sub() ul.Button1.PerformClick())
+                list.ToolStripMenuItem38.PerformClick()
+                Assert.Equal(0, N("SELECT count(*) FROM gen_jn WHERE certify = ? AND my_lock = 1", certify))
+                list.Close()
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ExportingTheListWritesTheLinesOfThePeriodToTheChosenFolder()
+        Ui.Run(Sub()
+                Dim certify = EnterVoucher(OpenEntry(), "1300")
+                DRAVOTRA.My.MyProject.Forms.Frm_Acc_Gen.Close()
+                Dim list = OpenList()
+                Dim folder = IO.Path.Combine(IO.Path.GetTempPath(), "gl-export-" & Guid.NewGuid().ToString("N"))
+                IO.Directory.CreateDirectory(folder)
+                list.FolderBrowserDialog1.SelectedPath = folder
+                ' The folder dialog is answered OK, on the folder chosen before.
+                Dim t As New Timer With {.Interval = 200}
+                AddHandler t.Tick, Sub()
+                                       For Each f As Form In Application.OpenForms
+                                           If f.Modal AndAlso f.GetType().Name <> "MessageBoxForm" Then
+                                               f.AcceptButton.PerformClick()
+                                               t.Stop()
+                                               Return
+                                           End If
+                                       Next
+                                   End Sub
+                t.Start()
+                list.Button14.PerformClick()
+                t.Dispose()
+                Dim file = IO.Path.Combine(folder, "GL01-03-2026 to 31-03-2026.xlsx")
+                Assert.True(IO.File.Exists(file), String.Join(",", IO.Directory.GetFiles(folder)))
+                Dim lines = IO.File.ReadAllLines(file)
+                Assert.StartsWith("ວັນທີ", lines(0))
+                Assert.Contains(lines, Function(l) l.Contains(certify) AndAlso l.Contains("1111"))
+                Assert.Contains(lines, Function(l) l.Contains(certify) AndAlso l.Contains("4111"))
+                list.Close()
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub TheGeneralJournalListShowsEachLineFindsAnAccountAndPrints()
+        Ui.Run(Sub()
+                Dim certify = EnterVoucher(OpenEntry(), "1400")
+                DRAVOTRA.My.MyProject.Forms.Frm_Acc_Gen.Close()
+                Q("DELETE FROM AP_Donnor WHERE Don_ID = '01'")
+                Q("INSERT INTO AP_Donnor (Don_ID, Don_Sym, don_nm_L, Don_nm_E) VALUES ('01', 'GOV', ?, 'Government')", "ລັດ")
+                Dim f = DRAVOTRA.My.MyProject.Forms.Frm_General_Jurnal_List
+                f.MdiParent = DRAVOTRA.My.MyProject.Forms.FrmAP_Main
+                f.Show()
+                f.txtFdate.Value = New Date(2026, 3, 1)
+                f.txtTdate.Value = New Date(2026, 3, 31)
+                f.Button9.PerformClick()
+                Dim mine = Function() Enumerable.Range(1, f.Fg1.Rows - 1).Where(Function(r) f.Fg1.TextMatrix(r, 2) = certify).ToList()
+                Assert.Equal(2, mine().Count)
+                Dim debit = mine().Single(Function(r) f.Fg1.TextMatrix(r, 3) = "1111")
+                Assert.Equal("ເງິນສົດ", f.Fg1.TextMatrix(debit, 5))
+                Assert.Equal("1,400.00", f.Fg1.TextMatrix(debit, 6))
+                f.txtac_code.Text = "4111"
+                Enter(f.txtac_code)
+                Assert.Equal(1, mine().Count)
+                Assert.Equal("1,400.00", f.Fg1.TextMatrix(mine()(0), 7))
+                f.Button3.PerformClick()
+                Dim report = Preview()
+                Assert.Equal("CrystalReport_General_Jurnal_List", report.GetType().Name)
+                Assert.True(report.Rows.Select("certify = '" & certify & "'").Length = 1)
+                Assert.Equal("ລາຍງານແຕ່ວັນທີ: 01/03/2026 ເຖິງ 31/03/2026", report.ReportDefinition.ReportObjects("Text14").Text)
+                f.Close()
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub TheUsageLogListsTheMonthsActionsByUserAndPrintsThem()
+        Ui.Run(Sub()
+                Dim certify = EnterVoucher(OpenEntry(), "1600")
+                DRAVOTRA.My.MyProject.Forms.Frm_Acc_Gen.Close()
+                AllUser.MWorkSetting = ""
+                AllUser.EditActive = False
+                Dim f = DRAVOTRA.My.MyProject.Forms.Frm_Log_List
+                f.MdiParent = DRAVOTRA.My.MyProject.Forms.FrmAP_Main
+                f.WindowState = FormWindowState.Maximized
+                f.Show()
+                Dim row = Function() Enumerable.Range(1, f.Fg2.Rows - 1).FirstOrDefault(Function(r) f.Fg2.TextMatrix(r, 5) = certify)
+                Assert.NotEqual(0, row())
+                Assert.Equal("admin", f.Fg2.TextMatrix(row(), 3))
+                Assert.Equal("Insert GENERAL JOURNAL", f.Fg2.TextMatrix(row(), 6))
+                Assert.Equal("1,600.00", f.Fg2.TextMatrix(row(), 7))
+                f.txtIn_no.Text = "nobody"
+                Enter(f.txtIn_no)
+                Assert.Equal(0, row())
+                f.txtIn_no.Text = "admin"
+                Enter(f.txtIn_no)
+                Assert.NotEqual(0, row())
+                f.Button3.PerformClick()
+                Dim report = Preview()
+                Assert.Equal("CrystalReport_Log_List", report.GetType().Name)
+                Assert.Equal(1, report.Rows.Select("certify = '" & certify & "'").Length)
                 f.Close()
             End Sub)
     End Sub
