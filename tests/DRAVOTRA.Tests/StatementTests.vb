@@ -11,9 +11,6 @@ Public Class StatementTests
         Exec("DELETE FROM AP_Office WHERE off_id LIKE '0106%' OR off_id LIKE '0107%'")
         Exec("INSERT INTO AP_Office (off_id, off_nm) VALUES ('0106', 'ສາຂາ 6'), ('010601', 'ໜ່ວຍ 1'), ('010602', 'ໜ່ວຍ 2'), ('0107', 'ສາຂາ 7'), ('010701', 'ໜ່ວຍ 3')")
         StartTests.SignIn("admin", "admin")
-        ' The sign-in sets day-first dates on the UI thread, but each Ui.Run step starts again in
-        ' the runner's culture once FrmLogin has loaded in an earlier step.
-        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-GB")
         AllUser.Lang = False
         Dim f As Form = Activator.CreateInstance(GetType(FrmLogin).Assembly.GetType("DRAVOTRA." & name))
         f.MdiParent = DRAVOTRA.My.MyProject.Forms.FrmAP_Main
