@@ -112,6 +112,25 @@ Public Class StatementTests
         Return Application.OpenForms.OfType(Of FrmPreview)().Last().ReportViewer
     End Function
 
+    ''' <summary>
+    ''' Clicks the button, and in the account picker it opens searches the code and double-clicks
+    ''' the first account found.
+    ''' </summary>
+    Private Shared Sub PickAccount(ByVal f As Form, ByVal button As String, ByVal code As String)
+        Dim t As New Timer With {.Interval = 50}
+        AddHandler t.Tick, Sub()
+                               Dim picker = Application.OpenForms.OfType(Of Frm_Acccode_items2)().FirstOrDefault()
+                               If picker Is Nothing OrElse Not picker.Visible Then Return
+                               t.Stop()
+                               picker.txtSearch.Text = code
+                               Pick(picker.Fg, 1, 1)
+                               GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(picker.Fg.Controls(0), {EventArgs.Empty})
+                           End Sub
+        t.Start()
+        Click(f, button)
+        t.Dispose()
+    End Sub
+
     Private Shared Function Cell(ByVal v As CrystalDecisions.Windows.Forms.CrystalReportViewer, ByVal row As Integer, ByVal col As String) As Object
         Return v.Grid.Rows(row).Cells(col).Value
     End Function
@@ -176,6 +195,24 @@ Public Class StatementTests
                    Click(f, "BtnDel")
                    Assert.Equal("4191", Scalar("SELECT string_agg(AC_code, ',') FROM BLS_Item WHERE SF_id = '12'"))
                    Assert.Equal(2, CType(C(f, "FG_AC"), Object).Rows)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AddingAnAccountToALineBringsItsSubAccounts()
+        Ui.Run(Sub()
+                   Dim f = Open("FrmRpt_BLS")
+                   Journal(f)
+                   Lines(f, "BLS_Item", "12|1|ຊັບສິນ|Assets|;4191 CR")
+                   Pick(C(f, "FG_AC_Book"), 1, 1)
+                   PickAccount(f, "BtnAdd", "1191")
+                   Dim fgac = C(f, "FG_AC")
+                   Assert.Equal(4, fgac.Rows)
+                   Assert.Equal("1191", fgac.TextMatrix(2, 2))
+                   Assert.Equal("1191.01", fgac.TextMatrix(3, 2))
+                   Assert.Equal("ເງິນສົດ 1", fgac.TextMatrix(3, 3))
+                   Click(f, "Button6")
+                   Assert.Equal("1191,1191.01,4191", Scalar("SELECT string_agg(AC_code, ',' ORDER BY AC_code) FROM BLS_Item WHERE SF_id = '12'"))
                End Sub)
     End Sub
 
