@@ -86,6 +86,14 @@ Public Class FinancialTests
         C(f, "Button3").PerformClick()
     End Sub
 
+    ''' <summary>Closes the report form and its previews.</summary>
+    Private Shared Sub Done(ByVal f As Form)
+        For Each p In Application.OpenForms.OfType(Of FrmPreview)().ToList()
+            p.Close()
+        Next
+        f.Close()
+    End Sub
+
     Private Shared Function Preview() As CrystalDecisions.Windows.Forms.CrystalReportViewer
         Return Application.OpenForms.OfType(Of FrmPreview)().Last().ReportViewer
     End Function
@@ -104,6 +112,7 @@ Public Class FinancialTests
                    Assert.Contains("CrystalReport_Financ", v.Text)
                    Assert.Contains("Text24: ຫົວ FrmRpt_Financial_statment", v.Text)
                    Assert.Equal(2, v.Grid.Rows.Count)
+                   Done(f)
                End Sub)
     End Sub
 
@@ -125,6 +134,7 @@ Public Class FinancialTests
                    Dim v = Preview()
                    Assert.Contains(report, v.Text)
                    Assert.Equal(2, v.Grid.Rows.Count)
+                   Done(f)
                End Sub)
     End Sub
     <Theory>
@@ -142,6 +152,27 @@ Public Class FinancialTests
                    Assert.Equal(10D, CDec(Scalar("SELECT amt FROM " & table & " WHERE SF_id = ?", qtyLine)))
                    Assert.Equal(1149.9D, CDec(Scalar("SELECT amt2 FROM " & table & " WHERE SF_id = '01.1'")))
                    Assert.Contains(report, Preview().Text)
+                   Done(f)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub BudgetExpenseSetsEachAccountsBudgetAgainstItsSpending()
+        Ui.Run(Sub()
+                   Dim f = Open(New FrmRpt_Budget_Expence)
+                   Journal(f.dpFromDate.Value.AddDays(5))
+                   Dim y = Format(f.dpFromDate.Value, "yyyy-MM-dd")
+                   Exec("DELETE FROM AP_Budget")
+                   Exec("INSERT INTO AP_Budget (com_id, ac_code, sum6_ton, sum6_thay, dt_year1) VALUES ('010101', '1101', 5000, 0, ?), ('010102', '1101', 1000, 0, ?), ('0101', '1101', 7777, 0, ?)", y, y, y)
+                   f.cmbMain_Cus_all.Checked = True
+                   f.Button3.PerformClick()
+                   ' Budget of the ticked offices 6000, less closing debit 1500 and period debit 1500.
+                   Assert.Equal(6000D, CDec(Scalar("SELECT Budget_ton FROM RPT_Budget_Expence WHERE ac_code = '1101'")))
+                   Assert.Equal(3000D, CDec(Scalar("SELECT Rem_amt FROM RPT_Budget_Expence WHERE ac_code = '1101'")))
+                   Dim v = Preview()
+                   Assert.Contains("CrystalReport_Budget_Expence", v.Text)
+                   Assert.Equal(1, v.Grid.Rows.Count)
+                   Done(f)
                End Sub)
     End Sub
 End Class
