@@ -175,4 +175,24 @@ Public Class FinancialTests
                    Done(f)
                End Sub)
     End Sub
+
+    <Fact>
+    Public Sub CvmTakesEachLinesIncomeFromItsAccounts()
+        Ui.Run(Sub()
+                   Dim f = Open(New FrmRpt_CVM)
+                   Journal(f.dpFromDate.Value.AddDays(5))
+                   ' The accounts are set under the income column (6) of lines 01 and 02.
+                   SetUp(f, "01,02", False, 6)
+                   f.txtQty_lit.Text = "100" : f.txtQty.Text = "50"
+                   Run(f)
+                   Assert.Equal("Income", Scalar("SELECT Rpt_id FROM CVM_Item WHERE SF_id = '01' AND AC_code = '1101'"))
+                   ' Like the water reports, CVM takes the lines of every office: 1000 + 500 + 9999.
+                   Assert.Equal(11499D, CDec(Scalar("SELECT Income FROM CVM WHERE SF_id = '01'")))
+                   Assert.Equal(1500D, CDec(Scalar("SELECT Income FROM CVM WHERE SF_id = '02'")))
+                   Assert.Equal(100D, CDec(Scalar("SELECT Quantity FROM CVM WHERE SF_id = '01'")))
+                   Assert.Contains("CrystalReport_CVM", Preview().Text)
+                   Assert.Equal(2, Preview().Grid.Rows.Count)
+                   Done(f)
+               End Sub)
+    End Sub
 End Class
