@@ -195,4 +195,21 @@ Public Class FinancialTests
                    Done(f)
                End Sub)
     End Sub
+
+    <Fact>
+    Public Sub MoneyTableTakesEachKpiAccountsYear()
+        Ui.Run(Sub()
+                   Dim f = Open(New FrmRpt_Table_money)
+                   ' The first amount column is the year before the report's (txty0).
+                   Journal(New Date(CInt(Val(f.txty0.Text)), 3, 5))
+                   SetUp(f)
+                   Run(f)
+                   ' Every office's lines: 1000 + 500 + 9999 on the debit of 1101.
+                   Assert.Equal(11499D, CDec(Scalar("SELECT amt FROM KPI_Table_Item WHERE K_id = 'I'")))
+                   Assert.Equal(1500D, CDec(Scalar("SELECT amt FROM KPI_Table_Item WHERE K_id = 'II'")))
+                   Assert.Contains("Text24: ຫົວ FrmRpt_Table_money", Preview().Text)
+                   Assert.Equal(2, Preview().Grid.Rows.Count)
+                   Done(f)
+               End Sub)
+    End Sub
 End Class
