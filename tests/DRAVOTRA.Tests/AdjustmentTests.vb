@@ -1,0 +1,391 @@
+Imports DRAVOTRA
+Imports System.Reflection
+Imports AxVSFlex8U
+
+''' <summary>Adjustment vouchers, opening balances and the period work.</summary>
+Public Class AdjustmentTests
+    ' The program's default form instances (kept per thread: read on the UI thread).
+    Private Shared ReadOnly Property Forms As DRAVOTRA.My.MyProject.MyForms
+        Get
+            Return DRAVOTRA.My.MyProject.Forms
+        End Get
+    End Property
+
+    ' The unit, donor, book and accounts the vouchers are booked on.
+    Private Shared Sub MakeData()
+        For Each s As String In {"DELETE FROM AP_Office WHERE off_id IN ('010101', '010102')", "DELETE FROM AP_List_of_Category", "DELETE FROM AP_Donnor", "DELETE FROM books", "DELETE FROM Acc_Code WHERE AC_CODE IN ('1111', '2222', '6111')",
+                         "INSERT INTO AP_Office (off_id, off_nm, ck) VALUES ('010101', 'ໜ່ວຍງານ ທົດລອງ', 1), ('010102', 'ໜ່ວຍງານ ສອງ', 1)",
+                         "INSERT INTO AP_List_of_Category (cat_id, cat_nm_L) VALUES ('I.1', 'ທົ່ວໄປ')",
+                         "INSERT INTO AP_Donnor (Don_ID, Don_Nm_L, Don_Sym) VALUES ('01', 'ລັດ', 'GOV')",
+                         "INSERT INTO books (bookid, bookname) VALUES ('GL', 'ປຶ້ມບັນຊີທົ່ວໄປ')",
+                         "INSERT INTO Acc_Code (AC_CODE, Name_L) VALUES ('1111', 'ເງິນສົດ'), ('2222', 'ໜີ້ຕ້ອງສົ່ງ'), ('6111', 'ຄ່າໃຊ້ຈ່າຍ')"}
+            MDConnection.Conn.Execute(s)
+        Next
+    End Sub
+
+    ' The user's moves on a grid: a click on a cell, a key down, typing and ending the edit, a key up.
+    Private Shared Sub Click(ByVal g As AxVSFlexGrid, ByVal r As Integer, ByVal c As Integer)
+        Dim dgv = CType(g.Controls(0), DataGridView)
+        dgv.CurrentCell = dgv.Rows(r).Cells(c)
+    End Sub
+
+    Private Shared Sub Raise(ByVal g As AxVSFlexGrid, ByVal name As String, ByVal e As EventArgs)
+        GetType(VSFlex8.VSFlexGrid).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(g, {g.Controls(0), e})
+    End Sub
+
+    Private Shared Sub Type(ByVal g As AxVSFlexGrid, ByVal r As Integer, ByVal c As Integer, ByVal text As String)
+        Click(g, r, c)
+        Dim dgv = CType(g.Controls(0), DataGridView)
+        Raise(g, "mGrid_KeyDown", New KeyEventArgs(Keys.D1))
+        If text IsNot Nothing Then
+            dgv.BeginEdit(True)
+            dgv.EditingControl.Text = text
+            dgv.EndEdit()
+        End If
+        Raise(g, "mGrid_KeyUp", New KeyEventArgs(Keys.Enter))
+    End Sub
+
+    ' A key pressed in a box, and steps taken while a dialog the next step opens is up.
+    Private Shared Sub Press(ByVal c As Control, ByVal k As Keys)
+        GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {New KeyEventArgs(k)})
+    End Sub
+
+    Private Shared Sub Modal(Of T As Form)(ByVal opens As Action, ByVal steps As Action(Of T))
+        Dim err As Exception = Nothing, d As T = Nothing
+        Forms.FrmAP_Main.BeginInvoke(New MethodInvoker(Sub()
+                                                           d = Application.OpenForms.OfType(Of T)().FirstOrDefault()
+                                                           Try
+                                                               steps(d)
+                                                           Catch ex As Exception
+                                                               err = ex
+                                                           End Try
+                                                           If d IsNot Nothing Then d.Close()
+                                                       End Sub))
+        opens()
+        ' A dialog is only hidden when it closes; it is let go here, as the program's next call makes it anew.
+        If d IsNot Nothing Then d.Dispose()
+        If err IsNot Nothing Then Throw New Exception(err.ToString(), err)
+    End Sub
+
+    Private Shared Function Rows(ByVal sql As String, ParamArray values() As String) As ADODB.Recordset
+        Return MDConnection.Query(sql, values)
+    End Function
+
+    ' A voucher of two lines through the form, as a user types it: the amount, the debit account and
+    ' its amount, the credit account and its amount; the last Enter finds it balanced and saves it.
+    Private Shared Function EnterVoucher(ByVal amount As String, ByVal dr As String, ByVal cr As String) As Frm_Acc_Adjust
+        AllUser.EditActive = False
+        Dim f = Forms.Frm_Acc_Adjust
+        f.MdiParent = Forms.FrmAP_Main
+        f.Show()
+        f.WindowState = FormWindowState.Maximized
+        f.txtAmount.Text = amount
+        f.txt_descrip.Text = "ປັບປຸງ " & dr
+        Type(f.FG, 1, 1, dr)
+        Type(f.FG, 1, 4, Nothing)
+        Type(f.FG, 2, 2, cr)
+        Type(f.FG, 2, 5, Nothing)
+        Return f
+    End Function
+
+    <Fact>
+    Public Sub AnAdjustmentVoucherIsEnteredAndSaved()
+        Ui.Run(Sub()
+                   StartTests.SignIn("admin", "admin")
+                   MakeData()
+                   Ui.Shown.Clear()
+                   Dim f = EnterVoucher("1000", "6111", "1111")
+                   Assert.Equal(1, Ui.Shown.Count)
+                   Dim bill = Rows("SELECT certify FROM AP_ACC_Adjust ORDER BY last_update DESC NULLS LAST LIMIT 1").Fields("certify").Value.ToString
+                   Assert.Matches("^AJ-\d{4}-\d{5}$", bill)
+                   Dim head = Rows("SELECT * FROM AP_ACC_Adjust WHERE certify = ?", bill)
+                   Assert.Equal("010101", head.Fields("Com_id").Value.ToString)
+                   Assert.Equal(1000.0, CDbl(head.Fields("TotalAmountDr").Value))
+                   Assert.Equal("ໜຶ່ງພັນ ກີບ", head.Fields("Amount_Later").Value.ToString)
+                   Dim items = Rows("SELECT ac_code, amt_dr, amt_cr, com_id FROM AP_ACC_Adjust_Item WHERE certify = ? ORDER BY ac_code", bill)
+                   Assert.Equal(2, items.RecordCount)
+                   Assert.Equal("1111", items.Fields("ac_code").Value.ToString)
+                   Assert.Equal(1000.0, CDbl(items.Fields("amt_cr").Value))
+                   Assert.Equal("010101", items.Fields("com_id").Value.ToString)
+                   ' The form is ready for the next voucher, numbered after this one.
+                   Assert.Equal(Left(bill, 8) & Format(CInt(Right(bill, 5)) + 1, "00000"), f.txtBill_no.Text)
+                   f.Close()
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub TheListReopensAVoucherWithItsLines()
+        Ui.Run(Sub()
+                   StartTests.SignIn("admin", "admin")
+                   MakeData()
+                   EnterVoucher("250", "6111", "2222").Close()
+                   Dim bill = Rows("SELECT certify FROM AP_ACC_Adjust ORDER BY last_update DESC NULLS LAST LIMIT 1").Fields("certify").Value.ToString
+                   Dim list = Forms.Frm_Acc_Adjust_List
+                   list.MdiParent = Forms.FrmAP_Main
+                   list.WindowState = FormWindowState.Maximized
+                   list.Show()
+                   Dim r = Enumerable.Range(1, list.Fg1.Rows - 1).First(Function(i) list.Fg1.TextMatrix(i, 2) = bill)
+                   Assert.Equal("250.00", list.Fg1.TextMatrix(r, 6))
+                   Click(list.Fg1, r, 2)
+                   Raise(list.Fg1, "mGrid_DoubleClick", EventArgs.Empty)
+                   Dim f = Forms.Frm_Acc_Adjust
+                   Assert.Equal(bill, f.txtBill_no.Text)
+                   Assert.False(f.txtBill_no.Enabled)
+                   Assert.Equal("6111", f.FG.TextMatrix(1, 1))
+                   Assert.Equal("2222", f.FG.TextMatrix(2, 2))
+                   Assert.Equal("250.00", f.FG.TextMatrix(2, 11))
+                   ' Its preview shows both lines.
+                   f.Button1.PerformClick()
+                   Dim pv = Application.OpenForms.OfType(Of FrmPreview)().Last()
+                   Dim shown = CType(pv.ReportViewer.ReportSource, CrystalDecisions.CrystalReports.Engine.ReportDocument).Rows
+                   Assert.Equal("6111,2222", String.Join(",", shown.Rows.Cast(Of DataRow)().Select(Function(x) x("ac_code").ToString)))
+                   pv.Dispose()
+                   ' Saved again, the voucher keeps its number and its two lines.
+                   f.Button9.PerformClick()
+                   Assert.Equal(2, CInt(Rows("SELECT count(*) AS n FROM AP_ACC_Adjust_Item WHERE certify = ?", bill).Fields("n").Value))
+                   Assert.Equal(1, CInt(Rows("SELECT count(*) AS n FROM AP_ACC_Adjust WHERE certify = ?", bill).Fields("n").Value))
+                   f.Close()
+                   list.Close()
+               End Sub)
+    End Sub
+
+    ' The list as the menu opens it, on the working year.
+    Private Shared Function OpeningList() As Frm_Opening_List
+        Dim list = Forms.Frm_Opening_List
+        list.MdiParent = Forms.FrmAP_Main
+        list.WindowState = FormWindowState.Maximized
+        list.Show()
+        Return list
+    End Function
+
+    ' A new opening balance through the list's New button: account, debit, Enter, Enter.
+    Private Shared Sub EnterOpening(ByVal list As Frm_Opening_List, ByVal code As String, ByVal dr As String)
+        list.BtnAddNew.PerformClick()
+        Dim f = Forms.FrmOpening
+        f.Cmb_Component.SelectedIndex = f.Cmb_Component.FindString("010101")
+        f.txtAcc_code.Text = code
+        f.txtAcc_nm.Text = "ບັນຊີ " & code
+        f.txtamt_Dr.Text = dr
+        Press(f.txtamt_Dr, Keys.Enter)
+        Press(f.txtamt_Cr, Keys.Enter)
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub OpeningBalancesAreEnteredListedAndEdited()
+        Ui.Run(Sub()
+                   StartTests.SignIn("admin", "admin")
+                   MakeData()
+                   MDConnection.Conn.Execute("DELETE FROM Opening WHERE com_ID IN ('010101', '010102')")
+                   Dim list = OpeningList()
+                   EnterOpening(list, "1111", "5000")
+                   EnterOpening(list, "2222", "0")
+                   Dim y = CStr(Year(CDate(AllUser.MWorkSetting)))
+                   Dim row = Rows("SELECT * FROM Opening WHERE com_ID = '010101' AND acc_code = '1111'")
+                   Assert.Equal(1, row.RecordCount)
+                   Assert.Equal(New Date(CInt(y), 1, 1), CDate(row.Fields("date_work").Value))
+                   Assert.Equal(5000.0, CDbl(row.Fields("amt_dr").Value))
+                   ' The list shows both, with their totals.
+                   list.Cmb_Component.SelectedIndex = list.Cmb_Component.FindString("010101")
+                   Assert.Equal(3, list.Fg1.Rows)
+                   Assert.Equal("1111", list.Fg1.TextMatrix(1, 3))
+                   Assert.Equal("5,000.00", list.txtDr.Text)
+                   list.Button3.PerformClick()
+                   Dim pv = Application.OpenForms.OfType(Of FrmPreview)().Last()
+                   Assert.Equal(2, CType(pv.ReportViewer.ReportSource, CrystalDecisions.CrystalReports.Engine.ReportDocument).Rows.Rows.Count)
+                   Assert.Contains("Text5: " & list.Cmb_Component.Text, pv.ReportViewer.Text)
+                   pv.Dispose()
+                   ' Edit: the row opens in the form, a new amount is saved over it.
+                   Click(list.Fg1, 1, 3)
+                   Raise(list.Fg1, "mGrid_MouseUp", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
+                   list.BtnEdit.PerformClick()
+                   Dim f = Forms.FrmOpening
+                   Assert.Equal("1111", f.txtAcc_code.Text)
+                   Assert.Equal("5,000.00", f.txtamt_Dr.Text)
+                   f.txtamt_Dr.Text = "7000"
+                   Press(f.txtamt_Dr, Keys.Enter)
+                   Press(f.txtamt_Cr, Keys.Enter)
+                   f.Close()
+                   row = Rows("SELECT * FROM Opening WHERE com_ID = '010101' AND acc_code = '1111'")
+                   Assert.Equal(1, row.RecordCount)
+                   Assert.Equal(7000.0, CDbl(row.Fields("amt_dr").Value))
+                   list.Close()
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AnOpeningBalanceMovesToAnotherUnit()
+        Ui.Run(Sub()
+                   StartTests.SignIn("admin", "admin")
+                   MakeData()
+                   MDConnection.Conn.Execute("DELETE FROM Opening WHERE com_ID IN ('010101', '010102')")
+                   Dim list = OpeningList()
+                   EnterOpening(list, "1111", "900")
+                   list.Cmb_Component.SelectedIndex = list.Cmb_Component.FindString("010101")
+                   Click(list.Fg1, 1, 3)
+                   Raise(list.Fg1, "mGrid_MouseUp", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
+                   Dim bill = list.Fg1.TextMatrix(1, 1)
+                   Ui.Shown.Clear()
+                   Modal(Sub() list.Button16.PerformClick(),
+                         Sub(d As Frm_Chang_Com_Open)
+                             Assert.Equal("010101", d.txt_Component_id.Text)
+                             d.Cmb_Component_New.SelectedIndex = d.Cmb_Component_New.FindString("010102")
+                             d.Button2.PerformClick()
+                         End Sub)
+                   Assert.Equal(1, Ui.Shown.Count)
+                   Assert.Equal("010102", Rows("SELECT com_ID FROM Opening WHERE Bill_Auto = ?", bill).Fields("com_ID").Value.ToString)
+                   list.Close()
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ClosingTheYearCarriesTheBalancesForward()
+        Ui.Run(Sub()
+                   StartTests.SignIn("admin", "admin")
+                   MakeData()
+                   Dim y = Year(CDate(AllUser.MWorkSetting))
+                   For Each s As String In {"DELETE FROM Opening WHERE com_ID = '010101' OR year(date_work) > " & y, "DELETE FROM gen_jn WHERE com_id = '010101'", "DELETE FROM AP_ACC_Adjust_Item WHERE com_id = '010101'",
+                                            "INSERT INTO Opening (Bill_Auto, date_work, com_ID, acc_code, acc_name, amount_dr, amount_cr, amt_dr, amt_cr, Curr_i, Rate_i) VALUES ('99999999999', '" & y & "-01-01', '010101', '1111', 'ເງິນສົດ', 5000, 0, 5000, 0, 'LAK', 1)",
+                                            "INSERT INTO gen_jn (certify, date_work, com_id, ac_code, amt_dr, amt_cr, curr) VALUES ('T1', '" & y & "-03-01', '010101', '6111', 300, 0, 'LAK'), ('T1', '" & y & "-03-01', '010101', '1111', 0, 300, 'LAK')",
+                                            "INSERT INTO AP_ACC_Adjust_Item (certify, date_work, com_id, ac_code, amt_dr, amt_cr, curr) VALUES ('T2', '" & y & "-12-31', '010101', '6111', 200, 0, 'LAK')"}
+                       MDConnection.Conn.Execute(s)
+                   Next
+                   Ui.Shown.Clear()
+                   Dim close = Sub() Modal(Sub() Forms.Frm_Close_Acct.ShowDialog(),
+                                           Sub(d As Frm_Close_Acct)
+                                               d.Cmb_Component.SelectedIndex = d.Cmb_Component.FindString("010101")
+                                               d.BtnSearch.PerformClick()
+                                           End Sub)
+                   close()
+                   Dim next1 = Rows("SELECT acc_code, amt_dr, amt_cr FROM Opening WHERE com_ID = '010101' AND year(date_work) = " & y + 1 & " ORDER BY acc_code")
+                   Assert.Equal(2, next1.RecordCount)
+                   Assert.Equal("1111", next1.Fields("acc_code").Value.ToString)
+                   Assert.Equal(4700.0, CDbl(next1.Fields("amt_dr").Value))
+                   next1.MoveNext()
+                   ' The loss of the journal and the adjustments (300 + 200) goes to 129.
+                   Assert.Equal("129", next1.Fields("acc_code").Value.ToString)
+                   Assert.Equal(500.0, CDbl(next1.Fields("amt_dr").Value))
+                   Assert.Equal(1, CInt(Rows("SELECT my_lock FROM gen_jn WHERE certify = 'T1' LIMIT 1").Fields("my_lock").Value))
+                   ' A second close of the same year is refused.
+                   close()
+                   Assert.Equal(2, CInt(Rows("SELECT count(*) AS n FROM Opening WHERE com_ID = '010101' AND year(date_work) = " & y + 1).Fields("n").Value))
+                   Assert.Contains("ໄດ້ປິດບັນຊີແລ້ວ", Ui.Shown.Last())
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub DeleteAllRemovesTheAdjustmentsOfTheChosenUnitInThePeriod()
+        Ui.Run(Sub()
+                   StartTests.SignIn("admin", "admin")
+                   MakeData()
+                   Dim d0 = Format(CDate(AllUser.MWorkSetting), "yyyy-MM-dd"), a = "AJ-" & Left(d0, 4) & "-90001", b = "AJ-" & Left(d0, 4) & "-90002"
+                   For Each s As String In {"DELETE FROM AP_ACC_Adjust", "DELETE FROM AP_ACC_Adjust_Item",
+                                            "INSERT INTO AP_ACC_Adjust (certify, date_work, com_id, Rate, amount, net_amt) VALUES ('" & a & "', '" & d0 & "', '010101', 1, 5, 5), ('" & b & "', '" & d0 & "', '010102', 1, 5, 5)",
+                                            "INSERT INTO AP_ACC_Adjust_Item (certify, date_work, com_id, ac_code) VALUES ('" & a & "', '" & d0 & "', '010101', '1111'), ('" & b & "', '" & d0 & "', '010102', '1111')"}
+                       MDConnection.Conn.Execute(s)
+                   Next
+                   Modal(Sub() Forms.Frm_Delete_ALL.ShowDialog(),
+                         Sub(d As Frm_Delete_ALL)
+                             d.OptAj.Checked = True
+                             d.Cmb_Component.SelectedIndex = d.Cmb_Component.FindString("010101")
+                             d.BtnDel.PerformClick()
+                         End Sub)
+                   Assert.Equal(b, Rows("SELECT string_agg(certify, ',') AS c FROM AP_ACC_Adjust").Fields("c").Value.ToString)
+                   Assert.Equal(b, Rows("SELECT string_agg(certify, ',') AS c FROM AP_ACC_Adjust_Item").Fields("c").Value.ToString)
+               End Sub)
+    End Sub
+
+    ' A report group and one account line of it, typed into a set-up form (its edit button, grids,
+    ' cell lists and save buttons) and saved.
+    Private Shared Sub GroupWithOneLine(ByVal f As Form, ByVal edit As Button, ByVal book As AxVSFlexGrid, ByVal lines As AxVSFlexGrid, ByVal status As ComboBox,
+                                        ByVal chek As ComboBox, ByVal list As ComboBox, ByVal saveGroups As Button, ByVal saveLines As Button)
+        f.MdiParent = Forms.FrmAP_Main
+        f.WindowState = FormWindowState.Maximized
+        f.Show()
+        edit.PerformClick()
+        Type(book, 1, 1, "T9")
+        Type(book, 1, 2, "ທົດລອງ")
+        Click(book, 1, 4)
+        status.SelectedIndex = 1
+        saveGroups.PerformClick()
+        Click(book, 1, 1)
+        Type(lines, 1, 1, "1")
+        Type(lines, 1, 2, "2222")
+        Type(lines, 1, 3, "ໜີ້ຕ້ອງສົ່ງ")
+        Click(lines, 1, 4)
+        chek.SelectedIndex = 1
+        Click(lines, 1, 7)
+        list.SelectedIndex = 1
+        saveLines.PerformClick()
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub TheDecliningProvisionAndThePayablesKeepTheirGroupsAndLines()
+        Ui.Run(Sub()
+                   StartTests.SignIn("admin", "admin")
+                   MakeData()
+                   For Each t As String In {"Declining_provision", "Acc_payable"}
+                       MDConnection.Conn.Execute("DELETE FROM " & t) : MDConnection.Conn.Execute("DELETE FROM " & t & "_Item")
+                   Next
+                   Dim d = Forms.Frm_Declining_Porvision
+                   GroupWithOneLine(d, d.Button31, d.FG_AC_Book, d.FG_AC, d.Cmb_Status, d.cmb_chek, d.cmb_list, d.Button25, d.Button28)
+                   Dim p = Forms.Frm_Acount_payable_Receivable
+                   GroupWithOneLine(p, p.BtnEdit, p.FG_AC_Book, p.FG_AC, p.Cmb_Status, p.cmb_chek, p.cmb_list, p.Button25, p.Button28)
+                   For Each t As String In {"Declining_provision", "Acc_payable"}
+                       Dim g = Rows("SELECT * FROM " & t)
+                       Assert.Equal(1, g.RecordCount)
+                       Assert.Equal("T9|ທົດລອງ|Grp", g.Fields("SF_id").Value.ToString & "|" & g.Fields("SF_nm").Value.ToString & "|" & g.Fields("grp").Value.ToString)
+                       Dim l = Rows("SELECT * FROM " & t & "_Item")
+                       Assert.Equal(1, l.RecordCount)
+                       Assert.Equal("T9|2222|CR|ເຄື່ອນໄຫວ|1|0", String.Join("|", {"SF_id", "AC_code", "chk", "List", "List_id", "kong"}.Select(Function(c) l.Fields(c).Value.ToString)))
+                   Next
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AnUnbalancedOrUnitlessVoucherIsRefusedAndNothingIsWritten()
+        Ui.Run(Sub()
+                   StartTests.SignIn("admin", "admin")
+                   MakeData()
+                   AllUser.EditActive = False
+                   Dim f = Forms.Frm_Acc_Adjust
+                   f.MdiParent = Forms.FrmAP_Main
+                   f.Show()
+                   f.txtAmount.Text = "500"
+                   Type(f.FG, 1, 1, "6111")
+                   Type(f.FG, 1, 4, Nothing)
+                   Dim count = Function() CInt(Rows("SELECT count(*) AS n FROM AP_ACC_Adjust WHERE certify = ?", f.txtBill_no.Text).Fields("n").Value)
+                   Ui.Shown.Clear()
+                   f.Button9.PerformClick()
+                   Assert.Contains("ດູນດ່ຽງ", Ui.Shown.Single())
+                   Type(f.FG, 2, 2, "1111")
+                   Assert.Equal("500.00", f.txtSumTotalAmountCr.Text)
+                   f.txt_Component_id.Text = ""
+                   f.Button9.PerformClick()
+                   Assert.Equal("ກະລຸນາເລືອກ ໜ່ວຍງານ ກ່ອນ!", Ui.Shown.Last())
+                   Assert.Equal(0, count())
+                   f.Close()
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AnOpeningIsKeptOnceAUnitAccountAndYearAndNeedsItsAccount()
+        Ui.Run(Sub()
+                   StartTests.SignIn("admin", "admin")
+                   MakeData()
+                   MDConnection.Conn.Execute("DELETE FROM Opening WHERE com_ID = '010101'")
+                   Dim list = OpeningList()
+                   EnterOpening(list, "1111", "100")
+                   EnterOpening(list, "1111", "300")
+                   Dim row = Rows("SELECT amt_dr FROM Opening WHERE com_ID = '010101' AND acc_code = '1111'")
+                   Assert.Equal(1, row.RecordCount)
+                   Assert.Equal(300.0, CDbl(row.Fields("amt_dr").Value))
+                   Ui.Shown.Clear()
+                   EnterOpening(list, "", "50")
+                   Assert.Equal("ກະລຸນາເລືອກເລກບັນຊີກ່ອນ !", Ui.Shown.First())
+                   Assert.Equal(1, CInt(Rows("SELECT count(*) AS n FROM Opening WHERE com_ID = '010101'").Fields("n").Value))
+                   list.Close()
+               End Sub)
+    End Sub
+End Class
