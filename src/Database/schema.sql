@@ -1217,7 +1217,7 @@ CREATE TABLE KPI_Table_Item (
     chk varchar,
     List varchar,
     List_id integer,
-    status integer,
+    status varchar,
     office_id varchar,
     last_update timestamp,
     last_user varchar,
@@ -2386,3 +2386,6 @@ INSERT INTO AP_Users (Usr_id, Usr_nm, Usr_pwd, Usr_status, Permiss, Off_id, Depa
 INSERT INTO AP_Rate (Curr_Report, Rate_Report, LAK, THB, USD, EUR, THB_LAK, USD_LAK, EUR_LAK, CNY_LAK, VND_LAK, SGD_LAK,
                      KRW_LAK, CHF_LAK, JPY_LAK, EUR_THB, USD_THB, EUR_USD, Curr, status)
     VALUES ('LAK', 1, 1, 1, 1, 1, 600, 21000, 23000, 2900, 0.85, 16000, 15, 24000, 140, 38, 35, 1.1, 'LAK', 1);
+-- The one row the water reports update for their averages (their code never inserts it).
+INSERT INTO RPT_water_Install_AVG DEFAULT VALUES;
+INSERT INTO RPT_water_volume_AVG DEFAULT VALUES;
