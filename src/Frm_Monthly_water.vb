@@ -21,7 +21,7 @@ Public Class Frm_Monthly_water
             End If
         Else
             Cmb_Component.Items.Clear()
-            load_Cmb("select off_nm from AP_Office  where  off_id ='" & Cat_id & "' ", "off_nm", Cmb_Component)
+            load_Cmb("select off_nm from AP_Office  where  off_id ='" & Off_Id & "' ", "off_nm", Cmb_Component)
             If Cmb_Component.Items.Count > 0 Then
                 Cmb_Component.SelectedIndex = 0
             End If
