@@ -15,7 +15,6 @@ Public NotInheritable Class Ui
         If host IsNot Nothing Then Return
         Dim ready As New ManualResetEvent(False)
         Dim t As New Thread(Sub()
-                                DRAVOTRA.Start.UseDayFirstDates()
                                 host = New Control()
                                 host.CreateControl()
                                 Dim h = host.Handle
@@ -23,7 +22,12 @@ Public NotInheritable Class Ui
                                 AddHandler tm.Tick, AddressOf AnswerBoxes
                                 tm.Start()
                                 ready.Set()
-                                Application.Run()
+                                ' A loop of its own, so the program's Application.Exit (leaving the main
+                                ' window) does not end this thread.
+                                Do
+                                    Application.DoEvents()
+                                    Thread.Sleep(5)
+                                Loop
                             End Sub)
         t.SetApartmentState(ApartmentState.STA)
         t.IsBackground = True
@@ -36,7 +40,7 @@ Public NotInheritable Class Ui
         Dim err As Exception = Nothing
         host.Invoke(New MethodInvoker(Sub()
                                           Try
-                                              ' The caller's culture comes along with the call; the windows run under the program's.
+                                              ' Invoke brings the caller's culture along; the windows run under the program's.
                                               DRAVOTRA.Start.UseDayFirstDates()
                                               action()
                                           Catch ex As Exception

@@ -1,0 +1,147 @@
+Imports DRAVOTRA
+
+''' <summary>The financial statement, the analysis tables and the other period reports.</summary>
+Public Class FinancialTests
+    ''' <summary>
+    ''' Signs in as a user of office 0101, whose report forms list its offices 010101 and 010102,
+    ''' and opens a report form as the main window's menu does.
+    ''' </summary>
+    Private Shared Function Open(Of T As Form)(ByVal f As T) As T
+        Exec("DELETE FROM AP_Office WHERE off_id LIKE '0101%'")
+        Exec("INSERT INTO AP_Office (off_id, off_nm) VALUES ('0101', 'ສາຂາ'), ('010101', 'ໜ່ວຍ 1'), ('010102', 'ໜ່ວຍ 2')")
+        Exec("DELETE FROM AP_Users WHERE usr_id = 'fin'")
+        Exec("INSERT INTO AP_Users (usr_id, usr_nm, usr_pwd, usr_status, off_id, depart_id, usr_write, usr_edit, usr_delete) VALUES ('fin', 'ບັນຊີ', 'fin', 'Admin', '0101', '01', 1, 1, 1)")
+        StartTests.SignIn("fin", "fin")
+        f.MdiParent = DRAVOTRA.My.MyProject.Forms.FrmAP_Main
+        f.WindowState = FormWindowState.Maximized
+        f.Show()
+        Return f
+    End Function
+
+    Private Shared Function Open(ByVal name As String) As Form
+        Return Open(CType(Activator.CreateInstance(GetType(FrmLogin).Assembly.GetType("DRAVOTRA." & name)), Form))
+    End Function
+
+    Private Shared Sub Exec(ByVal sql As String, ByVal ParamArray values() As String)
+        MDConnection.Query(sql, values)
+    End Sub
+
+    Private Shared Function Scalar(ByVal sql As String, ByVal ParamArray values() As String) As Object
+        Return MDConnection.Query(sql, values).Fields(0).Value
+    End Function
+
+    ''' <summary>A control of a form reached by name, for the forms the tests take by name.</summary>
+    Private Shared Function C(ByVal f As Form, ByVal name As String) As Object
+        Return f.GetType().GetProperty(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)
+    End Function
+
+    ''' <summary>Moves a grid's current cell and clicks it, as the user does.</summary>
+    Private Shared Sub Pick(ByVal grid As Control, ByVal row As Integer, ByVal col As Integer)
+        Dim g = CType(grid.Controls(0), DataGridView)
+        g.CurrentCell = g.Rows(row).Cells(col)
+        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(g, {EventArgs.Empty})
+    End Sub
+
+    ''' <summary>
+    ''' Journal lines on the given day: cash 1101 and capital 4101 of offices 010101 (1000) and
+    ''' 010102 (500), and cash 9999 at office 0101, which is not ticked.
+    ''' </summary>
+    Private Shared Sub Journal(ByVal day As Date)
+        Exec("DELETE FROM gen_jn") : Exec("DELETE FROM Opening") : Exec("DELETE FROM Acc_code WHERE ac_code IN ('1101','4101')")
+        Exec("INSERT INTO Acc_code (ac_code, Name_L, Name_E) VALUES ('1101', 'ເງິນສົດ', 'Cash'), ('4101', 'ທຶນ', 'Capital')")
+        Dim d = Format(day, "yyyy-MM-dd")
+        Exec("INSERT INTO gen_jn (ac_code, date_work, com_id, amt_dr, amt_cr) VALUES " &
+             "('1101', ?, '010101', 1000, 0), ('4101', ?, '010101', 0, 1000), ('1101', ?, '010102', 500, 0), ('4101', ?, '010102', 0, 500), ('1101', ?, '0101', 9999, 0)", d, d, d, d, d)
+    End Sub
+
+    ''' <summary>
+    ''' Through the form's edit panel: saves two lines (ids "I" and "II" unless given; numbered
+    ''' forms have a "no" column), then under the first line account 1101 on the debit side and
+    ''' under the second 4101 on the credit side (closing balances), picking each line in column
+    ''' bookCol.
+    ''' </summary>
+    Private Shared Sub SetUp(ByVal f As Form, Optional ByVal ids As String = "I,II", Optional ByVal numbered As Boolean = True, Optional ByVal bookCol As Integer = 1)
+        C(f, "BtnEdit").PerformClick()
+        Dim book = C(f, "FG_AC_Book"), items = C(f, "FG_AC"), id = ids.Split(","c)
+        book.Rows = 1
+        book.AddItem("1" & vbTab & id(0) & vbTab & If(numbered, "1" & vbTab, "") & "ຊັບສິນ" & vbTab & "Assets" & vbTab & "")
+        book.AddItem("2" & vbTab & id(1) & vbTab & If(numbered, "2" & vbTab, "") & "ທຶນ" & vbTab & "Capital" & vbTab & "")
+        C(f, "BtnSave").PerformClick()
+        For Each line In {New String() {"1", "1101", "DR"}, New String() {"2", "4101", "CR"}}
+            Pick(book, CInt(line(0)), bookCol)
+            items.Rows = 2
+            Pick(items, 1, 4)
+            items.TextMatrix(1, 2) = line(1)
+            C(f, "cmb_chek").SelectedIndex = C(f, "cmb_chek").FindStringExact(line(2))
+            C(f, "cmb_list").SelectedIndex = 1 : C(f, "cmb_list").SelectedIndex = 0
+            C(f, "Button6").PerformClick()
+        Next
+    End Sub
+
+    ''' <summary>Ticks every office, gives the report a heading and runs it.</summary>
+    Private Shared Sub Run(ByVal f As Form)
+        C(f, "cmbMain_Cus_all").Checked = True
+        C(f, "txtheader1").Text = "ຫົວ " & f.Name
+        Ui.Shown.Clear()
+        C(f, "Button3").PerformClick()
+    End Sub
+
+    Private Shared Function Preview() As CrystalDecisions.Windows.Forms.CrystalReportViewer
+        Return Application.OpenForms.OfType(Of FrmPreview)().Last().ReportViewer
+    End Function
+
+    <Fact>
+    Public Sub FinancialStatementTotalsTheLinesAccountsForTheTickedOffices()
+        Ui.Run(Sub()
+                   Dim f = Open(New FrmRpt_Financial_statment)
+                   Journal(f.dpFromDate.Value.AddDays(35))
+                   SetUp(f) : Run(f)
+                   Assert.Equal("CR", Scalar("SELECT chk FROM Financ_Item WHERE SF_id = 'II' AND AC_code = '4101'"))
+                   Assert.Equal(1500D, CDec(Scalar("SELECT amt FROM RPT_BLS_liability WHERE SF_id = 'I'")))
+                   Assert.Equal(1500D, CDec(Scalar("SELECT amt FROM RPT_BLS_liability WHERE SF_id = 'II'")))
+                   Assert.Equal("ຫົວ FrmRpt_Financial_statment", Scalar("SELECT Header_name FROM Header WHERE ID = '34' AND off_id = '0101'"))
+                   Dim v = Preview()
+                   Assert.Contains("CrystalReport_Financ", v.Text)
+                   Assert.Contains("Text24: ຫົວ FrmRpt_Financial_statment", v.Text)
+                   Assert.Equal(2, v.Grid.Rows.Count)
+               End Sub)
+    End Sub
+
+    <Theory>
+    <InlineData("FrmRpt_Financial_Table1", "CrystalReport_Financial_Table1")>
+    <InlineData("FrmRpt_Financial_Table2", "CrystalReport_Financial_Table2")>
+    <InlineData("FrmRpt_Financial_Table3", "CrystalReport_Financial_Table3")>
+    <InlineData("FrmRpt_Fixacc", "CrystalReport_Fixacc")>
+    <InlineData("FrmRpt_Declining", "CrystalReport_Declining")>
+    <InlineData("FrmRpt_Acc_payable", "CrystalReport_Acc_payable")>
+    Public Sub AnalysisTableTotalsEachLineForTheTickedOffices(ByVal form As String, ByVal report As String)
+        Ui.Run(Sub()
+                   Dim f = Open(form)
+                   Journal(C(f, "dpFromDate").Value.AddDays(5))
+                   SetUp(f) : Run(f)
+                   Assert.Equal(1500D, CDec(Scalar("SELECT amt FROM RPT_In_come_by_cat WHERE SF_id = 'I'")))
+                   Assert.Equal(1500D, CDec(Scalar("SELECT amt FROM RPT_In_come_by_cat WHERE SF_id = 'II'")))
+                   Assert.Equal(1, CInt(Scalar("SELECT count(*) FROM Header WHERE Header_name = ?", "ຫົວ " & form)))
+                   Dim v = Preview()
+                   Assert.Contains(report, v.Text)
+                   Assert.Equal(2, v.Grid.Rows.Count)
+               End Sub)
+    End Sub
+    <Theory>
+    <InlineData("FrmRpt_water_install", "txtQty", "01.2", "CrystalReport_water_instll")>
+    <InlineData("FrmRpt_water_volume", "txtQty_lit", "01.01", "CrystalReport_water_volume")>
+    Public Sub WaterReportDividesEachLineByTheQuantity(ByVal form As String, ByVal qtyBox As String, ByVal qtyLine As String, ByVal report As String)
+        Ui.Run(Sub()
+                   Dim f = Open(form), table = "RPT_" & form.Substring(7)
+                   Journal(C(f, "dpFromDate").Value.AddDays(5))
+                   SetUp(f, "01.1," & qtyLine, False)
+                   C(f, qtyBox).Text = "10"
+                   Run(f)
+                   ' These reports take the lines of every office: 1000 + 500 + 9999.
+                   Assert.Equal(11499D, CDec(Scalar("SELECT amt FROM " & table & " WHERE SF_id = '01.1'")))
+                   Assert.Equal(10D, CDec(Scalar("SELECT amt FROM " & table & " WHERE SF_id = ?", qtyLine)))
+                   Assert.Equal(1149.9D, CDec(Scalar("SELECT amt2 FROM " & table & " WHERE SF_id = '01.1'")))
+                   Assert.Contains(report, Preview().Text)
+               End Sub)
+    End Sub
+End Class
