@@ -543,7 +543,8 @@ CREATE TABLE AP_Suppliers (
 
 CREATE TABLE AP_Unit (
     U_name varchar,
-    K_id varchar
+    K_id varchar,
+    Unit_id varchar
 );
 
 CREATE TABLE AP_Users (
