@@ -9,8 +9,11 @@ Imports DRAVOTRA
 Public Class OtherScreenTests
     Implements IDisposable
 
+    ' What failed in a dialog step (see InDialog).
+    Private Shared StepError As Exception
+
     ' A dialog stays alive after ShowDialog; each is let go while the windows still run, not
-    ' left to the finalizer at the end of the run.
+    ' left to the finalizer at the end of the run. A failed dialog step fails the test here.
     Public Sub Dispose() Implements IDisposable.Dispose
         Ui.Run(Sub()
                    With DRAVOTRA.My.MyProject.Forms
@@ -18,6 +21,9 @@ Public Class OtherScreenTests
                        .FrmStaff_item = Nothing : .FrmStaff = Nothing : .Frm_Group_ACC_ChangID = Nothing
                    End With
                End Sub)
+        Dim ex As Exception = StepError
+        StepError = Nothing
+        If ex IsNot Nothing Then Throw New Exception("dialog step failed", ex)
     End Sub
 
     Private Shared Function Q(ByVal sql As String, ByVal ParamArray values() As String) As ADODB.Recordset
@@ -62,7 +68,7 @@ Public Class OtherScreenTests
                                Try
                                    stepIn(CType(f, T))
                                Catch ex As Exception
-                                   Console.WriteLine("STEP " & ex.ToString())
+                                   StepError = ex
                                Finally
                                    If f.Visible Then f.Close()
                                End Try
