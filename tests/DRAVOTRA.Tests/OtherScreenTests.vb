@@ -318,9 +318,9 @@ Public Class OtherScreenTests
                    f.Show()
                    Assert.Equal("811", f.txtCat_id_Old.Text)
                    Ui.Shown.Clear()
-                   For Each answer As String In {"Yes", "No", "Yes"}
-                       Ui.Answer = answer
-                       f.txtCat_id_New.Text = If(answer = "No", "813", If(Ui.Shown.Count = 0, "812", "814"))
+                   For Each tryId As String() In {New String() {"812", "Yes"}, New String() {"813", "No"}, New String() {"814", "Yes"}}
+                       f.txtCat_id_New.Text = tryId(0)
+                       Ui.Answer = tryId(1)
                        f.Button1.PerformClick()
                    Next
                    Ui.Answer = "Yes"
