@@ -387,9 +387,9 @@ Partial Public Class FrmAP_Main
         Panel2.Visible = False
         EditActive = False
 
-        Frm_Acc_Adjust_Curr.MdiParent = Me
-        Frm_Acc_Adjust_Curr.WindowState = FormWindowState.Maximized
-        Frm_Acc_Adjust_Curr.Show()
+        Frm_Acc_Adjust.MdiParent = Me
+        Frm_Acc_Adjust.WindowState = FormWindowState.Maximized
+        Frm_Acc_Adjust.Show()
     End Sub
 
     Private Sub ລາຍການຂມນປມບນຊທະນາຄານToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ລາຍການຂມນປມບນຊທະນາຄານToolStripMenuItem.Click
