@@ -86,12 +86,14 @@ Public Class FinancialTests
         C(f, "Button3").PerformClick()
     End Sub
 
-    ''' <summary>Closes the report form and its previews.</summary>
+    ''' <summary>Closes the report form and its previews, and takes away the test's offices and user.</summary>
     Private Shared Sub Done(ByVal f As Form)
         For Each p In Application.OpenForms.OfType(Of FrmPreview)().ToList()
             p.Close()
         Next
         f.Close()
+        Exec("DELETE FROM AP_Office WHERE off_id LIKE '0101%'")
+        Exec("DELETE FROM AP_Users WHERE usr_id = 'fin'")
     End Sub
 
     Private Shared Function Preview() As CrystalDecisions.Windows.Forms.CrystalReportViewer
