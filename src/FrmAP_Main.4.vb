@@ -131,11 +131,11 @@ Partial Public Class FrmAP_Main
         Panel2.Visible = False
         EditActive = False
         Apimage = False
-        FrmUser_DDC.MdiParent = Me
+        FrmUser.MdiParent = Me
 
-        FrmUser_DDC.WindowState = FormWindowState.Maximized
+        FrmUser.WindowState = FormWindowState.Maximized
 
-        FrmUser_DDC.Show()
+        FrmUser.Show()
     End Sub
 
     Private Sub ລາຍການກອນການກວດນບToolStripMenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
@@ -296,9 +296,9 @@ Partial Public Class FrmAP_Main
     Private Sub ລາຍການຜສະໜອງToolStripMenuItem2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Panel2.Visible = False
         Apimage = False
-        FrmSuppliers_OB.MdiParent = Me
-        FrmSuppliers_OB.WindowState = FormWindowState.Maximized
-        FrmSuppliers_OB.Show()
+        FrmSuppliers.MdiParent = Me
+        FrmSuppliers.WindowState = FormWindowState.Maximized
+        FrmSuppliers.Show()
     End Sub
 
     Private Sub ລາຍຊກມກອງຫກToolStripMenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
@@ -308,9 +308,9 @@ Partial Public Class FrmAP_Main
     Private Sub ລາຍການຜສະໜອງອປະໂພກToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Panel2.Visible = False
         Apimage = False
-        FrmSuppliers_OB2.MdiParent = Me
-        FrmSuppliers_OB2.WindowState = FormWindowState.Maximized
-        FrmSuppliers_OB2.Show()
+        FrmSuppliers.MdiParent = Me
+        FrmSuppliers.WindowState = FormWindowState.Maximized
+        FrmSuppliers.Show()
     End Sub
 
     Private Sub UsesOfProjectActivityAndSourceToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
