@@ -225,6 +225,11 @@ CREATE TABLE AP_Airline_Rpt_Owing (
     Plaid_Num varchar
 );
 
+CREATE TABLE AP_Bank (
+    Bank_id varchar,
+    Bank_nm varchar
+);
+
 CREATE TABLE AP_Bank_Account (
     Account_nm varchar,
     Account_id varchar
@@ -339,7 +344,8 @@ CREATE TABLE AP_Group_ACC_Change_ID (
 );
 
 CREATE TABLE AP_Group_Accc (
-    Grp_Ac_ID varchar
+    Grp_Ac_ID varchar,
+    Grp_Ac_nm varchar
 );
 
 CREATE TABLE AP_History (
@@ -542,6 +548,7 @@ CREATE TABLE AP_Suppliers (
 );
 
 CREATE TABLE AP_Unit (
+    Unit_id varchar,
     U_name varchar,
     K_id varchar
 );
