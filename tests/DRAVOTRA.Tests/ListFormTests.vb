@@ -38,17 +38,39 @@ Public Class ListFormTests
         Return s
     End Function
 
+
+    ' Adds one row through a list form's own new and save buttons.
+    Private Shared Sub Add(ByVal addNew As Button, ByVal save As Button, ByVal ParamArray boxes() As Object)
+        addNew.PerformClick()
+        For i As Integer = 0 To boxes.Length - 1 Step 2
+            CType(boxes(i), TextBox).Text = CStr(boxes(i + 1))
+        Next
+        save.PerformClick()
+    End Sub
+
+    ' Runs a step in a dialog of type T as soon as the code that opens it shows it.
+    Private Shared Sub InDialog(Of T As Form)(ByVal stepIn As Action(Of T))
+        Dim tm As New Timer With {.Interval = 50}
+        AddHandler tm.Tick, Sub()
+                               Dim f As Form = Application.OpenForms(GetType(T).Name)
+                               If f Is Nothing OrElse Not f.Visible Then Return
+                               tm.Stop()
+                               Try
+                                   stepIn(CType(f, T))
+                               Finally
+                                   If f.Visible Then f.Close()
+                               End Try
+                           End Sub
+        tm.Start()
+    End Sub
+
     <Fact>
     Public Sub BanksAreAddedRenamedAndDeleted()
         Ui.Run(Sub()
                    StartTests.SignIn("admin", "admin")
                    Dim f = Open(DRAVOTRA.My.MyProject.Forms.Frm_BANK)
-                   For Each b In {"B901|ທະນາຄານ ການຄ້າ", "B902|ທະນາຄານ ພັດທະນາ"}
-                       f.BtnAddNew.PerformClick()
-                       f.txtID.Text = b.Split("|"c)(0)
-                       f.txtName.Text = b.Split("|"c)(1)
-                       f.BtnSave.PerformClick()
-                   Next
+                   Add(f.BtnAddNew, f.BtnSave, f.txtID, "B901", f.txtName, "ທະນາຄານ ການຄ້າ")
+                   Add(f.BtnAddNew, f.BtnSave, f.txtID, "B902", f.txtName, "ທະນາຄານ ພັດທະນາ")
                    Assert.Contains("B901;B902;", Column(f.Fg, 1))
                    Pick(f.Fg, 1, "B902")
                    f.txtName.Text = "ທະນາຄານ ຮ່ວມພັດທະນາ"
@@ -59,6 +81,101 @@ Public Class ListFormTests
                    Dim rs = Q("SELECT Bank_id, Bank_nm FROM AP_Bank WHERE Bank_id LIKE 'B90%'")
                    Assert.Equal(1, rs.RecordCount)
                    Assert.Equal("ທະນາຄານ ຮ່ວມພັດທະນາ", rs!Bank_nm.Value)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ATakenIdOrAnEmptyFieldIsRefusedAndNothingIsWritten()
+        Ui.Run(Sub()
+                   StartTests.SignIn("admin", "admin")
+                   Dim f = Open(DRAVOTRA.My.MyProject.Forms.Frm_BANK)
+                   Add(f.BtnAddNew, f.BtnSave, f.txtID, "B911", f.txtName, "ທະນາຄານ ກ")
+                   Ui.Shown.Clear()
+                   Add(f.BtnAddNew, f.BtnSave, f.txtID, "B911", f.txtName, "ທະນາຄານ ຂ")
+                   Assert.Contains("ມີໃນຖານຂໍ້ມູນແລ້ວ", Ui.Shown(0))
+                   Assert.Equal("ທະນາຄານ ກ", Q("SELECT Bank_nm FROM AP_Bank WHERE Bank_id = ?", "B911")!Bank_nm.Value)
+                   f.Close()
+                   Dim u = Open(DRAVOTRA.My.MyProject.Forms.Frm_UnitS)
+                   Ui.Shown.Clear()
+                   Add(u.BtnAddNew, u.BtnSave, u.txtID, "U911", u.txtName, "ໜ່ວຍ ກ", u.txtK_id, "")
+                   Assert.Equal(1, Ui.Shown.Count)
+                   u.Close()
+                   Assert.Equal(0, Q("SELECT Unit_id FROM AP_Unit WHERE Unit_id = ?", "U911").RecordCount)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub BankAccountsAndBooksAreAddedAndRenamed()
+        Ui.Run(Sub()
+                   StartTests.SignIn("admin", "admin")
+                   Dim a = Open(DRAVOTRA.My.MyProject.Forms.Frm_Bank_Account)
+                   Add(a.BtnAddNew, a.BtnSave, a.txtID, "A921", a.txtName, "ບັນຊີ ກີບ")
+                   Add(a.BtnAddNew, a.BtnSave, a.txtID, "A922", a.txtName, "ບັນຊີ ໂດລາ")
+                   Pick(a.Fg, 1, "A922")
+                   a.txtName.Text = "ບັນຊີ ໂດລາ ສະຫະລັດ"
+                   a.BtnSave.PerformClick()
+                   a.Close()
+                   Dim rs = Q("SELECT Account_id, Account_nm FROM AP_Bank_Account WHERE Account_id LIKE 'A92%' ORDER BY Account_id")
+                   Assert.Equal(2, rs.RecordCount)
+                   rs.MoveNext()
+                   Assert.Equal("ບັນຊີ ໂດລາ ສະຫະລັດ", rs!Account_nm.Value)
+
+                   Dim b = Open(DRAVOTRA.My.MyProject.Forms.Frm_Book)
+                   Add(b.BtnAddNew, b.BtnSave, b.txtID, "K921", b.txtName, "ປຶ້ມເງິນສົດ")
+                   Add(b.BtnAddNew, b.BtnSave, b.txtID, "K922", b.txtName, "ປຶ້ມທະນາຄານ")
+                   Pick(b.Fg, 1, "K921")
+                   b.BtnDel.PerformClick()
+                   Assert.DoesNotContain("K921;", Column(b.Fg, 1))
+                   b.Close()
+                   Assert.Equal("ປຶ້ມທະນາຄານ", Q("SELECT bookname FROM books WHERE bookid LIKE 'K92%'")!bookname.Value)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub UnitsAreSavedWithTheirProjectAndListedByName()
+        Ui.Run(Sub()
+                   StartTests.SignIn("admin", "admin")
+                   Q("INSERT INTO AP_K (K_id, K_Nm) VALUES (?, ?)", "P931", "ໂຄງການ ນ້ຳ")
+                   Dim u = Open(DRAVOTRA.My.MyProject.Forms.Frm_UnitS)
+                   Add(u.BtnAddNew, u.BtnSave, u.txtID, "U931", u.txtName, "ໜ່ວຍ ກ", u.txtK_id, "P931")
+                   Add(u.BtnAddNew, u.BtnSave, u.txtID, "U932", u.txtName, "ໜ່ວຍ ຂ", u.txtK_id, "P931")
+                   Pick(u.Fg, 1, "U932")
+                   Assert.Equal("ໂຄງການ ນ້ຳ", u.Fg.TextMatrix(u.Fg.Row, 4))
+                   u.txtName.Text = "ໜ່ວຍ ຄ"
+                   u.BtnSave.PerformClick()
+                   u.Close()
+                   Dim rs = Q("SELECT U_name FROM AP_Unit WHERE K_id = ? ORDER BY Unit_id", "P931")
+                   Assert.Equal(2, rs.RecordCount)
+                   rs.MoveNext()
+                   Assert.Equal("ໜ່ວຍ ຄ", rs!U_name.Value)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AccountGroupsGetTheNextIdAndChangeItThroughTheChangeIdForm()
+        Ui.Run(Sub()
+                   StartTests.SignIn("admin", "admin")
+                   Q("DELETE FROM AP_Group_Accc")
+                   Dim changes = Function() Q("SELECT * FROM AP_Group_ACC_Change_ID WHERE Grp_Ac_ID_Old = ? AND Grp_Ac_ID_New = ?", "02", "20").RecordCount
+                   Dim before = changes()
+                   Dim g = DRAVOTRA.My.MyProject.Forms.Frm_Group_accode
+                   g.Show()
+                   Assert.Equal("01", g.txtID.Text)
+                   g.txtName.Text = "ກຸ່ມ ຊັບສິນ"
+                   g.BtnSave.PerformClick()
+                   Add(g.BtnAddNew, g.BtnSave, g.txtName, "ກຸ່ມ ໜີ້ສິນ")
+                   Assert.Equal("01;02;", Column(g.Fg, 1))
+                   Pick(g.Fg, 1, "02")
+                   InDialog(Of Frm_Group_ACC_ChangID)(Sub(c)
+                                                         Assert.Equal("02", c.txtCat_id_Old.Text)
+                                                         c.txtCat_id_New.Text = "20"
+                                                         c.Button1.PerformClick()
+                                                     End Sub)
+                   g.Button1.PerformClick()
+                   Assert.Equal("01;20;", Column(g.Fg, 1))
+                   g.Close()
+                   Assert.Equal("ກຸ່ມ ໜີ້ສິນ", Q("SELECT Grp_Ac_nm FROM AP_Group_Accc WHERE Grp_Ac_ID = ?", "20")!Grp_Ac_nm.Value)
+                   Assert.Equal(before + 1, changes())
                End Sub)
     End Sub
 End Class
