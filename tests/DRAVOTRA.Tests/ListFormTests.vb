@@ -178,4 +178,123 @@ Public Class ListFormTests
                    Assert.Equal(before + 1, changes())
                End Sub)
     End Sub
+
+    ' A bill of AP_Payment or AP_Rein dated d, with the staff, bank account, project and unit its
+    ' entry form joins.
+    Private Shared Sub Bill(ByVal table As String, ByVal id As String, ByVal d As Date, ByVal amt As String)
+        If Q("SELECT K_id FROM AP_K WHERE K_id = ?", "P941").RecordCount = 0 Then
+            Q("INSERT INTO AP_K (K_id, K_Nm) VALUES (?, ?)", "P941", "ໂຄງການ ກ")
+            Q("INSERT INTO AP_Unit (Unit_id, U_name, K_id) VALUES (?, ?, ?)", "U941", "ໜ່ວຍ ກ", "P941")
+            Q("INSERT INTO AP_Bank_Account (Account_id, Account_nm) VALUES (?, ?)", "A941", "ບັນຊີ ກ")
+            Q("INSERT INTO AP_Staffs (Stff_Id, Stff_nmL) VALUES (?, ?)", "S941", "ພະນັກງານ ກ")
+        End If
+        Q("DELETE FROM " & table & " WHERE Bill_ID = ?", id)
+        Q("INSERT INTO " & table & " (Bill_ID, Referno, Bill_Dt, Stff_Id, Account_id, K_id, Unit_id, ST, Curr, Rate, Bill_Amt, Bill_Amt_LAK, Remark) " &
+          "VALUES (?, ?, ?, 'S941', 'A941', 'P941', 'U941', 0, 'LAK', 1, ?, ?, '')", id, "R-" & id, Format(d, "yyyy-MM-dd"), amt, amt)
+    End Sub
+
+    ' A payment or receipt list: lists the bills of its dates, opens the chosen one in its entry
+    ' form, opens that form blank for a new one, and deletes the chosen one.
+    Private Shared Sub BillList(ByVal list As Form, ByVal table As String, ByVal entry As Func(Of Form), ByVal billNo As Func(Of TextBox), ByVal prefix As String)
+        Dim d = New Date(2026, 3, 10)
+        Bill(table, prefix & "1", d, "1500")
+        Bill(table, prefix & "2", d.AddDays(5), "2500")
+        Bill(table, prefix & "3", d.AddMonths(1), "99")
+        Open(list)
+        Dim fg = CType(list.Controls("Fg1"), AxVSFlex8U.AxVSFlexGrid)
+        CType(list.Controls("txtFdate"), DateTimePicker).Value = New Date(2026, 3, 1)
+        CType(list.Controls("txtTdate"), DateTimePicker).Value = New Date(2026, 3, 31)
+        CType(list.Controls("BtnSearch"), Button).PerformClick()
+        Assert.Equal(prefix & "1;" & prefix & "2;", Column(fg, 1))
+        Assert.Equal("2,500.00", fg.TextMatrix(2, 7))
+        Pick(fg, 1, prefix & "2", True)
+        Assert.Equal(prefix & "2", billNo().Text)
+        Assert.False(billNo().Enabled)
+        CType(list.Controls("BtnAddNew"), Button).PerformClick()
+        Assert.Equal("", billNo().Text)
+        entry().Close()
+        Pick(fg, 1, prefix & "1")
+        CType(list.Controls("BtnDel"), Button).PerformClick()
+        Assert.Equal(prefix & "2;", Column(fg, 1))
+        list.Close()
+        Assert.Equal(0, Q("SELECT Bill_ID FROM " & table & " WHERE Bill_ID = ?", prefix & "1").RecordCount)
+    End Sub
+
+    <Fact>
+    Public Sub PaymentAndReceiptListsOpenTheChosenBillAndDeleteIt()
+        Ui.Run(Sub()
+                   StartTests.SignIn("admin", "admin")
+                   BillList(DRAVOTRA.My.MyProject.Forms.Frm_InList_PAYMENT, "AP_Payment", Function() DRAVOTRA.My.MyProject.Forms.Frm_Payment, Function() DRAVOTRA.My.MyProject.Forms.Frm_Payment.txtIn_no, "PL94")
+                   BillList(DRAVOTRA.My.MyProject.Forms.Frm_InList_InRe, "AP_Rein", Function() DRAVOTRA.My.MyProject.Forms.Frm_RecIn, Function() DRAVOTRA.My.MyProject.Forms.Frm_RecIn.txtIn_no, "RL94")
+                   AllUser.EditActive = False
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub NoticesAreListedOpenedAndDeletedWithTheirBranches()
+        Ui.Run(Sub()
+                   StartTests.SignIn("admin", "admin")
+                   Q("DELETE FROM Notifications WHERE certify LIKE '25-95%'")
+                   For Each n In {"25-951|2025-06-02|ປະຊຸມປະຈຳເດືອນ", "25-952|2025-07-01|ກວດສອບບັນຊີ", "24-953|2024-07-01|ປີກາຍ"}
+                       Dim v = n.Split("|"c)
+                       Q("INSERT INTO Notifications (certify, Referno, from_date, to_date, descrip) VALUES (?, ?, ?, ?, ?)", v(0), "N-" & v(0), v(1), v(1), v(2))
+                       Q("INSERT INTO Notifications_Item (certify, off_id) VALUES (?, ?)", v(0), "00")
+                   Next
+                   Dim l = Open(DRAVOTRA.My.MyProject.Forms.Frm_notifications_List)
+                   l.txtFdate.Value = New Date(2025, 1, 1)
+                   l.txtTdate.Value = New Date(2025, 12, 31)
+                   l.BtnSearch.PerformClick()
+                   Assert.Equal("25-951;25-952;", Column(l.Fg1, 1))
+                   Assert.Equal("02/06/2025", l.Fg1.TextMatrix(1, 3))
+                   Pick(l.Fg1, 1, "25-952", True)
+                   Assert.Equal("ກວດສອບບັນຊີ", DRAVOTRA.My.MyProject.Forms.Frm_notifications_Show.txt_descrip.Text)
+                   l.BtnAddNew.PerformClick()
+                   Assert.Equal("", DRAVOTRA.My.MyProject.Forms.Frm_notifications_Show.txt_descrip.Text)
+                   DRAVOTRA.My.MyProject.Forms.Frm_notifications_Show.Close()
+                   Pick(l.Fg1, 1, "25-951")
+                   l.BtnDel.PerformClick()
+                   Assert.Equal("25-952;", Column(l.Fg1, 1))
+                   l.Close()
+                   Assert.Equal(0, Q("SELECT certify FROM Notifications_Item WHERE certify = ?", "25-951").RecordCount)
+                   AllUser.EditActive = False
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AccountsAreAddedFromTheChartEditedThroughItAndDeleted()
+        Ui.Run(Sub()
+                   StartTests.SignIn("admin", "admin")
+                   Q("DELETE FROM ACC_CODE WHERE AC_CODE LIKE '961%'")
+                   Dim c = Open(DRAVOTRA.My.MyProject.Forms.FrmAcc_Code)
+                   For Each a In {"9611|ເງິນສົດ", "9612|ເງິນຝາກ"}
+                       c.BtnAddNew.PerformClick()
+                       Dim f = DRAVOTRA.My.MyProject.Forms.Frm_NewAcc
+                       f.txtAc_code.Text = a.Split("|"c)(0)
+                       f.txtAc_NmL.Text = a.Split("|"c)(1)
+                       f.txtAc_NmE.Text = "Account " & a.Split("|"c)(0)
+                       f.BtnSave.PerformClick()
+                   Next
+                   DRAVOTRA.My.MyProject.Forms.Frm_NewAcc.Close()
+                   c.txtSearch.Text = "961"
+                   c.BtnSearch.PerformClick()
+                   Assert.Equal("9611;9612;", Column(c.Fg1, 1))
+                   Pick(c.Fg1, 1, "9612", True)
+                   Dim e = DRAVOTRA.My.MyProject.Forms.Frm_NewAcc
+                   Assert.False(e.txtAc_code.Enabled)
+                   Assert.Equal("ເງິນຝາກ", e.txtAc_NmL.Text)
+                   e.txtAc_NmL.Text = "ເງິນຝາກທະນາຄານ"
+                   e.BtnSave.PerformClick()
+                   e.Close()
+                   Pick(c.Fg1, 1, "9611")
+                   c.BtnDel.PerformClick()
+                   c.txtSearch.Text = "ທະນາຄານ"
+                   c.BtnSearch.PerformClick()
+                   Assert.Equal("9612;", Column(c.Fg1, 1))
+                   c.Close()
+                   Dim rs = Q("SELECT Name_L FROM ACC_CODE WHERE AC_CODE LIKE '961%'")
+                   Assert.Equal(1, rs.RecordCount)
+                   Assert.Equal("ເງິນຝາກທະນາຄານ", rs!Name_L.Value)
+                   AllUser.EditActive = False
+               End Sub)
+    End Sub
 End Class
