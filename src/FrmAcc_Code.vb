@@ -13,10 +13,10 @@ Public Class FrmAcc_Code
 
     Private Sub FrmAcc_Code_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         If AllUser.MDLanguage = 0 Then
-            Fg1.FormatString = "ລ/ດ|<ລະຫັດບັນຊີ|<ຊື່ບັນຊີ|<ຊື່ບັນຊີ (ອັງກິດ)|<ປະເພດ|<ລະດັບ1|<ລະດັບ2|<ລະດັບ3|<ລະດັບ4|<ສຳນັກງານ"
+            Fg1.FormatString = "ລ/ດ|<ລະຫັດບັນຊີ        |<ຊື່ບັນຊີ                              |<ຊື່ບັນຊີ (ອັງກິດ)                        |<ປະເພດ          |<ລະດັບ1|<ລະດັບ2|<ລະດັບ3|<ລະດັບ4|<ສຳນັກງານ"
         Else
             Label1.Text = "Code or name:"
-            Fg1.FormatString = "NO|<Account code|<Account name|<English name|<Type|<Level1|<Level2|<Level3|<Level4|<Office"
+            Fg1.FormatString = "NO|<Account code    |<Account name                        |<English name                        |<Type              |<Level1|<Level2|<Level3|<Level4|<Office"
         End If
         LoadData()
     End Sub

@@ -12,11 +12,11 @@ Public Class Frm_BANK
 
     Private Sub Frm_BANK_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         If AllUser.MDLanguage = 0 Then
-            Fg.FormatString = "ລ/ດ|<ລະຫັດທະນາຄານ|<ຊື່ທະນາຄານ"
+            Fg.FormatString = "ລ/ດ|<ລະຫັດທະນາຄານ|<ຊື່ທະນາຄານ                              "
         Else
             Label1.Text = "Bank ID:"
             Label2.Text = "Bank name:"
-            Fg.FormatString = "NO|<Bank ID|<Bank name"
+            Fg.FormatString = "NO|<Bank ID|<Bank name                              "
         End If
         LoadData()
     End Sub

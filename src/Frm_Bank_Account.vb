@@ -12,11 +12,11 @@ Public Class Frm_Bank_Account
 
     Private Sub Frm_Bank_Account_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         If AllUser.MDLanguage = 0 Then
-            Fg.FormatString = "ລ/ດ|<ເລກບັນຊີ|<ຊື່ບັນຊີ"
+            Fg.FormatString = "ລ/ດ|<ເລກບັນຊີ|<ຊື່ບັນຊີ                              "
         Else
             Label1.Text = "Account ID:"
             Label2.Text = "Account name:"
-            Fg.FormatString = "NO|<Account ID|<Account name"
+            Fg.FormatString = "NO|<Account ID|<Account name                              "
         End If
         LoadData()
     End Sub

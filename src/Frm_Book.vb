@@ -12,11 +12,11 @@ Public Class Frm_Book
 
     Private Sub Frm_Book_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         If AllUser.MDLanguage = 0 Then
-            Fg.FormatString = "ລ/ດ|<ລະຫັດປຶ້ມ|<ຊື່ປຶ້ມບັນຊີ"
+            Fg.FormatString = "ລ/ດ|<ລະຫັດປຶ້ມ|<ຊື່ປຶ້ມບັນຊີ                              "
         Else
             Label1.Text = "Book ID:"
             Label2.Text = "Book name:"
-            Fg.FormatString = "NO|<Book ID|<Book name"
+            Fg.FormatString = "NO|<Book ID|<Book name                              "
         End If
         LoadData()
     End Sub

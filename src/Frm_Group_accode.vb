@@ -13,12 +13,12 @@ Public Class Frm_Group_accode
 
     Private Sub Frm_Group_accode_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         If AllUser.MDLanguage = 0 Then
-            Fg.FormatString = "ລ/ດ|<ລະຫັດກຸ່ມ|<ຊື່ກຸ່ມ"
+            Fg.FormatString = "ລ/ດ|<ລະຫັດກຸ່ມ|<ຊື່ກຸ່ມ                              "
         Else
             Label1.Text = "Group ID:"
             Label2.Text = "Group name:"
             Button1.Text = "Change ID"
-            Fg.FormatString = "NO|<Group ID|<Group name"
+            Fg.FormatString = "NO|<Group ID|<Group name                              "
         End If
         LoadData()
         BtnAddNew_Click(sender, e)

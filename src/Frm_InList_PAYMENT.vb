@@ -16,11 +16,11 @@ Public Class Frm_InList_PAYMENT
         txtFdate.Value = DateSerial(Year(d), Month(d), 1)
         txtTdate.Value = txtFdate.Value.AddMonths(1).AddDays(-1)
         If AllUser.MDLanguage = 0 Then
-            Fg1.FormatString = "ລ/ດ|<ເລກບິນ|<ວັນທີ|<ເລກທີ່|<ຜູ້ອະນຸມັດ|<ໜ່ວຍງານ|<ສະກຸນເງິນ|>ຈຳນວນເງິນ|>ເປັນເງິນກີບ|<ໝາຍເຫດ"
+            Fg1.FormatString = "ລ/ດ|<ເລກບິນ    |<ວັນທີ          |<ເລກທີ່|<ຜູ້ອະນຸມັດ          |<ໜ່ວຍງານ|<ສະກຸນເງິນ|>ຈຳນວນເງິນ      |>ເປັນເງິນກີບ          |<ໝາຍເຫດ                        "
         Else
             Label1.Text = "From:"
             Label2.Text = "To:"
-            Fg1.FormatString = "NO|<Bill no|<Date|<Refer no|<Approved by|<Unit|<Currency|>Amount|>Amount LAK|<Remark"
+            Fg1.FormatString = "NO|<Bill no|<Date          |<Refer no|<Approved by    |<Unit|<Currency|>Amount|>Amount LAK        |<Remark                        "
         End If
         LoadData()
     End Sub

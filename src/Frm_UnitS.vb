@@ -13,12 +13,12 @@ Public Class Frm_UnitS
 
     Private Sub Frm_UnitS_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         If AllUser.MDLanguage = 0 Then
-            Fg.FormatString = "ລ/ດ|<ລະຫັດໜ່ວຍງານ|<ຊື່ໜ່ວຍງານ|<ລະຫັດໂຄງການ|<ຊື່ໂຄງການ"
+            Fg.FormatString = "ລ/ດ|<ລະຫັດໜ່ວຍງານ|<ຊື່ໜ່ວຍງານ                        |<ລະຫັດໂຄງການ|<ຊື່ໂຄງການ                        "
         Else
             Label1.Text = "Unit ID:"
             Label2.Text = "Unit name:"
             Label3.Text = "Project ID:"
-            Fg.FormatString = "NO|<Unit ID|<Unit name|<Project ID|<Project name"
+            Fg.FormatString = "NO|<Unit ID|<Unit name                        |<Project ID|<Project name                        "
         End If
         LoadData()
     End Sub

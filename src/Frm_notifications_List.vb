@@ -17,11 +17,11 @@ Public Class Frm_notifications_List
         txtFdate.Value = DateSerial(Year(d), 1, 1)
         txtTdate.Value = DateSerial(Year(d), 12, 31)
         If AllUser.MDLanguage = 0 Then
-            Fg1.FormatString = "ລ/ດ|<ເລກທີ|<ເລກອ້າງອີງ|<ແຕ່ວັນທີ|<ຫາວັນທີ|<ເນື້ອໃນ"
+            Fg1.FormatString = "ລ/ດ|<ເລກທີ            |<ເລກອ້າງອີງ|<ແຕ່ວັນທີ      |<ຫາວັນທີ      |<ເນື້ອໃນ                                                  "
         Else
             Label1.Text = "From:"
             Label2.Text = "To:"
-            Fg1.FormatString = "NO|<Number|<Refer no|<From|<To|<Text"
+            Fg1.FormatString = "NO|<Number          |<Refer no|<From          |<To            |<Text                                                  "
         End If
         LoadData()
     End Sub

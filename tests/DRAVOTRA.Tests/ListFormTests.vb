@@ -135,6 +135,7 @@ Public Class ListFormTests
     Public Sub UnitsAreSavedWithTheirProjectAndListedByName()
         Ui.Run(Sub()
                    StartTests.SignIn("admin", "admin")
+                   Q("DELETE FROM AP_K WHERE K_id = ?", "P931")
                    Q("INSERT INTO AP_K (K_id, K_Nm) VALUES (?, ?)", "P931", "ໂຄງການ ນ້ຳ")
                    Dim u = Open(DRAVOTRA.My.MyProject.Forms.Frm_UnitS)
                    Add(u.BtnAddNew, u.BtnSave, u.txtID, "U931", u.txtName, "ໜ່ວຍ ກ", u.txtK_id, "P931")
