@@ -87,7 +87,10 @@ Public Class Frm_Group_accode
         End If
     End Sub
 
-    ''' <summary>Frm_Group_ACC_ChangID loads the group named by SaleID when EditActive is set.</summary>
+    ''' <summary>
+    ''' Frm_Group_ACC_ChangID loads the group named by SaleID when EditActive is set; it is let go
+    ''' once closed, so the next change loads the group chosen then.
+    ''' </summary>
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         If Fg.Rows = 1 Or Fg.Row < 1 Then
             MsgBox("ກະລຸນາເລືອກກຸ່ມ ກ່ອນ!")
@@ -96,6 +99,7 @@ Public Class Frm_Group_accode
         AllUser.EditActive = True
         AllUser.SaleID = Fg.TextMatrix(Fg.Row, 1)
         Frm_Group_ACC_ChangID.ShowDialog()
+        Frm_Group_ACC_ChangID.Dispose()
         AllUser.EditActive = False
         LoadData()
         BtnAddNew_Click(sender, e)
