@@ -548,7 +548,6 @@ CREATE TABLE AP_Suppliers (
 );
 
 CREATE TABLE AP_Unit (
-    Unit_id varchar,
     U_name varchar,
     K_id varchar,
     Unit_id varchar
