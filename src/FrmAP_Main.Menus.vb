@@ -20,7 +20,7 @@ Partial Public Class FrmAP_Main
     End Sub
 
     Private Sub ToolStripMenuItem13_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem13.Click, tlsPass.Click
-        FrmUser.ShowDialog()
+        FrmChange_Password.ShowDialog()
     End Sub
 
     ''' <summary>

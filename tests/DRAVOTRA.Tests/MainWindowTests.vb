@@ -1,0 +1,363 @@
+Imports System.Collections.Generic
+Imports System.Drawing
+Imports System.Linq
+Imports DRAVOTRA
+
+''' <summary>
+''' The main window's menus and the system forms they open: office, working date, exchange rates,
+''' report setting, database connection, about and contact, language, change of user, window
+''' layout, menu style, the calculator, the update item and leaving the program.
+''' </summary>
+Public Class MainWindowTests
+    Private Shared Function Main() As FrmAP_Main
+        TakeUpQuit()
+        StartTests.SignIn("admin", "admin")
+        Return DRAVOTRA.My.MyProject.Forms.FrmAP_Main
+    End Function
+
+    ''' <summary>
+    ''' A main window closed by an earlier test ends with Application.Exit, whose quit message would
+    ''' end the next dialog at once: a dialog that closes itself takes it up.
+    ''' </summary>
+    Private Shared Sub TakeUpQuit()
+        Using f As New Form With {.ShowInTaskbar = False}
+            AddHandler f.Shown, Sub() f.Close()
+            f.ShowDialog()
+        End Using
+    End Sub
+
+    Private Shared Function Q(ByVal sql As String, ByVal ParamArray values() As String) As ADODB.Recordset
+        Return MDConnection.Query(sql, values)
+    End Function
+
+    ''' <summary>
+    ''' Clicks the item and runs the step in the dialog of type T it opens; returns whether it opened.
+    ''' The dialog is disposed then, as Mono fails to finalize a dialog that still has its owner.
+    ''' </summary>
+    Private Shared Function InDialog(Of T As Form)(ByVal item As Object, ByVal stepIn As Action(Of T)) As Boolean
+        Dim seen As Form = Nothing
+        Dim tm As New Timer With {.Interval = 50}
+        AddHandler tm.Tick, Sub()
+                               Dim f As Form = Application.OpenForms.OfType(Of T)().FirstOrDefault()
+                               If f Is Nothing OrElse Not f.Visible Then Return
+                               tm.Stop()
+                               seen = f
+                               Try
+                                   stepIn(CType(f, T))
+                               Finally
+                                   If f.Visible Then f.Close()
+                               End Try
+                           End Sub
+        tm.Start()
+        item.PerformClick()
+        tm.Stop()
+        If seen IsNot Nothing Then seen.Dispose()
+        Return seen IsNot Nothing
+    End Function
+
+    <Fact>
+    Public Sub EachMenuItemOpensItsWindowInsideTheMainWindow()
+        Ui.Run(Sub()
+                   Dim m = Main()
+                   Dim items As New Dictionary(Of ToolStripItem, String) From {
+                       {m.ລາຍການຜໃຫທນToolStripMenuItem, "Frm_Acc_Gen_List"}, {m.ລາຍການຂມນໝວດບນຊToolStripMenuItem, "Frm_Acc_Gen"},
+                       {m.ລາຍການຂມນສາລະບານບນຊToolStripMenuItem, "Frm_Acc_Adjust"}, {m.ລາຍການຂມນປມບນຊທະນາຄານToolStripMenuItem, "Frm_Acc_Adjust_List"},
+                       {m.ລາຍການບນຊງບປະມານToolStripMenuItem, "Frm_Acc_Adjust"}, {m.ລາຍການປບປງງບປະມານToolStripMenuItem, "Frm_Opening_List"},
+                       {m.ລາຍການຍອກຍກປະຈໍາເດອນToolStripMenuItem, "Frm_Book"}, {m.ສາລະບານບນຊToolStripMenuItem, "FrmAcc_Code"},
+                       {m.ToolStripMenuItem12, "FrmUser"}, {m.ແຈງການToolStripMenuItem, "Frm_notifications_List"},
+                       {m.ຂມນການໃຊງານLogToolStripMenuItem, "Frm_Log_List"}, {m.tlsSec, "FrmSectors"}, {m.tlsSup, "FrmSuppliers"},
+                       {m.ລາຍການລງບນຊທວໄປToolStripMenuItem, "FrmRpt_Gen_jurnal"}, {m.ປມບນຊປະຈາວນທວໄປToolStripMenuItem, "FrmRpt_posted_ledgers"},
+                       {m.ToolStripMenuItem24, "FrmRpt_posted_ledgers_Form2_Original"}, {m.ລາຍການປບປງToolStripMenuItem, "FrmRpt_posted_ledgers_Form2"},
+                       {m.ລາຍການປບປງເງນຕາToolStripMenuItem, "FrmRpt_posted_ledgers_Curr"}, {m.ໃບດນດຽງປະຈຳວນToolStripMenuItem, "FrmRpt_Barnce"},
+                       {m.ໃບດນດຽງປະຈຳເດອນ10ຫອງToolStripMenuItem, "FrmRpt_Barnce_10Col"}, {m.ໃບດນດຽງປະຈຳປToolStripMenuItem, "FrmRpt_Barnce_Yearly"},
+                       {m.ໃບສະຫບຊບສມບດToolStripMenuItem1, "FrmRpt_BLS"}, {m.ໃບສະຫບຊບສມບດຊບສນToolStripMenuItem, "FrmRpt_BLS_liability"},
+                       {m.ໃບລາຍງານຜນໄດຮບຕາມເນອໃນToolStripMenuItem1, "FrmRpt_Income_by_detail"}, {m.ໃບລາຍງານຜນໄດຮບຕາມຄອດວຽກToolStripMenuItem, "FrmRpt_Income_by_Cat"},
+                       {m.ToolStripMenuItem9, "FrmRpt_Financial_statment"}, {m.ToolStripMenuItem14, "FrmRpt_Financial_Table1"},
+                       {m.ToolStripMenuItem15, "FrmRpt_Financial_Table2"}, {m.ToolStripMenuItem16, "FrmRpt_Financial_Table3"},
+                       {m.ToolStripMenuItem19, "FrmRpt_Fixacc"}, {m.ToolStripMenuItem20, "FrmRpt_Declining"}, {m.ToolStripMenuItem21, "FrmRpt_Acc_payable"},
+                       {m.ToolStripMenuItem22, "FrmRpt_Budget_Expence"}, {m.ໃບສະຫລບເຄອນໄຫວທລະກດToolStripMenuItem, "FrmRpt_business"},
+                       {m.ໃບລາຍງານກະແສເງນສດທາງກງToolStripMenuItem1, "FrmRpt_flows_kong"}, {m.ໃບລາຍງານກະແສເງນສດທາງອອມToolStripMenuItem, "FrmRpt_flows_aom"}}
+                   For Each kv In items
+                       kv.Key.PerformClick()
+                       Dim f As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) x.GetType().Name = kv.Value)
+                       Assert.True(f IsNot Nothing AndAlso f.Visible AndAlso f.MdiParent Is m, kv.Value)
+                       f.Close()
+                   Next
+                   For Each b In New Button() {m.Button7}
+                       b.PerformClick()
+                       Dim g = Application.OpenForms.OfType(Of Frm_Group_accode)().Single()
+                       Assert.True(g.Visible)
+                       g.Close()
+                   Next
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub EachDialogItemOpensItsDialog()
+        Ui.Run(Sub()
+                   Dim m = Main()
+                   Assert.True(InDialog(Of FrmStaff_item)(m.ToolStripMenuItem6, Sub(f) Return))
+                   Assert.True(InDialog(Of Frm_Close_Acct)(m.ປດບນຊປະຈໍາເດອນToolStripMenuItem, Sub(f) Return))
+                   Assert.True(InDialog(Of FrmSet_as_default_printer)(m.ToolStripMenuItem72, Sub(f) Return))
+                   Assert.True(InDialog(Of Set_date_working)(m.Button10, Sub(f) Return))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub APasswordIsChangedOnlyWithTheOneInUseAndTheSameNewOneTwice()
+        Ui.Run(Sub()
+                   StartTests.CloseMain()
+                   TakeUpQuit()
+                   Q("DELETE FROM AP_Users WHERE Usr_id = 'pwuser'")
+                   Q("INSERT INTO AP_Users (Usr_id, Usr_nm, Usr_pwd, Usr_status, Permiss, Off_id, Depart_id, Company, Section, Usr_write, Usr_edit, Usr_delete) VALUES ('pwuser', 'ບຸນມີ', 'old', 'User', 'User', '01', '1', '01', '', 1, 1, 0)")
+                   StartTests.SignIn("pwuser", "old")
+                   Ui.Shown.Clear()
+                   InDialog(Of FrmChange_Password)(DRAVOTRA.My.MyProject.Forms.FrmAP_Main.tlsPass, Sub(f)
+                                                                                                     f.txtOld.Text = "bad" : f.txtNew.Text = "n1" : f.txtConfirm.Text = "n1"
+                                                                                                     f.BtnSave.PerformClick()
+                                                                                                     f.txtOld.Text = "old" : f.txtConfirm.Text = "n2"
+                                                                                                     f.BtnSave.PerformClick()
+                                                                                                     Assert.Equal("old", Q("SELECT Usr_pwd FROM AP_Users WHERE Usr_id = 'pwuser'").Fields(0).Value)
+                                                                                                     f.txtConfirm.Text = "n1"
+                                                                                                     f.BtnSave.PerformClick()
+                                                                                                 End Sub)
+                   Assert.Equal(3, Ui.Shown.Count)
+                   Assert.Equal("n1", Q("SELECT Usr_pwd FROM AP_Users WHERE Usr_id = 'pwuser'").Fields(0).Value)
+                   StartTests.CloseMain()
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub TheOfficeIsSavedWithItsLogoAndAnEmptyNameIsRefused()
+        Ui.Run(Sub()
+                   Dim m = Main()
+                   Dim logo = IO.Path.Combine(IO.Path.GetTempPath(), "office_logo.png")
+                   Using b As New Bitmap(8, 6)
+                       b.SetPixel(1, 1, Color.Red)
+                       b.Save(logo, Imaging.ImageFormat.Png)
+                   End Using
+                   Ui.Shown.Clear()
+                   InDialog(Of FrmOffice)(m.ToolStripMenuItem3, Sub(f)
+                                                                     f.Txt(0).Text = ""
+                                                                     f.BtnSave.PerformClick()
+                                                                     f.Txt(0).Text = "ສຳນັກງານ ທົດລອງ"
+                                                                     f.Txt(7).Text = "021 123456"
+                                                                     f.OpenFileDialog1.FileName = logo
+                                                                     f.txtLogo.Image = Image.FromFile(logo)
+                                                                     f.BtnSave.PerformClick()
+                                                                 End Sub)
+                   Assert.Equal(2, Ui.Shown.Count)
+                   Dim rs = Q("SELECT off_nm, Tel, com_logo FROM AP_Office WHERE off_id = ?", AllUser.Off_Id)
+                   Assert.Equal("ສຳນັກງານ ທົດລອງ", rs!off_nm.Value)
+                   Assert.Equal("021 123456", rs!Tel.Value)
+                   Assert.Equal(New IO.FileInfo(logo).Length + 1, CType(rs!com_logo.Value, Byte()).Length)
+                   InDialog(Of FrmOffice)(m.tlsOffice, Sub(f)
+                                                           Assert.Equal("ສຳນັກງານ ທົດລອງ", f.Txt(0).Text)
+                                                           Assert.Equal(8, f.txtLogo.Image.Width)
+                                                       End Sub)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub TheWorkingDateIsWhereTheReportsStart()
+        Ui.Run(Sub()
+                   Dim m = Main()
+                   InDialog(Of Set_date_working)(m.ToolStripMenuItem4, Sub(f)
+                                                                            f.DateTimePicker1.Value = New Date(2025, 3, 15)
+                                                                            f.BtnOK.PerformClick()
+                                                                        End Sub)
+                   m.ໃບສະຫບຊບສມບດToolStripMenuItem1.PerformClick()
+                   Dim r = DRAVOTRA.My.MyProject.Forms.FrmRpt_BLS
+                   r.OptDuring.Checked = False
+                   r.OptDuring.Checked = True
+                   Assert.Equal(New Date(2025, 3, 15), r.dpFromDate.Value.Date)
+                   r.Close()
+                   AllUser.MWorkSetting = Today.Date
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub TheRatesAreSavedAndTakenUpAndANonNumberIsRefused()
+        Ui.Run(Sub()
+                   Dim m = Main()
+                   Ui.Shown.Clear()
+                   InDialog(Of Rate_setting)(m.ToolStripMenuItem5, Sub(f)
+                                                                        f.Txt(1).Text = "abc"
+                                                                        f.BtnSave.PerformClick()
+                                                                        Assert.True(f.Visible)
+                                                                        f.Txt(1).Text = "21500.5"
+                                                                        f.Txt(11).Text = "1.08"
+                                                                        f.BtnSave.PerformClick()
+                                                                    End Sub)
+                   Assert.Equal(2, Ui.Shown.Count)
+                   Dim rs = Q("SELECT USD_LAK, EUR_USD, THB_LAK FROM AP_Rate WHERE status = 1")
+                   Assert.Equal(21500.5, CDbl(rs!USD_LAK.Value))
+                   Assert.Equal(1.08, CDbl(rs!EUR_USD.Value))
+                   Assert.Equal(600, CDbl(rs!THB_LAK.Value))
+                   Assert.Equal(21500.5, MDRateSetting.MDUSD_LAK)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub TheReportSettingTakesANumberOnly()
+        Ui.Run(Sub()
+                   Dim m = Main()
+                   Ui.Shown.Clear()
+                   InDialog(Of Frm_mformat)(m.ToolStripMenuItem23, Sub(f)
+                                                                        f.txtFormat.Text = "1; drop table x"
+                                                                        f.BtnOK.PerformClick()
+                                                                        f.txtFormat.Text = "2"
+                                                                        f.BtnOK.PerformClick()
+                                                                    End Sub)
+                   Assert.Equal(1, Ui.Shown.Count)
+                   Assert.Equal("2", AllUser.mformat)
+                   AllUser.mformat = "0"
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub TheConnectionSettingsAreWrittenOnlyWhenTheyConnect()
+        Ui.Run(Sub()
+                   Dim m = Main()
+                   Dim ini = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "DRAVOTRA.ini")
+                   Dim before As String = If(IO.File.Exists(ini), IO.File.ReadAllText(ini), Nothing)
+                   Dim db = AllUser.MDDatabaName
+                   Try
+                       Ui.Shown.Clear()
+                       InDialog(Of FrmData_server)(m.ToolStripMenuItem53, Sub(f)
+                                                                               Assert.Equal(db, f.txtDatabase.Text)
+                                                                               f.txtDatabase.Text = db & "_none"
+                                                                               f.BtnSave.PerformClick()
+                                                                               Assert.Equal(before, If(IO.File.Exists(ini), IO.File.ReadAllText(ini), Nothing))
+                                                                               f.txtDatabase.Text = db
+                                                                               f.txtServer.Text = "127.0.0.1"
+                                                                               f.BtnSave.PerformClick()
+                                                                           End Sub)
+                       Assert.Equal(2, Ui.Shown.Count)
+                       Assert.Contains("Server=127.0.0.1", IO.File.ReadAllLines(ini))
+                       Assert.Equal(1, Q("SELECT off_id FROM AP_Office WHERE off_id = ?", AllUser.Off_Id).RecordCount)
+                       Assert.Equal("127.0.0.1", AllUser.MDServerName)
+                   Finally
+                       If before Is Nothing Then IO.File.Delete(ini) Else IO.File.WriteAllText(ini, before)
+                       MDConnection.Conn.Close()
+                   End Try
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AboutAndContactShowTheOffice()
+        Ui.Run(Sub()
+                   Dim m = Main()
+                   Dim office = Q("SELECT off_nm FROM AP_Office WHERE off_id = ?", AllUser.Off_Id).Fields("off_nm").Value.ToString
+                   Assert.True(InDialog(Of FrmAbount_Program)(m.ToolStripMenuItem81, Sub(f) Assert.Contains(office, f.lblOffice.Text)))
+                   Ui.Shown.Clear()
+                   m.ToolStripMenuItem82.PerformClick()
+                   Assert.Contains(office, Ui.Shown(0))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub TheLanguageItemsSwitchTheWindowsOpenAndOpenedLater()
+        Ui.Run(Sub()
+                   Dim m = Main()
+                   m.EToolStripMenuItem.PerformClick()
+                   Assert.Equal(1, AllUser.MDLanguage)
+                   Assert.True(m.EToolStripMenuItem.Checked And Not m.LaoToolStripMenuItem.Checked)
+                   InDialog(Of FrmOffice)(m.ToolStripMenuItem3, Sub(f) Assert.Equal("Save", f.BtnSave.Text))
+                   m.tlslang_lao.PerformClick()
+                   Assert.Equal(0, AllUser.MDLanguage)
+                   Assert.True(m.LaoToolStripMenuItem.Checked)
+                   Assert.Equal("ບັນທຶກ", DRAVOTRA.My.MyProject.Forms.FrmOffice.BtnSave.Text)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ChangingTheUserShowsTheNewUserInTheOpenWindow()
+        Ui.Run(Sub()
+                   Dim m = Main()
+                   Q("DELETE FROM AP_Users WHERE Usr_id = 'clerk2'")
+                   Q("INSERT INTO AP_Users (Usr_id, Usr_nm, Usr_pwd, Usr_status, Permiss, Off_id, Depart_id, Company, Section, Usr_write, Usr_edit, Usr_delete) VALUES ('clerk2', 'ສົມໃຈ', 'pw', 'User', 'User', '01', '1', '01', '', 1, 1, 0)")
+                   m.ປຽນຜໃຊToolStripMenuItem.PerformClick()
+                   Dim login = DRAVOTRA.My.MyProject.Forms.FrmLogin
+                   Assert.True(login.Visible)
+                   login.txtUserID.Text = "clerk2"
+                   login.txtPassword.Text = "pw"
+                   login.BtnOK.PerformClick()
+                   Assert.False(login.Visible)
+                   Assert.True(m.Visible)
+                   Assert.Equal("clerk2", AllUser.MUserID)
+                   Assert.Contains("ສົມໃຈ", m.ToolStripStatusLabel2.Text)
+                   Assert.False(m.tlsUser.Available)
+                   StartTests.CloseMain()
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub TheWindowItemsArrangeTheOpenWindowsAndTheStyleItemsTheMenus()
+        Ui.Run(Sub()
+                   Dim m = Main()
+                   m.ToolStripMenuItem14.PerformClick()
+                   m.ToolStripMenuItem16.PerformClick()
+                   Dim a = DRAVOTRA.My.MyProject.Forms.FrmRpt_Financial_Table1, b = DRAVOTRA.My.MyProject.Forms.FrmRpt_Financial_Table3
+                   m.tlstileVertical.PerformClick()
+                   Assert.Equal(a.Top, b.Top)
+                   Assert.NotEqual(a.Left, b.Left)
+                   m.tlstileHorizontal.PerformClick()
+                   Assert.Equal(a.Left, b.Left)
+                   Assert.NotEqual(a.Top, b.Top)
+                   m.tlscascade.PerformClick()
+                   Assert.True(a.Left <> b.Left And a.Top <> b.Top)
+                   a.Close()
+                   b.Close()
+                   m.ToolStripMenuItem79.PerformClick()
+                   Assert.Equal(ToolStripRenderMode.System, m.MenuStrip1.RenderMode)
+                   m.ToolStripMenuItem77.PerformClick()
+                   Assert.Equal(ToolStripRenderMode.Professional, m.MenuStrip1.RenderMode)
+                   Assert.True(m.ToolStripMenuItem77.Checked And Not m.ToolStripMenuItem79.Checked)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub TheCalculatorStartsFromTheSystemPath()
+        Ui.Run(Sub()
+                   Dim m = Main()
+                   Dim path = Environment.GetEnvironmentVariable("PATH")
+                   Dim before = Process.GetProcesses().Select(Function(p) p.Id).ToList()
+                   Try
+                       ' calc.exe is found on the path, as the system's is; the stand-in is built beside the program.
+                       Environment.SetEnvironmentVariable("PATH", path & IO.Path.PathSeparator & AppDomain.CurrentDomain.BaseDirectory)
+                       m.ToolStripMenuItem73.PerformClick()
+                   Finally
+                       Environment.SetEnvironmentVariable("PATH", path)
+                   End Try
+                   Threading.Thread.Sleep(1000)
+                   Dim started = Process.GetProcesses().Where(Function(p) Not before.Contains(p.Id) AndAlso IO.File.ReadAllText("/proc/" & p.Id & "/cmdline").Contains("calc.exe")).ToList()
+                   Assert.Equal(1, started.Count)
+                   started(0).Kill()
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub TheUpdateItemLogsTheUpdateAndStartsTheUpdaterAsTheProgramCloses()
+        Ui.Run(Sub()
+                   Dim m = Main()
+                   Dim count = Function() CInt(Q("SELECT count(*) AS n FROM AP_History WHERE Usr_id = ? AND Action LIKE ?", "admin", "ອັບ%").Fields("n").Value)
+                   Dim before = count()
+                   m.ປບປງລະບບToolStripMenuItem.PerformClick()
+                   Assert.Equal(before + 1, count())
+                   Assert.False(m.Visible)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub TheExitItemClosesTheProgramWithItsHistoryRow()
+        Ui.Run(Sub()
+                   Dim m = Main()
+                   Dim count = Function() CInt(Q("SELECT count(*) AS n FROM AP_History WHERE Usr_id = ? AND Action LIKE ?", "admin", "ອອກ%").Fields("n").Value)
+                   Dim before = count()
+                   m.ToolStripMenuItem18.PerformClick()
+                   Assert.Equal(before + 1, count())
+                   Assert.False(m.Visible)
+               End Sub)
+    End Sub
+End Class
