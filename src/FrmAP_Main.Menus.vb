@@ -43,6 +43,15 @@ Partial Public Class FrmAP_Main
         End If
     End Sub
 
+    ''' <summary>The expense plan: a new plan in Frm_Budget, as the voucher items open their entry forms.</summary>
+    Private Sub ແຜນລາຍຈຍToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ແຜນລາຍຈຍToolStripMenuItem.Click
+        Panel2.Visible = False
+        EditActive = False
+        Frm_Budget.MdiParent = Me
+        Frm_Budget.WindowState = FormWindowState.Maximized
+        Frm_Budget.Show()
+    End Sub
+
     Private Sub tlscascade_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tlscascade.Click
         Me.LayoutMdi(MdiLayout.Cascade)
     End Sub

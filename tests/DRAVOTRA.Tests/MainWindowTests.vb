@@ -63,7 +63,7 @@ Public Class MainWindowTests
                        {m.ລາຍການຜໃຫທນToolStripMenuItem, "Frm_Acc_Gen_List"}, {m.ລາຍການຂມນໝວດບນຊToolStripMenuItem, "Frm_Acc_Gen"},
                        {m.ລາຍການຂມນສາລະບານບນຊToolStripMenuItem, "Frm_Acc_Adjust"}, {m.ລາຍການຂມນປມບນຊທະນາຄານToolStripMenuItem, "Frm_Acc_Adjust_List"},
                        {m.ລາຍການບນຊງບປະມານToolStripMenuItem, "Frm_Acc_Adjust"}, {m.ລາຍການປບປງງບປະມານToolStripMenuItem, "Frm_Opening_List"},
-                       {m.ລາຍການຍອກຍກປະຈໍາເດອນToolStripMenuItem, "Frm_Book"}, {m.ສາລະບານບນຊToolStripMenuItem, "FrmAcc_Code"},
+                       {m.ລາຍການຍອກຍກປະຈໍາເດອນToolStripMenuItem, "Frm_Book"}, {m.ແຜນລາຍຈຍToolStripMenuItem, "Frm_Budget"}, {m.ສາລະບານບນຊToolStripMenuItem, "FrmAcc_Code"},
                        {m.ToolStripMenuItem12, "FrmUser"}, {m.ແຈງການToolStripMenuItem, "Frm_notifications_List"},
                        {m.ຂມນການໃຊງານLogToolStripMenuItem, "Frm_Log_List"}, {m.tlsSec, "FrmSectors"}, {m.tlsSup, "FrmSuppliers"},
                        {m.ລາຍການລງບນຊທວໄປToolStripMenuItem, "FrmRpt_Gen_jurnal"}, {m.ປມບນຊປະຈາວນທວໄປToolStripMenuItem, "FrmRpt_posted_ledgers"},
