@@ -51,14 +51,11 @@ Public Class VoucherTests
         Next
     End Sub
 
-    ''' <summary>Clicks a cell of the grid (mouse down and up over it).</summary>
+    ''' <summary>Clicks a cell of the grid: it becomes the current cell, then the mouse button comes up.</summary>
     Private Shared Sub Click(ByVal g As AxVSFlex8U.AxVSFlexGrid, ByVal r As Integer, ByVal c As Integer)
         Dim d = Cells(g)
-        Dim box = d.GetCellDisplayRectangle(c, r, False)
-        Dim args As New MouseEventArgs(MouseButtons.Left, 1, box.X + 2, box.Y + 2, 0)
-        For Each m As String In {"OnMouseDown", "OnMouseUp"}
-            GetType(DataGridView).GetMethod(m, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(d, New Object() {args})
-        Next
+        d.CurrentCell = d.Rows(r).Cells(c)
+        GetType(DataGridView).GetMethod("OnMouseUp", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(d, New Object() {New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)})
     End Sub
 
     ''' <summary>Presses Enter in a text box.</summary>
@@ -452,7 +449,6 @@ Public Class VoucherTests
     <Fact>
     Public Sub TheListGivesAUserOnlyTheButtonsOfTheirRights()
         Ui.Run(Sub()
-                   StartTests.CloseMain()
                    Q("DELETE FROM AP_Users WHERE Usr_id = 'clerk2'")
                    Q("INSERT INTO AP_Users (Usr_id, Usr_nm, Usr_pwd, Usr_status, Permiss, Off_id, Depart_id, Company, Section, Usr_write, Usr_edit, Usr_delete) VALUES ('clerk2', ?, 'pw', 'User', 'User', '01', '1', '01', '', 1, 0, 0)", "ພະນັກງານ")
                    StartTests.SignIn("clerk2", "pw")
@@ -462,7 +458,7 @@ Public Class VoucherTests
                    Assert.False(f.BtnEdit.Enabled)
                    Assert.False(f.BtnDel.Enabled)
                    f.Close()
-                   StartTests.CloseMain()
+                   StartTests.SignIn("admin", "admin")
                End Sub)
     End Sub
 End Class
