@@ -184,7 +184,7 @@ Partial Public Class Frm_Acc_Gen
         ' Once the last row has an account name, this edit only appends a blank row and skips
         ' every lookup below. The lookups run only while the last row is still empty.
         If FG.TextMatrix(FG.Rows - 1, 3) <> "" Then
-            AddEntryRow("")
+            FG.Rows = FG.Rows + 1
         Else
             If FG.Col = 1 Then
                 ' R and L keep the edited cell, and load_Ac writes its results into row R.
@@ -315,6 +315,6 @@ Partial Public Class Frm_Acc_Gen
         FG.TextMatrix(R, 10) = Format(CDbl(MD_AMTDR_LAK), "#,##0.00")
         FG.TextMatrix(R, 11) = Format(CDbl(MD_AMTCR_LAK), "#,##0.00")
         ' This keeps an empty row at the bottom for the next entry.
-        If FG.TextMatrix(FG.Rows - 1, 3) <> "" Then AddEntryRow("")
+        If FG.TextMatrix(FG.Rows - 1, 3) <> "" Then FG.Rows = FG.Rows + 1
     End Sub
 End Class

@@ -78,7 +78,7 @@ Partial Public Class Frm_Acc_Gen
 
         ' Keeps one empty row at the bottom of the grid for the next entry.
         If FG.get_TextMatrix(FG.Rows - 1, 3) <> "" Then
-            AddEntryRow("")
+            FG.Rows = FG.Rows + 1
         End If
 
     End Sub

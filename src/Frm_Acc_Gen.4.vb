@@ -277,14 +277,6 @@ Partial Public Class Frm_Acc_Gen
         Load_fg()
     End Sub
 
-    ''' <summary>
-    ''' Appends the entry row. Its amount, rate and converted-amount cells hold 0.00, because
-    ''' the sums, the line lookups and the save read every row's cells as numbers.
-    ''' </summary>
-    Private Sub AddEntryRow(ByVal no As String)
-        FG.AddItem(no & vbTab & vbTab & vbTab & vbTab & "0.00" & vbTab & "0.00" & vbTab & vbTab & vbTab & vbTab & "0.00" & vbTab & "0.00" & vbTab & "0.00" & vbTab & "0.00" & vbTab & "0.00")
-    End Sub
-
     Private Sub Addnew()
         txt_Component_id2.ReadOnly = False
         txt_dt.Enabled = True
@@ -294,7 +286,7 @@ Partial Public Class Frm_Acc_Gen
         ' The grid keeps only the header, then one empty line is added for entry.
         FG.Rows = 1
         CMBBK_ID.Enabled = True
-        AddEntryRow(CStr(FG.Row))
+        FG.AddItem(CStr(FG.Row))
         Txt_Referno.Text = ""
         txtBill_no.Text = ""
         txt_cheque.Text = ""
