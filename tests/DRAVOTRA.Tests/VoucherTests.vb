@@ -112,8 +112,6 @@ Public Class VoucherTests
     ''' <summary>Signs in and opens the voucher entry as the main window's menu does.</summary>
     Private Shared Function OpenEntry() As Frm_Acc_Gen
         StartTests.SignIn("admin", "admin")
-        ' Day-first dates, as the first sign-in sets them (each step runs in the test's own context).
-        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-GB")
         Reference()
         AllUser.MWorkSetting = "2026-03-25"
         AllUser.EditActive = False
@@ -452,7 +450,6 @@ Public Class VoucherTests
                    Q("DELETE FROM AP_Users WHERE Usr_id = 'clerk2'")
                    Q("INSERT INTO AP_Users (Usr_id, Usr_nm, Usr_pwd, Usr_status, Permiss, Off_id, Depart_id, Company, Section, Usr_write, Usr_edit, Usr_delete) VALUES ('clerk2', ?, 'pw', 'User', 'User', '01', '1', '01', '', 1, 0, 0)", "ພະນັກງານ")
                    StartTests.SignIn("clerk2", "pw")
-                   Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-GB")
                    Dim f = OpenList()
                    Assert.True(f.BtnAddNew.Enabled)
                    Assert.False(f.BtnEdit.Enabled)
