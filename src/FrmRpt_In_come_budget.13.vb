@@ -1,319 +1,262 @@
 Imports ADODB
 ''' <summary>
-''' The office and supplier ticks (FG1, FG2, FG_SEARCH) and the period pickers this form lacked, as its sibling FrmRpt_BLS has them.
+''' The office or supplier ticks (FG1, FG2, FG_SEARCH) and period handlers this form lacked, written
+''' as its sibling FrmRpt_In_come_Core_in (and FrmRpt_flows_kong) has them.
 ''' </summary>
 Partial Public Class FrmRpt_In_come_budget
     Inherits System.Windows.Forms.Form
 
     Private Sub Load_Main_CUS()
-        ' Single quotes are doubled so the id can sit inside a SQL string literal.
-        Dim Off_Id_Sql As String = Replace(Off_Id, "'", "''")
-        ' Office "00" lists every office with a two-character id except itself.
-        If Off_Id = "00" Then
-            Office_code = "  and  len(AP_Office.off_id)=2 and  AP_Office.off_id <>'" & Off_Id_Sql & "'  "
-        Else
-            ' For ids of length 6, 8 or 10, the >= and <= on the same prefix act as an equality.
-            ' Every office whose id starts with Off_Id matches, at any depth, including the user's
-            ' own office. Example: "123456" matches "123456" and "12345601".
-            If Len(Off_Id) = 6 Or Len(Off_Id) = 8 Or Len(Off_Id) = 10 Then
-                Office_code = "  and  left(AP_Office.off_id,'" & Len(Off_Id) & "')>='" & Off_Id_Sql & "' and  left(AP_Office.off_id,'" & Len(Off_Id) & "')<='" & Off_Id_Sql & "'       "
+        rs = New ADODB.Recordset
+        FG1.ColDataType(0) = VSFlex8U.DataTypeSettings.flexDTBoolean
+        FG2.ColDataType(0) = VSFlex8U.DataTypeSettings.flexDTBoolean
+        FG2.Rows = 0
+        FG2.FormatString = "    |<                          "
+        FG1.FormatString = "    |<                          "
+        FG1.Rows = 0
+        With rs
+            MDConnection.LoadRs("SELECT   Supp_nmL  FROM   AP_Suppliers where 1=1 " & sa & " " & Sql2 & " ORDER BY Supp_id", rs)
+            If .RecordCount > 0 Then
+                While Not .EOF
+                    FG1.AddItem("0" & Chr(9) & .Fields("Supp_nmL").Value.ToString)
+                    .MoveNext()
+                End While
             Else
-                ' For other lengths the match also drops the user's own office and keeps only ids
-                ' exactly two characters longer, one level down. Example: "1234" matches "123401"
-                ' but not "12340101".
-                Office_code = "  and  left(AP_Office.off_id,'" & Len(Off_Id) & "')>='" & Off_Id_Sql & "' and  left(AP_Office.off_id,'" & Len(Off_Id) & "')<='" & Off_Id_Sql & "'" & "  and  AP_Office.off_id <>'" & Off_Id_Sql & "' " & "  and  len(AP_Office.off_id)='" & Len(Off_Id) + 2 & "'  "
+                FG1.Rows = 1
             End If
-        End If
-        Call ConnectDB()
-        Dim rsOffice As ADODB.Recordset
-        rs = New ADODB.RecordsetClass
-        ' Column 0 is boolean so the grid shows it as a checkbox.
-        Me.FG1.set_ColDataType(0, VSFlex8U.DataTypeSettings.flexDTBoolean)
-        Me.FG1.FormatString = "    |<" & "              " & "|<" & "                          "
-        ' Rows is cleared before AddItem, so a reload never keeps old offices.
-        Me.FG1.Rows = 0
-        rsOffice = rs
-        Call LoadRs("SELECT   off_id,off_nm  FROM   AP_Office where 1=1  " & Office_code & "  ORDER BY off_id", rs)
-        If rsOffice.RecordCount > 0 Then
-            Do While Not rsOffice.EOF
-                ' Every office starts unticked. The columns are tick, id and name.
-                Me.FG1.AddItem("0" & vbTab & rsOffice.Fields("off_id").Value.ToString & vbTab & rsOffice.Fields("off_nm").Value.ToString)
-                rsOffice.MoveNext()
-            Loop
-        Else
-            ' An empty result leaves one blank row rather than none.
-            Me.FG1.Rows = 1
-        End If
-
-        rsOffice = Nothing
+        End With
     End Sub
 
     Private Sub FG1_KeyUpEvent(ByVal sender As Object, ByVal e As AxVSFlex8U._IVSFlexGridEvents_KeyUpEvent) Handles FG1.KeyUpEvent
-        Dim i As Integer
-        i = 0
-        Me.FG_SEARCH.Rows = 0
-        Do While i <> Me.FG1.Rows
-            ' Any value other than "0" counts as ticked. FG_SEARCH gets the grid row index and the
-            ' office id.
-            If Me.FG1.get_TextMatrix(i, 0) <> "0" Then
-                Me.FG_SEARCH.AddItem(i & vbTab & Me.FG1.get_TextMatrix(i, 1))
-            ElseIf Me.FG1.get_TextMatrix(i, 0) = "0" Then
-                ' One unticked row is enough to clear the "all" checkbox. ch_cmb is set first, so
-                ' it already holds 1 when that checkbox raises CheckedChanged.
+        Dim i As Integer = 0
+        FG_SEARCH.Rows = 0
+
+        While i <> FG1.Rows
+            If FG1.TextMatrix(i, 0) <> "0" Then
+                FG_SEARCH.AddItem(i & vbTab & FG1.TextMatrix(i, 1))
+            ElseIf FG1.TextMatrix(i, 0) = "0" Then
                 ch_cmb = 1
-                Me.cmbMain_Cus_all.Checked = False
+                cmbMain_Cus_all.Checked = False
             End If
             i = i + 1
-        Loop
-        ' These run only after FG_SEARCH has been rebuilt from the current ticks.
-        Call Load_SUB_CUS()
-        Call Check_ALL_CUS()
-        Call SET_SQL_SEARCH_CUS_NAME()
+        End While
+        Load_SUB_CUS()
+        Check_ALL_CUS()
+        SET_SQL_SEARCH_CUS_NAME()
+
     End Sub
 
     Private Sub FG1_MouseUpEvent(ByVal sender As Object, ByVal e As AxVSFlex8U._IVSFlexGridEvents_MouseUpEvent) Handles FG1.MouseUpEvent
-        Dim i As Integer
-        i = 0
-        Me.FG_SEARCH.Rows = 0
-        Do While i <> Me.FG1.Rows
-            If Me.FG1.get_TextMatrix(i, 0) <> "0" Then
-                Me.FG_SEARCH.AddItem(i & vbTab & Me.FG1.get_TextMatrix(i, 1))
+        Dim i As Integer = 0
+        FG_SEARCH.Rows = 0
 
-            ElseIf Me.FG1.get_TextMatrix(i, 0) = "0" Then
+        While i <> FG1.Rows
+            If FG1.TextMatrix(i, 0) <> "0" Then
+                FG_SEARCH.AddItem(i & vbTab & FG1.TextMatrix(i, 1))
+            ElseIf FG1.TextMatrix(i, 0) = "0" Then
                 ch_cmb = 1
-                Me.cmbMain_Cus_all.Checked = False
+                cmbMain_Cus_all.Checked = False
             End If
             i = i + 1
-        Loop
-
-        Call Load_SUB_CUS()
-        Call Check_ALL_CUS()
-        Call SET_SQL_SEARCH_CUS_NAME()
+        End While
+        Load_SUB_CUS()
+        Check_ALL_CUS()
+        SET_SQL_SEARCH_CUS_NAME()
     End Sub
 
     Private Sub FG1_SelChange(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FG1.SelChange
-        If Me.FG1.Col = 0 Then
-            Me.FG1.Editable = VSFlex8U.EditableSettings.flexEDKbdMouse
-        Else
-            If Me.FG1.Col <> 0 Then
-                Me.FG1.Editable = VSFlex8U.EditableSettings.flexEDNone
-            End If
+        If FG1.Col = 0 Then
+            FG1.Editable = VSFlex8U.EditableSettings.flexEDKbdMouse
+        ElseIf FG1.Col <> 0 Then
+            FG1.Editable = VSFlex8U.EditableSettings.flexEDNone
         End If
     End Sub
 
-    Private Sub cmbMain_Cus_all_CheckedChanged(sender As Object, e As EventArgs) Handles cmbMain_Cus_all.CheckedChanged
+    Private Sub cmbMain_Cus_all_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbMain_Cus_all.CheckedChanged
         Dim i As Integer = 0
         If cmbMain_Cus_all.Checked = True Then
+
+
             FG_SEARCH.Rows = 0
-            Do While Not i = FG1.Rows
+            While i <> FG1.Rows
                 FG1.TextMatrix(i, 0) = "1"
-                ' The cell was just set to "1", so every FG1 row is copied. FG_SEARCH holds the
-                ' FG1 row index in column 0 and the name in column 1.
-                If FG1.TextMatrix(i, 0) <> "0" Then
-                    FG_SEARCH.AddItem(CStr(i) & vbTab & FG1.TextMatrix(i, 1))
-                End If
+                If FG1.TextMatrix(i, 0) <> "0" Then FG_SEARCH.AddItem(i & vbTab & FG1.TextMatrix(i, 1))
                 i = i + 1
-            Loop
+            End While
             ch_cmb = 0
+
         ElseIf cmbMain_Cus_all.Checked = False Then
+
             If ch_cmb = 0 Then
                 i = 0
                 FG_SEARCH.Rows = 0
-                Do While Not i = FG1.Rows
+                While i <> FG1.Rows
                     FG1.TextMatrix(i, 0) = "0"
-                    ' The cell was just set to "0", so nothing is copied and FG_SEARCH stays
-                    ' empty.
-                    If FG1.TextMatrix(i, 0) <> "0" Then
-                        FG_SEARCH.AddItem(CStr(i) & vbTab & FG1.TextMatrix(i, 1))
-                    End If
+                    If FG1.TextMatrix(i, 0) <> "0" Then FG_SEARCH.AddItem(i & vbTab & FG1.TextMatrix(i, 1))
                     i = i + 1
-                Loop
-            Else
-                ch_cmb = 1
+                End While
+            Else : ch_cmb = 1
             End If
         End If
+
         Load_SUB_CUS()
     End Sub
 
     Private Sub Load_SUB_CUS()
-
-        Dim i As Integer
         rs = New ADODB.Recordset
+        Dim i As Integer = 0
         FG2.Rows = 0
-        For i = 0 To FG_SEARCH.Rows - 1
-            ' Quotes are doubled so a name such as O'Neil stays inside the N'...' Unicode literal
-            ' as O''Neil.
+        While i <> FG_SEARCH.Rows
             SQL_Query_sub_Cus = " WHERE Supp_nmL=N'" & Replace(FG_SEARCH.TextMatrix(i, 1), "'", "''") & "'"
-            Call LoadRs("SELECT   Supp_nmL  FROM   AP_Suppliers " & SQL_Query_sub_Cus & "    ", rs)
-            If rs.RecordCount > 0 Then
-                Do Until rs.EOF
+            With rs
+                MDConnection.LoadRs("SELECT   Supp_nmL  FROM   AP_Suppliers " & SQL_Query_sub_Cus & "    ", rs)
+                If .RecordCount > 0 Then
 
-                    FG2.AddItem("0" & vbTab & rs.Fields("Supp_nmL").Value.ToString)
+                    While Not .EOF
+                        FG2.AddItem("0" & Chr(9) & .Fields("Supp_nmL").Value.ToString)
+                        .MoveNext()
+                    End While
+                Else
+                    FG2.Rows = 1
 
-                    rs.MoveNext()
-                Loop
-            Else
-                FG2.Rows = 1
-            End If
-        Next
+                End If
+            End With
+            i = i + 1
+        End While
     End Sub
 
     Private Sub SET_SQL_SEARCH_CUS_NAME()
-        Dim i As Integer
-        Dim Number_row As Integer = 1
-        i = 0
+        Dim i As Integer = 0
+        Dim cuscorr As Integer = 1
         txtSearch_cus_name.Text = ""
 
-        ' The first ticked row opens with WHERE and later ones add OR. Ticking A and B gives
-        ' "WHERE ...=N'A' OR ...=N'B'". With no ticks the text stays empty.
-        Do While Not i = FG2.Rows
+        While i <> FG2.Rows
             If FG2.TextMatrix(i, 0) <> "0" Then
-                If Number_row = 0 Then
-
-                    txtSearch_cus_name.Text &= "    OR  AP_Suppliers.Supp_nmL=N'" & Replace(FG2.TextMatrix(i, 1), "'", "''") & "'   "
-                ElseIf Number_row = 1 Then
-                    txtSearch_cus_name.Text &= "    WHERE   AP_Suppliers.Supp_nmL=N'" & Replace(FG2.TextMatrix(i, 1), "'", "''") & "' "
-                    Number_row = 0
+                If cuscorr = 0 Then
+                    txtSearch_cus_name.Text = txtSearch_cus_name.Text & "    OR  AP_Suppliers.Supp_nmL=N'" & Replace(FG2.TextMatrix(i, 1), "'", "''") & "'   "
+                ElseIf cuscorr = 1 Then
+                    txtSearch_cus_name.Text = txtSearch_cus_name.Text & "    WHERE   AP_Suppliers.Supp_nmL=N'" & Replace(FG2.TextMatrix(i, 1), "'", "''") & "' "
+                    cuscorr = 0
                 End If
             Else
-                ' After a tick-all, unticking one row clears CheckBox1. Because ch_cmb is already
-                ' 1, Check_ALL_CUS then leaves the remaining ticks in place.
                 If ch_cmb = 1 Then
                     CheckBox1.Checked = False
                 End If
             End If
             i = i + 1
-        Loop
+        End While
     End Sub
 
     Private Sub SEARCH_CUS_ID_BY_CUS_NAME()
         rs = New ADODB.Recordset
-        Dim i, Number_row As Integer
         txtcus_ID.Text = ""
         TextBox1.Text = ""
-        Number_row = 1
-        For i = 0 To FG2.Rows - 1
+        Dim cuscorr As Integer = 1
+        Dim i As Integer = 0
+        While i <> FG2.Rows
             If FG2.TextMatrix(i, 0) <> "0" Then
-                ' The query text does not depend on i, so it runs once for each ticked row and
-                ' appends the same IDs each time.
-                LoadRs("SELECT     dbo.AP_Airline_Bill.Cus_ID  FROM         dbo.AP_Airline_Bill INNER JOIN  dbo.AP_Customers ON dbo.AP_Airline_Bill.Cus_ID = dbo.AP_Customers.Cust_id  " & txtSearch_cus_name.Text & "  ", rs)
-                If rs.RecordCount > 0 Then
-                    Do Until rs.EOF
-                        ' txtcus_ID opens with AND because it is appended after a date condition.
-                        ' TextBox1 opens with WHERE because it stands alone. If the ticked
-                        ' suppliers have no bills, both stay empty.
-                        If Number_row = 0 Then
-                            txtcus_ID.Text &= "  OR   Cus_ID=N'" & Replace(rs.Fields("Cus_ID").Value.ToString, "'", "''") & "'  "
-                            TextBox1.Text &= " OR     dbo.AP_Airline_plaid.Cus_ID=N'" & Replace(rs.Fields("Cus_ID").Value.ToString, "'", "''") & "'  "
-                        ElseIf Number_row = 1 Then
-                            txtcus_ID.Text &= "   AND    Cus_ID=N'" & Replace(rs.Fields("Cus_ID").Value.ToString, "'", "''") & "'  "
-                            TextBox1.Text &= " WHERE    dbo.AP_Airline_plaid.Cus_ID=N'" & Replace(rs.Fields("Cus_ID").Value.ToString, "'", "''") & "'  "
-                            Number_row = 0
-                        End If
-                        rs.MoveNext()
-                    Loop
-                End If
+
+                With rs
+                    MDConnection.LoadRs("SELECT     dbo.AP_Airline_Bill.Cus_ID  FROM         dbo.AP_Airline_Bill INNER JOIN " _
+                                         & " dbo.AP_Customers ON dbo.AP_Airline_Bill.Cus_ID = dbo.AP_Customers.Cust_id  " _
+                                         & txtSearch_cus_name.Text & "  ", rs)
+                    If .RecordCount > 0 Then
+                        While Not .EOF
+                            If cuscorr = 0 Then
+                                txtcus_ID.Text = txtcus_ID.Text & "  OR   Cus_ID=N'" & Replace(.Fields("Cus_ID").Value.ToString, "'", "''") & "'  "
+                                TextBox1.Text = TextBox1.Text & " OR     dbo.AP_Airline_plaid.Cus_ID=N'" & Replace(.Fields("Cus_ID").Value.ToString, "'", "''") & "'  "
+                            ElseIf cuscorr = 1 Then
+                                txtcus_ID.Text = txtcus_ID.Text & "   AND    Cus_ID=N'" & Replace(.Fields("Cus_ID").Value.ToString, "'", "''") & "'  "
+                                TextBox1.Text = TextBox1.Text & " WHERE    dbo.AP_Airline_plaid.Cus_ID=N'" & Replace(.Fields("Cus_ID").Value.ToString, "'", "''") & "'  "
+                                cuscorr = 0
+                            End If
+                            .MoveNext()
+                        End While
+                    End If
+                End With
             End If
-        Next
+
+
+            i = i + 1
+        End While
+
     End Sub
 
-    Private Sub FG2_KeyUpEvent(sender As Object, e As AxVSFlex8U._IVSFlexGridEvents_KeyUpEvent) Handles FG2.KeyUpEvent
-        ' Must be set before the rebuild, because SET_SQL_SEARCH_CUS_NAME may untick CheckBox1,
-        ' and its handler reads this flag.
+    Private Sub FG2_KeyUpEvent(ByVal sender As Object, ByVal e As AxVSFlex8U._IVSFlexGridEvents_KeyUpEvent) Handles FG2.KeyUpEvent
         ch_cmb = 1
-        Call SET_SQL_SEARCH_CUS_NAME()
-        Call SEARCH_CUS_ID_BY_CUS_NAME()
+        SET_SQL_SEARCH_CUS_NAME()
+        SEARCH_CUS_ID_BY_CUS_NAME()
     End Sub
 
-    Private Sub FG2_MouseUpEvent(sender As Object, e As AxVSFlex8U._IVSFlexGridEvents_MouseUpEvent) Handles FG2.MouseUpEvent
+    Private Sub FG2_MouseUpEvent(ByVal sender As System.Object, ByVal e As AxVSFlex8U._IVSFlexGridEvents_MouseUpEvent) Handles FG2.MouseUpEvent
         ch_cmb = 1
-        Call SET_SQL_SEARCH_CUS_NAME()
-        Call SEARCH_CUS_ID_BY_CUS_NAME()
+        SET_SQL_SEARCH_CUS_NAME()
+        SEARCH_CUS_ID_BY_CUS_NAME()
     End Sub
 
-    Private Sub FG2_SelChange(sender As Object, e As EventArgs) Handles FG2.SelChange
-        ' Only the tick column can be edited, so names cannot be changed from the grid.
+    Private Sub FG2_SelChange(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FG2.SelChange
         If FG2.Col = 0 Then
             FG2.Editable = VSFlex8U.EditableSettings.flexEDKbdMouse
         ElseIf FG2.Col <> 0 Then
             FG2.Editable = VSFlex8U.EditableSettings.flexEDNone
         End If
+
     End Sub
 
-    Private Sub CheckBox1_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBox1.CheckedChanged
-        ' Ticks are applied first so the filter strings below are built from the new state.
-        Call Check_ALL_CUS()
-        Call SET_SQL_SEARCH_CUS_NAME()
-        Call SEARCH_CUS_ID_BY_CUS_NAME()
+    Private Sub CheckBox1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBox1.CheckedChanged
+        Check_ALL_CUS()
+        SET_SQL_SEARCH_CUS_NAME()
+        SEARCH_CUS_ID_BY_CUS_NAME()
     End Sub
 
     Private Sub Check_ALL_CUS()
-        Dim i As Integer = 0
+        Dim RowIndex1 As Integer = 0
         If CheckBox1.Checked = True Then
-
-            Do While Not i = FG2.Rows
-                FG2.TextMatrix(i, 0) = "1"
-
-                i = i + 1
-            Loop
+            While RowIndex1 <> FG2.Rows
+                FG2.TextMatrix(RowIndex1, 0) = "1"
+                RowIndex1 = RowIndex1 + 1
+            End While
             ch_cmb = 0
         ElseIf CheckBox1.Checked = False Then
             If ch_cmb = 0 Then
-                i = 0
-                Do While Not i = FG2.Rows
-                    FG2.TextMatrix(i, 0) = "0"
-                    i = i + 1
-                Loop
+                RowIndex1 = 0
+                While RowIndex1 <> FG2.Rows
+                    FG2.TextMatrix(RowIndex1, 0) = "0"
+                    RowIndex1 = RowIndex1 + 1
+                End While
             Else
                 ch_cmb = 1
             End If
+
         End If
-
     End Sub
 
-    Private Sub FG_SEARCH_SelChange(sender As Object, e As EventArgs) Handles FG_SEARCH.SelChange
-
+    Private Sub FG_SEARCH_SelChange(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FG_SEARCH.SelChange
     End Sub
 
-    Private Sub rdo_By_Cus_CheckedChanged(sender As Object, e As EventArgs) Handles rdo_By_Cus.CheckedChanged
-        Dim l_search As Integer
-        Dim search_2 As Integer
-        ' All suppliers: every FG1 row is ticked and the supplier panel is locked. By supplier:
-        ' every tick is cleared and the panel is opened.
+    Private Sub rdo_By_Cus_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdo_By_Cus.CheckedChanged
         If rdo_All_Cus.Checked = True Then
-            For search_2 = 0 To FG1.Rows - 1 Step 1
-                FG1.TextMatrix(search_2, 0) = 1
-            Next
-            Panel2.Enabled = False
-        Else
-            For l_search = 0 To FG1.Rows - 1 Step 1
-                FG1.TextMatrix(l_search, 0) = 0
-
-            Next
-            Panel2.Enabled = True
+            GroupBox2.Enabled = False
+            GroupBox3.Enabled = False
+        ElseIf rdo_By_Cus.Checked = True Then
+            GroupBox2.Enabled = True
+            GroupBox3.Enabled = True
         End If
     End Sub
 
-    Private Sub dpAllYear_ValueChanged(sender As Object, e As EventArgs) Handles dpAllYear.ValueChanged
-        Dim bdate As DateTime = Now
-        ' Takes today's day and month in the year before dpAllYear. For year N this gives N-1. The
-        ' string is parsed with the current culture, so the order must be day-first.
-        bdate = Format(Date.Now, "dd/MM/" & CDbl(dpAllYear.Text) - 1 & " hh:mm:ss tt")
-        dpYear.Value = bdate
-        ' The first day of dpMonth's month, in dpYear's year.
-        dpFromDate.Value = "1" & "/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy")
+    Private Sub dpAllYear_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dpAllYear.ValueChanged
+        Dim AA_newDate2 As New DateTime
+        AA_newDate2 = Now
+        AA_newDate2 = Format(Date.Now, "dd/MM/" & dpAllYear.Text - 1 & " hh:mm:ss tt")
+        dpYear.Value = AA_newDate2
+        dpFromDate.Value = CDate("1/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy"))
         DTmonth_from.Value = dpMonth.Value
-        ' DateDiff of a value with itself is 0, so this adds one month to the first of
-        ' DTmonth_from's month in dpAllYear's year and subtracts a day. The result is the last day
-        ' of that month, for example 29 for month 2 in a leap year. The range therefore runs from
-        ' dpYear's year to dpAllYear's year.
         dpToDate.Value = DateAdd("d", -1, DateAdd("m", DateDiff("m", DTmonth_from.Value, DTmonth_from.Value) + 1, CDate(Month(DTmonth_from.Value) & "/" & Year(dpAllYear.Value))))
     End Sub
 
-    Private Sub rdo_All_Cus_MouseClick(sender As Object, e As MouseEventArgs) Handles rdo_All_Cus.MouseClick
-        Dim i As Integer
-        For i = 0 To FG1.Rows - 1 Step 1
-            FG1.TextMatrix(i, 0) = -1
+    Private Sub rdo_All_Cus_MouseClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles rdo_All_Cus.MouseClick
+        For j As Integer = 0 To FG1.Rows - 1
+            FG1.TextMatrix(j, 0) = -1
         Next
     End Sub
 End Class

@@ -2,6 +2,16 @@ Imports DRAVOTRA
 
 ''' <summary>Balance sheets, income statements and cash flows.</summary>
 Public Class StatementTests
+    Implements IDisposable
+
+    ''' <summary>Closes the report form a test opened and its previews.</summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Ui.Run(Sub()
+                   For Each w In Application.OpenForms.Cast(Of Form)().Where(Function(x) TypeOf x Is FrmPreview OrElse x.GetType().Name.StartsWith("FrmRpt_")).ToList()
+                       w.Close()
+                   Next
+               End Sub)
+    End Sub
     ''' <summary>
     ''' Offices 0106 (branch) with units 010601 and 010602, and 0107 with unit 010701. Signs in as
     ''' the administrator (office 01, whose report forms list the branches) and opens the form as
