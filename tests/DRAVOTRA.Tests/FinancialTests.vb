@@ -57,23 +57,24 @@ Public Class FinancialTests
     ''' <summary>
     ''' Through the form's edit panel: saves two lines (ids "I" and "II" unless given; numbered
     ''' forms have a "no" column), then under the first line account 1101 on the debit side and
-    ''' under the second 4101 on the credit side (closing balances), picking each line in column
-    ''' bookCol.
+    ''' under the second 4101 on the credit side (closing balances; or the given "account side
+    ''' list" pairs, list 1 = the period's movement), picking each line in column bookCol.
     ''' </summary>
-    Private Shared Sub SetUp(ByVal f As Form, Optional ByVal ids As String = "I,II", Optional ByVal numbered As Boolean = True, Optional ByVal bookCol As Integer = 1)
+    Private Shared Sub SetUp(ByVal f As Form, Optional ByVal ids As String = "I,II", Optional ByVal numbered As Boolean = True, Optional ByVal bookCol As Integer = 1, Optional ByVal accounts As String = "1101 DR 0,4101 CR 0")
         C(f, "BtnEdit").PerformClick()
         Dim book = C(f, "FG_AC_Book"), items = C(f, "FG_AC"), id = ids.Split(","c)
         book.Rows = 1
         book.AddItem("1" & vbTab & id(0) & vbTab & If(numbered, "1" & vbTab, "") & "ຊັບສິນ" & vbTab & "Assets" & vbTab & "")
         book.AddItem("2" & vbTab & id(1) & vbTab & If(numbered, "2" & vbTab, "") & "ທຶນ" & vbTab & "Capital" & vbTab & "")
         C(f, "BtnSave").PerformClick()
-        For Each line In {New String() {"1", "1101", "DR"}, New String() {"2", "4101", "CR"}}
-            Pick(book, CInt(line(0)), bookCol)
+        For n As Integer = 1 To 2
+            Dim a = accounts.Split(","c)(n - 1).Split(" "c)
+            Pick(book, n, bookCol)
             items.Rows = 2
             Pick(items, 1, 4)
-            items.TextMatrix(1, 2) = line(1)
-            C(f, "cmb_chek").SelectedIndex = C(f, "cmb_chek").FindStringExact(line(2))
-            C(f, "cmb_list").SelectedIndex = 1 : C(f, "cmb_list").SelectedIndex = 0
+            items.TextMatrix(1, 2) = a(0)
+            C(f, "cmb_chek").SelectedIndex = -1 : C(f, "cmb_chek").SelectedIndex = C(f, "cmb_chek").FindStringExact(a(1))
+            C(f, "cmb_list").SelectedIndex = 1 - CInt(a(2)) : C(f, "cmb_list").SelectedIndex = CInt(a(2))
             C(f, "Button6").PerformClick()
         Next
     End Sub
@@ -211,6 +212,45 @@ Public Class FinancialTests
                    Assert.Equal(1500D, CDec(Scalar("SELECT amt FROM KPI_Table_Item WHERE K_id = 'II'")))
                    Assert.Contains("Text24: ຫົວ FrmRpt_Table_money", Preview().Text)
                    Assert.Equal(2, Preview().Grid.Rows.Count)
+                   Done(f)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub StatementLineTakesTheClosingBalanceOrTheMovementAndAccount145TheYearsResult()
+        Ui.Run(Sub()
+                   Dim f = Open(New FrmRpt_Financial_statment)
+                   Journal(f.dpFromDate.Value.AddDays(35))
+                   Exec("INSERT INTO Opening (com_ID, acc_code, date_work, amt_dr, amt_cr) VALUES ('010101', '1101', ?, 200, 0)", Format(f.dpFromDate.Value, "yyyy-MM-dd"))
+                   Exec("INSERT INTO gen_jn (ac_code, date_work, com_id, amt_dr, amt_cr) VALUES ('7101', ?, '010101', 0, 300)", Format(f.dpFromDate.Value.AddDays(35), "yyyy-MM-dd"))
+                   ' Line I: 1101 at its closing balance; line II: 1101 at the period's movement, and 145.
+                   SetUp(f, accounts:="1101 DR 0,1101 DR 1")
+                   Exec("INSERT INTO Financ_Item (SF_id, AC_code, chk, List_id, kong, phk) VALUES ('II', '145', 'CR', 0, 0, 0)")
+                   Run(f)
+                   Assert.Equal(1700D, CDec(Scalar("SELECT amt FROM RPT_BLS_liability WHERE SF_id = 'I'")))
+                   ' The credit result of the 6 and 7 accounts (300) goes to 145: 1500 + 300.
+                   Assert.Equal(1800D, CDec(Scalar("SELECT amt FROM RPT_BLS_liability WHERE SF_id = 'II'")))
+                   Done(f)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub StatementWithNoLinesSaysDataEmptyOpensNoPreviewAndKeepsOneHeader()
+        Ui.Run(Sub()
+                   Dim f = Open(New FrmRpt_Financial_statment)
+                   f.BtnEdit.PerformClick()
+                   f.FG_AC_Book.Rows = 1
+                   f.BtnSave.PerformClick()
+                   Dim before = Application.OpenForms.OfType(Of FrmPreview)().Count()
+                   For Each heading In {"ກ", "ຂ"}
+                       f.txtheader1.Text = heading
+                       Ui.Shown.Clear()
+                       f.Button3.PerformClick()
+                       Assert.Equal({"Data empty"}, Ui.Shown.ToArray())
+                   Next
+                   Assert.Equal(before, Application.OpenForms.OfType(Of FrmPreview)().Count())
+                   Assert.Equal("ຂ", Scalar("SELECT Header_name FROM Header WHERE ID = '34' AND off_id = '0101'"))
+                   Assert.Equal(1, CInt(Scalar("SELECT count(*) FROM Header WHERE ID = '34' AND off_id = '0101'")))
                    Done(f)
                End Sub)
     End Sub
