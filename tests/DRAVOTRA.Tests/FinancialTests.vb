@@ -254,4 +254,21 @@ Public Class FinancialTests
                    Done(f)
                End Sub)
     End Sub
+
+    <Fact>
+    Public Sub AnalysisTableGroupLineTakesTheSumOfItsTwoCharacterGroup()
+        Ui.Run(Sub()
+                   Dim f = Open(New FrmRpt_Financial_Table1)
+                   Journal(f.dpFromDate.Value.AddDays(5))
+                   SetUp(f, "01.1,01.2")
+                   ' Line 01 is marked Grp: it takes 01.1 (1500) + 01.2 (1500); line 02 has no group.
+                   Exec("INSERT INTO Fnc_Table1 (SF_id, No, SF_nm, grp) VALUES ('01', '0', 'ລວມ', 'Grp'), ('02', '3', 'ອື່ນ', '')")
+                   Run(f)
+                   Assert.Equal(3000D, CDec(Scalar("SELECT amt FROM RPT_In_come_by_cat WHERE SF_id = '01'")))
+                   Assert.Equal(1500D, CDec(Scalar("SELECT amt FROM RPT_In_come_by_cat WHERE SF_id = '01.1'")))
+                   Assert.Equal(0D, CDec(Scalar("SELECT amt FROM RPT_In_come_by_cat WHERE SF_id = '02'")))
+                   Assert.Equal(4, Preview().Grid.Rows.Count)
+                   Done(f)
+               End Sub)
+    End Sub
 End Class
