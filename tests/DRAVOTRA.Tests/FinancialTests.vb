@@ -35,11 +35,27 @@ Public Class FinancialTests
         Return f.GetType().GetProperty(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)
     End Function
 
-    ''' <summary>Moves a grid's current cell and clicks it, as the user does.</summary>
-    Private Shared Sub Pick(ByVal grid As Control, ByVal row As Integer, ByVal col As Integer)
+    ''' <summary>Moves a grid's current cell and clicks (or double-clicks) it, as the user does.</summary>
+    Private Shared Sub Pick(ByVal grid As Control, ByVal row As Integer, ByVal col As Integer, Optional ByVal twice As Boolean = False)
         Dim g = CType(grid.Controls(0), DataGridView)
         g.CurrentCell = g.Rows(row).Cells(col)
-        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(g, {EventArgs.Empty})
+        GetType(Control).GetMethod(If(twice, "OnDoubleClick", "OnClick"), Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(g, {EventArgs.Empty})
+    End Sub
+
+    ''' <summary>Clicks the form's add button and, in the account list it opens, finds code and double-clicks it.</summary>
+    Private Shared Sub AddAccount(ByVal f As Form, ByVal code As String)
+        Dim t As New Timer With {.Interval = 50}
+        AddHandler t.Tick, Sub()
+                               Dim d = Application.OpenForms.OfType(Of Frm_Acccode_items2)().FirstOrDefault(Function(x) x.Visible)
+                               If d Is Nothing Then Return
+                               t.Stop()
+                               d.txtSearch.Text = code
+                               Pick(d.Fg, 1, 1, True)
+                               If d.Visible Then d.Close()
+                           End Sub
+        t.Start()
+        C(f, "BtnAdd").PerformClick()
+        t.Dispose()
     End Sub
 
     ''' <summary>
@@ -56,7 +72,9 @@ Public Class FinancialTests
 
     ''' <summary>
     ''' Through the form's edit panel: saves two lines (ids "I" and "II" unless given; numbered
-    ''' forms have a "no" column), then under the first line account 1101 on the debit side and
+    ''' forms have a "no" column), then (from the account list where the form has its add
+    ''' button, else typed in; the line's earlier accounts taken off) under the first line account
+    ''' 1101 on the debit side and
     ''' under the second 4101 on the credit side (closing balances; or the given "account side
     ''' list" pairs, list 1 = the period's movement), picking each line in column bookCol.
     ''' </summary>
@@ -70,9 +88,16 @@ Public Class FinancialTests
         For n As Integer = 1 To 2
             Dim a = accounts.Split(","c)(n - 1).Split(" "c)
             Pick(book, n, bookCol)
-            items.Rows = 2
-            Pick(items, 1, 4)
-            items.TextMatrix(1, 2) = a(0)
+            items.Rows = 1
+            Dim row = 1
+            If f.GetType().GetProperty("BtnAdd", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance) IsNot Nothing Then
+                AddAccount(f, a(0))
+                row = items.Rows - 1
+            Else
+                items.Rows = 2
+                items.TextMatrix(1, 2) = a(0)
+            End If
+            Pick(items, row, 4)
             C(f, "cmb_chek").SelectedIndex = -1 : C(f, "cmb_chek").SelectedIndex = C(f, "cmb_chek").FindStringExact(a(1))
             C(f, "cmb_list").SelectedIndex = 1 - CInt(a(2)) : C(f, "cmb_list").SelectedIndex = CInt(a(2))
             C(f, "Button6").PerformClick()
