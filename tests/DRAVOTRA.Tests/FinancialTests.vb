@@ -72,11 +72,11 @@ Public Class FinancialTests
 
     ''' <summary>
     ''' Through the form's edit panel: saves two lines (ids "I" and "II" unless given; numbered
-    ''' forms have a "no" column), then (from the account list where the form has its add
-    ''' button, else typed in; the line's earlier accounts taken off) under the first line account
-    ''' 1101 on the debit side and
-    ''' under the second 4101 on the credit side (closing balances; or the given "account side
-    ''' list" pairs, list 1 = the period's movement), picking each line in column bookCol.
+    ''' forms have a "no" column), then takes off each line's earlier accounts and sets under the
+    ''' first line account 1101 on the debit side and under the second 4101 on the credit side
+    ''' (closing balances; or the given "account side list" triples, list 1 = the period's
+    ''' movement), picking each line in column bookCol and each account from the account list
+    ''' where the form has its add button (else typing it in).
     ''' </summary>
     Private Shared Sub SetUp(ByVal f As Form, Optional ByVal ids As String = "I,II", Optional ByVal numbered As Boolean = True, Optional ByVal bookCol As Integer = 1, Optional ByVal accounts As String = "1101 DR 0,4101 CR 0")
         C(f, "BtnEdit").PerformClick()
