@@ -225,6 +225,11 @@ CREATE TABLE AP_Airline_Rpt_Owing (
     Plaid_Num varchar
 );
 
+CREATE TABLE AP_Bank (
+    Bank_id varchar,
+    Bank_nm varchar
+);
+
 CREATE TABLE AP_Bank_Account (
     Account_nm varchar,
     Account_id varchar
@@ -339,7 +344,8 @@ CREATE TABLE AP_Group_ACC_Change_ID (
 );
 
 CREATE TABLE AP_Group_Accc (
-    Grp_Ac_ID varchar
+    Grp_Ac_ID varchar,
+    Grp_Ac_nm varchar
 );
 
 CREATE TABLE AP_History (
@@ -388,7 +394,7 @@ CREATE TABLE AP_Office (
     Fax varchar,
     off_nmE varchar,
     off_StrtE varchar,
-    com_logo varchar,
+    com_logo bytea,
     off_NoE varchar,
     ISO_logo varchar,
     off_VillageE varchar,
@@ -543,7 +549,8 @@ CREATE TABLE AP_Suppliers (
 
 CREATE TABLE AP_Unit (
     U_name varchar,
-    K_id varchar
+    K_id varchar,
+    Unit_id varchar
 );
 
 CREATE TABLE AP_Users (
