@@ -190,6 +190,8 @@ Public Class PeopleTests
                    tm.Start()
                    list.Button2.PerformClick()
                    list.Close()
+                   ' The dialog is let go: Mono fails to finalize a closed dialog whose owner is gone.
+                   DRAVOTRA.My.MyProject.Forms.FrmStaff.Dispose()
                    Assert.Equal("ທ້າວ ກ", Q("SELECT Stff_nmL FROM AP_Staffs WHERE Stff_Id = ?", "ST91")!Stff_nmL.Value)
                End Sub)
     End Sub
