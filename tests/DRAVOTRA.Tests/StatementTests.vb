@@ -184,6 +184,24 @@ Public Class StatementTests
     End Sub
 
     <Fact>
+    Public Sub BalanceSheetAfterAdjustmentTakesTheAdjustmentEntriesToo()
+        Ui.Run(Sub()
+                   Dim f = Open("FrmRpt_BLS")
+                   Journal(f)
+                   Lines(f, "BLS_Item", "12|1|ຊັບສິນ|Assets|;1191 DR")
+                   Exec("DELETE FROM AP_ACC_adjust_Item WHERE ac_code = '1191'")
+                   Exec("INSERT INTO AP_ACC_adjust_Item (ac_code, date_work, com_id, amt_dr, amt_cr) VALUES ('1191', ?, '010601', 300, 0)", Format(CType(C(f, "dpFromDate"), DateTimePicker).Value.AddDays(40), "yyyy-MM-dd"))
+                   Dim kind As ComboBox = C(f, "ComboBox1")
+                   Run(f, "ໃບສະຫຼຸບຊັບສົມບັດ")
+                   Assert.Equal(1700D, CDec(Scalar("SELECT amt FROM RPT_BLS WHERE SF_id = '12'")))
+                   kind.SelectedIndex = 2
+                   Dim v = Run(f, "ໃບສະຫຼຸບຊັບສົມບັດ")
+                   Assert.Equal(2000D, CDec(Scalar("SELECT amt FROM RPT_BLS WHERE SF_id = '12'")))
+                   Assert.Contains("Text1: " & kind.Text, v.Text)
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub AStatementWithoutLinesSaysDataEmptyAndShowsNoPreview()
         Ui.Run(Sub()
                    Dim f = Open("FrmRpt_BLS")
