@@ -225,6 +225,11 @@ CREATE TABLE AP_Airline_Rpt_Owing (
     Plaid_Num varchar
 );
 
+CREATE TABLE AP_Bank (
+    Bank_id varchar,
+    Bank_nm varchar
+);
+
 CREATE TABLE AP_Bank_Account (
     Account_nm varchar,
     Account_id varchar
@@ -339,7 +344,8 @@ CREATE TABLE AP_Group_ACC_Change_ID (
 );
 
 CREATE TABLE AP_Group_Accc (
-    Grp_Ac_ID varchar
+    Grp_Ac_ID varchar,
+    Grp_Ac_nm varchar
 );
 
 CREATE TABLE AP_History (
@@ -388,7 +394,7 @@ CREATE TABLE AP_Office (
     Fax varchar,
     off_nmE varchar,
     off_StrtE varchar,
-    com_logo varchar,
+    com_logo bytea,
     off_NoE varchar,
     ISO_logo varchar,
     off_VillageE varchar,
@@ -543,7 +549,8 @@ CREATE TABLE AP_Suppliers (
 
 CREATE TABLE AP_Unit (
     U_name varchar,
-    K_id varchar
+    K_id varchar,
+    Unit_id varchar
 );
 
 CREATE TABLE AP_Users (
@@ -1217,7 +1224,7 @@ CREATE TABLE KPI_Table_Item (
     chk varchar,
     List varchar,
     List_id integer,
-    status integer,
+    status varchar,
     office_id varchar,
     last_update timestamp,
     last_user varchar,
@@ -2386,3 +2393,6 @@ INSERT INTO AP_Users (Usr_id, Usr_nm, Usr_pwd, Usr_status, Permiss, Off_id, Depa
 INSERT INTO AP_Rate (Curr_Report, Rate_Report, LAK, THB, USD, EUR, THB_LAK, USD_LAK, EUR_LAK, CNY_LAK, VND_LAK, SGD_LAK,
                      KRW_LAK, CHF_LAK, JPY_LAK, EUR_THB, USD_THB, EUR_USD, Curr, status)
     VALUES ('LAK', 1, 1, 1, 1, 1, 600, 21000, 23000, 2900, 0.85, 16000, 15, 24000, 140, 38, 35, 1.1, 'LAK', 1);
+-- The one row the water reports update for their averages (their code never inserts it).
+INSERT INTO RPT_water_Install_AVG DEFAULT VALUES;
+INSERT INTO RPT_water_volume_AVG DEFAULT VALUES;

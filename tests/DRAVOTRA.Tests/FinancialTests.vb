@@ -35,11 +35,27 @@ Public Class FinancialTests
         Return f.GetType().GetProperty(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)
     End Function
 
-    ''' <summary>Moves a grid's current cell and clicks it, as the user does.</summary>
-    Private Shared Sub Pick(ByVal grid As Control, ByVal row As Integer, ByVal col As Integer)
+    ''' <summary>Moves a grid's current cell and clicks (or double-clicks) it, as the user does.</summary>
+    Private Shared Sub Pick(ByVal grid As Control, ByVal row As Integer, ByVal col As Integer, Optional ByVal twice As Boolean = False)
         Dim g = CType(grid.Controls(0), DataGridView)
         g.CurrentCell = g.Rows(row).Cells(col)
-        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(g, {EventArgs.Empty})
+        GetType(Control).GetMethod(If(twice, "OnDoubleClick", "OnClick"), Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(g, {EventArgs.Empty})
+    End Sub
+
+    ''' <summary>Clicks the form's add button and, in the account list it opens, finds code and double-clicks it.</summary>
+    Private Shared Sub AddAccount(ByVal f As Form, ByVal code As String)
+        Dim t As New Timer With {.Interval = 50}
+        AddHandler t.Tick, Sub()
+                               Dim d = Application.OpenForms.OfType(Of Frm_Acccode_items2)().FirstOrDefault(Function(x) x.Visible)
+                               If d Is Nothing Then Return
+                               t.Stop()
+                               d.txtSearch.Text = code
+                               Pick(d.Fg, 1, 1, True)
+                               If d.Visible Then d.Close()
+                           End Sub
+        t.Start()
+        C(f, "BtnAdd").PerformClick()
+        t.Dispose()
     End Sub
 
     ''' <summary>
@@ -56,24 +72,34 @@ Public Class FinancialTests
 
     ''' <summary>
     ''' Through the form's edit panel: saves two lines (ids "I" and "II" unless given; numbered
-    ''' forms have a "no" column), then under the first line account 1101 on the debit side and
-    ''' under the second 4101 on the credit side (closing balances), picking each line in column
-    ''' bookCol.
+    ''' forms have a "no" column), then takes off each line's earlier accounts and sets under the
+    ''' first line account 1101 on the debit side and under the second 4101 on the credit side
+    ''' (closing balances; or the given "account side list" triples, list 1 = the period's
+    ''' movement), picking each line in column bookCol and each account from the account list
+    ''' where the form has its add button (else typing it in).
     ''' </summary>
-    Private Shared Sub SetUp(ByVal f As Form, Optional ByVal ids As String = "I,II", Optional ByVal numbered As Boolean = True, Optional ByVal bookCol As Integer = 1)
+    Private Shared Sub SetUp(ByVal f As Form, Optional ByVal ids As String = "I,II", Optional ByVal numbered As Boolean = True, Optional ByVal bookCol As Integer = 1, Optional ByVal accounts As String = "1101 DR 0,4101 CR 0")
         C(f, "BtnEdit").PerformClick()
         Dim book = C(f, "FG_AC_Book"), items = C(f, "FG_AC"), id = ids.Split(","c)
         book.Rows = 1
         book.AddItem("1" & vbTab & id(0) & vbTab & If(numbered, "1" & vbTab, "") & "ຊັບສິນ" & vbTab & "Assets" & vbTab & "")
         book.AddItem("2" & vbTab & id(1) & vbTab & If(numbered, "2" & vbTab, "") & "ທຶນ" & vbTab & "Capital" & vbTab & "")
         C(f, "BtnSave").PerformClick()
-        For Each line In {New String() {"1", "1101", "DR"}, New String() {"2", "4101", "CR"}}
-            Pick(book, CInt(line(0)), bookCol)
-            items.Rows = 2
-            Pick(items, 1, 4)
-            items.TextMatrix(1, 2) = line(1)
-            C(f, "cmb_chek").SelectedIndex = C(f, "cmb_chek").FindStringExact(line(2))
-            C(f, "cmb_list").SelectedIndex = 1 : C(f, "cmb_list").SelectedIndex = 0
+        For n As Integer = 1 To 2
+            Dim a = accounts.Split(","c)(n - 1).Split(" "c)
+            Pick(book, n, bookCol)
+            items.Rows = 1
+            Dim row = 1
+            If f.GetType().GetProperty("BtnAdd", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance) IsNot Nothing Then
+                AddAccount(f, a(0))
+                row = items.Rows - 1
+            Else
+                items.Rows = 2
+                items.TextMatrix(1, 2) = a(0)
+            End If
+            Pick(items, row, 4)
+            C(f, "cmb_chek").SelectedIndex = -1 : C(f, "cmb_chek").SelectedIndex = C(f, "cmb_chek").FindStringExact(a(1))
+            C(f, "cmb_list").SelectedIndex = 1 - CInt(a(2)) : C(f, "cmb_list").SelectedIndex = CInt(a(2))
             C(f, "Button6").PerformClick()
         Next
     End Sub
@@ -84,6 +110,16 @@ Public Class FinancialTests
         C(f, "txtheader1").Text = "ຫົວ " & f.Name
         Ui.Shown.Clear()
         C(f, "Button3").PerformClick()
+    End Sub
+
+    ''' <summary>Closes the report form and its previews, and takes away the test's offices and user.</summary>
+    Private Shared Sub Done(ByVal f As Form)
+        For Each p In Application.OpenForms.OfType(Of FrmPreview)().ToList()
+            p.Close()
+        Next
+        f.Close()
+        Exec("DELETE FROM AP_Office WHERE off_id LIKE '0101%'")
+        Exec("DELETE FROM AP_Users WHERE usr_id = 'fin'")
     End Sub
 
     Private Shared Function Preview() As CrystalDecisions.Windows.Forms.CrystalReportViewer
@@ -104,6 +140,7 @@ Public Class FinancialTests
                    Assert.Contains("CrystalReport_Financ", v.Text)
                    Assert.Contains("Text24: ຫົວ FrmRpt_Financial_statment", v.Text)
                    Assert.Equal(2, v.Grid.Rows.Count)
+                   Done(f)
                End Sub)
     End Sub
 
@@ -125,6 +162,7 @@ Public Class FinancialTests
                    Dim v = Preview()
                    Assert.Contains(report, v.Text)
                    Assert.Equal(2, v.Grid.Rows.Count)
+                   Done(f)
                End Sub)
     End Sub
     <Theory>
@@ -142,6 +180,120 @@ Public Class FinancialTests
                    Assert.Equal(10D, CDec(Scalar("SELECT amt FROM " & table & " WHERE SF_id = ?", qtyLine)))
                    Assert.Equal(1149.9D, CDec(Scalar("SELECT amt2 FROM " & table & " WHERE SF_id = '01.1'")))
                    Assert.Contains(report, Preview().Text)
+                   Done(f)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub BudgetExpenseSetsEachAccountsBudgetAgainstItsSpending()
+        Ui.Run(Sub()
+                   Dim f = Open(New FrmRpt_Budget_Expence)
+                   Journal(f.dpFromDate.Value.AddDays(5))
+                   Dim y = Format(f.dpFromDate.Value, "yyyy-MM-dd")
+                   Exec("DELETE FROM AP_Budget")
+                   Exec("INSERT INTO AP_Budget (com_id, ac_code, sum6_ton, sum6_thay, dt_year1) VALUES ('010101', '1101', 5000, 0, ?), ('010102', '1101', 1000, 0, ?), ('0101', '1101', 7777, 0, ?)", y, y, y)
+                   f.cmbMain_Cus_all.Checked = True
+                   f.Button3.PerformClick()
+                   ' Budget of the ticked offices 6000, less closing debit 1500 and period debit 1500.
+                   Assert.Equal(6000D, CDec(Scalar("SELECT Budget_ton FROM RPT_Budget_Expence WHERE ac_code = '1101'")))
+                   Assert.Equal(3000D, CDec(Scalar("SELECT Rem_amt FROM RPT_Budget_Expence WHERE ac_code = '1101'")))
+                   Dim v = Preview()
+                   Assert.Contains("CrystalReport_Budget_Expence", v.Text)
+                   Assert.Equal(1, v.Grid.Rows.Count)
+                   Done(f)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub CvmTakesEachLinesIncomeFromItsAccounts()
+        Ui.Run(Sub()
+                   Dim f = Open(New FrmRpt_CVM)
+                   Journal(f.dpFromDate.Value.AddDays(5))
+                   ' The accounts are set under the income column (6) of lines 01 and 02.
+                   SetUp(f, "01,02", False, 6)
+                   f.txtQty_lit.Text = "100" : f.txtQty.Text = "50"
+                   Run(f)
+                   Assert.Equal("Income", Scalar("SELECT Rpt_id FROM CVM_Item WHERE SF_id = '01' AND AC_code = '1101'"))
+                   ' Like the water reports, CVM takes the lines of every office: 1000 + 500 + 9999.
+                   Assert.Equal(11499D, CDec(Scalar("SELECT Income FROM CVM WHERE SF_id = '01'")))
+                   Assert.Equal(1500D, CDec(Scalar("SELECT Income FROM CVM WHERE SF_id = '02'")))
+                   Assert.Equal(100D, CDec(Scalar("SELECT Quantity FROM CVM WHERE SF_id = '01'")))
+                   Assert.Contains("CrystalReport_CVM", Preview().Text)
+                   Assert.Equal(2, Preview().Grid.Rows.Count)
+                   Done(f)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub MoneyTableTakesEachKpiAccountsYear()
+        Ui.Run(Sub()
+                   Dim f = Open(New FrmRpt_Table_money)
+                   ' The first amount column is the year before the report's (txty0).
+                   Journal(New Date(CInt(Val(f.txty0.Text)), 3, 5))
+                   SetUp(f)
+                   Run(f)
+                   ' Every office's lines: 1000 + 500 + 9999 on the debit of 1101.
+                   Assert.Equal(11499D, CDec(Scalar("SELECT amt FROM KPI_Table_Item WHERE K_id = 'I'")))
+                   Assert.Equal(1500D, CDec(Scalar("SELECT amt FROM KPI_Table_Item WHERE K_id = 'II'")))
+                   Assert.Contains("Text24: ຫົວ FrmRpt_Table_money", Preview().Text)
+                   Assert.Equal(2, Preview().Grid.Rows.Count)
+                   Done(f)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub StatementLineTakesTheClosingBalanceOrTheMovementAndAccount145TheYearsResult()
+        Ui.Run(Sub()
+                   Dim f = Open(New FrmRpt_Financial_statment)
+                   Journal(f.dpFromDate.Value.AddDays(35))
+                   Exec("INSERT INTO Opening (com_ID, acc_code, date_work, amt_dr, amt_cr) VALUES ('010101', '1101', ?, 200, 0)", Format(f.dpFromDate.Value, "yyyy-MM-dd"))
+                   Exec("INSERT INTO gen_jn (ac_code, date_work, com_id, amt_dr, amt_cr) VALUES ('7101', ?, '010101', 0, 300)", Format(f.dpFromDate.Value.AddDays(35), "yyyy-MM-dd"))
+                   ' Line I: 1101 at its closing balance; line II: 1101 at the period's movement, and 145.
+                   SetUp(f, accounts:="1101 DR 0,1101 DR 1")
+                   Exec("INSERT INTO Financ_Item (SF_id, AC_code, chk, List_id, kong, phk) VALUES ('II', '145', 'CR', 0, 0, 0)")
+                   Run(f)
+                   Assert.Equal(1700D, CDec(Scalar("SELECT amt FROM RPT_BLS_liability WHERE SF_id = 'I'")))
+                   ' The credit result of the 6 and 7 accounts (300) goes to 145: 1500 + 300.
+                   Assert.Equal(1800D, CDec(Scalar("SELECT amt FROM RPT_BLS_liability WHERE SF_id = 'II'")))
+                   Done(f)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub StatementWithNoLinesSaysDataEmptyOpensNoPreviewAndKeepsOneHeader()
+        Ui.Run(Sub()
+                   Dim f = Open(New FrmRpt_Financial_statment)
+                   f.BtnEdit.PerformClick()
+                   f.FG_AC_Book.Rows = 1
+                   f.BtnSave.PerformClick()
+                   Dim before = Application.OpenForms.OfType(Of FrmPreview)().Count()
+                   For Each heading In {"ກ", "ຂ"}
+                       f.txtheader1.Text = heading
+                       Ui.Shown.Clear()
+                       f.Button3.PerformClick()
+                       Assert.Equal({"Data empty"}, Ui.Shown.ToArray())
+                   Next
+                   Assert.Equal(before, Application.OpenForms.OfType(Of FrmPreview)().Count())
+                   Assert.Equal("ຂ", Scalar("SELECT Header_name FROM Header WHERE ID = '34' AND off_id = '0101'"))
+                   Assert.Equal(1, CInt(Scalar("SELECT count(*) FROM Header WHERE ID = '34' AND off_id = '0101'")))
+                   Done(f)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AnalysisTableGroupLineTakesTheSumOfItsTwoCharacterGroup()
+        Ui.Run(Sub()
+                   Dim f = Open(New FrmRpt_Financial_Table1)
+                   Journal(f.dpFromDate.Value.AddDays(5))
+                   SetUp(f, "01.1,01.2")
+                   ' Line 01 is marked Grp: it takes 01.1 (1500) + 01.2 (1500); line 02 has no group.
+                   Exec("INSERT INTO Fnc_Table1 (SF_id, No, SF_nm, grp) VALUES ('01', '0', 'ລວມ', 'Grp'), ('02', '3', 'ອື່ນ', '')")
+                   Run(f)
+                   Assert.Equal(3000D, CDec(Scalar("SELECT amt FROM RPT_In_come_by_cat WHERE SF_id = '01'")))
+                   Assert.Equal(1500D, CDec(Scalar("SELECT amt FROM RPT_In_come_by_cat WHERE SF_id = '01.1'")))
+                   Assert.Equal(0D, CDec(Scalar("SELECT amt FROM RPT_In_come_by_cat WHERE SF_id = '02'")))
+                   Assert.Equal(4, Preview().Grid.Rows.Count)
+                   Done(f)
                End Sub)
     End Sub
 End Class

@@ -51,14 +51,11 @@ Public Class VoucherTests
         Next
     End Sub
 
-    ''' <summary>Clicks a cell of the grid (mouse down and up over it).</summary>
+    ''' <summary>Clicks a cell of the grid: it becomes the current cell, then the mouse button comes up.</summary>
     Private Shared Sub Click(ByVal g As AxVSFlex8U.AxVSFlexGrid, ByVal r As Integer, ByVal c As Integer)
         Dim d = Cells(g)
-        Dim box = d.GetCellDisplayRectangle(c, r, False)
-        Dim args As New MouseEventArgs(MouseButtons.Left, 1, box.X + 2, box.Y + 2, 0)
-        For Each m As String In {"OnMouseDown", "OnMouseUp"}
-            GetType(DataGridView).GetMethod(m, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(d, New Object() {args})
-        Next
+        d.CurrentCell = d.Rows(r).Cells(c)
+        GetType(DataGridView).GetMethod("OnMouseUp", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(d, New Object() {New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)})
     End Sub
 
     ''' <summary>Presses Enter in a text box.</summary>
@@ -115,8 +112,6 @@ Public Class VoucherTests
     ''' <summary>Signs in and opens the voucher entry as the main window's menu does.</summary>
     Private Shared Function OpenEntry() As Frm_Acc_Gen
         StartTests.SignIn("admin", "admin")
-        ' Day-first dates, as the first sign-in sets them (each step runs in the test's own context).
-        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-GB")
         Reference()
         AllUser.MWorkSetting = "2026-03-25"
         AllUser.EditActive = False
@@ -447,5 +442,20 @@ Public Class VoucherTests
                 Assert.Equal(1, report.Rows.Select("certify = '" & certify & "'").Length)
                 f.Close()
             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub TheListGivesAUserOnlyTheButtonsOfTheirRights()
+        Ui.Run(Sub()
+                   Q("DELETE FROM AP_Users WHERE Usr_id = 'clerk2'")
+                   Q("INSERT INTO AP_Users (Usr_id, Usr_nm, Usr_pwd, Usr_status, Permiss, Off_id, Depart_id, Company, Section, Usr_write, Usr_edit, Usr_delete) VALUES ('clerk2', ?, 'pw', 'User', 'User', '01', '1', '01', '', 1, 0, 0)", "ພະນັກງານ")
+                   StartTests.SignIn("clerk2", "pw")
+                   Dim f = OpenList()
+                   Assert.True(f.BtnAddNew.Enabled)
+                   Assert.False(f.BtnEdit.Enabled)
+                   Assert.False(f.BtnDel.Enabled)
+                   f.Close()
+                   StartTests.SignIn("admin", "admin")
+               End Sub)
     End Sub
 End Class
