@@ -62,7 +62,7 @@ Public Class StatementTests
         Dim d0 = Format(first, "yyyy-MM-dd"), d = Format(first.AddDays(35), "yyyy-MM-dd")
         Dim codes = "('1191', '1191.01', '4191', '6191', '7191')"
         Exec("DELETE FROM gen_jn WHERE ac_code IN " & codes) : Exec("DELETE FROM Opening WHERE acc_code IN " & codes)
-        Exec("DELETE FROM Acc_code WHERE ac_code IN " & codes)
+        Exec("DELETE FROM Acc_code WHERE ac_code IN " & codes) : Exec("DELETE FROM AP_ACC_adjust_Item WHERE ac_code IN " & codes)
         Exec("INSERT INTO Acc_code (ac_code, Name_L, Name_E) VALUES ('1191', 'ເງິນສົດ', 'Cash'), ('1191.01', 'ເງິນສົດ 1', 'Cash 1'), ('4191', 'ທຶນ', 'Capital')")
         Exec("INSERT INTO Opening (acc_code, date_work, com_id, amt_dr, amt_cr) VALUES ('1191', ?, '010601', 200, 0), ('4191', ?, '010601', 0, 200)", d0, d0)
         Exec("INSERT INTO gen_jn (ac_code, date_work, com_id, amt_dr, amt_cr) VALUES " &
@@ -189,7 +189,6 @@ Public Class StatementTests
                    Dim f = Open("FrmRpt_BLS")
                    Journal(f)
                    Lines(f, "BLS_Item", "12|1|ຊັບສິນ|Assets|;1191 DR")
-                   Exec("DELETE FROM AP_ACC_adjust_Item WHERE ac_code = '1191'")
                    Exec("INSERT INTO AP_ACC_adjust_Item (ac_code, date_work, com_id, amt_dr, amt_cr) VALUES ('1191', ?, '010601', 300, 0)", Format(CType(C(f, "dpFromDate"), DateTimePicker).Value.AddDays(40), "yyyy-MM-dd"))
                    Dim kind As ComboBox = C(f, "ComboBox1")
                    Run(f, "ໃບສະຫຼຸບຊັບສົມບັດ")
