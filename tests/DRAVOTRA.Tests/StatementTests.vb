@@ -14,13 +14,16 @@ Public Class StatementTests
     End Sub
     ''' <summary>
     ''' Offices 0106 (branch) with units 010601 and 010602, and 0107 with unit 010701. Signs in as
-    ''' the administrator (office 01, whose report forms list the branches) and opens the form as
+    ''' an administrator of office 01, whose report forms list the branches, and opens the form as
     ''' the main window's menu does.
     ''' </summary>
     Private Shared Function Open(ByVal name As String) As Form
         Exec("DELETE FROM AP_Office WHERE off_id LIKE '0106%' OR off_id LIKE '0107%'")
         Exec("INSERT INTO AP_Office (off_id, off_nm) VALUES ('0106', 'ສາຂາ 6'), ('010601', 'ໜ່ວຍ 1'), ('010602', 'ໜ່ວຍ 2'), ('0107', 'ສາຂາ 7'), ('010701', 'ໜ່ວຍ 3')")
-        StartTests.SignIn("admin", "admin")
+        Exec("DELETE FROM AP_Users WHERE usr_id = 'stmt'")
+        Exec("INSERT INTO AP_Users (usr_id, usr_nm, usr_pwd, usr_status, off_id, depart_id, usr_write, usr_edit, usr_delete) VALUES ('stmt', 'ບັນຊີ', 'stmt', 'Admin', '01', '01', 1, 1, 1)")
+        StartTests.SignIn("stmt", "stmt")
+        Assert.Equal("stmt", AllUser.MUserID)
         AllUser.Lang = False
         Dim f As Form = Activator.CreateInstance(GetType(FrmLogin).Assembly.GetType("DRAVOTRA." & name))
         f.MdiParent = DRAVOTRA.My.MyProject.Forms.FrmAP_Main
@@ -129,10 +132,11 @@ Public Class StatementTests
     Private Shared Sub PickAccount(ByVal f As Form, ByVal button As String, ByVal code As String)
         Dim t As New Timer With {.Interval = 50}
         AddHandler t.Tick, Sub()
-                               Dim picker = Application.OpenForms.OfType(Of Frm_Acccode_items2)().FirstOrDefault()
-                               If picker Is Nothing OrElse Not picker.Visible Then Return
-                               t.Stop()
+                               Dim picker = Application.OpenForms.OfType(Of Frm_Acccode_items2)().FirstOrDefault(Function(x) x.Visible)
+                               If picker Is Nothing Then Return
                                picker.txtSearch.Text = code
+                               If picker.Fg.Rows < 2 OrElse picker.Fg.TextMatrix(1, 1) <> code Then Return
+                               t.Stop()
                                Pick(picker.Fg, 1, 1)
                                GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(picker.Fg.Controls(0), {EventArgs.Empty})
                            End Sub
@@ -233,10 +237,9 @@ Public Class StatementTests
                    Lines(f, "BLS_Item", "12|1|ຊັບສິນ|Assets|;4191 CR")
                    Pick(C(f, "FG_AC_Book"), 1, 1)
                    PickAccount(f, "BtnAdd", "1191")
-                   Dim fgac = C(f, "FG_AC")
-                   Assert.Equal(4, fgac.Rows)
-                   Assert.Equal("1191", fgac.TextMatrix(2, 2))
-                   Assert.Equal("1191.01", fgac.TextMatrix(3, 2))
+                   Dim fgac = C(f, "FG_AC"), codes As New List(Of String)
+                   For i As Integer = 1 To fgac.Rows - 1 : codes.Add(fgac.TextMatrix(i, 2)) : Next
+                   Assert.Equal("4191 1191 1191.01", String.Join(" ", codes))
                    Assert.Equal("ເງິນສົດ 1", fgac.TextMatrix(3, 3))
                    Click(f, "Button6")
                    Assert.Equal("1191,1191.01,4191", Scalar("SELECT string_agg(AC_code, ',' ORDER BY AC_code) FROM BLS_Item WHERE SF_id = '12'"))
