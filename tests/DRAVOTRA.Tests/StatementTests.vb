@@ -4,9 +4,10 @@ Imports DRAVOTRA
 Public Class StatementTests
     Implements IDisposable
 
-    ''' <summary>Closes the report form a test opened and its previews.</summary>
+    ''' <summary>Closes the report form a test opened and its previews, and goes back to Lao.</summary>
     Public Sub Dispose() Implements IDisposable.Dispose
         Ui.Run(Sub()
+                   AllUser.Lang = False
                    For Each w In Application.OpenForms.Cast(Of Form)().Where(Function(x) TypeOf x Is FrmPreview OrElse x.GetType().Name.StartsWith("FrmRpt_")).ToList()
                        w.Close()
                    Next
