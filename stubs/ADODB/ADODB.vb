@@ -88,29 +88,39 @@ Namespace ADODB
             Tx = Nothing
         End Sub
 
+        Private Shared ReadOnly YearAlone As New Text.RegularExpressions.Regex("type timestamp[^""]*""(\d{4})""$")
+
         ''' Runs each statement of the rewritten batch; the first one that returns rows fills rs.
         Friend Sub Run(ByVal sql As String, ByVal params As List(Of Parameter), ByVal rs As Recordset)
             rs.Clear()
             If params IsNot Nothing AndAlso params.Count > 0 Then sql = SqlRewriter.NameMarkers(sql)
             For Each stmt As String In SqlRewriter.Translate(sql)
-                Try
-                    Using c As New NpgsqlCommand(stmt, Db, Tx)
-                        If params IsNot Nothing Then
-                            For i As Integer = 0 To params.Count - 1
-                                Dim v As Object = If(params(i).Value, DBNull.Value)
-                                Dim p As New NpgsqlParameter("p" & (i + 1), v)
-                                ' Strings go as untyped text: the server converts them to the column's type, as SQL Server does.
-                                If TypeOf v Is String Then p.NpgsqlDbType = NpgsqlTypes.NpgsqlDbType.Unknown
-                                c.Parameters.Add(p)
-                            Next
-                        End If
-                        Using r As NpgsqlDataReader = c.ExecuteReader()
-                            If r.FieldCount > 0 AndAlso rs.State = 0 Then rs.Load(r)
+                Dim retried As Boolean = False
+                Do
+                    Try
+                        Using c As New NpgsqlCommand(stmt, Db, Tx)
+                            If params IsNot Nothing Then
+                                For i As Integer = 0 To params.Count - 1
+                                    Dim v As Object = If(params(i).Value, DBNull.Value)
+                                    Dim p As New NpgsqlParameter("p" & (i + 1), v)
+                                    ' Strings go as untyped text: the server converts them to the column's type, as SQL Server does.
+                                    If TypeOf v Is String Then p.NpgsqlDbType = NpgsqlTypes.NpgsqlDbType.Unknown
+                                    c.Parameters.Add(p)
+                                Next
+                            End If
+                            Using r As NpgsqlDataReader = c.ExecuteReader()
+                                If r.FieldCount > 0 AndAlso rs.State = 0 Then rs.Load(r)
+                            End Using
                         End Using
-                    End Using
-                Catch ex As NpgsqlException
-                    Throw New Exception(ex.Message & vbCrLf & "SQL: " & stmt, ex)
-                End Try
+                        Exit Do
+                    Catch ex As PostgresException When ex.SqlState = "22007" AndAlso Tx Is Nothing AndAlso Not retried AndAlso YearAlone.IsMatch(ex.MessageText)
+                        ' SQL Server reads a date given as a year alone as its 1 January (date_work = '2025').
+                        Dim y As String = YearAlone.Match(ex.MessageText).Groups(1).Value
+                        stmt = stmt.Replace("'" & y & "'", "'" & y & "-01-01'") : retried = True
+                    Catch ex As NpgsqlException
+                        Throw New Exception(ex.Message & vbCrLf & "SQL: " & stmt, ex)
+                    End Try
+                Loop
             Next
         End Sub
     End Class

@@ -263,6 +263,21 @@ Public Class StatementTests
                End Sub)
     End Sub
 
+    <Fact>
+    Public Sub AnIncomeStatementWithoutThisYearsOpeningsTakesLastYearsFirstOfJanuaryOnes()
+        Ui.Run(Sub()
+                   Dim f = Open("FrmRpt_In_come_Core_in")
+                   Journal(f)
+                   Dim year As Integer = CType(C(f, "dpFromDate"), DateTimePicker).Value.Year
+                   Exec("DELETE FROM Opening WHERE year(date_work) = " & year)
+                   Exec("INSERT INTO Opening (acc_code, date_work, com_id, amt_dr, amt_cr) VALUES ('1191', ?, '010601', 200, 0)", year - 1 & "-01-01")
+                   Lines(f, "In_come_by_Core_in_Item", "12|ເງິນສົດ|Cash|;1191 DR")
+                   Run(f, "ໃບລາຍງານ")
+                   Assert.Equal(200D, CDec(Scalar("SELECT open_amt FROM RPT_In_come_by_Core_in WHERE SF_id = '12'")))
+                   Assert.Equal(11699D, CDec(Scalar("SELECT amt FROM RPT_In_come_by_Core_in WHERE SF_id = '12'")))
+               End Sub)
+    End Sub
+
     ''' <summary>
     ''' Each income statement and cash flow: its lines and accounts, run in Lao and in English, the
     ''' amounts of its lines (the office ticks apply where the form marks the offices; the others
