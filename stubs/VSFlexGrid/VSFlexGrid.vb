@@ -165,12 +165,12 @@ Namespace VSFlex8
             End Set
         End Property
 
-        ''' <summary>The cell's number: 0 when empty or not a number, -1 for "True".</summary>
+        ''' <summary>The cell's number: 0 when empty or not a number, -1 for "True" and for a ticked check box.</summary>
         Public ReadOnly Property ValueMatrix(ByVal row As Integer, ByVal col As Integer) As Double
             Get
                 Dim s As String = Trim(TextMatrix(row, col)), d As Double
                 If s.Equals("True", StringComparison.OrdinalIgnoreCase) Then Return -1
-                If Double.TryParse(s, NumberStyles.Any, CultureInfo.CurrentCulture, d) Then Return d
+                If Double.TryParse(s, NumberStyles.Any, CultureInfo.CurrentCulture, d) Then Return If(d <> 0 AndAlso IsBoolean(col), -1, d)
                 Return 0
             End Get
         End Property

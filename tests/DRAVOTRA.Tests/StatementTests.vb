@@ -278,6 +278,19 @@ Public Class StatementTests
                End Sub)
     End Sub
 
+    <Fact>
+    Public Sub SavingALinesAccountsAgainKeepsTheirDirectFlowTick()
+        Ui.Run(Sub()
+                   Dim f = Open("FrmRpt_Statement_of_cash_flows1")
+                   Journal(f)
+                   Lines(f, "Cash_flow_Item", "12|ເງິນສົດ|Cash;1191 DR+")
+                   Pick(C(f, "FG_AC_Book"), 1, 1)
+                   Assert.Equal("1191", C(f, "FG_AC").TextMatrix(1, 2))
+                   Click(f, "Button6")
+                   Assert.Equal(1, CInt(Scalar("SELECT kong FROM Cash_flow_Item WHERE SF_id = '12'")))
+               End Sub)
+    End Sub
+
     ''' <summary>
     ''' Each income statement and cash flow: its lines and accounts, run in Lao and in English, the
     ''' amounts of its lines (the office ticks apply where the form marks the offices; the others
