@@ -56,6 +56,7 @@ Public Class FinancialTests
         t.Start()
         C(f, "BtnAdd").PerformClick()
         t.Dispose()
+        DRAVOTRA.My.MyProject.Forms.Frm_Acccode_items2 = Nothing
     End Sub
 
     ''' <summary>
