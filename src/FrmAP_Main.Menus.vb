@@ -20,7 +20,7 @@ Partial Public Class FrmAP_Main
     End Sub
 
     Private Sub ToolStripMenuItem13_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem13.Click, tlsPass.Click
-        FrmUser.ShowDialog()
+        FrmChange_Password.ShowDialog()
     End Sub
 
     ''' <summary>
@@ -41,6 +41,15 @@ Partial Public Class FrmAP_Main
         Else
             MsgBox("ສຳຮອງຂໍ້ມູນບໍ່ສຳເລັດ", MsgBoxStyle.Exclamation)
         End If
+    End Sub
+
+    ''' <summary>The expense plan: a new plan in Frm_Budget, as the voucher items open their entry forms.</summary>
+    Private Sub ແຜນລາຍຈຍToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ແຜນລາຍຈຍToolStripMenuItem.Click
+        Panel2.Visible = False
+        EditActive = False
+        Frm_Budget.MdiParent = Me
+        Frm_Budget.WindowState = FormWindowState.Maximized
+        Frm_Budget.Show()
     End Sub
 
     Private Sub tlscascade_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tlscascade.Click
