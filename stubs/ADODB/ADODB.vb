@@ -83,11 +83,6 @@ Namespace ADODB
             Tx = Nothing
         End Sub
 
-        Public Sub RollbackTrans()
-            Tx.Rollback()
-            Tx = Nothing
-        End Sub
-
         Private Shared ReadOnly YearAlone As New Text.RegularExpressions.Regex("type timestamp[^""]*""(\d{4})""$")
 
         ''' Runs each statement of the rewritten batch; the first one that returns rows fills rs.
@@ -204,16 +199,8 @@ Namespace ADODB
             Pos = 0
         End Sub
 
-        Public Sub MoveLast()
-            Pos = Rows.Count - 1
-        End Sub
-
         Public Sub MoveNext()
             Move(1)
-        End Sub
-
-        Public Sub MovePrevious()
-            Move(-1)
         End Sub
 
         Public Sub Move(ByVal NumRecords As Integer)
