@@ -509,16 +509,7 @@ Partial Public Class FrmRpt_Barnce_10Col
     End Sub
 
     Private Sub Cmb6month_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Cmb6month.SelectedIndexChanged
-        If Cmb6month.SelectedIndex = 0 Then
-            ' Unlike the option handler, this does not reset DT6month, so the picker's current
-            ' year is used.
-            dpFromDate.Text = CDate("01/01/" & Year(DT6month.Value))
-            dpToDate.Text = DateAdd(DateInterval.Day, -1, (DateAdd(DateInterval.Month, 6, CDate("01/01/" & Year(DT6month.Value)))))
-        Else
-            dpFromDate.Text = CDate("01/07/" & Year(DT6month.Value))
-            dpToDate.Text = DateAdd(DateInterval.Day, -1, (DateAdd(DateInterval.Month, 6, CDate("01/07/" & Year(DT6month.Value)))))
-        End If
-        txtNo_id.Text = "6 ເດືອນ" & Cmb6month.Text & "  ສົກປິ " & Format(DT6month.Value, "yyyy")
+        DT6month_ValueChanged(sender, e)
     End Sub
 
     Private Sub OptYear_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OptYear.CheckedChanged

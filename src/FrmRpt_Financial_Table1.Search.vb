@@ -152,18 +152,7 @@ Partial Public Class FrmRpt_Financial_Table1
     ''' usable only when picking customers.
     ''' </summary>
     Private Sub rdo_By_Cus_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdo_By_Cus.CheckedChanged
-        If rdo_All_Cus.Checked = True Then
-            For i As Integer = 0 To FG1.Rows - 1
-                FG1.TextMatrix(i, 0) = 1
-            Next
-            Panel2.Enabled = False
-        Else
-            For i As Integer = 0 To FG1.Rows - 1
-                FG1.TextMatrix(i, 0) = 0
-            Next
-            Panel2.Enabled = True
-        End If
-
+        cmbhistory_all_CheckedChanged(sender, e)
     End Sub
 
     Private Sub dpAllYear_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dpAllYear.ValueChanged

@@ -139,38 +139,11 @@ Partial Public Class FrmRpt_business
     End Sub
 
     Private Sub Cmbgrp_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cmbgrp.SelectedIndexChanged
-        Enable_Search_Data()
-        If Cmbgrp.Text = "" Then Cmbgrp.SelectedIndex = 0
-        ' This handler also runs when OptGrp is not checked, and it still overwrites dpFromDate
-        ' and dpToDate.
-        DateTimePicker1.Value = AllUser.MWorkSetting
-        If Cmbgrp.SelectedIndex = 0 Then
-            dpFromDate.Text = CDate("01/01/" & Year(DateTimePicker1.Value))
-            dpToDate.Text = DateAdd("d", -1, DateAdd("m", 3, CDate("01/01/" & Year(DateTimePicker1.Value))))
-        ElseIf Cmbgrp.SelectedIndex = 1 Then
-            dpFromDate.Text = CDate("01/04/" & Year(DateTimePicker1.Value))
-            dpToDate.Text = DateAdd("d", -1, DateAdd("m", 3, CDate("01/04/" & Year(DateTimePicker1.Value))))
-        ElseIf Cmbgrp.SelectedIndex = 2 Then
-            dpFromDate.Text = CDate("01/07/" & Year(DateTimePicker1.Value))
-            dpToDate.Text = DateAdd("d", -1, DateAdd("m", 3, CDate("01/07/" & Year(DateTimePicker1.Value))))
-        ElseIf Cmbgrp.SelectedIndex = 3 Then
-            dpFromDate.Text = CDate("01/10/" & Year(DateTimePicker1.Value))
-            dpToDate.Text = DateAdd("d", -1, DateAdd("m", 3, CDate("01/10/" & Year(DateTimePicker1.Value))))
-        End If
-        txtNo_id.Text = "ປະຈໍາ" & Cmbgrp.Text & "  ປິ " & Format(DateTimePicker1.Value, "yyyy")
+        OptGrp_CheckedChanged(sender, e)
     End Sub
 
     Private Sub Cmb6month_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cmb6month.SelectedIndexChanged
-        ' Unlike Opt6month_CheckedChanged, this handler does not reset DT6month, so it uses the
-        ' year currently shown there.
-        If Cmb6month.SelectedIndex = 0 Then
-            dpFromDate.Text = CDate("01/01/" & Year(DT6month.Value))
-            dpToDate.Text = DateAdd("d", -1, DateAdd("m", 6, CDate("01/01/" & Year(DT6month.Value))))
-        Else
-            dpFromDate.Text = CDate("01/07/" & Year(DT6month.Value))
-            dpToDate.Text = DateAdd("d", -1, DateAdd("m", 6, (CDate("01/07/" & Year(DT6month.Value)))))
-        End If
-        txtNo_id.Text = "6 ເດືອນ" & Cmb6month.Text & "  ສົກປິ " & Format(DT6month.Value, "yyyy")
+        DT6month_ValueChanged(sender, e)
     End Sub
 
     Private Sub cmbhistory_all_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdo_All_Cus.CheckedChanged
