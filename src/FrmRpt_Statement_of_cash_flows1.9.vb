@@ -403,12 +403,6 @@ Partial Public Class FrmRpt_Statement_of_cash_flows1
     End Sub
 
     Private Sub rdo_By_Cus_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdo_By_Cus.CheckedChanged
-        If rdo_All_Cus.Checked = True Then
-            GroupBox2.Enabled = False
-            GroupBox3.Enabled = False
-        ElseIf rdo_By_Cus.Checked = True Then
-            GroupBox2.Enabled = True
-            GroupBox3.Enabled = True
-        End If
+        cmbhistory_all_CheckedChanged(sender, e)
     End Sub
 End Class

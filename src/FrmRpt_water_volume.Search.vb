@@ -180,16 +180,6 @@ Partial Public Class FrmRpt_water_volume
         RsOffice = Nothing
     End Sub
 
-    Private Sub FG1_ClickEvent(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FG1.ClickEvent
-        ' Only the tick column is editable. SelChange applies the same rule, so moving by keyboard
-        ' is covered too.
-        If FG1.Col = 0 Then
-            FG1.Editable = VSFlex8U.EditableSettings.flexEDKbdMouse
-        ElseIf FG1.Col <> 0 Then
-            FG1.Editable = VSFlex8U.EditableSettings.flexEDNone
-        End If
-    End Sub
-
     Private Sub FG1_KeyUpEvent(ByVal sender As System.Object, ByVal e As AxVSFlex8U._IVSFlexGridEvents_KeyUpEvent) Handles FG1.KeyUpEvent
 
     End Sub
