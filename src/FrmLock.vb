@@ -1,7 +1,7 @@
 ''' <summary>
 ''' Opened by the general journal list (Frm_Acc_Gen_List): locks the chosen voucher (AllUser.SaleID)
 ''' by setting my_lock to 1 on its journal lines. A locked voucher can be neither edited nor
-''' deleted from the list.
+''' deleted from the list. FrmUnLock is this window setting my_lock back to 0.
 ''' </summary>
 Public Class FrmLock
     Inherits System.Windows.Forms.Form
@@ -9,6 +9,8 @@ Public Class FrmLock
     Friend WithEvents txtcertify As System.Windows.Forms.TextBox
     Friend WithEvents Button1 As System.Windows.Forms.Button
     Friend WithEvents Button2 As System.Windows.Forms.Button
+    ' The my_lock value Button1 writes, and the message that follows.
+    Protected LockValue As Integer = 1, Done As String = "ລັອກສຳເລັດ"
 
     Public Sub New()
         txtcertify = New System.Windows.Forms.TextBox With {.Location = New System.Drawing.Point(12, 12), .Size = New System.Drawing.Size(300, 24), .ReadOnly = True}
@@ -30,8 +32,8 @@ Public Class FrmLock
             MsgBox("ກະລຸນາເລືອກໃບຢັ້ງຢືນກ່ອນ")
             Exit Sub
         End If
-        MDConnection.Query("UPDATE gen_jn SET my_lock = 1 WHERE certify = ?", txtcertify.Text)
-        MsgBox("ລັອກສຳເລັດ")
+        MDConnection.Query("UPDATE gen_jn SET my_lock = " & LockValue & " WHERE certify = ?", txtcertify.Text)
+        MsgBox(Done)
         Me.Close()
     End Sub
 
