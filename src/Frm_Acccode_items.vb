@@ -1,5 +1,3 @@
-Imports ADODB
-
 ''' <summary>
 ''' The account picker. It lists Acc_Code (code and Lao name), searched from the text box, which
 ''' starts with AllUser.MD_KH. A double click hands the account back through AllUser (MD_ACCODE,
@@ -46,14 +44,8 @@ Public Class Frm_Acccode_items
     End Sub
 
     Private Sub LoadData()
-        Dim cmd As New ADODB.Command
-        Dim rs As ADODB.Recordset
         Fg.Rows = 1
-        cmd.ActiveConnection = MDConnection.Conn
-        cmd.CommandText = "SELECT AC_CODE, Name_L FROM Acc_Code WHERE AC_CODE LIKE ? OR Name_L LIKE ? ORDER BY AC_CODE"
-        cmd.Parameters.Append(cmd.CreateParameter("AC_CODE", DataTypeEnum.adVarWChar, ParameterDirectionEnum.adParamInput, 4000, Trim(txtSearch.Text) & "%"))
-        cmd.Parameters.Append(cmd.CreateParameter("Name_L", DataTypeEnum.adVarWChar, ParameterDirectionEnum.adParamInput, 4000, "%" & Trim(txtSearch.Text) & "%"))
-        rs = cmd.Execute()
+        Dim rs As ADODB.Recordset = MDConnection.Query("SELECT AC_CODE, Name_L FROM Acc_Code WHERE AC_CODE LIKE ? OR Name_L LIKE ? ORDER BY AC_CODE", Trim(txtSearch.Text) & "%", "%" & Trim(txtSearch.Text) & "%")
         Do While Not rs.EOF
             Fg.AddItem(CType(rs.AbsolutePosition, String) + Chr(9) + rs.Fields("AC_CODE").Value.ToString + Chr(9) + rs.Fields("Name_L").Value.ToString)
             rs.MoveNext()
