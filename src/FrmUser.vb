@@ -109,10 +109,7 @@ Public Class FrmUser
     End Function
 
     Private Sub Choose(ByVal cmb As ComboBox, ByVal text As String)
-        cmb.SelectedIndex = -1
-        For i As Integer = 0 To cmb.Items.Count - 1
-            If cmb.Items(i).ToString = text Then cmb.SelectedIndex = i
-        Next
+        cmb.SelectedIndex = cmb.Items.IndexOf(text)
     End Sub
 
     Private Sub Fg_ClickEvent(ByVal sender As Object, ByVal e As System.EventArgs) Handles Fg.ClickEvent

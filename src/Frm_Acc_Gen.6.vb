@@ -271,8 +271,4 @@ Partial Public Class Frm_Acc_Gen
                 Call txt_cheque.Focus()
         End Select
     End Sub
-
-    Private Sub Txt_Referno_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Txt_Referno.TextChanged
-
-    End Sub
 End Class
