@@ -4,36 +4,16 @@
 ''' pick leaves them empty.
 ''' </summary>
 Public Class Frm_Bank_AccountITEMS
-    Dim rs As ADODB.Recordset
+    Inherits Frm_Unit_ITEMS
 
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        Me.Close()
+    Public Sub New()
+        LaoHead = "ລ/ດ|<ເລກບັນຊີ|<ຊື່ບັນຊີ"
+        EngHead = "NO|<Account ID|<Account name"
+        Name = "Frm_Bank_AccountITEMS"
+        Text = "Bank item"
     End Sub
 
-    Private Sub Frm_Bank_AccountITEMS_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        AllUser.KIDP = ""
-        AllUser.KNMP = ""
-        If AllUser.MDLanguage = 0 Then
-            Fg.FormatString = "ລ/ດ|<ເລກບັນຊີ|<ຊື່ບັນຊີ"
-        Else
-            Fg.FormatString = "NO|<Account ID|<Account name"
-        End If
-        LoadData()
-    End Sub
-
-    Private Sub LoadData()
-        Fg.Rows = 1
-        rs = MDConnection.Query("SELECT Account_id, Account_nm FROM AP_Bank_Account ORDER BY Account_id")
-        Do While Not rs.EOF
-            Fg.AddItem(CType(rs.AbsolutePosition, String) + Chr(9) + rs.Fields("Account_id").Value.ToString + Chr(9) + rs.Fields("Account_nm").Value.ToString)
-            rs.MoveNext()
-        Loop
-    End Sub
-
-    Private Sub Fg_DblClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Fg.DblClick
-        If Fg.Row < 1 Then Exit Sub
-        AllUser.KIDP = Fg.TextMatrix(Fg.Row, 1)
-        AllUser.KNMP = Fg.TextMatrix(Fg.Row, 2)
-        Me.Close()
-    End Sub
+    Protected Overrides Function Rows() As ADODB.Recordset
+        Return MDConnection.Query("SELECT Account_id, Account_nm FROM AP_Bank_Account ORDER BY Account_id")
+    End Function
 End Class

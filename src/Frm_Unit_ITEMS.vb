@@ -1,10 +1,17 @@
 ''' <summary>
 ''' The unit picker of the payment and receipt forms: the units (AP_Unit) of the project the caller
 ''' put in AllUser.MD_KID. A double click hands the unit back in AllUser.KIDP (id) and KNMP (name);
-''' closing without a pick leaves them empty.
+''' closing without a pick leaves them empty. Frm_Bank_AccountITEMS is this picker on the bank accounts.
 ''' </summary>
 Public Class Frm_Unit_ITEMS
     Dim rs As ADODB.Recordset
+    ' The grid headings, Lao and English.
+    Protected LaoHead As String = "ລ/ດ|<ລະຫັດໜ່ວຍງານ|<ຊື່ໜ່ວຍງານ", EngHead As String = "NO|<Unit ID|<Unit name"
+
+    ''' <summary>The rows listed: id and name.</summary>
+    Protected Overridable Function Rows() As ADODB.Recordset
+        Return MDConnection.Query("SELECT Unit_id, U_name FROM AP_Unit WHERE K_id = ? ORDER BY Unit_id", AllUser.MD_KID)
+    End Function
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         Me.Close()
@@ -14,18 +21,18 @@ Public Class Frm_Unit_ITEMS
         AllUser.KIDP = ""
         AllUser.KNMP = ""
         If AllUser.MDLanguage = 0 Then
-            Fg.FormatString = "ລ/ດ|<ລະຫັດໜ່ວຍງານ|<ຊື່ໜ່ວຍງານ"
+            Fg.FormatString = LaoHead
         Else
-            Fg.FormatString = "NO|<Unit ID|<Unit name"
+            Fg.FormatString = EngHead
         End If
         LoadData()
     End Sub
 
     Private Sub LoadData()
         Fg.Rows = 1
-        rs = MDConnection.Query("SELECT Unit_id, U_name FROM AP_Unit WHERE K_id = ? ORDER BY Unit_id", AllUser.MD_KID)
+        rs = Rows()
         Do While Not rs.EOF
-            Fg.AddItem(CType(rs.AbsolutePosition, String) + Chr(9) + rs.Fields("Unit_id").Value.ToString + Chr(9) + rs.Fields("U_name").Value.ToString)
+            Fg.AddItem(CType(rs.AbsolutePosition, String) + Chr(9) + rs.Fields(0).Value.ToString + Chr(9) + rs.Fields(1).Value.ToString)
             rs.MoveNext()
         Loop
     End Sub
