@@ -1,15 +1,24 @@
-Imports ADODB
-
 ''' <summary>
 ''' The donor picker of the vouchers. It lists AP_Donnor (id and Lao name), searched from the text
 ''' box. A double click hands the donor back through AllUser.KIDP (id) and AllUser.KNMP (name);
-''' closing without a pick leaves KIDP empty.
+''' closing without a pick leaves KIDP empty. Frm_Of_component_Item is this picker on the units.
 ''' </summary>
 Public Class Frm_Donnor_item
     Inherits System.Windows.Forms.Form
 
     Friend WithEvents txtSearch As System.Windows.Forms.TextBox
     Friend WithEvents Fg As AxVSFlex8U.AxVSFlexGrid
+    Protected Head As String = "ລ/ດ|<ລະຫັດ       |<ຊື່ແຫລ່ງທຶນ                              "
+
+    ''' <summary>The rows (id, name) whose id starts with, or whose name holds, the text searched.</summary>
+    Protected Overridable Function Rows(ByVal s As String) As ADODB.Recordset
+        Return MDConnection.Query("SELECT Don_ID, Don_Nm_L FROM AP_Donnor WHERE Don_ID LIKE ? OR Don_Nm_L LIKE ? ORDER BY Don_ID", s & "%", "%" & s & "%")
+    End Function
+
+    ''' <summary>Hands the pick back; "" for none.</summary>
+    Protected Overridable Sub HandBack(ByVal id As String, ByVal name As String)
+        AllUser.KIDP = id : AllUser.KNMP = name
+    End Sub
 
     Public Sub New()
         Me.txtSearch = New System.Windows.Forms.TextBox()
@@ -36,16 +45,16 @@ Public Class Frm_Donnor_item
     End Sub
 
     Private Sub Frm_Donnor_item_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        AllUser.KIDP = "" : AllUser.KNMP = ""
-        Fg.FormatString = "ລ/ດ|<ລະຫັດ       |<ຊື່ແຫລ່ງທຶນ                              "
+        HandBack("", "")
+        Fg.FormatString = Head
         LoadData()
     End Sub
 
     Private Sub LoadData()
-        Dim rs As ADODB.Recordset = MDConnection.Query("SELECT Don_ID, Don_Nm_L FROM AP_Donnor WHERE Don_ID LIKE ? OR Don_Nm_L LIKE ? ORDER BY Don_ID", Trim(txtSearch.Text) & "%", "%" & Trim(txtSearch.Text) & "%")
+        Dim rs As ADODB.Recordset = Rows(Trim(txtSearch.Text))
         Fg.Rows = 1
         Do While Not rs.EOF
-            Fg.AddItem(CStr(rs.AbsolutePosition) & vbTab & rs.Fields("Don_ID").Value.ToString & vbTab & rs.Fields("Don_Nm_L").Value.ToString)
+            Fg.AddItem(CStr(rs.AbsolutePosition) & vbTab & rs.Fields(0).Value.ToString & vbTab & rs.Fields(1).Value.ToString)
             rs.MoveNext()
         Loop
     End Sub
@@ -56,8 +65,7 @@ Public Class Frm_Donnor_item
 
     Private Sub Fg_DblClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Fg.DblClick
         If Fg.Row < 1 Then Exit Sub
-        AllUser.KIDP = Fg.TextMatrix(Fg.Row, 1)
-        AllUser.KNMP = Fg.TextMatrix(Fg.Row, 2)
+        HandBack(Fg.TextMatrix(Fg.Row, 1), Fg.TextMatrix(Fg.Row, 2))
         Me.Close()
     End Sub
 End Class

@@ -1,5 +1,3 @@
-Imports ADODB
-
 ''' <summary>
 ''' The unit (office) picker of the vouchers. It lists the offices of AP_Office whose id has more
 ''' than five characters (the units a voucher is booked to), searched from the text box. A double
@@ -7,58 +5,18 @@ Imports ADODB
 ''' without a pick leaves Cat_id empty.
 ''' </summary>
 Public Class Frm_Of_component_Item
-    Inherits System.Windows.Forms.Form
-
-    Friend WithEvents txtSearch As System.Windows.Forms.TextBox
-    Friend WithEvents Fg As AxVSFlex8U.AxVSFlexGrid
+    Inherits Frm_Donnor_item
 
     Public Sub New()
-        Me.txtSearch = New System.Windows.Forms.TextBox()
-        Me.Fg = New AxVSFlex8U.AxVSFlexGrid()
-        CType(Me.Fg, System.ComponentModel.ISupportInitialize).BeginInit()
-        Me.SuspendLayout()
-        Me.txtSearch.Location = New System.Drawing.Point(5, 5)
-        Me.txtSearch.Size = New System.Drawing.Size(473, 30)
-        Me.txtSearch.Name = "txtSearch"
-        Me.Fg.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
-            Or System.Windows.Forms.AnchorStyles.Left) _
-            Or System.Windows.Forms.AnchorStyles.Right, System.Windows.Forms.AnchorStyles)
-        Me.Fg.Location = New System.Drawing.Point(5, 40)
-        Me.Fg.Size = New System.Drawing.Size(473, 350)
-        Me.Fg.Name = "Fg"
-        Me.ClientSize = New System.Drawing.Size(484, 396)
-        Me.Controls.Add(Me.txtSearch)
-        Me.Controls.Add(Me.Fg)
-        Me.Font = New System.Drawing.Font("Saysettha OT", 11.25!)
-        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
-        Me.Text = "ໜ່ວຍງານ"
-        CType(Me.Fg, System.ComponentModel.ISupportInitialize).EndInit()
-        Me.ResumeLayout(False)
+        Head = "ລ/ດ|<ລະຫັດ       |<ຊື່ໜ່ວຍງານ                              "
+        Text = "ໜ່ວຍງານ"
     End Sub
 
-    Private Sub Frm_Of_component_Item_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        AllUser.Cat_id = "" : AllUser.Cat_nm = ""
-        Fg.FormatString = "ລ/ດ|<ລະຫັດ       |<ຊື່ໜ່ວຍງານ                              "
-        LoadData()
-    End Sub
+    Protected Overrides Function Rows(ByVal s As String) As ADODB.Recordset
+        Return MDConnection.Query("SELECT off_id, off_nm FROM AP_Office WHERE len(off_id) > 5 AND (off_id LIKE ? OR off_nm LIKE ?) ORDER BY off_id", s & "%", "%" & s & "%")
+    End Function
 
-    Private Sub LoadData()
-        Dim rs As ADODB.Recordset = MDConnection.Query("SELECT off_id, off_nm FROM AP_Office WHERE len(off_id) > 5 AND (off_id LIKE ? OR off_nm LIKE ?) ORDER BY off_id", Trim(txtSearch.Text) & "%", "%" & Trim(txtSearch.Text) & "%")
-        Fg.Rows = 1
-        Do While Not rs.EOF
-            Fg.AddItem(CStr(rs.AbsolutePosition) & vbTab & rs.Fields("off_id").Value.ToString & vbTab & rs.Fields("off_nm").Value.ToString)
-            rs.MoveNext()
-        Loop
-    End Sub
-
-    Private Sub txtSearch_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtSearch.TextChanged
-        LoadData()
-    End Sub
-
-    Private Sub Fg_DblClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Fg.DblClick
-        If Fg.Row < 1 Then Exit Sub
-        AllUser.Cat_id = Fg.TextMatrix(Fg.Row, 1)
-        AllUser.Cat_nm = Fg.TextMatrix(Fg.Row, 2)
-        Me.Close()
+    Protected Overrides Sub HandBack(ByVal id As String, ByVal name As String)
+        AllUser.Cat_id = id : AllUser.Cat_nm = name
     End Sub
 End Class
