@@ -22,7 +22,6 @@ Namespace ADODB
     End Enum
 
     Public Class Connection
-        Public Property ConnectionString As String = ""
         Private Db As NpgsqlConnection
         Private Tx As NpgsqlTransaction
 
@@ -34,22 +33,20 @@ Namespace ADODB
         End Property
 
         ''' Takes an ADO/OLE DB string (Data Source, Initial Catalog, User ID, Password) and opens it through Npgsql.
-        Public Sub Open(Optional ByVal ConnectionString As String = "")
-            If ConnectionString <> "" Then Me.ConnectionString = ConnectionString
+        Public Sub Open(ByVal ConnectionString As String)
             Dim ado As New Common.DbConnectionStringBuilder()
-            ado.ConnectionString = Me.ConnectionString
+            ado.ConnectionString = ConnectionString
             Dim pg As New NpgsqlConnectionStringBuilder()
             For Each key As String In ado.Keys
                 Dim v As String = CStr(ado(key))
                 Select Case key.ToLowerInvariant()
-                    Case "data source", "server", "host"
+                    Case "data source"
                         Dim hp() As String = v.Split(","c)
                         pg.Host = hp(0).Trim()
                         If hp.Length > 1 Then pg.Port = CInt(hp(1))
-                    Case "port" : pg.Port = CInt(v)
-                    Case "initial catalog", "database" : pg.Database = v
-                    Case "user id", "uid", "username" : pg.Username = v
-                    Case "password", "pwd" : pg.Password = v
+                    Case "initial catalog" : pg.Database = v
+                    Case "user id" : pg.Username = v
+                    Case "password" : pg.Password = v
                 End Select
             Next
             Db = New NpgsqlConnection(pg.ConnectionString)
@@ -90,33 +87,37 @@ Namespace ADODB
             rs.Clear()
             If params IsNot Nothing AndAlso params.Count > 0 Then sql = SqlRewriter.NameMarkers(sql)
             For Each stmt As String In SqlRewriter.Translate(sql)
-                Dim retried As Boolean = False
-                Do
+                Try
                     Try
-                        Using c As New NpgsqlCommand(stmt, Db, Tx)
-                            If params IsNot Nothing Then
-                                For i As Integer = 0 To params.Count - 1
-                                    Dim v As Object = If(params(i).Value, DBNull.Value)
-                                    Dim p As New NpgsqlParameter("p" & (i + 1), v)
-                                    ' Strings go as untyped text: the server converts them to the column's type, as SQL Server does.
-                                    If TypeOf v Is String Then p.NpgsqlDbType = NpgsqlTypes.NpgsqlDbType.Unknown
-                                    c.Parameters.Add(p)
-                                Next
-                            End If
-                            Using r As NpgsqlDataReader = c.ExecuteReader()
-                                If r.FieldCount > 0 AndAlso rs.State = 0 Then rs.Load(r)
-                            End Using
-                        End Using
-                        Exit Do
-                    Catch ex As PostgresException When ex.SqlState = "22007" AndAlso Tx Is Nothing AndAlso Not retried AndAlso YearAlone.IsMatch(ex.MessageText)
-                        ' SQL Server reads a date given as a year alone as its 1 January (date_work = '2025').
+                        RunOne(stmt, params, rs)
+                    Catch ex As PostgresException When ex.SqlState = "22007" AndAlso Tx Is Nothing AndAlso YearAlone.IsMatch(ex.MessageText)
+                        ' SQL Server reads a date given as a year alone as its 1 January (date_work = '2025'). Only the
+                        ' server knows that the text meets a date (acc_code = '1191' stays a text), so it is mended once refused.
                         Dim y As String = YearAlone.Match(ex.MessageText).Groups(1).Value
-                        stmt = stmt.Replace("'" & y & "'", "'" & y & "-01-01'") : retried = True
-                    Catch ex As NpgsqlException
-                        Throw New Exception(ex.Message & vbCrLf & "SQL: " & stmt, ex)
+                        stmt = stmt.Replace("'" & y & "'", "'" & y & "-01-01'")
+                        RunOne(stmt, params, rs)
                     End Try
-                Loop
+                Catch ex As NpgsqlException
+                    Throw New Exception(ex.Message & vbCrLf & "SQL: " & stmt, ex)
+                End Try
             Next
+        End Sub
+
+        Private Sub RunOne(ByVal stmt As String, ByVal params As List(Of Parameter), ByVal rs As Recordset)
+            Using c As New NpgsqlCommand(stmt, Db, Tx)
+                If params IsNot Nothing Then
+                    For i As Integer = 0 To params.Count - 1
+                        Dim v As Object = If(params(i).Value, DBNull.Value)
+                        Dim p As New NpgsqlParameter("p" & (i + 1), v)
+                        ' Strings go as untyped text: the server converts them to the column's type, as SQL Server does.
+                        If TypeOf v Is String Then p.NpgsqlDbType = NpgsqlTypes.NpgsqlDbType.Unknown
+                        c.Parameters.Add(p)
+                    Next
+                End If
+                Using r As NpgsqlDataReader = c.ExecuteReader()
+                    If r.FieldCount > 0 AndAlso rs.State = 0 Then rs.Load(r)
+                End Using
+            End Using
         End Sub
     End Class
 
@@ -126,12 +127,10 @@ Namespace ADODB
         Private Pos As Integer
         Private Opened As Boolean
         Private FieldList As Fields
-        Private Conn As Connection
 
         ''' Runs Source on the connection and loads every row into this same object, dropping what it held.
-        Public Sub Open(ByVal Source As Object, Optional ByVal ActiveConnection As Object = Nothing, Optional ByVal CursorType As Integer = -1, Optional ByVal LockType As Integer = -1, Optional ByVal Options As Integer = -1)
-            If ActiveConnection IsNot Nothing Then Conn = DirectCast(ActiveConnection, Connection)
-            Conn.Run(CStr(Source), Nothing, Me)
+        Public Sub Open(ByVal Source As String, ByVal ActiveConnection As Connection)
+            ActiveConnection.Run(Source, Nothing, Me)
         End Sub
 
         Friend Sub Clear()
@@ -176,12 +175,6 @@ Namespace ADODB
         Public ReadOnly Property EOF As Boolean
             Get
                 Return Pos >= Rows.Count
-            End Get
-        End Property
-
-        Public ReadOnly Property BOF As Boolean
-            Get
-                Return Pos < 0 OrElse Rows.Count = 0
             End Get
         End Property
 
@@ -414,7 +407,6 @@ Namespace ADODB
 
     ''' Bound by position; the type and size are left to the server, as for the untyped text it is sent as.
     Public Class Parameter
-        Public Property Name As String
         Public Property Value As Object
     End Class
 
@@ -433,7 +425,7 @@ Namespace ADODB
         Public ReadOnly Property Parameters As New Parameters
 
         Public Function CreateParameter(Optional ByVal Name As String = "", Optional ByVal Type As DataTypeEnum = DataTypeEnum.adVarWChar, Optional ByVal Direction As ParameterDirectionEnum = ParameterDirectionEnum.adParamInput, Optional ByVal Size As Integer = 0, Optional ByVal Value As Object = Nothing) As Parameter
-            Return New Parameter With {.Name = Name, .Value = Value}
+            Return New Parameter With {.Value = Value}
         End Function
 
         ''' Runs CommandText with the "?" markers bound to Parameters by position.

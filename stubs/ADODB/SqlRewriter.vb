@@ -55,15 +55,12 @@ Namespace ADODB
             Return result
         End Function
 
-        ' N'x' -> 'x'; [Name] -> "name"; dbo.name -> name (search_path finds the dbo schema).
+        ' N'x' -> 'x'; dbo.name -> name (search_path finds the dbo schema).
         Private Sub TokenEdit(ByVal i As Integer)
             Dim t As TSqlParserToken = Toks(i)
             Select Case t.TokenType
                 Case TSqlTokenType.UnicodeStringLiteral
                     Rep(i) = t.Text.Substring(1)
-                Case TSqlTokenType.QuotedIdentifier
-                    ' Lower case, as PostgreSQL folds the plain names of the schema.
-                    If t.Text.StartsWith("[") Then Rep(i) = """" & t.Text.Substring(1, t.Text.Length - 2).ToLowerInvariant() & """"
                 Case TSqlTokenType.Identifier
                     If t.Text.Equals("dbo", StringComparison.OrdinalIgnoreCase) AndAlso i + 1 < Toks.Count AndAlso Toks(i + 1).TokenType = TSqlTokenType.Dot Then
                         Rep(i) = ""
@@ -114,32 +111,15 @@ Namespace ADODB
             If node.FunctionName.Value.Equals("isnull", StringComparison.OrdinalIgnoreCase) Then Rep(node.FunctionName.FirstTokenIndex) = "coalesce"
         End Sub
 
-        ' convert(type, x [, style]) and cast(x as type) -> CAST(x AS pgtype). The styles the program
-        ' passes (102) are ISO forms that PostgreSQL reads without one.
+        ' convert(type, x [, style]) -> CAST(x AS pgtype). The program converts only to datetime, with
+        ' style 102, an ISO form that PostgreSQL reads without one.
         Public Overrides Sub Visit(ByVal node As ConvertCall)
-            Later.Add(Sub() Replace(node, "CAST(" & Text(node.Parameter) & " AS " & PgType(node.DataType) & ")"))
-        End Sub
-
-        Public Overrides Sub Visit(ByVal node As CastCall)
             Later.Add(Sub() Replace(node, "CAST(" & Text(node.Parameter) & " AS " & PgType(node.DataType) & ")"))
         End Sub
 
         Private Function PgType(ByVal t As DataTypeReference) As String
             Dim s As SqlDataTypeReference = TryCast(t, SqlDataTypeReference)
-            If s Is Nothing Then Return Text(t)
-            Select Case s.SqlDataTypeOption
-                Case SqlDataTypeOption.DateTime, SqlDataTypeOption.SmallDateTime, SqlDataTypeOption.DateTime2
-                    Return "timestamp"
-                Case SqlDataTypeOption.VarChar, SqlDataTypeOption.NVarChar, SqlDataTypeOption.Char, SqlDataTypeOption.NChar
-                    If s.Parameters.Count = 0 OrElse TypeOf s.Parameters(0) Is MaxLiteral Then Return "varchar"
-                    Return "varchar(" & Text(s.Parameters(0)) & ")"
-                Case SqlDataTypeOption.Money, SqlDataTypeOption.SmallMoney
-                    Return "numeric(19,4)"
-                Case SqlDataTypeOption.Float
-                    Return "double precision"
-                Case SqlDataTypeOption.Bit, SqlDataTypeOption.TinyInt
-                    Return "integer"
-            End Select
+            If s IsNot Nothing AndAlso s.SqlDataTypeOption = SqlDataTypeOption.DateTime Then Return "timestamp"
             Return Text(t)
         End Function
 
@@ -168,19 +148,6 @@ Namespace ADODB
             Loop Until Toks(i).TokenType = TSqlTokenType.Like
             Rep(i) = "ILIKE"
         End Sub
-
-        ' INSERT t (...) -> INSERT INTO t (...)
-        Public Overrides Sub Visit(ByVal node As InsertSpecification)
-            Dim i As Integer = NextToken(node.FirstTokenIndex)
-            If Toks(i).TokenType <> TSqlTokenType.Into Then After(node.FirstTokenIndex) = " INTO"
-        End Sub
-
-        Private Function NextToken(ByVal i As Integer) As Integer
-            Do
-                i += 1
-            Loop While Toks(i).TokenType = TSqlTokenType.WhiteSpace OrElse Toks(i).TokenType = TSqlTokenType.SingleLineComment OrElse Toks(i).TokenType = TSqlTokenType.MultilineComment
-            Return i
-        End Function
 
         Private Function Statement(ByVal st As TSqlStatement) As String
             If TypeOf st Is UpdateStatement Then

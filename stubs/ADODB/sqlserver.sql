@@ -6,8 +6,6 @@ CREATE OR REPLACE FUNCTION public.year(timestamp) RETURNS integer
     LANGUAGE sql IMMUTABLE AS 'SELECT extract(year FROM $1)::integer';
 CREATE OR REPLACE FUNCTION public.month(timestamp) RETURNS integer
     LANGUAGE sql IMMUTABLE AS 'SELECT extract(month FROM $1)::integer';
-CREATE OR REPLACE FUNCTION public.day(timestamp) RETURNS integer
-    LANGUAGE sql IMMUTABLE AS 'SELECT extract(day FROM $1)::integer';
 -- LEN leaves out trailing blanks.
 CREATE OR REPLACE FUNCTION public.len(text) RETURNS integer
     LANGUAGE sql IMMUTABLE AS 'SELECT length(rtrim($1))';

@@ -14,15 +14,9 @@ Namespace CrystalDecisions.CrystalReports.Engine
         ''' <summary>The rows of the data source, as they were when SetDataSource was called.</summary>
         Public ReadOnly Property Rows As New DataTable
 
-        ''' <summary>Takes a DataTable, a DataSet (its first table) or a recordset, read late-bound.</summary>
-        Public Sub SetDataSource(ByVal source As Object)
-            If TypeOf source Is DataSet Then source = source.Tables(0)
-            If TypeOf source Is DataTable Then
-                _Rows = source
-                Return
-            End If
+        ''' <summary>Takes a recordset, read late-bound.</summary>
+        Public Sub SetDataSource(ByVal rs As Object)
             _Rows = New DataTable
-            Dim rs As Object = source
             For i As Integer = 0 To rs.Fields.Count - 1
                 Dim name As String = rs.Fields.Item(i).Name, unique As String = name, n As Integer = 1
                 Do While _Rows.Columns.Contains(unique)
@@ -62,12 +56,11 @@ Namespace CrystalDecisions.CrystalReports.Engine
     End Class
 
     Public Class ReportDefinition
-        Public ReadOnly Property Sections As New ReportItems(Of Section)(Function(name) New Section With {.Name = name})
+        Public ReadOnly Property Sections As New ReportItems(Of Section)(Function(name) New Section)
         Public ReadOnly Property ReportObjects As New ReportItems(Of TextObject)(Function(name) New TextObject With {.Name = name})
     End Class
 
     Public Class Section
-        Public Property Name As String
     End Class
 
     Public Class TextObject

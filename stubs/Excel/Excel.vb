@@ -22,13 +22,12 @@ Namespace Microsoft.Office.Interop.Excel
     End Class
 
     Public Class Workbook
-        Private ReadOnly list As New List(Of Worksheet) From {New Worksheet With {.Name = "Sheet1"}}
+        Private ReadOnly Sheet1 As New Worksheet
 
-        ''' <summary>A sheet by name (case ignored) or by 1-based position.</summary>
+        ''' <summary>The new workbook's one sheet, by its name (case ignored).</summary>
         Public ReadOnly Property Sheets(ByVal Index As Object) As Worksheet
             Get
-                If TypeOf Index Is String Then Return list.Find(Function(s) String.Equals(s.Name, Index, StringComparison.OrdinalIgnoreCase))
-                Return list(Index - 1)
+                Return If(String.Equals(Index, "Sheet1", StringComparison.OrdinalIgnoreCase), Sheet1, Nothing)
             End Get
         End Property
 
@@ -38,8 +37,6 @@ Namespace Microsoft.Office.Interop.Excel
 
     Public Class Worksheet
         Friend ReadOnly Values As New Dictionary(Of (Row As Integer, Col As Integer), Object)
-
-        Public Property Name As String
 
         Public ReadOnly Property Cells As Range
             Get

@@ -15,8 +15,6 @@ Namespace VSFlex8
         Private mRow As Integer = 1, mCol As Integer = 1
         Private mQuiet As Integer
         Private mEditable As EditableSettings = EditableSettings.flexEDNone
-        Private mRedraw As RedrawSettings = RedrawSettings.flexRDDirect
-        Private mFormat As String = ""
 
         Public Event SelChange As EventHandler
         Public Event ClickEvent As EventHandler
@@ -129,12 +127,8 @@ Namespace VSFlex8
 
         ''' <summary>Columns separated by "|"; a leading ^, &lt; or &gt; aligns the column centre, left
         ''' or right. The texts go to row 0, their widths (spaces included) give the column widths.</summary>
-        Public Property FormatString() As String
-            Get
-                Return mFormat
-            End Get
+        Public WriteOnly Property FormatString() As String
             Set(ByVal value As String)
-                mFormat = value
                 Dim parts() As String = value.Split("|"c)
                 Cols = parts.Length
                 If Rows = 0 Then Rows = 1
@@ -182,16 +176,12 @@ Namespace VSFlex8
             Quiet(Sub() mGrid.Rows.Add(fields))
         End Sub
 
-        ''' <summary>Removes the given row, or the current row when none is given.</summary>
-        Public Sub RemoveItem(Optional ByVal row As Integer = -1)
-            If row < 0 Then row = Me.Row
-            Quiet(Sub() mGrid.Rows.RemoveAt(row))
+        ''' <summary>Removes the current row.</summary>
+        Public Sub RemoveItem()
+            Quiet(Sub() mGrid.Rows.RemoveAt(Row))
         End Sub
 
-        Public Property ColHidden(ByVal col As Integer) As Boolean
-            Get
-                Return Not mGrid.Columns(col).Visible
-            End Get
+        Public WriteOnly Property ColHidden(ByVal col As Integer) As Boolean
             Set(ByVal value As Boolean)
                 Quiet(Sub() mGrid.Columns(col).Visible = Not value)
             End Set
@@ -216,12 +206,8 @@ Namespace VSFlex8
             End Set
         End Property
 
-        Public Property Redraw() As RedrawSettings
-            Get
-                Return mRedraw
-            End Get
+        Public WriteOnly Property Redraw() As RedrawSettings
             Set(ByVal value As RedrawSettings)
-                mRedraw = value
                 If value <> RedrawSettings.flexRDNone Then mGrid.Invalidate()
             End Set
         End Property
