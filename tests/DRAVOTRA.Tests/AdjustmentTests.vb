@@ -91,7 +91,7 @@ Public Class AdjustmentTests
     <Fact>
     Public Sub AnAdjustmentVoucherIsEnteredAndSaved()
         Ui.Run(Sub()
-                   StartTests.SignIn("admin", "admin")
+                   SignIn("admin", "admin")
                    MakeData()
                    Ui.Shown.Clear()
                    Dim f = EnterVoucher("1000", "6111", "1111")
@@ -116,7 +116,7 @@ Public Class AdjustmentTests
     <Fact>
     Public Sub TheListReopensAVoucherWithItsLines()
         Ui.Run(Sub()
-                   StartTests.SignIn("admin", "admin")
+                   SignIn("admin", "admin")
                    MakeData()
                    EnterVoucher("250", "6111", "2222").Close()
                    Dim bill = Rows("SELECT certify FROM AP_ACC_Adjust ORDER BY last_update DESC NULLS LAST LIMIT 1").Fields("certify").Value.ToString
@@ -175,7 +175,7 @@ Public Class AdjustmentTests
     <Fact>
     Public Sub OpeningBalancesAreEnteredListedAndEdited()
         Ui.Run(Sub()
-                   StartTests.SignIn("admin", "admin")
+                   SignIn("admin", "admin")
                    MakeData()
                    MDConnection.Conn.Execute("DELETE FROM Opening WHERE com_ID IN ('010101', '010102')")
                    Dim list = OpeningList()
@@ -217,7 +217,7 @@ Public Class AdjustmentTests
     <Fact>
     Public Sub AnOpeningBalanceMovesToAnotherUnit()
         Ui.Run(Sub()
-                   StartTests.SignIn("admin", "admin")
+                   SignIn("admin", "admin")
                    MakeData()
                    MDConnection.Conn.Execute("DELETE FROM Opening WHERE com_ID IN ('010101', '010102')")
                    Dim list = OpeningList()
@@ -242,7 +242,7 @@ Public Class AdjustmentTests
     <Fact>
     Public Sub ClosingTheYearCarriesTheBalancesForward()
         Ui.Run(Sub()
-                   StartTests.SignIn("admin", "admin")
+                   SignIn("admin", "admin")
                    MakeData()
                    Dim y = Year(CDate(AllUser.MWorkSetting))
                    For Each s As String In {"DELETE FROM Opening WHERE com_ID = '010101' OR year(date_work) > " & y, "DELETE FROM gen_jn WHERE com_id = '010101'", "DELETE FROM AP_ACC_Adjust_Item WHERE com_id = '010101'",
@@ -281,7 +281,7 @@ Public Class AdjustmentTests
     <Fact>
     Public Sub DeleteAllRemovesTheAdjustmentsOfTheChosenUnitInThePeriod()
         Ui.Run(Sub()
-                   StartTests.SignIn("admin", "admin")
+                   SignIn("admin", "admin")
                    MakeData()
                    Dim d0 = Format(CDate(AllUser.MWorkSetting), "yyyy-MM-dd"), a = "AJ-" & Left(d0, 4) & "-90001", b = "AJ-" & Left(d0, 4) & "-90002"
                    For Each s As String In {"DELETE FROM AP_ACC_Adjust", "DELETE FROM AP_ACC_Adjust_Item",
@@ -337,7 +337,7 @@ Public Class AdjustmentTests
     <Fact>
     Public Sub TheDecliningProvisionAndThePayablesKeepTheirGroupsAndLines()
         Ui.Run(Sub()
-                   StartTests.SignIn("admin", "admin")
+                   SignIn("admin", "admin")
                    MakeData()
                    For Each t As String In {"Declining_provision", "Acc_payable"}
                        MDConnection.Conn.Execute("DELETE FROM " & t) : MDConnection.Conn.Execute("DELETE FROM " & t & "_Item")
@@ -360,7 +360,7 @@ Public Class AdjustmentTests
     <Fact>
     Public Sub AnUnbalancedOrUnitlessVoucherIsRefusedAndNothingIsWritten()
         Ui.Run(Sub()
-                   StartTests.SignIn("admin", "admin")
+                   SignIn("admin", "admin")
                    MakeData()
                    AllUser.EditActive = False
                    Dim f = Forms.Frm_Acc_Adjust
@@ -386,7 +386,7 @@ Public Class AdjustmentTests
     <Fact>
     Public Sub AnOpeningIsKeptOnceAUnitAccountAndYearAndNeedsItsAccount()
         Ui.Run(Sub()
-                   StartTests.SignIn("admin", "admin")
+                   SignIn("admin", "admin")
                    MakeData()
                    MDConnection.Conn.Execute("DELETE FROM Opening WHERE com_ID = '010101'")
                    Dim list = OpeningList()
@@ -406,7 +406,7 @@ Public Class AdjustmentTests
     <Fact>
     Public Sub TheUnitAndDonorPickersHandTheirChoiceToTheVoucher()
         Ui.Run(Sub()
-                   StartTests.SignIn("admin", "admin")
+                   SignIn("admin", "admin")
                    MakeData()
                    MDConnection.Conn.Execute("INSERT INTO AP_Donnor (Don_ID, Don_Nm_L, Don_Sym) VALUES ('02', 'ທະນາຄານໂລກ', 'WB')")
                    AllUser.EditActive = False

@@ -11,7 +11,7 @@ Public Class FinancialTests
         Exec("INSERT INTO AP_Office (off_id, off_nm) VALUES ('0101', 'ສາຂາ'), ('010101', 'ໜ່ວຍ 1'), ('010102', 'ໜ່ວຍ 2')")
         Exec("DELETE FROM AP_Users WHERE usr_id = 'fin'")
         Exec("INSERT INTO AP_Users (usr_id, usr_nm, usr_pwd, usr_status, off_id, depart_id, usr_write, usr_edit, usr_delete) VALUES ('fin', 'ບັນຊີ', 'fin', 'Admin', '0101', '01', 1, 1, 1)")
-        StartTests.SignIn("fin", "fin")
+        SignIn("fin", "fin")
         f.MdiParent = DRAVOTRA.My.MyProject.Forms.FrmAP_Main
         f.WindowState = FormWindowState.Maximized
         f.Show()

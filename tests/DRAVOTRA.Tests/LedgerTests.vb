@@ -28,7 +28,7 @@ Public Class LedgerTests
     Private Shared Sub Run(ByVal steps As Action)
         Ui.Run(Sub()
                    Try
-                       StartTests.SignIn("admin", "admin")
+                       SignIn("admin", "admin")
                        ' Each call on the program's thread runs under the test thread's culture,
                        ' so the day-first culture that sign-in sets is set again here.
                        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-GB")

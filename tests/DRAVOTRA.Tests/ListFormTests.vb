@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports DRAVOTRA
 
 ''' <summary>
@@ -7,38 +6,6 @@ Imports DRAVOTRA
 ''' window as its menu opens it, driven by its buttons, and read back from the database.
 ''' </summary>
 Public Class ListFormTests
-    Private Shared Function Q(ByVal sql As String, ByVal ParamArray values() As String) As ADODB.Recordset
-        Return MDConnection.Query(sql, values)
-    End Function
-
-    Private Shared Function Open(Of T As Form)(ByVal f As T) As T
-        f.MdiParent = DRAVOTRA.My.MyProject.Forms.FrmAP_Main
-        f.WindowState = FormWindowState.Maximized
-        f.Show()
-        Return f
-    End Function
-
-    ' Clicks (or double-clicks) the grid row whose column col reads text.
-    Private Shared Sub Pick(ByVal g As AxVSFlex8U.AxVSFlexGrid, ByVal col As Integer, ByVal text As String, Optional ByVal twice As Boolean = False)
-        For r As Integer = 1 To g.Rows - 1
-            If g.TextMatrix(r, col) = text Then
-                g.Row = r
-                g.Controls(0).GetType().GetMethod(If(twice, "OnDoubleClick", "OnClick"), BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(g.Controls(0), New Object() {EventArgs.Empty})
-                Return
-            End If
-        Next
-        Throw New Exception(text & " is not in the list")
-    End Sub
-
-    Private Shared Function Column(ByVal g As AxVSFlex8U.AxVSFlexGrid, ByVal col As Integer) As String
-        Dim s As String = ""
-        For r As Integer = 1 To g.Rows - 1
-            s &= g.TextMatrix(r, col) & ";"
-        Next
-        Return s
-    End Function
-
-
     ' Adds one row through a list form's own new and save buttons.
     Private Shared Sub Add(ByVal addNew As Button, ByVal save As Button, ByVal ParamArray boxes() As Object)
         addNew.PerformClick()
@@ -48,34 +15,18 @@ Public Class ListFormTests
         save.PerformClick()
     End Sub
 
-    ' Runs a step in a dialog of type T as soon as the code that opens it shows it.
-    Private Shared Sub InDialog(Of T As Form)(ByVal stepIn As Action(Of T))
-        Dim tm As New Timer With {.Interval = 50}
-        AddHandler tm.Tick, Sub()
-                               Dim f As Form = Application.OpenForms(GetType(T).Name)
-                               If f Is Nothing OrElse Not f.Visible Then Return
-                               tm.Stop()
-                               Try
-                                   stepIn(CType(f, T))
-                               Finally
-                                   If f.Visible Then f.Close()
-                               End Try
-                           End Sub
-        tm.Start()
-    End Sub
-
     <Fact>
     Public Sub BanksAreAddedRenamedAndDeleted()
         Ui.Run(Sub()
-                   StartTests.SignIn("admin", "admin")
+                   SignIn("admin", "admin")
                    Dim f = Open(DRAVOTRA.My.MyProject.Forms.Frm_BANK)
                    Add(f.BtnAddNew, f.BtnSave, f.txtID, "B901", f.txtName, "ທະນາຄານ ການຄ້າ")
                    Add(f.BtnAddNew, f.BtnSave, f.txtID, "B902", f.txtName, "ທະນາຄານ ພັດທະນາ")
                    Assert.Contains("B901;B902;", Column(f.Fg, 1))
-                   Pick(f.Fg, 1, "B902")
+                   ClickRow(f.Fg, 1, "B902")
                    f.txtName.Text = "ທະນາຄານ ຮ່ວມພັດທະນາ"
                    f.BtnSave.PerformClick()
-                   Pick(f.Fg, 1, "B901")
+                   ClickRow(f.Fg, 1, "B901")
                    f.BtnDel.PerformClick()
                    f.Close()
                    Dim rs = Q("SELECT Bank_id, Bank_nm FROM AP_Bank WHERE Bank_id LIKE 'B90%'")
@@ -87,7 +38,7 @@ Public Class ListFormTests
     <Fact>
     Public Sub ATakenIdOrAnEmptyFieldIsRefusedAndNothingIsWritten()
         Ui.Run(Sub()
-                   StartTests.SignIn("admin", "admin")
+                   SignIn("admin", "admin")
                    Dim f = Open(DRAVOTRA.My.MyProject.Forms.Frm_BANK)
                    Add(f.BtnAddNew, f.BtnSave, f.txtID, "B911", f.txtName, "ທະນາຄານ ກ")
                    Ui.Shown.Clear()
@@ -107,11 +58,11 @@ Public Class ListFormTests
     <Fact>
     Public Sub BankAccountsAndBooksAreAddedAndRenamed()
         Ui.Run(Sub()
-                   StartTests.SignIn("admin", "admin")
+                   SignIn("admin", "admin")
                    Dim a = Open(DRAVOTRA.My.MyProject.Forms.Frm_Bank_Account)
                    Add(a.BtnAddNew, a.BtnSave, a.txtID, "A921", a.txtName, "ບັນຊີ ກີບ")
                    Add(a.BtnAddNew, a.BtnSave, a.txtID, "A922", a.txtName, "ບັນຊີ ໂດລາ")
-                   Pick(a.Fg, 1, "A922")
+                   ClickRow(a.Fg, 1, "A922")
                    a.txtName.Text = "ບັນຊີ ໂດລາ ສະຫະລັດ"
                    a.BtnSave.PerformClick()
                    a.Close()
@@ -123,7 +74,7 @@ Public Class ListFormTests
                    Dim b = Open(DRAVOTRA.My.MyProject.Forms.Frm_Book)
                    Add(b.BtnAddNew, b.BtnSave, b.txtID, "K921", b.txtName, "ປຶ້ມເງິນສົດ")
                    Add(b.BtnAddNew, b.BtnSave, b.txtID, "K922", b.txtName, "ປຶ້ມທະນາຄານ")
-                   Pick(b.Fg, 1, "K921")
+                   ClickRow(b.Fg, 1, "K921")
                    b.BtnDel.PerformClick()
                    Assert.DoesNotContain("K921;", Column(b.Fg, 1))
                    b.Close()
@@ -134,13 +85,13 @@ Public Class ListFormTests
     <Fact>
     Public Sub UnitsAreSavedWithTheirProjectAndListedByName()
         Ui.Run(Sub()
-                   StartTests.SignIn("admin", "admin")
+                   SignIn("admin", "admin")
                    Q("DELETE FROM AP_K WHERE K_id = ?", "P931")
                    Q("INSERT INTO AP_K (K_id, K_Nm) VALUES (?, ?)", "P931", "ໂຄງການ ນ້ຳ")
                    Dim u = Open(DRAVOTRA.My.MyProject.Forms.Frm_UnitS)
                    Add(u.BtnAddNew, u.BtnSave, u.txtID, "U931", u.txtName, "ໜ່ວຍ ກ", u.txtK_id, "P931")
                    Add(u.BtnAddNew, u.BtnSave, u.txtID, "U932", u.txtName, "ໜ່ວຍ ຂ", u.txtK_id, "P931")
-                   Pick(u.Fg, 1, "U932")
+                   ClickRow(u.Fg, 1, "U932")
                    Assert.Equal("ໂຄງການ ນ້ຳ", u.Fg.TextMatrix(u.Fg.Row, 4))
                    u.txtName.Text = "ໜ່ວຍ ຄ"
                    u.BtnSave.PerformClick()
@@ -155,7 +106,7 @@ Public Class ListFormTests
     <Fact>
     Public Sub AccountGroupsGetTheNextIdAndChangeItThroughTheChangeIdForm()
         Ui.Run(Sub()
-                   StartTests.SignIn("admin", "admin")
+                   SignIn("admin", "admin")
                    Q("DELETE FROM AP_Group_Accc")
                    Dim changes = Function() Q("SELECT * FROM AP_Group_ACC_Change_ID WHERE Grp_Ac_ID_Old = ? AND Grp_Ac_ID_New = ?", "02", "20").RecordCount
                    Dim before = changes()
@@ -166,13 +117,12 @@ Public Class ListFormTests
                    g.BtnSave.PerformClick()
                    Add(g.BtnAddNew, g.BtnSave, g.txtName, "ກຸ່ມ ໜີ້ສິນ")
                    Assert.Equal("01;02;", Column(g.Fg, 1))
-                   Pick(g.Fg, 1, "02")
-                   InDialog(Of Frm_Group_ACC_ChangID)(Sub(c)
-                                                         Assert.Equal("02", c.txtCat_id_Old.Text)
-                                                         c.txtCat_id_New.Text = "20"
-                                                         c.Button1.PerformClick()
-                                                     End Sub)
-                   g.Button1.PerformClick()
+                   ClickRow(g.Fg, 1, "02")
+                   InDialog(Of Frm_Group_ACC_ChangID)(AddressOf g.Button1.PerformClick, Sub(c)
+                                                                                           Assert.Equal("02", c.txtCat_id_Old.Text)
+                                                                                           c.txtCat_id_New.Text = "20"
+                                                                                           c.Button1.PerformClick()
+                                                                                       End Sub)
                    Assert.Equal("01;20;", Column(g.Fg, 1))
                    g.Close()
                    Assert.Equal("ກຸ່ມ ໜີ້ສິນ", Q("SELECT Grp_Ac_nm FROM AP_Group_Accc WHERE Grp_Ac_ID = ?", "20")!Grp_Ac_nm.Value)
@@ -208,13 +158,13 @@ Public Class ListFormTests
         CType(list.Controls("BtnSearch"), Button).PerformClick()
         Assert.Equal(prefix & "1;" & prefix & "2;", Column(fg, 1))
         Assert.Equal("2,500.00", fg.TextMatrix(2, 7))
-        Pick(fg, 1, prefix & "2", True)
+        ClickRow(fg, 1, prefix & "2", True)
         Assert.Equal(prefix & "2", billNo().Text)
         Assert.False(billNo().Enabled)
         CType(list.Controls("BtnAddNew"), Button).PerformClick()
         Assert.Equal("", billNo().Text)
         entry().Close()
-        Pick(fg, 1, prefix & "1")
+        ClickRow(fg, 1, prefix & "1")
         CType(list.Controls("BtnDel"), Button).PerformClick()
         Assert.Equal(prefix & "2;", Column(fg, 1))
         list.Close()
@@ -224,7 +174,7 @@ Public Class ListFormTests
     <Fact>
     Public Sub PaymentAndReceiptListsOpenTheChosenBillAndDeleteIt()
         Ui.Run(Sub()
-                   StartTests.SignIn("admin", "admin")
+                   SignIn("admin", "admin")
                    BillList(DRAVOTRA.My.MyProject.Forms.Frm_InList_PAYMENT, "AP_Payment", Function() DRAVOTRA.My.MyProject.Forms.Frm_Payment, Function() DRAVOTRA.My.MyProject.Forms.Frm_Payment.txtIn_no, "PL94")
                    BillList(DRAVOTRA.My.MyProject.Forms.Frm_InList_InRe, "AP_Rein", Function() DRAVOTRA.My.MyProject.Forms.Frm_RecIn, Function() DRAVOTRA.My.MyProject.Forms.Frm_RecIn.txtIn_no, "RL94")
                    AllUser.EditActive = False
@@ -234,7 +184,7 @@ Public Class ListFormTests
     <Fact>
     Public Sub NoticesAreListedOpenedAndDeletedWithTheirBranches()
         Ui.Run(Sub()
-                   StartTests.SignIn("admin", "admin")
+                   SignIn("admin", "admin")
                    Q("DELETE FROM Notifications WHERE certify LIKE '25-95%'")
                    For Each n In {"25-951|2025-06-02|ປະຊຸມປະຈຳເດືອນ", "25-952|2025-07-01|ກວດສອບບັນຊີ", "24-953|2024-07-01|ປີກາຍ"}
                        Dim v = n.Split("|"c)
@@ -247,12 +197,12 @@ Public Class ListFormTests
                    l.BtnSearch.PerformClick()
                    Assert.Equal("25-951;25-952;", Column(l.Fg1, 1))
                    Assert.Equal("02/06/2025", l.Fg1.TextMatrix(1, 3))
-                   Pick(l.Fg1, 1, "25-952", True)
+                   ClickRow(l.Fg1, 1, "25-952", True)
                    Assert.Equal("ກວດສອບບັນຊີ", DRAVOTRA.My.MyProject.Forms.Frm_notifications_Show.txt_descrip.Text)
                    l.BtnAddNew.PerformClick()
                    Assert.Equal("", DRAVOTRA.My.MyProject.Forms.Frm_notifications_Show.txt_descrip.Text)
                    DRAVOTRA.My.MyProject.Forms.Frm_notifications_Show.Close()
-                   Pick(l.Fg1, 1, "25-951")
+                   ClickRow(l.Fg1, 1, "25-951")
                    l.BtnDel.PerformClick()
                    Assert.Equal("25-952;", Column(l.Fg1, 1))
                    l.Close()
@@ -264,7 +214,7 @@ Public Class ListFormTests
     <Fact>
     Public Sub AccountsAreAddedFromTheChartEditedThroughItAndDeleted()
         Ui.Run(Sub()
-                   StartTests.SignIn("admin", "admin")
+                   SignIn("admin", "admin")
                    Q("DELETE FROM ACC_CODE WHERE AC_CODE LIKE '961%'")
                    Dim c = Open(DRAVOTRA.My.MyProject.Forms.FrmAcc_Code)
                    For Each a In {"9611|ເງິນສົດ", "9612|ເງິນຝາກ"}
@@ -279,14 +229,14 @@ Public Class ListFormTests
                    c.txtSearch.Text = "961"
                    c.BtnSearch.PerformClick()
                    Assert.Equal("9611;9612;", Column(c.Fg1, 1))
-                   Pick(c.Fg1, 1, "9612", True)
+                   ClickRow(c.Fg1, 1, "9612", True)
                    Dim e = DRAVOTRA.My.MyProject.Forms.Frm_NewAcc
                    Assert.False(e.txtAc_code.Enabled)
                    Assert.Equal("ເງິນຝາກ", e.txtAc_NmL.Text)
                    e.txtAc_NmL.Text = "ເງິນຝາກທະນາຄານ"
                    e.BtnSave.PerformClick()
                    e.Close()
-                   Pick(c.Fg1, 1, "9611")
+                   ClickRow(c.Fg1, 1, "9611")
                    c.BtnDel.PerformClick()
                    c.txtSearch.Text = "ທະນາຄານ"
                    c.BtnSearch.PerformClick()

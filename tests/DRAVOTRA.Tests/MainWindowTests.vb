@@ -11,7 +11,7 @@ Imports DRAVOTRA
 Public Class MainWindowTests
     Private Shared Function Main() As FrmAP_Main
         TakeUpQuit()
-        StartTests.SignIn("admin", "admin")
+        SignIn("admin", "admin")
         Return DRAVOTRA.My.MyProject.Forms.FrmAP_Main
     End Function
 
@@ -25,35 +25,6 @@ Public Class MainWindowTests
             f.ShowDialog()
         End Using
     End Sub
-
-    Private Shared Function Q(ByVal sql As String, ByVal ParamArray values() As String) As ADODB.Recordset
-        Return MDConnection.Query(sql, values)
-    End Function
-
-    ''' <summary>
-    ''' Clicks the item and runs the step in the dialog of type T it opens; returns whether it opened.
-    ''' The dialog is disposed then, as Mono fails to finalize a dialog that still has its owner.
-    ''' </summary>
-    Private Shared Function InDialog(Of T As Form)(ByVal item As Object, ByVal stepIn As Action(Of T)) As Boolean
-        Dim seen As Form = Nothing
-        Dim tm As New Timer With {.Interval = 50}
-        AddHandler tm.Tick, Sub()
-                               Dim f As Form = Application.OpenForms.OfType(Of T)().FirstOrDefault()
-                               If f Is Nothing OrElse Not f.Visible Then Return
-                               tm.Stop()
-                               seen = f
-                               Try
-                                   stepIn(CType(f, T))
-                               Finally
-                                   If f.Visible Then f.Close()
-                               End Try
-                           End Sub
-        tm.Start()
-        item.PerformClick()
-        tm.Stop()
-        If seen IsNot Nothing Then seen.Dispose()
-        Return seen IsNot Nothing
-    End Function
 
     <Fact>
     Public Sub EachMenuItemOpensItsWindowInsideTheMainWindow()
@@ -96,23 +67,23 @@ Public Class MainWindowTests
     Public Sub EachDialogItemOpensItsDialog()
         Ui.Run(Sub()
                    Dim m = Main()
-                   Assert.True(InDialog(Of FrmStaff_item)(m.ToolStripMenuItem6, Sub(f) Return))
-                   Assert.True(InDialog(Of Frm_Close_Acct)(m.ປດບນຊປະຈໍາເດອນToolStripMenuItem, Sub(f) Return))
-                   Assert.True(InDialog(Of FrmSet_as_default_printer)(m.ToolStripMenuItem72, Sub(f) Return))
-                   Assert.True(InDialog(Of Set_date_working)(m.Button10, Sub(f) Return))
+                   Assert.True(InDialog(Of FrmStaff_item)(AddressOf m.ToolStripMenuItem6.PerformClick, Sub(f) Return))
+                   Assert.True(InDialog(Of Frm_Close_Acct)(AddressOf m.ປດບນຊປະຈໍາເດອນToolStripMenuItem.PerformClick, Sub(f) Return))
+                   Assert.True(InDialog(Of FrmSet_as_default_printer)(AddressOf m.ToolStripMenuItem72.PerformClick, Sub(f) Return))
+                   Assert.True(InDialog(Of Set_date_working)(AddressOf m.Button10.PerformClick, Sub(f) Return))
                End Sub)
     End Sub
 
     <Fact>
     Public Sub APasswordIsChangedOnlyWithTheOneInUseAndTheSameNewOneTwice()
         Ui.Run(Sub()
-                   StartTests.CloseMain()
+                   CloseMain()
                    TakeUpQuit()
                    Q("DELETE FROM AP_Users WHERE Usr_id = 'pwuser'")
                    Q("INSERT INTO AP_Users (Usr_id, Usr_nm, Usr_pwd, Usr_status, Permiss, Off_id, Depart_id, Company, Section, Usr_write, Usr_edit, Usr_delete) VALUES ('pwuser', 'ບຸນມີ', 'old', 'User', 'User', '01', '1', '01', '', 1, 1, 0)")
-                   StartTests.SignIn("pwuser", "old")
+                   SignIn("pwuser", "old")
                    Ui.Shown.Clear()
-                   InDialog(Of FrmChange_Password)(DRAVOTRA.My.MyProject.Forms.FrmAP_Main.tlsPass, Sub(f)
+                   InDialog(Of FrmChange_Password)(AddressOf DRAVOTRA.My.MyProject.Forms.FrmAP_Main.tlsPass.PerformClick, Sub(f)
                                                                                                      f.txtOld.Text = "bad" : f.txtNew.Text = "n1" : f.txtConfirm.Text = "n1"
                                                                                                      f.BtnSave.PerformClick()
                                                                                                      f.txtOld.Text = "old" : f.txtConfirm.Text = "n2"
@@ -123,7 +94,7 @@ Public Class MainWindowTests
                                                                                                  End Sub)
                    Assert.Equal(3, Ui.Shown.Count)
                    Assert.Equal("n1", Q("SELECT Usr_pwd FROM AP_Users WHERE Usr_id = 'pwuser'").Fields(0).Value)
-                   StartTests.CloseMain()
+                   CloseMain()
                End Sub)
     End Sub
 
@@ -137,7 +108,7 @@ Public Class MainWindowTests
                        b.Save(logo, Imaging.ImageFormat.Png)
                    End Using
                    Ui.Shown.Clear()
-                   InDialog(Of FrmOffice)(m.ToolStripMenuItem3, Sub(f)
+                   InDialog(Of FrmOffice)(AddressOf m.ToolStripMenuItem3.PerformClick, Sub(f)
                                                                      f.Txt(0).Text = ""
                                                                      f.BtnSave.PerformClick()
                                                                      f.Txt(0).Text = "ສຳນັກງານ ທົດລອງ"
@@ -151,7 +122,7 @@ Public Class MainWindowTests
                    Assert.Equal("ສຳນັກງານ ທົດລອງ", rs!off_nm.Value)
                    Assert.Equal("021 123456", rs!Tel.Value)
                    Assert.Equal(New IO.FileInfo(logo).Length + 1, CType(rs!com_logo.Value, Byte()).Length)
-                   InDialog(Of FrmOffice)(m.tlsOffice, Sub(f)
+                   InDialog(Of FrmOffice)(AddressOf m.tlsOffice.PerformClick, Sub(f)
                                                            Assert.Equal("ສຳນັກງານ ທົດລອງ", f.Txt(0).Text)
                                                            Assert.Equal(8, f.txtLogo.Image.Width)
                                                        End Sub)
@@ -162,7 +133,7 @@ Public Class MainWindowTests
     Public Sub TheWorkingDateIsWhereTheReportsStart()
         Ui.Run(Sub()
                    Dim m = Main()
-                   InDialog(Of Set_date_working)(m.ToolStripMenuItem4, Sub(f)
+                   InDialog(Of Set_date_working)(AddressOf m.ToolStripMenuItem4.PerformClick, Sub(f)
                                                                             f.DateTimePicker1.Value = New Date(2025, 3, 15)
                                                                             f.BtnOK.PerformClick()
                                                                         End Sub)
@@ -181,7 +152,7 @@ Public Class MainWindowTests
         Ui.Run(Sub()
                    Dim m = Main()
                    Ui.Shown.Clear()
-                   InDialog(Of Rate_setting)(m.ToolStripMenuItem5, Sub(f)
+                   InDialog(Of Rate_setting)(AddressOf m.ToolStripMenuItem5.PerformClick, Sub(f)
                                                                         f.Txt(1).Text = "abc"
                                                                         f.BtnSave.PerformClick()
                                                                         Assert.True(f.Visible)
@@ -203,7 +174,7 @@ Public Class MainWindowTests
         Ui.Run(Sub()
                    Dim m = Main()
                    Ui.Shown.Clear()
-                   InDialog(Of Frm_mformat)(m.ToolStripMenuItem23, Sub(f)
+                   InDialog(Of Frm_mformat)(AddressOf m.ToolStripMenuItem23.PerformClick, Sub(f)
                                                                         f.txtFormat.Text = "1; drop table x"
                                                                         f.BtnOK.PerformClick()
                                                                         f.txtFormat.Text = "2"
@@ -224,7 +195,7 @@ Public Class MainWindowTests
                    Dim db = AllUser.MDDatabaName
                    Try
                        Ui.Shown.Clear()
-                       InDialog(Of FrmData_server)(m.ToolStripMenuItem53, Sub(f)
+                       InDialog(Of FrmData_server)(AddressOf m.ToolStripMenuItem53.PerformClick, Sub(f)
                                                                                Assert.Equal(db, f.txtDatabase.Text)
                                                                                f.txtDatabase.Text = db & "_none"
                                                                                f.BtnSave.PerformClick()
@@ -249,7 +220,7 @@ Public Class MainWindowTests
         Ui.Run(Sub()
                    Dim m = Main()
                    Dim office = Q("SELECT off_nm FROM AP_Office WHERE off_id = ?", AllUser.Off_Id).Fields("off_nm").Value.ToString
-                   Assert.True(InDialog(Of FrmAbount_Program)(m.ToolStripMenuItem81, Sub(f) Assert.Contains(office, f.lblOffice.Text)))
+                   Assert.True(InDialog(Of FrmAbount_Program)(AddressOf m.ToolStripMenuItem81.PerformClick, Sub(f) Assert.Contains(office, f.lblOffice.Text)))
                    Ui.Shown.Clear()
                    m.ToolStripMenuItem82.PerformClick()
                    Assert.Contains(office, Ui.Shown(0))
@@ -263,7 +234,7 @@ Public Class MainWindowTests
                    m.EToolStripMenuItem.PerformClick()
                    Assert.Equal(1, AllUser.MDLanguage)
                    Assert.True(m.EToolStripMenuItem.Checked And Not m.LaoToolStripMenuItem.Checked)
-                   InDialog(Of FrmOffice)(m.ToolStripMenuItem3, Sub(f) Assert.Equal("Save", f.BtnSave.Text))
+                   InDialog(Of FrmOffice)(AddressOf m.ToolStripMenuItem3.PerformClick, Sub(f) Assert.Equal("Save", f.BtnSave.Text))
                    m.tlslang_lao.PerformClick()
                    Assert.Equal(0, AllUser.MDLanguage)
                    Assert.True(m.LaoToolStripMenuItem.Checked)
@@ -288,7 +259,7 @@ Public Class MainWindowTests
                    Assert.Equal("clerk2", AllUser.MUserID)
                    Assert.Contains("ສົມໃຈ", m.ToolStripStatusLabel2.Text)
                    Assert.False(m.tlsUser.Available)
-                   StartTests.CloseMain()
+                   CloseMain()
                End Sub)
     End Sub
 

@@ -89,7 +89,7 @@ Public Class OtherScreenTests
     <Fact>
     Public Sub APaymentWithItsUnitAndBankIsSavedInWordsAndLoadsBack()
         Ui.Run(Sub()
-                   StartTests.SignIn("admin", "admin")
+                   SignIn("admin", "admin")
                    Project("P801")
                    AllUser.EditActive = False
                    Dim f = Open(DRAVOTRA.My.MyProject.Forms.Frm_Payment)
@@ -129,7 +129,7 @@ Public Class OtherScreenTests
     <Fact>
     Public Sub AReceiptTakesTheNextNumberAndNeedsAReferenceAndAProject()
         Ui.Run(Sub()
-                   StartTests.SignIn("admin", "admin")
+                   SignIn("admin", "admin")
                    Project("P802")
                    AllUser.EditActive = False
                    Dim f = Open(DRAVOTRA.My.MyProject.Forms.Frm_RecIn)
@@ -166,7 +166,7 @@ Public Class OtherScreenTests
     <Fact>
     Public Sub ABudgetIsSpreadOverTheMonthsAndSavedOnceAYear()
         Ui.Run(Sub()
-                   StartTests.SignIn("admin", "admin")
+                   SignIn("admin", "admin")
                    Q("INSERT INTO ACC_CODE (AC_CODE, Name_L) VALUES (?, ?)", "6801", "ຄ່າສານເຄມີ")
                    Q("INSERT INTO AP_Donnor (Don_ID, Don_Nm_L) VALUES (?, ?)", "801", "ລັດຖະບານ")
                    Q("INSERT INTO AP_Office (off_id, off_nm) VALUES (?, ?)", "010801", "ໜ່ວຍງານ ນ້ຳ 801")
@@ -201,7 +201,7 @@ Public Class OtherScreenTests
     <Fact>
     Public Sub ABudgetOpenedForEditingIsReplacedAndAnEmptyAccountIsRefused()
         Ui.Run(Sub()
-                   StartTests.SignIn("admin", "admin")
+                   SignIn("admin", "admin")
                    Q("INSERT INTO ACC_CODE (AC_CODE, Name_L) VALUES (?, ?)", "6802", "ຄ່າໄຟຟ້າ")
                    Q("INSERT INTO AP_Donnor (Don_ID, Don_Nm_L) VALUES (?, ?)", "802", "ອົງການ 802")
                    Q("INSERT INTO AP_Office (off_id, off_nm) VALUES (?, ?)", "010802", "ໜ່ວຍງານ ນ້ຳ 802")
@@ -240,7 +240,7 @@ Public Class OtherScreenTests
     <Fact>
     Public Sub ChangingAnAccountCodeMovesItsJournalAndOpeningLines()
         Ui.Run(Sub()
-                   StartTests.SignIn("admin", "admin")
+                   SignIn("admin", "admin")
                    Q("INSERT INTO ACC_CODE (AC_CODE, Name_L) VALUES (?, ?)", "5801", "ເງິນສົດ 801")
                    Q("INSERT INTO ACC_CODE (AC_CODE, Name_L) VALUES (?, ?)", "5809", "ເງິນສົດ 809")
                    Q("INSERT INTO gen_jn (AC_CODE, code_dr, code_cr) VALUES (?, ?, ?)", "5801", "5801", "5809")
@@ -270,7 +270,7 @@ Public Class OtherScreenTests
     <Fact>
     Public Sub ANewAccountIsSavedWithItsLevelNamesOnceAndEditedInPlace()
         Ui.Run(Sub()
-                   StartTests.SignIn("admin", "admin")
+                   SignIn("admin", "admin")
                    AllUser.EditActive = False
                    Dim f = Open(DRAVOTRA.My.MyProject.Forms.Frm_NewAcc)
                    Ui.Shown.Clear()
@@ -309,7 +309,7 @@ Public Class OtherScreenTests
     <Fact>
     Public Sub ADonorIdChangesOnlyToAFreeIdAndWhenConfirmed()
         Ui.Run(Sub()
-                   StartTests.SignIn("admin", "admin")
+                   SignIn("admin", "admin")
                    Q("INSERT INTO AP_Donnor (Don_ID, Don_Nm_L) VALUES (?, ?)", "811", "ຜູ້ໃຫ້ທຶນ 811")
                    Q("INSERT INTO AP_Donnor (Don_ID, Don_Nm_L) VALUES (?, ?)", "812", "ຜູ້ໃຫ້ທຶນ 812")
                    AllUser.EditActive = True
@@ -339,7 +339,7 @@ Public Class OtherScreenTests
     <Fact>
     Public Sub MonthlyWaterFiguresAreSavedListedPreviewedAndDeleted()
         Ui.Run(Sub()
-                   StartTests.SignIn("admin", "admin")
+                   SignIn("admin", "admin")
                    Dim f = Open(DRAVOTRA.My.MyProject.Forms.Frm_Monthly_water)
                    For Each m As Integer In {3, 4}
                        f.DT_Month.Value = New Date(2026, m, 1)
@@ -381,7 +381,7 @@ Public Class OtherScreenTests
     <Fact>
     Public Sub AGroupIdIsChanged()
         Ui.Run(Sub()
-                   StartTests.SignIn("admin", "admin")
+                   SignIn("admin", "admin")
                    Q("INSERT INTO AP_Group_Accc (Grp_Ac_ID) VALUES (?)", "81")
                    AllUser.EditActive = True
                    AllUser.SaleID = "81"
@@ -401,7 +401,7 @@ Public Class OtherScreenTests
     <Fact>
     Public Sub TheStaffPickerAddsAStaffMemberAndHandsOneBack()
         Ui.Run(Sub()
-                   StartTests.SignIn("admin", "admin")
+                   SignIn("admin", "admin")
                    Q("INSERT INTO AP_Staffs (Stff_Id, Stff_nmL) VALUES (?, ?)", "S801", "ສົມຈິດ")
                    InDialog(Of FrmStaff_item)(Sub(f)
                                                   InDialog(Of FrmStaff)(Sub(s)

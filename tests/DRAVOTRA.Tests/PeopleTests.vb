@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports DRAVOTRA
 
 ''' <summary>
@@ -6,29 +5,6 @@ Imports DRAVOTRA
 ''' Each form is opened inside the main window as its menu opens it.
 ''' </summary>
 Public Class PeopleTests
-    Private Shared Function Q(ByVal sql As String, ByVal ParamArray values() As String) As ADODB.Recordset
-        Return MDConnection.Query(sql, values)
-    End Function
-
-    Private Shared Function Open(Of T As Form)(ByVal f As T) As T
-        f.MdiParent = DRAVOTRA.My.MyProject.Forms.FrmAP_Main
-        f.WindowState = FormWindowState.Maximized
-        f.Show()
-        Return f
-    End Function
-
-    ' Clicks the grid row whose column col reads text.
-    Private Shared Sub ClickRow(ByVal g As AxVSFlex8U.AxVSFlexGrid, ByVal col As Integer, ByVal text As String)
-        For r As Integer = 1 To g.Rows - 1
-            If g.TextMatrix(r, col) = text Then
-                g.Row = r
-                g.Controls(0).GetType().GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(g.Controls(0), New Object() {EventArgs.Empty})
-                Return
-            End If
-        Next
-        Throw New Exception(text & " is not in the list")
-    End Sub
-
     Private Shared Function Listed(ByVal g As AxVSFlex8U.AxVSFlexGrid, ByVal col As Integer, ByVal text As String) As Boolean
         For r As Integer = 1 To g.Rows - 1
             If g.TextMatrix(r, col) = text Then Return True
@@ -39,7 +15,7 @@ Public Class PeopleTests
     <Fact>
     Public Sub ASectionIsAddedEditedAndDeleted()
         Ui.Run(Sub()
-                   StartTests.SignIn("admin", "admin")
+                   SignIn("admin", "admin")
                    Dim f = Open(DRAVOTRA.My.MyProject.Forms.FrmSectors)
                    f.txtSecID.Text = "S91"
                    f.txtSecNm.Text = "ພາກສ່ວນ ກ"
@@ -64,7 +40,7 @@ Public Class PeopleTests
     <Fact>
     Public Sub ASupplierIsAddedEditedAndDeleted()
         Ui.Run(Sub()
-                   StartTests.SignIn("admin", "admin")
+                   SignIn("admin", "admin")
                    Dim f = Open(DRAVOTRA.My.MyProject.Forms.FrmSuppliers)
                    f.txtSuppID.Text = "SP91"
                    f.txtSuppNm.Text = "ຮ້ານ ກ"
@@ -95,7 +71,7 @@ Public Class PeopleTests
     <Fact>
     Public Sub AUserIsAddedWithTheirMenuItemsEditedAndDeleted()
         Ui.Run(Sub()
-                   StartTests.SignIn("admin", "admin")
+                   SignIn("admin", "admin")
                    Dim f = Open(DRAVOTRA.My.MyProject.Forms.FrmUser)
                    f.txtUsrID.Text = "u91"
                    f.txtUsrNm.Text = "ນາງ ກ"
@@ -127,15 +103,10 @@ Public Class PeopleTests
                    Assert.Equal("ພະແນກບັນຊີ", f.cmbDepart.Text)
                    f.txtPwd.Text = "pw2"
                    f.BtnEdit.PerformClick()
-                   Dim login As New FrmLogin()
-                   login.Show()
-                   login.txtUserID.Text = "u91"
-                   login.txtPassword.Text = "pw2"
-                   login.BtnOK.PerformClick()
+                   SignIn("u91", "pw2")
                    Assert.Equal("u91", AllUser.MUserID)
-                   login.Close()
 
-                   StartTests.SignIn("admin", "admin")
+                   SignIn("admin", "admin")
                    f.BtnDelete.PerformClick()
                    Assert.Equal(0, Q("SELECT Usr_id FROM AP_Users WHERE Usr_id = ?", "u91").RecordCount)
                    Assert.Equal(0, Q("SELECT Menu_Nm FROM Ap_Section_Item WHERE Usr_Id = ?", "u91").RecordCount)
@@ -147,7 +118,7 @@ Public Class PeopleTests
     <Fact>
     Public Sub AnEmptyOrTakenIdIsRefused()
         Ui.Run(Sub()
-                   StartTests.SignIn("admin", "admin")
+                   SignIn("admin", "admin")
                    Dim users = Q("SELECT Usr_id FROM AP_Users").RecordCount
                    Dim u = Open(DRAVOTRA.My.MyProject.Forms.FrmUser)
                    u.txtUsrNm.Text = "ບໍ່ມີລະຫັດ"
@@ -175,23 +146,15 @@ Public Class PeopleTests
     <Fact>
     Public Sub AStaffMemberIsAddedFromTheStaffList()
         Ui.Run(Sub()
-                   StartTests.SignIn("admin", "admin")
+                   SignIn("admin", "admin")
                    Dim list = DRAVOTRA.My.MyProject.Forms.FrmStaff_item
                    list.Show()
-                   Dim tm As New Timer With {.Interval = 50}
-                   AddHandler tm.Tick, Sub()
-                                           Dim d = DRAVOTRA.My.MyProject.Forms.FrmStaff
-                                           If Not d.Visible Then Return
-                                           tm.Stop()
-                                           d.txtStaffID.Text = "ST91"
-                                           d.txtStaffNm.Text = "ທ້າວ ກ"
-                                           d.BtnSave.PerformClick()
-                                       End Sub
-                   tm.Start()
-                   list.Button2.PerformClick()
+                   InDialog(Of FrmStaff)(AddressOf list.Button2.PerformClick, Sub(d)
+                                                                                  d.txtStaffID.Text = "ST91"
+                                                                                  d.txtStaffNm.Text = "ທ້າວ ກ"
+                                                                                  d.BtnSave.PerformClick()
+                                                                              End Sub)
                    list.Close()
-                   ' The dialog is let go: Mono fails to finalize a closed dialog whose owner is gone.
-                   DRAVOTRA.My.MyProject.Forms.FrmStaff.Dispose()
                    Assert.Equal("ທ້າວ ກ", Q("SELECT Stff_nmL FROM AP_Staffs WHERE Stff_Id = ?", "ST91")!Stff_nmL.Value)
                End Sub)
     End Sub

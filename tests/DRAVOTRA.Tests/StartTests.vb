@@ -2,14 +2,6 @@ Imports DRAVOTRA
 
 ''' <summary>Signing in, the main window and leaving the program.</summary>
 Public Class StartTests
-    Friend Shared Sub SignIn(ByVal user As String, ByVal password As String)
-        Dim login = DRAVOTRA.My.MyProject.Forms.FrmLogin
-        login.Show()
-        login.txtUserID.Text = user
-        login.txtPassword.Text = password
-        login.BtnOK.PerformClick()
-    End Sub
-
     <Fact>
     Public Sub SigningInOpensTheMainWindowWithTheUserInTheStatusBar()
         Ui.Run(Sub()
@@ -49,16 +41,6 @@ Public Class StartTests
                    DRAVOTRA.My.MyProject.Forms.FrmAP_Main.Close()
                    Assert.Equal(before + 1, count())
                End Sub)
-    End Sub
-
-    ''' <summary>Closes the main window if a test left it open, so the next sign-in loads it anew.</summary>
-    Friend Shared Sub CloseMain()
-        For Each f As Form In Application.OpenForms
-            If f.Name = "FrmAP_Main" Then
-                f.Close()
-                Exit For
-            End If
-        Next
     End Sub
 
     <Fact>

@@ -23,7 +23,7 @@ Public Class StatementTests
         Exec("INSERT INTO AP_Office (off_id, off_nm) VALUES ('0106', 'ສາຂາ 6'), ('010601', 'ໜ່ວຍ 1'), ('010602', 'ໜ່ວຍ 2'), ('0107', 'ສາຂາ 7'), ('010701', 'ໜ່ວຍ 3')")
         Exec("DELETE FROM AP_Users WHERE usr_id = 'stmt'")
         Exec("INSERT INTO AP_Users (usr_id, usr_nm, usr_pwd, usr_status, off_id, depart_id, usr_write, usr_edit, usr_delete) VALUES ('stmt', 'ບັນຊີ', 'stmt', 'Admin', '01', '01', 1, 1, 1)")
-        StartTests.SignIn("stmt", "stmt")
+        SignIn("stmt", "stmt")
         Assert.Equal("stmt", AllUser.MUserID)
         AllUser.Lang = False
         Dim f As Form = Activator.CreateInstance(GetType(FrmLogin).Assembly.GetType("DRAVOTRA." & name))

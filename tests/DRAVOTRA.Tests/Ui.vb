@@ -71,3 +71,114 @@ Public NotInheritable Class Ui
         Return If(fld Is Nothing, f.Text, CStr(fld.GetValue(f)))
     End Function
 End Class
+
+''' <summary>The steps the test classes share: signing in, rows, forms, grids, dialogs and previews.</summary>
+Public Module Steps
+    Public Sub SignIn(ByVal user As String, ByVal password As String)
+        Dim login = DRAVOTRA.My.MyProject.Forms.FrmLogin
+        login.Show()
+        login.txtUserID.Text = user
+        login.txtPassword.Text = password
+        login.BtnOK.PerformClick()
+    End Sub
+
+    ''' <summary>Closes the main window if a test left it open, so the next sign-in loads it anew.</summary>
+    Public Sub CloseMain()
+        For Each f As Form In Application.OpenForms
+            If f.Name = "FrmAP_Main" Then
+                f.Close()
+                Exit For
+            End If
+        Next
+    End Sub
+
+    Public Function Q(ByVal sql As String, ByVal ParamArray values() As String) As ADODB.Recordset
+        Return DRAVOTRA.MDConnection.Query(sql, values)
+    End Function
+
+    Public Function Scalar(ByVal sql As String, ByVal ParamArray values() As String) As Object
+        Return Q(sql, values).Fields(0).Value
+    End Function
+
+    ''' <summary>Opens a form inside the main window as its menu does.</summary>
+    Public Function Open(Of T As Form)(ByVal f As T) As T
+        f.MdiParent = DRAVOTRA.My.MyProject.Forms.FrmAP_Main
+        f.WindowState = FormWindowState.Maximized
+        f.Show()
+        Return f
+    End Function
+
+    ''' <summary>Clicks (or double-clicks) the grid row whose column col reads text.</summary>
+    Public Sub ClickRow(ByVal g As AxVSFlex8U.AxVSFlexGrid, ByVal col As Integer, ByVal text As String, Optional ByVal twice As Boolean = False)
+        For r As Integer = 1 To g.Rows - 1
+            If g.TextMatrix(r, col) = text Then
+                g.Row = r
+                Raise(g.Controls(0), If(twice, "OnDoubleClick", "OnClick"), EventArgs.Empty)
+                Return
+            End If
+        Next
+        Throw New Exception(text & " is not in the list")
+    End Sub
+
+    ''' <summary>Moves a grid's current cell and clicks (or double-clicks) it, as the user does.</summary>
+    Public Sub ClickCell(ByVal grid As Control, ByVal row As Integer, ByVal col As Integer, Optional ByVal twice As Boolean = False)
+        Dim g = CType(grid.Controls(0), DataGridView)
+        g.CurrentCell = g.Rows(row).Cells(col)
+        Raise(g, If(twice, "OnDoubleClick", "OnClick"), EventArgs.Empty)
+    End Sub
+
+    ''' <summary>A grid column's cells, each followed by ";".</summary>
+    Public Function Column(ByVal g As AxVSFlex8U.AxVSFlexGrid, ByVal col As Integer) As String
+        Dim s As String = ""
+        For r As Integer = 1 To g.Rows - 1
+            s &= g.TextMatrix(r, col) & ";"
+        Next
+        Return s
+    End Function
+
+    ''' <summary>Calls a control's protected On... method, as a user's key or mouse does.</summary>
+    Public Sub Raise(ByVal c As Control, ByVal method As String, ByVal e As EventArgs)
+        c.GetType().GetMethod(method, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, New Object() {e})
+    End Sub
+
+    ''' <summary>
+    ''' Runs opens, and the step in the dialog of type T it opens as soon as it shows; the dialog is
+    ''' closed if the step left it open, and disposed, as Mono fails to finalize a dialog that still
+    ''' has its owner. A failed step fails the caller. Returns whether the dialog opened.
+    ''' </summary>
+    Public Function InDialog(Of T As Form)(ByVal opens As Action, ByVal stepIn As Action(Of T)) As Boolean
+        Dim seen As Form = Nothing, err As Exception = Nothing
+        Dim tm As New System.Windows.Forms.Timer With {.Interval = 50}
+        AddHandler tm.Tick, Sub()
+                               Dim f As Form = Application.OpenForms.OfType(Of T)().FirstOrDefault()
+                               If f Is Nothing OrElse Not f.Visible Then Return
+                               tm.Stop()
+                               seen = f
+                               Try
+                                   stepIn(CType(f, T))
+                               Catch ex As Exception
+                                   err = ex
+                               Finally
+                                   If f.Visible Then f.Close()
+                               End Try
+                           End Sub
+        tm.Start()
+        opens()
+        tm.Dispose()
+        If seen IsNot Nothing Then seen.Dispose()
+        If err IsNot Nothing Then Throw New Exception(err.ToString(), err)
+        Return seen IsNot Nothing
+    End Function
+
+    ''' <summary>The viewer of the newest preview window, Nothing when none is open.</summary>
+    Public Function Viewer() As CrystalDecisions.Windows.Forms.CrystalReportViewer
+        Dim p = Application.OpenForms.OfType(Of DRAVOTRA.FrmPreview)().LastOrDefault()
+        Return If(p Is Nothing, Nothing, p.ReportViewer)
+    End Function
+
+    ''' <summary>The report the newest preview window shows, Nothing when none is open.</summary>
+    Public Function Previewed() As CrystalDecisions.CrystalReports.Engine.ReportDocument
+        Dim v = Viewer()
+        Return If(v Is Nothing, Nothing, CType(v.ReportSource, CrystalDecisions.CrystalReports.Engine.ReportDocument))
+    End Function
+End Module

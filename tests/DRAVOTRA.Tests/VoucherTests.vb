@@ -111,7 +111,7 @@ Public Class VoucherTests
 
     ''' <summary>Signs in and opens the voucher entry as the main window's menu does.</summary>
     Private Shared Function OpenEntry() As Frm_Acc_Gen
-        StartTests.SignIn("admin", "admin")
+        SignIn("admin", "admin")
         Reference()
         AllUser.MWorkSetting = "2026-03-25"
         AllUser.EditActive = False
@@ -449,13 +449,13 @@ Public Class VoucherTests
         Ui.Run(Sub()
                    Q("DELETE FROM AP_Users WHERE Usr_id = 'clerk2'")
                    Q("INSERT INTO AP_Users (Usr_id, Usr_nm, Usr_pwd, Usr_status, Permiss, Off_id, Depart_id, Company, Section, Usr_write, Usr_edit, Usr_delete) VALUES ('clerk2', ?, 'pw', 'User', 'User', '01', '1', '01', '', 1, 0, 0)", "ພະນັກງານ")
-                   StartTests.SignIn("clerk2", "pw")
+                   SignIn("clerk2", "pw")
                    Dim f = OpenList()
                    Assert.True(f.BtnAddNew.Enabled)
                    Assert.False(f.BtnEdit.Enabled)
                    Assert.False(f.BtnDel.Enabled)
                    f.Close()
-                   StartTests.SignIn("admin", "admin")
+                   SignIn("admin", "admin")
                End Sub)
     End Sub
 End Class
