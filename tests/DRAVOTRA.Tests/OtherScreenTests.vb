@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports DRAVOTRA
 
 ''' <summary>
@@ -7,73 +6,10 @@ Imports DRAVOTRA
 ''' these screens yet, so each is opened inside the main window as the menus open theirs.
 ''' </summary>
 Public Class OtherScreenTests
-    Implements IDisposable
-
-    ' What failed in a dialog step (see InDialog).
-    Private Shared StepError As Exception
-
-    ' A dialog stays alive after ShowDialog; each is let go while the windows still run, not
-    ' left to the finalizer at the end of the run. A failed dialog step fails the test here.
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Ui.Run(Sub()
-                   With DRAVOTRA.My.MyProject.Forms
-                       .Frm_Unit_ITEMS = Nothing : .Frm_Bank_AccountITEMS = Nothing : .Frm_Acccode_items = Nothing
-                       .FrmStaff_item = Nothing : .FrmStaff = Nothing : .Frm_Group_ACC_ChangID = Nothing
-                   End With
-               End Sub)
-        Dim ex As Exception = StepError
-        StepError = Nothing
-        If ex IsNot Nothing Then Throw New Exception("dialog step failed", ex)
-    End Sub
-
-    Private Shared Function Q(ByVal sql As String, ByVal ParamArray values() As String) As ADODB.Recordset
-        Return MDConnection.Query(sql, values)
-    End Function
-
-    Private Shared Function Open(Of T As Form)(ByVal f As T) As T
-        f.MdiParent = DRAVOTRA.My.MyProject.Forms.FrmAP_Main
-        f.Show()
-        Return f
-    End Function
-
     ' A key as the keyboard gives it: KeyDown, and KeyPress for Enter.
     Private Shared Sub Key(ByVal c As Control, ByVal k As Keys)
         Raise(c, "OnKeyDown", New KeyEventArgs(k))
         If k = Keys.Enter Then Raise(c, "OnKeyPress", New KeyPressEventArgs(ChrW(13)))
-    End Sub
-
-    Private Shared Sub Raise(ByVal c As Control, ByVal method As String, ByVal e As EventArgs)
-        c.GetType().GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, New Object() {e})
-    End Sub
-
-    ' Double-clicks the grid row whose column col reads text.
-    Private Shared Sub Pick(ByVal g As AxVSFlex8U.AxVSFlexGrid, ByVal col As Integer, ByVal text As String)
-        For r As Integer = 1 To g.Rows - 1
-            If g.TextMatrix(r, col) = text Then
-                g.Row = r
-                Raise(g.Controls(0), "OnDoubleClick", EventArgs.Empty)
-                Return
-            End If
-        Next
-        Throw New Exception(text & " is not in the list")
-    End Sub
-
-    ' Runs a step in a dialog of type T as soon as the code that opens it shows it.
-    Private Shared Sub InDialog(Of T As Form)(ByVal stepIn As Action(Of T))
-        Dim tm As New Timer With {.Interval = 50}
-        AddHandler tm.Tick, Sub()
-                               Dim f As Form = Application.OpenForms.OfType(Of T)().FirstOrDefault()
-                               If f Is Nothing OrElse Not f.Visible Then Return
-                               tm.Stop()
-                               Try
-                                   stepIn(CType(f, T))
-                               Catch ex As Exception
-                                   StepError = ex
-                               Finally
-                                   If f.Visible Then f.Close()
-                               End Try
-                           End Sub
-        tm.Start()
     End Sub
 
     Private Shared Sub Project(ByVal id As String)
@@ -95,10 +31,8 @@ Public Class OtherScreenTests
                    Dim f = Open(DRAVOTRA.My.MyProject.Forms.Frm_Payment)
                    f.txt_Referno.Text = "PV-801"
                    f.txt_kid.Text = "P801"
-                   InDialog(Of Frm_Unit_ITEMS)(Sub(p) Pick(p.Fg, 2, "ໜ່ວຍ ກ"))
-                   f.Button2.PerformClick()
-                   InDialog(Of Frm_Bank_AccountITEMS)(Sub(p) Pick(p.Fg, 1, "P801-B"))
-                   f.Button3.PerformClick()
+                   InDialog(Of Frm_Unit_ITEMS)(AddressOf f.Button2.PerformClick, Sub(p) ClickRow(p.Fg, 2, "ໜ່ວຍ ກ", True))
+                   InDialog(Of Frm_Bank_AccountITEMS)(AddressOf f.Button3.PerformClick, Sub(p) ClickRow(p.Fg, 1, "P801-B", True))
                    f.RadioButton2.Checked = True
                    f.txtBill_Amt.Text = "1250.50"
                    Key(f.txtBill_Amt, Keys.Enter)
@@ -145,8 +79,7 @@ Public Class OtherScreenTests
                        f.BtnAddNew.PerformClick()
                        f.txt_Referno.Text = ref
                        f.txt_kid.Text = "P802"
-                       InDialog(Of Frm_Unit_ITEMS)(Sub(p) Pick(p.Fg, 1, "P802-2"))
-                       f.Button2.PerformClick()
+                       InDialog(Of Frm_Unit_ITEMS)(AddressOf f.Button2.PerformClick, Sub(p) ClickRow(p.Fg, 1, "P802-2", True))
                        f.txtBill_Amt.Text = "21"
                        Key(f.txtBill_Amt, Keys.Enter)
                        f.BtnSave.PerformClick()
@@ -173,8 +106,7 @@ Public Class OtherScreenTests
                    AllUser.EditActive = False
                    Dim f = Open(DRAVOTRA.My.MyProject.Forms.Frm_Budget)
                    f.Cmb_Component.Text = "ໜ່ວຍງານ ນ້ຳ 801"
-                   InDialog(Of Frm_Acccode_items)(Sub(p) Pick(p.Fg, 1, "6801"))
-                   f.Button1.PerformClick()
+                   InDialog(Of Frm_Acccode_items)(AddressOf f.Button1.PerformClick, Sub(p) ClickRow(p.Fg, 1, "6801", True))
                    f.txtAmt.Text = "1000"
                    Key(f.txtAmt, Keys.Enter)
                    Assert.Equal("83.33", f.txtT7.Text)
@@ -385,12 +317,11 @@ Public Class OtherScreenTests
                    Q("INSERT INTO AP_Group_Accc (Grp_Ac_ID) VALUES (?)", "81")
                    AllUser.EditActive = True
                    AllUser.SaleID = "81"
-                   InDialog(Of Frm_Group_ACC_ChangID)(Sub(d)
-                                                          Assert.Equal("81", d.txtCat_id_Old.Text)
-                                                          d.txtCat_id_New.Text = "82"
-                                                          d.Button1.PerformClick()
-                                                      End Sub)
-                   DRAVOTRA.My.MyProject.Forms.Frm_Group_ACC_ChangID.ShowDialog()
+                   InDialog(Of Frm_Group_ACC_ChangID)(Sub() DRAVOTRA.My.MyProject.Forms.Frm_Group_ACC_ChangID.ShowDialog(), Sub(d)
+                                                                                                                            Assert.Equal("81", d.txtCat_id_Old.Text)
+                                                                                                                            d.txtCat_id_New.Text = "82"
+                                                                                                                            d.Button1.PerformClick()
+                                                                                                                        End Sub)
                    AllUser.EditActive = False
                    Assert.Equal(0, Q("SELECT Grp_Ac_ID FROM AP_Group_Accc WHERE Grp_Ac_ID = ?", "81").RecordCount)
                    Assert.Equal(1, Q("SELECT Grp_Ac_ID FROM AP_Group_Accc WHERE Grp_Ac_ID = ?", "82").RecordCount)
@@ -403,16 +334,14 @@ Public Class OtherScreenTests
         Ui.Run(Sub()
                    SignIn("admin", "admin")
                    Q("INSERT INTO AP_Staffs (Stff_Id, Stff_nmL) VALUES (?, ?)", "S801", "ສົມຈິດ")
-                   InDialog(Of FrmStaff_item)(Sub(f)
-                                                  InDialog(Of FrmStaff)(Sub(s)
-                                                                            s.txtStaffID.Text = "S802"
-                                                                            s.txtStaffNm.Text = "ບຸນມີ"
-                                                                            s.BtnSave.PerformClick()
-                                                                        End Sub)
-                                                  f.Button2.PerformClick()
-                                                  Pick(f.Fg, 1, "S801")
-                                              End Sub)
-                   DRAVOTRA.My.MyProject.Forms.FrmStaff_item.ShowDialog()
+                   InDialog(Of FrmStaff_item)(Sub() DRAVOTRA.My.MyProject.Forms.FrmStaff_item.ShowDialog(), Sub(f)
+                                                                                                            InDialog(Of FrmStaff)(AddressOf f.Button2.PerformClick, Sub(s)
+                                                                                                                                                                        s.txtStaffID.Text = "S802"
+                                                                                                                                                                        s.txtStaffNm.Text = "ບຸນມີ"
+                                                                                                                                                                        s.BtnSave.PerformClick()
+                                                                                                                                                                    End Sub)
+                                                                                                            ClickRow(f.Fg, 1, "S801", True)
+                                                                                                        End Sub)
                    Assert.Equal("S801", AllUser.StaffID)
                    Assert.Equal("ສົມຈິດ", AllUser.StaffNm)
                    Assert.Equal("ບຸນມີ", Q("SELECT Stff_nmL FROM AP_Staffs WHERE Stff_Id = ?", "S802")!Stff_nmL.Value)
