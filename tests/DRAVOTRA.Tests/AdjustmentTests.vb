@@ -45,40 +45,16 @@ Public Class AdjustmentTests
         Raise(g, "mGrid_KeyUp", New KeyEventArgs(Keys.Enter))
     End Sub
 
-    ' A key pressed in a box, and steps taken while a dialog the next step opens is up.
+    ' A key pressed in a box.
     Private Shared Sub Press(ByVal c As Control, ByVal k As Keys)
         GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {New KeyEventArgs(k)})
     End Sub
-
-    Private Shared Sub Modal(Of T As Form)(ByVal opens As Action, ByVal steps As Action(Of T))
-        Dim err As Exception = Nothing, d As T = Nothing
-        Forms.FrmAP_Main.BeginInvoke(New MethodInvoker(Sub()
-                                                           d = Application.OpenForms.OfType(Of T)().FirstOrDefault()
-                                                           Try
-                                                               steps(d)
-                                                           Catch ex As Exception
-                                                               err = ex
-                                                           End Try
-                                                           If d IsNot Nothing Then d.Close()
-                                                       End Sub))
-        opens()
-        ' A dialog is only hidden when it closes; it is let go here, as the program's next call makes it anew.
-        If d IsNot Nothing Then d.Dispose()
-        If err IsNot Nothing Then Throw New Exception(err.ToString(), err)
-    End Sub
-
-    Private Shared Function Rows(ByVal sql As String, ParamArray values() As String) As ADODB.Recordset
-        Return MDConnection.Query(sql, values)
-    End Function
 
     ' A voucher of two lines through the form, as a user types it: the amount, the debit account and
     ' its amount, the credit account and its amount; the last Enter finds it balanced and saves it.
     Private Shared Function EnterVoucher(ByVal amount As String, ByVal dr As String, ByVal cr As String) As Frm_Acc_Adjust
         AllUser.EditActive = False
-        Dim f = Forms.Frm_Acc_Adjust
-        f.MdiParent = Forms.FrmAP_Main
-        f.Show()
-        f.WindowState = FormWindowState.Maximized
+        Dim f = Open(Forms.Frm_Acc_Adjust)
         f.txtAmount.Text = amount
         f.txt_descrip.Text = "ປັບປຸງ " & dr
         Type(f.FG, 1, 1, dr)
@@ -96,13 +72,13 @@ Public Class AdjustmentTests
                    Ui.Shown.Clear()
                    Dim f = EnterVoucher("1000", "6111", "1111")
                    Assert.Equal(1, Ui.Shown.Count)
-                   Dim bill = Rows("SELECT certify FROM AP_ACC_Adjust ORDER BY last_update DESC NULLS LAST LIMIT 1").Fields("certify").Value.ToString
+                   Dim bill = Q("SELECT certify FROM AP_ACC_Adjust ORDER BY last_update DESC NULLS LAST LIMIT 1").Fields("certify").Value.ToString
                    Assert.Matches("^AJ-\d{4}-\d{5}$", bill)
-                   Dim head = Rows("SELECT * FROM AP_ACC_Adjust WHERE certify = ?", bill)
+                   Dim head = Q("SELECT * FROM AP_ACC_Adjust WHERE certify = ?", bill)
                    Assert.Equal("010101", head.Fields("Com_id").Value.ToString)
                    Assert.Equal(1000.0, CDbl(head.Fields("TotalAmountDr").Value))
                    Assert.Equal("ໜຶ່ງພັນ ກີບ", head.Fields("Amount_Later").Value.ToString)
-                   Dim items = Rows("SELECT ac_code, amt_dr, amt_cr, com_id FROM AP_ACC_Adjust_Item WHERE certify = ? ORDER BY ac_code", bill)
+                   Dim items = Q("SELECT ac_code, amt_dr, amt_cr, com_id FROM AP_ACC_Adjust_Item WHERE certify = ? ORDER BY ac_code", bill)
                    Assert.Equal(2, items.RecordCount)
                    Assert.Equal("1111", items.Fields("ac_code").Value.ToString)
                    Assert.Equal(1000.0, CDbl(items.Fields("amt_cr").Value))
@@ -119,15 +95,11 @@ Public Class AdjustmentTests
                    SignIn("admin", "admin")
                    MakeData()
                    EnterVoucher("250", "6111", "2222").Close()
-                   Dim bill = Rows("SELECT certify FROM AP_ACC_Adjust ORDER BY last_update DESC NULLS LAST LIMIT 1").Fields("certify").Value.ToString
-                   Dim list = Forms.Frm_Acc_Adjust_List
-                   list.MdiParent = Forms.FrmAP_Main
-                   list.WindowState = FormWindowState.Maximized
-                   list.Show()
+                   Dim bill = Q("SELECT certify FROM AP_ACC_Adjust ORDER BY last_update DESC NULLS LAST LIMIT 1").Fields("certify").Value.ToString
+                   Dim list = Open(Forms.Frm_Acc_Adjust_List)
                    Dim r = Enumerable.Range(1, list.Fg1.Rows - 1).First(Function(i) list.Fg1.TextMatrix(i, 2) = bill)
                    Assert.Equal("250.00", list.Fg1.TextMatrix(r, 6))
-                   Click(list.Fg1, r, 2)
-                   Raise(list.Fg1, "mGrid_DoubleClick", EventArgs.Empty)
+                   ClickCell(list.Fg1, r, 2, True)
                    Dim f = Forms.Frm_Acc_Adjust
                    Assert.Equal(bill, f.txtBill_no.Text)
                    Assert.False(f.txtBill_no.Enabled)
@@ -138,13 +110,13 @@ Public Class AdjustmentTests
                    ' Its preview shows both lines.
                    f.Button1.PerformClick()
                    Dim pv = Application.OpenForms.OfType(Of FrmPreview)().Last()
-                   Dim shown = CType(pv.ReportViewer.ReportSource, CrystalDecisions.CrystalReports.Engine.ReportDocument).Rows
+                   Dim shown = Previewed().Rows
                    Assert.Equal("6111,2222", String.Join(",", shown.Rows.Cast(Of DataRow)().Select(Function(x) x("ac_code").ToString)))
                    pv.Dispose()
                    ' Saved again, the voucher keeps its number and its two lines.
                    f.Button9.PerformClick()
-                   Assert.Equal(2, CInt(Rows("SELECT count(*) AS n FROM AP_ACC_Adjust_Item WHERE certify = ?", bill).Fields("n").Value))
-                   Assert.Equal(1, CInt(Rows("SELECT count(*) AS n FROM AP_ACC_Adjust WHERE certify = ?", bill).Fields("n").Value))
+                   Assert.Equal(2, CInt(Q("SELECT count(*) AS n FROM AP_ACC_Adjust_Item WHERE certify = ?", bill).Fields("n").Value))
+                   Assert.Equal(1, CInt(Q("SELECT count(*) AS n FROM AP_ACC_Adjust WHERE certify = ?", bill).Fields("n").Value))
                    f.Close()
                    list.Close()
                End Sub)
@@ -152,11 +124,7 @@ Public Class AdjustmentTests
 
     ' The list as the menu opens it, on the working year.
     Private Shared Function OpeningList() As Frm_Opening_List
-        Dim list = Forms.Frm_Opening_List
-        list.MdiParent = Forms.FrmAP_Main
-        list.WindowState = FormWindowState.Maximized
-        list.Show()
-        Return list
+        Return Open(Forms.Frm_Opening_List)
     End Function
 
     ' A new opening balance through the list's New button: account, debit, Enter, Enter.
@@ -182,7 +150,7 @@ Public Class AdjustmentTests
                    EnterOpening(list, "1111", "5000")
                    EnterOpening(list, "2222", "0")
                    Dim y = CStr(Year(CDate(AllUser.MWorkSetting)))
-                   Dim row = Rows("SELECT * FROM Opening WHERE com_ID = '010101' AND acc_code = '1111'")
+                   Dim row = Q("SELECT * FROM Opening WHERE com_ID = '010101' AND acc_code = '1111'")
                    Assert.Equal(1, row.RecordCount)
                    Assert.Equal(New Date(CInt(y), 1, 1), CDate(row.Fields("date_work").Value))
                    Assert.Equal(5000.0, CDbl(row.Fields("amt_dr").Value))
@@ -207,7 +175,7 @@ Public Class AdjustmentTests
                    Press(f.txtamt_Dr, Keys.Enter)
                    Press(f.txtamt_Cr, Keys.Enter)
                    f.Close()
-                   row = Rows("SELECT * FROM Opening WHERE com_ID = '010101' AND acc_code = '1111'")
+                   row = Q("SELECT * FROM Opening WHERE com_ID = '010101' AND acc_code = '1111'")
                    Assert.Equal(1, row.RecordCount)
                    Assert.Equal(7000.0, CDbl(row.Fields("amt_dr").Value))
                    list.Close()
@@ -227,14 +195,14 @@ Public Class AdjustmentTests
                    Raise(list.Fg1, "mGrid_MouseUp", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
                    Dim bill = list.Fg1.TextMatrix(1, 1)
                    Ui.Shown.Clear()
-                   Modal(Sub() list.Button16.PerformClick(),
+                   InDialog(Sub() list.Button16.PerformClick(),
                          Sub(d As Frm_Chang_Com_Open)
                              Assert.Equal("010101", d.txt_Component_id.Text)
                              d.Cmb_Component_New.SelectedIndex = d.Cmb_Component_New.FindString("010102")
                              d.Button2.PerformClick()
                          End Sub)
                    Assert.Equal(1, Ui.Shown.Count)
-                   Assert.Equal("010102", Rows("SELECT com_ID FROM Opening WHERE Bill_Auto = ?", bill).Fields("com_ID").Value.ToString)
+                   Assert.Equal("010102", Q("SELECT com_ID FROM Opening WHERE Bill_Auto = ?", bill).Fields("com_ID").Value.ToString)
                    list.Close()
                End Sub)
     End Sub
@@ -252,7 +220,7 @@ Public Class AdjustmentTests
                        MDConnection.Conn.Execute(s)
                    Next
                    Ui.Shown.Clear()
-                   Dim close = Sub(unit As String) Modal(Sub() Forms.Frm_Close_Acct.ShowDialog(),
+                   Dim close = Sub(unit As String) InDialog(Sub() Forms.Frm_Close_Acct.ShowDialog(),
                                                          Sub(d As Frm_Close_Acct)
                                                              d.Cmb_Component.SelectedIndex = Math.Max(0, d.Cmb_Component.FindString(unit))
                                                              d.BtnSearch.PerformClick()
@@ -260,9 +228,9 @@ Public Class AdjustmentTests
                    ' "All units" is refused: a close is made for one unit.
                    close("")
                    Assert.Equal("ເລືອກສາຂາກ່ອນ", Ui.Shown.Single())
-                   Assert.Equal(0, CInt(Rows("SELECT count(*) AS n FROM Opening WHERE year(date_work) = " & y + 1).Fields("n").Value))
+                   Assert.Equal(0, CInt(Q("SELECT count(*) AS n FROM Opening WHERE year(date_work) = " & y + 1).Fields("n").Value))
                    close("010101")
-                   Dim next1 = Rows("SELECT acc_code, amt_dr, amt_cr FROM Opening WHERE com_ID = '010101' AND year(date_work) = " & y + 1 & " ORDER BY acc_code")
+                   Dim next1 = Q("SELECT acc_code, amt_dr, amt_cr FROM Opening WHERE com_ID = '010101' AND year(date_work) = " & y + 1 & " ORDER BY acc_code")
                    Assert.Equal(2, next1.RecordCount)
                    Assert.Equal("1111", next1.Fields("acc_code").Value.ToString)
                    Assert.Equal(4700.0, CDbl(next1.Fields("amt_dr").Value))
@@ -270,10 +238,10 @@ Public Class AdjustmentTests
                    ' The loss of the journal and the adjustments (300 + 200) goes to 129.
                    Assert.Equal("129", next1.Fields("acc_code").Value.ToString)
                    Assert.Equal(500.0, CDbl(next1.Fields("amt_dr").Value))
-                   Assert.Equal(1, CInt(Rows("SELECT my_lock FROM gen_jn WHERE certify = 'T1' LIMIT 1").Fields("my_lock").Value))
+                   Assert.Equal(1, CInt(Q("SELECT my_lock FROM gen_jn WHERE certify = 'T1' LIMIT 1").Fields("my_lock").Value))
                    ' A second close of the same year is refused.
                    close("010101")
-                   Assert.Equal(2, CInt(Rows("SELECT count(*) AS n FROM Opening WHERE com_ID = '010101' AND year(date_work) = " & y + 1).Fields("n").Value))
+                   Assert.Equal(2, CInt(Q("SELECT count(*) AS n FROM Opening WHERE com_ID = '010101' AND year(date_work) = " & y + 1).Fields("n").Value))
                    Assert.Contains("ໄດ້ປິດບັນຊີແລ້ວ", Ui.Shown.Last())
                End Sub)
     End Sub
@@ -289,7 +257,7 @@ Public Class AdjustmentTests
                                             "INSERT INTO AP_ACC_Adjust_Item (certify, date_work, com_id, ac_code) VALUES ('" & a & "', '" & d0 & "', '010101', '1111'), ('" & b & "', '" & d0 & "', '010102', '1111')"}
                        MDConnection.Conn.Execute(s)
                    Next
-                   Dim delete = Sub() Modal(Sub() Forms.Frm_Delete_ALL.ShowDialog(),
+                   Dim delete = Sub() InDialog(Sub() Forms.Frm_Delete_ALL.ShowDialog(),
                                             Sub(d As Frm_Delete_ALL)
                                                 d.OptAj.Checked = True
                                                 d.Cmb_Component.SelectedIndex = d.Cmb_Component.FindString("010101")
@@ -302,10 +270,10 @@ Public Class AdjustmentTests
                    Finally
                        Ui.Answer = "Yes"
                    End Try
-                   Assert.Equal(2, CInt(Rows("SELECT count(*) AS n FROM AP_ACC_Adjust").Fields("n").Value))
+                   Assert.Equal(2, CInt(Q("SELECT count(*) AS n FROM AP_ACC_Adjust").Fields("n").Value))
                    delete()
-                   Assert.Equal(b, Rows("SELECT string_agg(certify, ',') AS c FROM AP_ACC_Adjust").Fields("c").Value.ToString)
-                   Assert.Equal(b, Rows("SELECT string_agg(certify, ',') AS c FROM AP_ACC_Adjust_Item").Fields("c").Value.ToString)
+                   Assert.Equal(b, Q("SELECT string_agg(certify, ',') AS c FROM AP_ACC_Adjust").Fields("c").Value.ToString)
+                   Assert.Equal(b, Q("SELECT string_agg(certify, ',') AS c FROM AP_ACC_Adjust_Item").Fields("c").Value.ToString)
                End Sub)
     End Sub
 
@@ -313,9 +281,7 @@ Public Class AdjustmentTests
     ' cell lists and save buttons) and saved.
     Private Shared Sub GroupWithOneLine(ByVal f As Form, ByVal edit As Button, ByVal book As AxVSFlexGrid, ByVal lines As AxVSFlexGrid, ByVal status As ComboBox,
                                         ByVal chek As ComboBox, ByVal list As ComboBox, ByVal saveGroups As Button, ByVal saveLines As Button)
-        f.MdiParent = Forms.FrmAP_Main
-        f.WindowState = FormWindowState.Maximized
-        f.Show()
+        Open(f)
         edit.PerformClick()
         Type(book, 1, 1, "T9")
         Type(book, 1, 2, "ທົດລອງ")
@@ -347,10 +313,10 @@ Public Class AdjustmentTests
                    Dim p = Forms.Frm_Acount_payable_Receivable
                    GroupWithOneLine(p, p.BtnEdit, p.FG_AC_Book, p.FG_AC, p.Cmb_Status, p.cmb_chek, p.cmb_list, p.Button25, p.Button28)
                    For Each t As String In {"Declining_provision", "Acc_payable"}
-                       Dim g = Rows("SELECT * FROM " & t)
+                       Dim g = Q("SELECT * FROM " & t)
                        Assert.Equal(1, g.RecordCount)
                        Assert.Equal("T9|ທົດລອງ|Grp", g.Fields("SF_id").Value.ToString & "|" & g.Fields("SF_nm").Value.ToString & "|" & g.Fields("grp").Value.ToString)
-                       Dim l = Rows("SELECT * FROM " & t & "_Item")
+                       Dim l = Q("SELECT * FROM " & t & "_Item")
                        Assert.Equal(1, l.RecordCount)
                        Assert.Equal("T9|2222|CR|ເຄື່ອນໄຫວ|1|0", String.Join("|", {"SF_id", "AC_code", "chk", "List", "List_id", "kong"}.Select(Function(c) l.Fields(c).Value.ToString)))
                    Next
@@ -363,13 +329,11 @@ Public Class AdjustmentTests
                    SignIn("admin", "admin")
                    MakeData()
                    AllUser.EditActive = False
-                   Dim f = Forms.Frm_Acc_Adjust
-                   f.MdiParent = Forms.FrmAP_Main
-                   f.Show()
+                   Dim f = Open(Forms.Frm_Acc_Adjust)
                    f.txtAmount.Text = "500"
                    Type(f.FG, 1, 1, "6111")
                    Type(f.FG, 1, 4, Nothing)
-                   Dim count = Function() CInt(Rows("SELECT count(*) AS n FROM AP_ACC_Adjust WHERE certify = ?", f.txtBill_no.Text).Fields("n").Value)
+                   Dim count = Function() CInt(Q("SELECT count(*) AS n FROM AP_ACC_Adjust WHERE certify = ?", f.txtBill_no.Text).Fields("n").Value)
                    Ui.Shown.Clear()
                    f.Button9.PerformClick()
                    Assert.Contains("ດູນດ່ຽງ", Ui.Shown.Single())
@@ -392,13 +356,13 @@ Public Class AdjustmentTests
                    Dim list = OpeningList()
                    EnterOpening(list, "1111", "100")
                    EnterOpening(list, "1111", "300")
-                   Dim row = Rows("SELECT amt_dr FROM Opening WHERE com_ID = '010101' AND acc_code = '1111'")
+                   Dim row = Q("SELECT amt_dr FROM Opening WHERE com_ID = '010101' AND acc_code = '1111'")
                    Assert.Equal(1, row.RecordCount)
                    Assert.Equal(300.0, CDbl(row.Fields("amt_dr").Value))
                    Ui.Shown.Clear()
                    EnterOpening(list, "", "50")
                    Assert.Equal("ກະລຸນາເລືອກເລກບັນຊີກ່ອນ !", Ui.Shown.First())
-                   Assert.Equal(1, CInt(Rows("SELECT count(*) AS n FROM Opening WHERE com_ID = '010101'").Fields("n").Value))
+                   Assert.Equal(1, CInt(Q("SELECT count(*) AS n FROM Opening WHERE com_ID = '010101'").Fields("n").Value))
                    list.Close()
                End Sub)
     End Sub
@@ -410,26 +374,22 @@ Public Class AdjustmentTests
                    MakeData()
                    MDConnection.Conn.Execute("INSERT INTO AP_Donnor (Don_ID, Don_Nm_L, Don_Sym) VALUES ('02', 'ທະນາຄານໂລກ', 'WB')")
                    AllUser.EditActive = False
-                   Dim f = Forms.Frm_Acc_Adjust
-                   f.MdiParent = Forms.FrmAP_Main
-                   f.Show()
-                   Modal(Sub() f.Button4.PerformClick(),
+                   Dim f = Open(Forms.Frm_Acc_Adjust)
+                   InDialog(Sub() f.Button4.PerformClick(),
                          Sub(d As Frm_Of_component_Item)
                              d.txtSearch.Text = "ສອງ"
                              Assert.Equal(2, d.Fg.Rows)
-                             Click(d.Fg, 1, 1)
-                             Raise(d.Fg, "mGrid_DoubleClick", EventArgs.Empty)
+                             ClickCell(d.Fg, 1, 1, True)
                          End Sub)
                    Assert.Equal("010102", f.txt_Component_id.Text)
                    Assert.Equal("ໜ່ວຍງານ ສອງ", f.txt_Component_nm.Text)
-                   Modal(Sub() f.Button7.PerformClick(),
+                   InDialog(Sub() f.Button7.PerformClick(),
                          Sub(d As Frm_Donnor_item)
-                             Click(d.Fg, 2, 1)
-                             Raise(d.Fg, "mGrid_DoubleClick", EventArgs.Empty)
+                             ClickCell(d.Fg, 2, 1, True)
                          End Sub)
                    Assert.Equal("02", f.txtdonnor_id.Text)
                    ' Closed without a choice, a picker leaves the voucher as it was.
-                   Modal(Sub() f.Button7.PerformClick(), Sub(d As Frm_Donnor_item) d.Close())
+                   InDialog(Sub() f.Button7.PerformClick(), Sub(d As Frm_Donnor_item) d.Close())
                    Assert.Equal("ທະນາຄານໂລກ", f.txtdonnor_nm.Text)
                    f.Close()
                End Sub)
