@@ -7,67 +7,27 @@ Public Class FinancialTests
     ''' and opens a report form as the main window's menu does.
     ''' </summary>
     Private Shared Function Open(Of T As Form)(ByVal f As T) As T
-        Exec("DELETE FROM AP_Office WHERE off_id LIKE '0101%'")
-        Exec("INSERT INTO AP_Office (off_id, off_nm) VALUES ('0101', 'ສາຂາ'), ('010101', 'ໜ່ວຍ 1'), ('010102', 'ໜ່ວຍ 2')")
-        Exec("DELETE FROM AP_Users WHERE usr_id = 'fin'")
-        Exec("INSERT INTO AP_Users (usr_id, usr_nm, usr_pwd, usr_status, off_id, depart_id, usr_write, usr_edit, usr_delete) VALUES ('fin', 'ບັນຊີ', 'fin', 'Admin', '0101', '01', 1, 1, 1)")
+        Q("DELETE FROM AP_Office WHERE off_id LIKE '0101%'")
+        Q("INSERT INTO AP_Office (off_id, off_nm) VALUES ('0101', 'ສາຂາ'), ('010101', 'ໜ່ວຍ 1'), ('010102', 'ໜ່ວຍ 2')")
+        Q("DELETE FROM AP_Users WHERE usr_id = 'fin'")
+        Q("INSERT INTO AP_Users (usr_id, usr_nm, usr_pwd, usr_status, off_id, depart_id, usr_write, usr_edit, usr_delete) VALUES ('fin', 'ບັນຊີ', 'fin', 'Admin', '0101', '01', 1, 1, 1)")
         SignIn("fin", "fin")
-        f.MdiParent = DRAVOTRA.My.MyProject.Forms.FrmAP_Main
-        f.WindowState = FormWindowState.Maximized
-        f.Show()
-        Return f
+        Return Steps.Open(f)
     End Function
 
     Private Shared Function Open(ByVal name As String) As Form
-        Return Open(CType(Activator.CreateInstance(GetType(FrmLogin).Assembly.GetType("DRAVOTRA." & name)), Form))
+        Return Open(NewForm(name))
     End Function
-
-    Private Shared Sub Exec(ByVal sql As String, ByVal ParamArray values() As String)
-        MDConnection.Query(sql, values)
-    End Sub
-
-    Private Shared Function Scalar(ByVal sql As String, ByVal ParamArray values() As String) As Object
-        Return MDConnection.Query(sql, values).Fields(0).Value
-    End Function
-
-    ''' <summary>A control of a form reached by name, for the forms the tests take by name.</summary>
-    Private Shared Function C(ByVal f As Form, ByVal name As String) As Object
-        Return f.GetType().GetProperty(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)
-    End Function
-
-    ''' <summary>Moves a grid's current cell and clicks (or double-clicks) it, as the user does.</summary>
-    Private Shared Sub Pick(ByVal grid As Control, ByVal row As Integer, ByVal col As Integer, Optional ByVal twice As Boolean = False)
-        Dim g = CType(grid.Controls(0), DataGridView)
-        g.CurrentCell = g.Rows(row).Cells(col)
-        GetType(Control).GetMethod(If(twice, "OnDoubleClick", "OnClick"), Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(g, {EventArgs.Empty})
-    End Sub
-
-    ''' <summary>Clicks the form's add button and, in the account list it opens, finds code and double-clicks it.</summary>
-    Private Shared Sub AddAccount(ByVal f As Form, ByVal code As String)
-        Dim t As New Timer With {.Interval = 50}
-        AddHandler t.Tick, Sub()
-                               Dim d = Application.OpenForms.OfType(Of Frm_Acccode_items2)().FirstOrDefault(Function(x) x.Visible)
-                               If d Is Nothing Then Return
-                               t.Stop()
-                               d.txtSearch.Text = code
-                               Pick(d.Fg, 1, 1, True)
-                               If d.Visible Then d.Close()
-                           End Sub
-        t.Start()
-        C(f, "BtnAdd").PerformClick()
-        t.Dispose()
-        DRAVOTRA.My.MyProject.Forms.Frm_Acccode_items2 = Nothing
-    End Sub
 
     ''' <summary>
     ''' Journal lines on the given day: cash 1101 and capital 4101 of offices 010101 (1000) and
     ''' 010102 (500), and cash 9999 at office 0101, which is not ticked.
     ''' </summary>
     Private Shared Sub Journal(ByVal day As Date)
-        Exec("DELETE FROM gen_jn") : Exec("DELETE FROM Opening") : Exec("DELETE FROM Acc_code WHERE ac_code IN ('1101','4101')")
-        Exec("INSERT INTO Acc_code (ac_code, Name_L, Name_E) VALUES ('1101', 'ເງິນສົດ', 'Cash'), ('4101', 'ທຶນ', 'Capital')")
+        Q("DELETE FROM gen_jn") : Q("DELETE FROM Opening") : Q("DELETE FROM Acc_code WHERE ac_code IN ('1101','4101')")
+        Q("INSERT INTO Acc_code (ac_code, Name_L, Name_E) VALUES ('1101', 'ເງິນສົດ', 'Cash'), ('4101', 'ທຶນ', 'Capital')")
         Dim d = Format(day, "yyyy-MM-dd")
-        Exec("INSERT INTO gen_jn (ac_code, date_work, com_id, amt_dr, amt_cr) VALUES " &
+        Q("INSERT INTO gen_jn (ac_code, date_work, com_id, amt_dr, amt_cr) VALUES " &
              "('1101', ?, '010101', 1000, 0), ('4101', ?, '010101', 0, 1000), ('1101', ?, '010102', 500, 0), ('4101', ?, '010102', 0, 500), ('1101', ?, '0101', 9999, 0)", d, d, d, d, d)
     End Sub
 
@@ -88,17 +48,17 @@ Public Class FinancialTests
         C(f, "BtnSave").PerformClick()
         For n As Integer = 1 To 2
             Dim a = accounts.Split(","c)(n - 1).Split(" "c)
-            Pick(book, n, bookCol)
+            ClickCell(book, n, bookCol)
             items.Rows = 1
             Dim row = 1
             If f.GetType().GetProperty("BtnAdd", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance) IsNot Nothing Then
-                AddAccount(f, a(0))
+                PickAccount(C(f, "BtnAdd"), a(0))
                 row = items.Rows - 1
             Else
                 items.Rows = 2
                 items.TextMatrix(1, 2) = a(0)
             End If
-            Pick(items, row, 4)
+            ClickCell(items, row, 4)
             C(f, "cmb_chek").SelectedIndex = -1 : C(f, "cmb_chek").SelectedIndex = C(f, "cmb_chek").FindStringExact(a(1))
             C(f, "cmb_list").SelectedIndex = 1 - CInt(a(2)) : C(f, "cmb_list").SelectedIndex = CInt(a(2))
             C(f, "Button6").PerformClick()
@@ -119,13 +79,9 @@ Public Class FinancialTests
             p.Close()
         Next
         f.Close()
-        Exec("DELETE FROM AP_Office WHERE off_id LIKE '0101%'")
-        Exec("DELETE FROM AP_Users WHERE usr_id = 'fin'")
+        Q("DELETE FROM AP_Office WHERE off_id LIKE '0101%'")
+        Q("DELETE FROM AP_Users WHERE usr_id = 'fin'")
     End Sub
-
-    Private Shared Function Preview() As CrystalDecisions.Windows.Forms.CrystalReportViewer
-        Return Application.OpenForms.OfType(Of FrmPreview)().Last().ReportViewer
-    End Function
 
     <Fact>
     Public Sub FinancialStatementTotalsTheLinesAccountsForTheTickedOffices()
@@ -191,8 +147,8 @@ Public Class FinancialTests
                    Dim f = Open(New FrmRpt_Budget_Expence)
                    Journal(f.dpFromDate.Value.AddDays(5))
                    Dim y = Format(f.dpFromDate.Value, "yyyy-MM-dd")
-                   Exec("DELETE FROM AP_Budget")
-                   Exec("INSERT INTO AP_Budget (com_id, ac_code, sum6_ton, sum6_thay, dt_year1) VALUES ('010101', '1101', 5000, 0, ?), ('010102', '1101', 1000, 0, ?), ('0101', '1101', 7777, 0, ?)", y, y, y)
+                   Q("DELETE FROM AP_Budget")
+                   Q("INSERT INTO AP_Budget (com_id, ac_code, sum6_ton, sum6_thay, dt_year1) VALUES ('010101', '1101', 5000, 0, ?), ('010102', '1101', 1000, 0, ?), ('0101', '1101', 7777, 0, ?)", y, y, y)
                    f.cmbMain_Cus_all.Checked = True
                    f.Button3.PerformClick()
                    ' Budget of the ticked offices 6000, less closing debit 1500 and period debit 1500.
@@ -247,11 +203,11 @@ Public Class FinancialTests
         Ui.Run(Sub()
                    Dim f = Open(New FrmRpt_Financial_statment)
                    Journal(f.dpFromDate.Value.AddDays(35))
-                   Exec("INSERT INTO Opening (com_ID, acc_code, date_work, amt_dr, amt_cr) VALUES ('010101', '1101', ?, 200, 0)", Format(f.dpFromDate.Value, "yyyy-MM-dd"))
-                   Exec("INSERT INTO gen_jn (ac_code, date_work, com_id, amt_dr, amt_cr) VALUES ('7101', ?, '010101', 0, 300)", Format(f.dpFromDate.Value.AddDays(35), "yyyy-MM-dd"))
+                   Q("INSERT INTO Opening (com_ID, acc_code, date_work, amt_dr, amt_cr) VALUES ('010101', '1101', ?, 200, 0)", Format(f.dpFromDate.Value, "yyyy-MM-dd"))
+                   Q("INSERT INTO gen_jn (ac_code, date_work, com_id, amt_dr, amt_cr) VALUES ('7101', ?, '010101', 0, 300)", Format(f.dpFromDate.Value.AddDays(35), "yyyy-MM-dd"))
                    ' Line I: 1101 at its closing balance; line II: 1101 at the period's movement, and 145.
                    SetUp(f, accounts:="1101 DR 0,1101 DR 1")
-                   Exec("INSERT INTO Financ_Item (SF_id, AC_code, chk, List_id, kong, phk) VALUES ('II', '145', 'CR', 0, 0, 0)")
+                   Q("INSERT INTO Financ_Item (SF_id, AC_code, chk, List_id, kong, phk) VALUES ('II', '145', 'CR', 0, 0, 0)")
                    Run(f)
                    Assert.Equal(1700D, CDec(Scalar("SELECT amt FROM RPT_BLS_liability WHERE SF_id = 'I'")))
                    ' The credit result of the 6 and 7 accounts (300) goes to 145: 1500 + 300.
@@ -288,7 +244,7 @@ Public Class FinancialTests
                    Journal(f.dpFromDate.Value.AddDays(5))
                    SetUp(f, "01.1,01.2")
                    ' Line 01 is marked Grp: it takes 01.1 (1500) + 01.2 (1500); line 02 has no group.
-                   Exec("INSERT INTO Fnc_Table1 (SF_id, No, SF_nm, grp) VALUES ('01', '0', 'ລວມ', 'Grp'), ('02', '3', 'ອື່ນ', '')")
+                   Q("INSERT INTO Fnc_Table1 (SF_id, No, SF_nm, grp) VALUES ('01', '0', 'ລວມ', 'Grp'), ('02', '3', 'ອື່ນ', '')")
                    Run(f)
                    Assert.Equal(3000D, CDec(Scalar("SELECT amt FROM RPT_In_come_by_cat WHERE SF_id = '01'")))
                    Assert.Equal(1500D, CDec(Scalar("SELECT amt FROM RPT_In_come_by_cat WHERE SF_id = '01.1'")))

@@ -6,21 +6,21 @@ Public Class LedgerTests
     ' Each test keeps to its own year and account codes, so rows other tests make stay out.
     Private Shared Sub Journal(ByVal day As Date, ByVal certify As String, ByVal ParamArray lines() As Object)
         ' lines: account, debit, credit, ...
-        MDConnection.Query("DELETE FROM gen_jn WHERE certify = ?", certify)
+        Q("DELETE FROM gen_jn WHERE certify = ?", certify)
         For i As Integer = 0 To lines.Length - 1 Step 3
-            MDConnection.Query("INSERT INTO gen_jn (certify, date_work, book, com_id, don_id, ac_code, ac_name, descrip, amt_dr, amt_cr, amount, curr, rate) VALUES (?, ?, 'GJ', '01', 'T5', ?, ?, ?, ?, ?, ?, 'LAK', 1)",
+            Q("INSERT INTO gen_jn (certify, date_work, book, com_id, don_id, ac_code, ac_name, descrip, amt_dr, amt_cr, amount, curr, rate) VALUES (?, ?, 'GJ', '01', 'T5', ?, ?, ?, ?, ?, ?, 'LAK', 1)",
                                certify, Format(day, "yyyy-MM-dd"), lines(i), "ac " & lines(i), "line " & certify, lines(i + 1), lines(i + 2), lines(i + 1) + lines(i + 2))
         Next
     End Sub
 
     Private Shared Sub Accounts(ByVal ParamArray codes() As String)
-        If CInt(MDConnection.Query("SELECT count(*) AS n FROM AP_Donnor WHERE Don_ID = 'T5'").Fields("n").Value) = 0 Then
-            MDConnection.Query("INSERT INTO AP_Donnor (Don_ID, Don_Sym, Don_Nm_L, Don_Nm_E) VALUES ('T5', 'T5', 'ທຶນ T5', 'Fund T5')")
-            MDConnection.Query("INSERT INTO books (bookid, bookname) VALUES ('GJ', 'ປຶ້ມລາຍວັນ')")
+        If CInt(Q("SELECT count(*) AS n FROM AP_Donnor WHERE Don_ID = 'T5'").Fields("n").Value) = 0 Then
+            Q("INSERT INTO AP_Donnor (Don_ID, Don_Sym, Don_Nm_L, Don_Nm_E) VALUES ('T5', 'T5', 'ທຶນ T5', 'Fund T5')")
+            Q("INSERT INTO books (bookid, bookname) VALUES ('GJ', 'ປຶ້ມລາຍວັນ')")
         End If
-        For Each c In codes
-            MDConnection.Query("DELETE FROM ACC_CODE WHERE AC_CODE = ?", c)
-            MDConnection.Query("INSERT INTO ACC_CODE (AC_CODE, AC_CODE2, Name_L, Name_E, H1) VALUES (?, ?, ?, ?, ?)", c, c, "ບັນຊີ " & c, "Account " & c, Left(c, 2))
+        For Each c As String In codes
+            Q("DELETE FROM ACC_CODE WHERE AC_CODE = ?", c)
+            Q("INSERT INTO ACC_CODE (AC_CODE, AC_CODE2, Name_L, Name_E, H1) VALUES (?, ?, ?, ?, ?)", c, c, "ບັນຊີ " & c, "Account " & c, Left(c, 2))
         Next
     End Sub
 
@@ -29,9 +29,6 @@ Public Class LedgerTests
         Ui.Run(Sub()
                    Try
                        SignIn("admin", "admin")
-                       ' Each call on the program's thread runs under the test thread's culture,
-                       ' so the day-first culture that sign-in sets is set again here.
-                       Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-GB")
                        steps()
                    Finally
                        For Each p In Application.OpenForms.OfType(Of FrmPreview).ToList()
@@ -40,23 +37,6 @@ Public Class LedgerTests
                    End Try
                End Sub)
     End Sub
-
-    ''' <summary>Opens a report form the way FrmAP_Main's menu does.</summary>
-    Private Shared Function Open(Of T As Form)(ByVal f As T) As T
-        f.MdiParent = DRAVOTRA.My.MyProject.Forms.FrmAP_Main
-        f.WindowState = FormWindowState.Maximized
-        f.Show()
-        Return f
-    End Function
-
-    ''' <summary>The report the last preview window shows.</summary>
-    Private Shared Function Previewed() As ReportDocument
-        Dim last As FrmPreview = Nothing
-        For Each f As Form In Application.OpenForms
-            If TypeOf f Is FrmPreview Then last = f
-        Next
-        Return If(last Is Nothing, Nothing, CType(last.ReportViewer.ReportSource, ReportDocument))
-    End Function
 
     Private Shared Function Total(ByVal rpt As ReportDocument, ByVal column As String) As Decimal
         Dim t As Decimal = 0
@@ -67,16 +47,16 @@ Public Class LedgerTests
     End Function
 
     Private Shared Sub Opening(ByVal day As Date, ByVal ParamArray lines() As Object)
-        MDConnection.Query("DELETE FROM Opening WHERE date_work = ?", Format(day, "yyyy-MM-dd"))
+        Q("DELETE FROM Opening WHERE date_work = ?", Format(day, "yyyy-MM-dd"))
         For i As Integer = 0 To lines.Length - 1 Step 3
-            MDConnection.Query("INSERT INTO Opening (com_id, off_id, don_id, acc_code, date_work, amt_dr, amt_cr) VALUES ('01', '01', 'T5', ?, ?, ?, ?)",
+            Q("INSERT INTO Opening (com_id, off_id, don_id, acc_code, date_work, amt_dr, amt_cr) VALUES ('01', '01', 'T5', ?, ?, ?, ?)",
                                lines(i), Format(day, "yyyy-MM-dd"), lines(i + 1), lines(i + 2))
         Next
     End Sub
 
     ''' <summary>One trial balance row of the last run: opening, period and closing debit and credit.</summary>
     Private Shared Function Balance(ByVal account As String) As String
-        Dim rs = MDConnection.Query("SELECT * FROM RPT_Barande WHERE ac_code = ?", account)
+        Dim rs = Q("SELECT * FROM RPT_Barande WHERE ac_code = ?", account)
         Dim cols = {"open_amt_dr", "open_amt_cr", "amt_dr", "amt_cr", "close_amt_dr", "close_amt_cr"}
         Return String.Join(" ", Array.ConvertAll(cols, Function(c) CDec(rs.Fields(c).Value).ToString("0")))
     End Function
@@ -131,7 +111,7 @@ Public Class LedgerTests
                 Assert.IsType(Of CrystalReport_Barance_Yearly)(rpt)
                 Assert.Equal(Total(rpt, "close_amt_dr"), Total(rpt, "close_amt_cr"))
                 Assert.Equal("ນາງ ກ", rpt.ReportDefinition.ReportObjects("Text45").Text)
-                Dim h = MDConnection.Query("SELECT Signatur_1, Locate_Bill FROM Header WHERE ID = '20' AND off_id = '01'")
+                Dim h = Q("SELECT Signatur_1, Locate_Bill FROM Header WHERE ID = '20' AND off_id = '01'")
                 Assert.Equal("ນາງ ກ", h.Fields("Signatur_1").Value.ToString)
                 Assert.Equal("ວຽງຈັນ", h.Fields("Locate_Bill").Value.ToString)
                 f.Close()
@@ -188,7 +168,7 @@ Public Class LedgerTests
                 f.dpToDate.Value = #6/30/2034#
                 f.ComboBox1.SelectedIndex = 0
                 f.Button3.PerformClick()
-                Dim rs = MDConnection.Query("SELECT * FROM RPT_Barande_10Col WHERE ac_code = '11102034'")
+                Dim rs = Q("SELECT * FROM RPT_Barande_10Col WHERE ac_code = '11102034'")
                 Dim cols = {"open_amt_dr", "Pream_dr", "Pream_cr", "amt_dr", "amt_cr", "Ftot_dr", "Ftot_cr", "close_amt_dr", "close_amt_cr"}
                 Assert.Equal("1000 0 300 500 0 500 300 1200 0", String.Join(" ", Array.ConvertAll(cols, Function(c) CDec(rs.Fields(c).Value).ToString("0"))))
                 Dim rpt = Previewed()
@@ -209,10 +189,10 @@ Public Class LedgerTests
                 f.Rdo_kip.Checked = True
                 f.Rdo_acc_all.Checked = True
                 f.Button2.PerformClick()
-                Dim rs = MDConnection.Query("SELECT opening, amt_dr, amt_cr, rem FROM RPT_Ledgers WHERE ac_code = '11102036' ORDER BY cnt")
+                Dim rs = Q("SELECT opening, amt_dr, amt_cr, rem FROM RPT_Ledgers WHERE ac_code = '11102036' ORDER BY cnt")
                 Assert.Equal(1, rs.RecordCount)
                 Assert.Equal("700 500 0 1200", String.Join(" ", Array.ConvertAll({"opening", "amt_dr", "amt_cr", "rem"}, Function(c) CDec(rs.Fields(c).Value).ToString("0"))))
-                rs = MDConnection.Query("SELECT opening, amt_dr, rem FROM RPT_Ledgers WHERE ac_code = '61102036'")
+                rs = Q("SELECT opening, amt_dr, rem FROM RPT_Ledgers WHERE ac_code = '61102036'")
                 Assert.Equal("300 0 300", String.Join(" ", Array.ConvertAll({"opening", "amt_dr", "rem"}, Function(c) CDec(rs.Fields(c).Value).ToString("0"))))
                 Dim rpt = Previewed()
                 Assert.IsType(Of CrystalReport_posted_ledgers)(rpt)
@@ -238,7 +218,7 @@ Public Class LedgerTests
                 f.Rdo_acc_all.Checked = True
                 f.Rdo_EN.Checked = True
                 f.Button2.PerformClick()
-                Dim rs = MDConnection.Query("SELECT ac_nm, opening, amt_dr, rem FROM RPT_Ledgers WHERE ac_code = '11102037'")
+                Dim rs = Q("SELECT ac_nm, opening, amt_dr, rem FROM RPT_Ledgers WHERE ac_code = '11102037'")
                 Assert.Equal("Account 11102037 700 500 1200", rs.Fields("ac_nm").Value.ToString & " " & String.Join(" ", Array.ConvertAll({"opening", "amt_dr", "rem"}, Function(c) CDec(rs.Fields(c).Value).ToString("0"))))
                 Assert.IsType(Of CrystalReport_posted_ledgers_Form2_E)(Previewed())
                 f.Close()
@@ -292,8 +272,8 @@ Public Class LedgerTests
     Public Sub TrialBalanceKindsTakeAdjustmentsAloneOrWithTheJournal()
         Run(Sub()
                 Ledger(2040)
-                MDConnection.Query("DELETE FROM AP_ACC_adjust_Item WHERE certify = 'AJ-2040'")
-                MDConnection.Query("INSERT INTO AP_ACC_adjust_Item (certify, date_work, com_id, don_id, ac_code, amt_dr, amt_cr) VALUES ('AJ-2040', '2040-12-31', '01', 'T5', '11102040', 50, 0), ('AJ-2040', '2040-12-31', '01', 'T5', '71102040', 0, 50)")
+                Q("DELETE FROM AP_ACC_adjust_Item WHERE certify = 'AJ-2040'")
+                Q("INSERT INTO AP_ACC_adjust_Item (certify, date_work, com_id, don_id, ac_code, amt_dr, amt_cr) VALUES ('AJ-2040', '2040-12-31', '01', 'T5', '11102040', 50, 0), ('AJ-2040', '2040-12-31', '01', 'T5', '71102040', 0, 50)")
                 Dim f = Open(New FrmRpt_Barnce2)
                 f.OptDuring.Checked = True
                 f.dpFromDate.Value = #1/1/2040#
@@ -329,12 +309,12 @@ Public Class LedgerTests
     Public Sub OnlyTheTickedOfficesLinesEnterTheTrialBalance()
         Run(Sub()
                 Accounts("11102042", "61102042")
-                MDConnection.Query("DELETE FROM AP_Office WHERE off_id IN ('0198', '0199')")
-                MDConnection.Query("INSERT INTO AP_Office (off_id, off_nm) VALUES ('0198', 'ສາຂາ 98'), ('0199', 'ສາຂາ 99')")
+                Q("DELETE FROM AP_Office WHERE off_id IN ('0198', '0199')")
+                Q("INSERT INTO AP_Office (off_id, off_nm) VALUES ('0198', 'ສາຂາ 98'), ('0199', 'ສາຂາ 99')")
                 Try
                     Journal(#3/1/2042#, "OF-98", "61102042", 40, 0, "11102042", 0, 40)
                     Journal(#3/2/2042#, "OF-99", "61102042", 60, 0, "11102042", 0, 60)
-                    MDConnection.Query("UPDATE gen_jn SET com_id = '01' || right(certify, 2) WHERE certify IN ('OF-98', 'OF-99')")
+                    Q("UPDATE gen_jn SET com_id = '01' || right(certify, 2) WHERE certify IN ('OF-98', 'OF-99')")
                     Dim f = Open(DRAVOTRA.My.MyProject.Forms.FrmRpt_Barnce_Yearly)
                     f.DT_Yearly.Value = #3/1/2042#
                     f.rdo_By_Cus.Checked = True
@@ -346,8 +326,8 @@ Public Class LedgerTests
                     Assert.Equal("0 0 0 60 0 60", Balance("11102042"))
                     f.Close()
                 Finally
-                    MDConnection.Query("DELETE FROM gen_jn WHERE certify IN ('OF-98', 'OF-99')")
-                    MDConnection.Query("DELETE FROM AP_Office WHERE off_id IN ('0198', '0199')")
+                    Q("DELETE FROM gen_jn WHERE certify IN ('OF-98', 'OF-99')")
+                    Q("DELETE FROM AP_Office WHERE off_id IN ('0198', '0199')")
                 End Try
             End Sub)
     End Sub

@@ -19,41 +19,18 @@ Public Class StatementTests
     ''' the main window's menu does.
     ''' </summary>
     Private Shared Function Open(ByVal name As String) As Form
-        Exec("DELETE FROM AP_Office WHERE off_id LIKE '0106%' OR off_id LIKE '0107%'")
-        Exec("INSERT INTO AP_Office (off_id, off_nm) VALUES ('0106', 'ສາຂາ 6'), ('010601', 'ໜ່ວຍ 1'), ('010602', 'ໜ່ວຍ 2'), ('0107', 'ສາຂາ 7'), ('010701', 'ໜ່ວຍ 3')")
-        Exec("DELETE FROM AP_Users WHERE usr_id = 'stmt'")
-        Exec("INSERT INTO AP_Users (usr_id, usr_nm, usr_pwd, usr_status, off_id, depart_id, usr_write, usr_edit, usr_delete) VALUES ('stmt', 'ບັນຊີ', 'stmt', 'Admin', '01', '01', 1, 1, 1)")
+        Q("DELETE FROM AP_Office WHERE off_id LIKE '0106%' OR off_id LIKE '0107%'")
+        Q("INSERT INTO AP_Office (off_id, off_nm) VALUES ('0106', 'ສາຂາ 6'), ('010601', 'ໜ່ວຍ 1'), ('010602', 'ໜ່ວຍ 2'), ('0107', 'ສາຂາ 7'), ('010701', 'ໜ່ວຍ 3')")
+        Q("DELETE FROM AP_Users WHERE usr_id = 'stmt'")
+        Q("INSERT INTO AP_Users (usr_id, usr_nm, usr_pwd, usr_status, off_id, depart_id, usr_write, usr_edit, usr_delete) VALUES ('stmt', 'ບັນຊີ', 'stmt', 'Admin', '01', '01', 1, 1, 1)")
         SignIn("stmt", "stmt")
         Assert.Equal("stmt", AllUser.MUserID)
         AllUser.Lang = False
-        Dim f As Form = Activator.CreateInstance(GetType(FrmLogin).Assembly.GetType("DRAVOTRA." & name))
-        f.MdiParent = DRAVOTRA.My.MyProject.Forms.FrmAP_Main
-        f.WindowState = FormWindowState.Maximized
-        f.Show()
-        Return f
-    End Function
-
-    Private Shared Function C(ByVal f As Form, ByVal name As String) As Object
-        Return f.Controls.Find(name, True)(0)
+        Return Steps.Open(NewForm(name))
     End Function
 
     Private Shared Sub Click(ByVal f As Form, ByVal button As String)
         CType(C(f, button), Button).PerformClick()
-    End Sub
-
-    Private Shared Sub Exec(ByVal sql As String, ByVal ParamArray values() As String)
-        MDConnection.Query(sql, values)
-    End Sub
-
-    Private Shared Function Scalar(ByVal sql As String, ByVal ParamArray values() As String) As Object
-        Return MDConnection.Query(sql, values).Fields(0).Value
-    End Function
-
-    ''' <summary>Moves a grid's current cell and clicks it, as the user does.</summary>
-    Private Shared Sub Pick(ByVal grid As Control, ByVal row As Integer, ByVal col As Integer)
-        Dim g = CType(grid.Controls(0), DataGridView)
-        g.CurrentCell = g.Rows(row).Cells(col)
-        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(g, {EventArgs.Empty})
     End Sub
 
     ''' <summary>
@@ -65,15 +42,15 @@ Public Class StatementTests
         Dim first As Date = CType(C(f, "dpFromDate"), DateTimePicker).Value
         Dim d0 = Format(first, "yyyy-MM-dd"), d = Format(first.AddDays(35), "yyyy-MM-dd")
         Dim codes = "('1191', '1191.01', '4191', '6191', '7191')"
-        Exec("DELETE FROM gen_jn WHERE ac_code IN " & codes) : Exec("DELETE FROM Opening WHERE acc_code IN " & codes)
-        Exec("DELETE FROM Acc_code WHERE ac_code IN " & codes) : Exec("DELETE FROM AP_ACC_adjust_Item WHERE ac_code IN " & codes)
-        Exec("INSERT INTO Acc_code (ac_code, Name_L, Name_E) VALUES ('1191', 'ເງິນສົດ', 'Cash'), ('1191.01', 'ເງິນສົດ 1', 'Cash 1'), ('4191', 'ທຶນ', 'Capital')")
-        Exec("INSERT INTO Opening (acc_code, date_work, com_id, amt_dr, amt_cr) VALUES ('1191', ?, '010601', 200, 0), ('4191', ?, '010601', 0, 200)", d0, d0)
-        Exec("INSERT INTO gen_jn (ac_code, date_work, com_id, amt_dr, amt_cr) VALUES " &
+        Q("DELETE FROM gen_jn WHERE ac_code IN " & codes) : Q("DELETE FROM Opening WHERE acc_code IN " & codes)
+        Q("DELETE FROM Acc_code WHERE ac_code IN " & codes) : Q("DELETE FROM AP_ACC_adjust_Item WHERE ac_code IN " & codes)
+        Q("INSERT INTO Acc_code (ac_code, Name_L, Name_E) VALUES ('1191', 'ເງິນສົດ', 'Cash'), ('1191.01', 'ເງິນສົດ 1', 'Cash 1'), ('4191', 'ທຶນ', 'Capital')")
+        Q("INSERT INTO Opening (acc_code, date_work, com_id, amt_dr, amt_cr) VALUES ('1191', ?, '010601', 200, 0), ('4191', ?, '010601', 0, 200)", d0, d0)
+        Q("INSERT INTO gen_jn (ac_code, date_work, com_id, amt_dr, amt_cr) VALUES " &
              "('1191', ?, '010601', 1000, 0), ('4191', ?, '010601', 0, 1000), ('1191', ?, '010602', 500, 0), ('4191', ?, '010602', 0, 500), ('1191', ?, '010701', 9999, 0)", d, d, d, d, d)
         For Each m In more
             Dim p = m.Split(","c)
-            Exec("INSERT INTO gen_jn (ac_code, date_work, com_id, amt_dr, amt_cr) VALUES (?, ?, '010601', " & p(1) & ", " & p(2) & ")", p(0), d)
+            Q("INSERT INTO gen_jn (ac_code, date_work, com_id, amt_dr, amt_cr) VALUES (?, ?, '010601', " & p(1) & ", " & p(2) & ")", p(0), d)
         Next
     End Sub
 
@@ -83,7 +60,7 @@ Public Class StatementTests
     ''' ticks the direct-flow box). The old lines' accounts are cleared first.
     ''' </summary>
     Private Shared Sub Lines(ByVal f As Form, ByVal itemTable As String, ByVal ParamArray lines() As String)
-        Exec("DELETE FROM " & itemTable)
+        Q("DELETE FROM " & itemTable)
         Click(f, "BtnEdit")
         Dim book = C(f, "FG_AC_Book"), fgac = C(f, "FG_AC")
         Dim chk As ComboBox = C(f, "cmb_chek"), lst As ComboBox = C(f, "cmb_list")
@@ -95,13 +72,13 @@ Public Class StatementTests
         Next
         Click(f, "BtnSave")
         For i = 1 To lines.Length
-            Pick(book, i, 1)
+            ClickCell(book, i, 1)
             Dim accounts = lines(i - 1).Split(";"c)(1).Split(","c)
             fgac.Rows = 1
             For Each a In accounts
                 Click(f, "Button5")
                 Dim r As Integer = fgac.Rows - 1, p = a.Split(" "c)
-                Pick(fgac, r, 4)
+                ClickCell(fgac, r, 4)
                 fgac.TextMatrix(r, 2) = p(0)
                 chk.SelectedIndex = chk.FindStringExact(p(1).TrimEnd("+"c))
                 lst.SelectedIndex = 1 : lst.SelectedIndex = 0
@@ -123,28 +100,8 @@ Public Class StatementTests
         Dim before = Application.OpenForms.OfType(Of FrmPreview)().Count
         Click(f, "Button3")
         If Application.OpenForms.OfType(Of FrmPreview)().Count = before Then Return Nothing
-        Return Application.OpenForms.OfType(Of FrmPreview)().Last().ReportViewer
+        Return Preview()
     End Function
-
-    ''' <summary>
-    ''' Clicks the button, and in the account picker it opens searches the code and double-clicks
-    ''' the first account found.
-    ''' </summary>
-    Private Shared Sub PickAccount(ByVal f As Form, ByVal button As String, ByVal code As String)
-        Dim t As New Timer With {.Interval = 50}
-        AddHandler t.Tick, Sub()
-                               Dim picker = Application.OpenForms.OfType(Of Frm_Acccode_items2)().FirstOrDefault(Function(x) x.Visible)
-                               If picker Is Nothing Then Return
-                               picker.txtSearch.Text = code
-                               If picker.Fg.Rows < 2 OrElse picker.Fg.TextMatrix(1, 1) <> code Then Return
-                               t.Stop()
-                               Pick(picker.Fg, 1, 1)
-                               GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(picker.Fg.Controls(0), {EventArgs.Empty})
-                           End Sub
-        t.Start()
-        Click(f, button)
-        t.Dispose()
-    End Sub
 
     Private Shared Function Cell(ByVal v As CrystalDecisions.Windows.Forms.CrystalReportViewer, ByVal row As Integer, ByVal col As String) As Object
         Return v.Grid.Rows(row).Cells(col).Value
@@ -194,7 +151,7 @@ Public Class StatementTests
                    Dim f = Open("FrmRpt_BLS")
                    Journal(f)
                    Lines(f, "BLS_Item", "12|1|ຊັບສິນ|Assets|;1191 DR")
-                   Exec("INSERT INTO AP_ACC_adjust_Item (ac_code, date_work, com_id, amt_dr, amt_cr) VALUES ('1191', ?, '010601', 300, 0)", Format(CType(C(f, "dpFromDate"), DateTimePicker).Value.AddDays(40), "yyyy-MM-dd"))
+                   Q("INSERT INTO AP_ACC_adjust_Item (ac_code, date_work, com_id, amt_dr, amt_cr) VALUES ('1191', ?, '010601', 300, 0)", Format(CType(C(f, "dpFromDate"), DateTimePicker).Value.AddDays(40), "yyyy-MM-dd"))
                    Dim kind As ComboBox = C(f, "ComboBox1")
                    Run(f, "ໃບສະຫຼຸບຊັບສົມບັດ")
                    Assert.Equal(1700D, CDec(Scalar("SELECT amt FROM RPT_BLS WHERE SF_id = '12'")))
@@ -222,7 +179,7 @@ Public Class StatementTests
                    Dim f = Open("FrmRpt_BLS")
                    Journal(f)
                    Lines(f, "BLS_Item", "12|1|ຊັບສິນ|Assets|;1191 DR,1191.01 DR,4191 CR")
-                   Pick(C(f, "FG_AC"), 2, 2)
+                   ClickCell(C(f, "FG_AC"), 2, 2)
                    Ui.Answer = "Yes"
                    Click(f, "BtnDel")
                    Assert.Equal("4191", Scalar("SELECT string_agg(AC_code, ',') FROM BLS_Item WHERE SF_id = '12'"))
@@ -236,8 +193,8 @@ Public Class StatementTests
                    Dim f = Open("FrmRpt_BLS")
                    Journal(f)
                    Lines(f, "BLS_Item", "12|1|ຊັບສິນ|Assets|;4191 CR")
-                   Pick(C(f, "FG_AC_Book"), 1, 1)
-                   PickAccount(f, "BtnAdd", "1191")
+                   ClickCell(C(f, "FG_AC_Book"), 1, 1)
+                   PickAccount(C(f, "BtnAdd"), "1191")
                    Dim fgac = C(f, "FG_AC"), codes As New List(Of String)
                    For i As Integer = 1 To fgac.Rows - 1 : codes.Add(fgac.TextMatrix(i, 2)) : Next
                    Assert.Equal("4191 1191 1191.01", String.Join(" ", codes))
@@ -269,8 +226,8 @@ Public Class StatementTests
                    Dim f = Open("FrmRpt_In_come_Core_in")
                    Journal(f)
                    Dim year As Integer = CType(C(f, "dpFromDate"), DateTimePicker).Value.Year
-                   Exec("DELETE FROM Opening WHERE year(date_work) = " & year)
-                   Exec("INSERT INTO Opening (acc_code, date_work, com_id, amt_dr, amt_cr) VALUES ('1191', ?, '010601', 200, 0)", year - 1 & "-01-01")
+                   Q("DELETE FROM Opening WHERE year(date_work) = " & year)
+                   Q("INSERT INTO Opening (acc_code, date_work, com_id, amt_dr, amt_cr) VALUES ('1191', ?, '010601', 200, 0)", year - 1 & "-01-01")
                    Lines(f, "In_come_by_Core_in_Item", "12|ເງິນສົດ|Cash|;1191 DR")
                    Run(f, "ໃບລາຍງານ")
                    Assert.Equal(200D, CDec(Scalar("SELECT open_amt FROM RPT_In_come_by_Core_in WHERE SF_id = '12'")))
@@ -284,7 +241,7 @@ Public Class StatementTests
                    Dim f = Open("FrmRpt_Statement_of_cash_flows1")
                    Journal(f)
                    Lines(f, "Cash_flow_Item", "12|ເງິນສົດ|Cash;1191 DR+")
-                   Pick(C(f, "FG_AC_Book"), 1, 1)
+                   ClickCell(C(f, "FG_AC_Book"), 1, 1)
                    Assert.Equal("1191", C(f, "FG_AC").TextMatrix(1, 2))
                    Click(f, "Button6")
                    Assert.Equal(1, CInt(Scalar("SELECT kong FROM Cash_flow_Item WHERE SF_id = '12'")))
@@ -310,8 +267,8 @@ Public Class StatementTests
         Ui.Run(Sub()
                    Dim f = Open(form)
                    Journal(f)
-                   Exec("DELETE FROM Header WHERE ID = ? AND off_id = '01'", headerId)
-                   Exec("INSERT INTO Header (ID, off_id, Header_name) VALUES (?, '01', '')", headerId)
+                   Q("DELETE FROM Header WHERE ID = ? AND off_id = '01'", headerId)
+                   Q("INSERT INTO Header (ID, off_id, Header_name) VALUES (?, '01', '')", headerId)
                    Lines(f, table & "_Item", String.Format(cells, "12", "1", "ເງິນສົດ", "Cash") & ";1191 DR" & direct, String.Format(cells, "13", "2", "ທຶນ", "Capital") & ";4191 CR" & direct)
                    Dim v = Run(f, "ໃບລາຍງານ")
                    Assert.Equal(CDec(cash), CDec(Scalar("SELECT amt FROM RPT_" & table & " WHERE SF_id = '12'")))

@@ -108,6 +108,16 @@ Public Module Steps
         Return f
     End Function
 
+    ''' <summary>A new instance of the program's form of that name.</summary>
+    Public Function NewForm(ByVal name As String) As Form
+        Return CType(Activator.CreateInstance(GetType(DRAVOTRA.FrmLogin).Assembly.GetType("DRAVOTRA." & name)), Form)
+    End Function
+
+    ''' <summary>A control of a form reached by name, for the forms the tests take by name.</summary>
+    Public Function C(ByVal f As Form, ByVal name As String) As Object
+        Return f.Controls.Find(name, True)(0)
+    End Function
+
     ''' <summary>Clicks (or double-clicks) the grid row whose column col reads text.</summary>
     Public Sub ClickRow(ByVal g As AxVSFlex8U.AxVSFlexGrid, ByVal col As Integer, ByVal text As String, Optional ByVal twice As Boolean = False)
         For r As Integer = 1 To g.Rows - 1
@@ -170,15 +180,23 @@ Public Module Steps
         Return seen IsNot Nothing
     End Function
 
+    ''' <summary>Clicks the button and, in the account list it opens, finds code and double-clicks it.</summary>
+    Public Sub PickAccount(ByVal opens As Button, ByVal code As String)
+        InDialog(Of DRAVOTRA.Frm_Acccode_items2)(AddressOf opens.PerformClick, Sub(d)
+                                                                              d.txtSearch.Text = code
+                                                                              ClickCell(d.Fg, 1, 1, True)
+                                                                          End Sub)
+    End Sub
+
     ''' <summary>The viewer of the newest preview window, Nothing when none is open.</summary>
-    Public Function Viewer() As CrystalDecisions.Windows.Forms.CrystalReportViewer
+    Public Function Preview() As CrystalDecisions.Windows.Forms.CrystalReportViewer
         Dim p = Application.OpenForms.OfType(Of DRAVOTRA.FrmPreview)().LastOrDefault()
         Return If(p Is Nothing, Nothing, p.ReportViewer)
     End Function
 
     ''' <summary>The report the newest preview window shows, Nothing when none is open.</summary>
     Public Function Previewed() As CrystalDecisions.CrystalReports.Engine.ReportDocument
-        Dim v = Viewer()
+        Dim v = Preview()
         Return If(v Is Nothing, Nothing, CType(v.ReportSource, CrystalDecisions.CrystalReports.Engine.ReportDocument))
     End Function
 End Module
