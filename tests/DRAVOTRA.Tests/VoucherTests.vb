@@ -1,16 +1,11 @@
-Imports System.Reflection
 Imports System.Linq
 Imports DRAVOTRA
 
 ''' <summary>Journal vouchers: entry, print, list and search, edit, delete, number and company change,
 ''' export, lock, the general journal list and the usage log.</summary>
 Public Class VoucherTests
-    Private Shared Function Q(ByVal sql As String, ByVal ParamArray values() As String) As ADODB.Recordset
-        Return MDConnection.Query(sql, values)
-    End Function
-
     Private Shared Function N(ByVal sql As String, ByVal ParamArray values() As String) As Double
-        Return CDbl(Q(sql, values).Fields(0).Value)
+        Return CDbl(Scalar(sql, values))
     End Function
 
     ''' <summary>The book, offices and accounts a voucher names (their own screens are other parts').</summary>
@@ -47,7 +42,7 @@ Public Class VoucherTests
     Private Shared Sub Press(ByVal g As AxVSFlex8U.AxVSFlexGrid, ByVal key As Keys)
         Dim d = Cells(g)
         For Each m As String In {"OnKeyDown", "OnKeyUp"}
-            GetType(DataGridView).GetMethod(m, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(d, New Object() {New KeyEventArgs(key)})
+            Raise(d, m, New KeyEventArgs(key))
         Next
     End Sub
 
@@ -55,21 +50,19 @@ Public Class VoucherTests
     Private Shared Sub Click(ByVal g As AxVSFlex8U.AxVSFlexGrid, ByVal r As Integer, ByVal c As Integer)
         Dim d = Cells(g)
         d.CurrentCell = d.Rows(r).Cells(c)
-        GetType(DataGridView).GetMethod("OnMouseUp", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(d, New Object() {New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)})
+        Raise(d, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
     End Sub
 
     ''' <summary>Presses Enter in a text box.</summary>
     Private Shared Sub Enter(ByVal box As TextBox)
-        GetType(TextBox).GetMethod("OnKeyDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(box, New Object() {New KeyEventArgs(Keys.Enter)})
+        Raise(box, "OnKeyDown", New KeyEventArgs(Keys.Enter))
     End Sub
 
     ''' <summary>Opens the voucher list as the main window's menu does and lists March 2026.</summary>
     Private Shared Function OpenList() As Frm_Acc_Gen_List
         Dim f = DRAVOTRA.My.MyProject.Forms.Frm_Acc_Gen_List
-        f.MdiParent = DRAVOTRA.My.MyProject.Forms.FrmAP_Main
-        f.WindowState = FormWindowState.Maximized
         f.ShowIcon = False
-        f.Show()
+        Open(f)
         f.txtFdate.Value = New Date(2026, 3, 1)
         f.txtTdate.Value = New Date(2026, 3, 31)
         f.Button9.PerformClick()
@@ -87,26 +80,10 @@ Public Class VoucherTests
         Return 0
     End Function
 
-    ''' <summary>Runs steps once the modal dialog f is up (it is opened by the next click).</summary>
-    Private Shared Sub InDialog(ByVal f As Form, ByVal steps As Action)
-        Dim h As EventHandler = Nothing
-        h = Sub(s, e)
-                If Not f.Visible Then Return
-                RemoveHandler f.VisibleChanged, h
-                f.BeginInvoke(steps)
-            End Sub
-        AddHandler f.VisibleChanged, h
-    End Sub
-
     ''' <summary>The report the newest preview window shows.</summary>
     Private Shared Function Preview() As CrystalDecisions.CrystalReports.Engine.ReportDocument
-        Dim last As FrmPreview = Nothing
-        For Each f As Form In Application.OpenForms
-            If TypeOf f Is FrmPreview Then last = CType(f, FrmPreview)
-        Next
-        Dim report = CType(last.ReportViewer.ReportSource, CrystalDecisions.CrystalReports.Engine.ReportDocument)
-        last.Close()
-        Return report
+        Preview = Previewed()
+        Application.OpenForms.OfType(Of FrmPreview)().Last().Close()
     End Function
 
     ''' <summary>Signs in and opens the voucher entry as the main window's menu does.</summary>
@@ -115,11 +92,7 @@ Public Class VoucherTests
         Reference()
         AllUser.MWorkSetting = "2026-03-25"
         AllUser.EditActive = False
-        Dim f = DRAVOTRA.My.MyProject.Forms.Frm_Acc_Gen
-        f.MdiParent = DRAVOTRA.My.MyProject.Forms.FrmAP_Main
-        f.WindowState = FormWindowState.Maximized
-        f.Show()
-        Return f
+        Return Open(DRAVOTRA.My.MyProject.Forms.Frm_Acc_Gen)
     End Function
 
     ''' <summary>Enters a two-line voucher (debit 1111, credit 4111) and lets the last Enter save it.</summary>
@@ -271,20 +244,17 @@ Public Class VoucherTests
                 DRAVOTRA.My.MyProject.Forms.Frm_Acc_Gen.Close()
                 Dim list = OpenList()
                 Pick(list, certify)
-                Dim d = DRAVOTRA.My.MyProject.Forms.Frm_Chang_Certify
                 Dim renamed = "GV" & certify.Substring(2)
                 Ui.Shown.Clear()
-                InDialog(d, Sub()
-                                Assert.Equal(certify, d.txtcertify_old.Text)
-                                d.Button2.PerformClick()
-                                d.txtcertify_New.Text = taken
-                                d.Button2.PerformClick()
-                                d.txtcertify_New.Text = renamed
-                                d.Button2.PerformClick()
-                                d.Button1.PerformClick()
-                            End Sub)
-                list.Button15.PerformClick()
-                d.Dispose()
+                InDialog(Of Frm_Chang_Certify)(AddressOf list.Button15.PerformClick, Sub(d)
+                                                                                      Assert.Equal(certify, d.txtcertify_old.Text)
+                                                                                      d.Button2.PerformClick()
+                                                                                      d.txtcertify_New.Text = taken
+                                                                                      d.Button2.PerformClick()
+                                                                                      d.txtcertify_New.Text = renamed
+                                                                                      d.Button2.PerformClick()
+                                                                                      d.Button1.PerformClick()
+                                                                                  End Sub)
                 Assert.Equal(3, Ui.Shown.Count)
                 Assert.Equal(0, N("SELECT count(*) FROM gen_jn WHERE certify = ?", certify))
                 Assert.Equal(1, N("SELECT count(*) FROM AP_ACC_Gen WHERE certify = ?", renamed))
@@ -303,18 +273,15 @@ Public Class VoucherTests
                 DRAVOTRA.My.MyProject.Forms.Frm_Acc_Gen.Close()
                 Dim list = OpenList()
                 Pick(list, certify)
-                Dim d = DRAVOTRA.My.MyProject.Forms.Frm_Chang_Com
                 Dim renamed As String = ""
-                InDialog(d, Sub()
-                                For i As Integer = 0 To d.Cmb_Component_New.Items.Count - 1
-                                    If d.Cmb_Component_New.Items(i).ToString.StartsWith("010204") Then d.Cmb_Component_New.SelectedIndex = i
-                                Next
-                                renamed = d.txtcertify_New.Text
-                                d.Button2.PerformClick()
-                                d.Button1.PerformClick()
-                            End Sub)
-                list.Button16.PerformClick()
-                d.Dispose()
+                InDialog(Of Frm_Chang_Com)(AddressOf list.Button16.PerformClick, Sub(d)
+                                                                                  For i As Integer = 0 To d.Cmb_Component_New.Items.Count - 1
+                                                                                      If d.Cmb_Component_New.Items(i).ToString.StartsWith("010204") Then d.Cmb_Component_New.SelectedIndex = i
+                                                                                  Next
+                                                                                  renamed = d.txtcertify_New.Text
+                                                                                  d.Button2.PerformClick()
+                                                                                  d.Button1.PerformClick()
+                                                                              End Sub)
                 Assert.StartsWith("GL-2026-010204-", renamed)
                 Assert.Equal("010204", Q("SELECT Com_id FROM AP_ACC_Gen WHERE certify = ?", renamed).Fields(0).Value.ToString)
                 Assert.Equal(2, N("SELECT count(*) FROM gen_jn WHERE certify = ? AND Com_id = '010204'", renamed))
@@ -331,9 +298,7 @@ Public Class VoucherTests
                 Dim list = OpenList()
                 Pick(list, certify)
                 Assert.True(list.Button11.Enabled)
-                Dim lk = DRAVOTRA.My.MyProject.Forms.FrmLock
-                InDialog(lk, Sub() lk.Button1.PerformClick())
-                list.Button11.PerformClick()
+                InDialog(Of FrmLock)(AddressOf list.Button11.PerformClick, Sub(lk) lk.Button1.PerformClick())
                 Assert.Equal(2, N("SELECT count(*) FROM gen_jn WHERE certify = ? AND my_lock = 1", certify))
                 Pick(list, certify)
                 Assert.False(list.Button11.Enabled)
@@ -342,9 +307,7 @@ Public Class VoucherTests
                 list.BtnDel.PerformClick()
                 Assert.Equal(2, Ui.Shown.Count)
                 Assert.Equal(2, N("SELECT count(*) FROM gen_jn WHERE certify = ?", certify))
-                Dim ul = DRAVOTRA.My.MyProject.Forms.FrmUnLock
-                InDialog(ul, Sub() ul.Button1.PerformClick())
-                list.ToolStripMenuItem38.PerformClick()
+                InDialog(Of FrmUnLock)(AddressOf list.ToolStripMenuItem38.PerformClick, Sub(ul) ul.Button1.PerformClick())
                 Assert.Equal(0, N("SELECT count(*) FROM gen_jn WHERE certify = ? AND my_lock = 1", certify))
                 list.Close()
             End Sub)
@@ -390,9 +353,7 @@ Public Class VoucherTests
                 DRAVOTRA.My.MyProject.Forms.Frm_Acc_Gen.Close()
                 Q("DELETE FROM AP_Donnor WHERE Don_ID = '01'")
                 Q("INSERT INTO AP_Donnor (Don_ID, Don_Sym, don_nm_L, Don_nm_E) VALUES ('01', 'GOV', ?, 'Government')", "ລັດ")
-                Dim f = DRAVOTRA.My.MyProject.Forms.Frm_General_Jurnal_List
-                f.MdiParent = DRAVOTRA.My.MyProject.Forms.FrmAP_Main
-                f.Show()
+                Dim f = Open(DRAVOTRA.My.MyProject.Forms.Frm_General_Jurnal_List)
                 f.txtFdate.Value = New Date(2026, 3, 1)
                 f.txtTdate.Value = New Date(2026, 3, 31)
                 f.Button9.PerformClick()
@@ -421,10 +382,7 @@ Public Class VoucherTests
                 DRAVOTRA.My.MyProject.Forms.Frm_Acc_Gen.Close()
                 AllUser.MWorkSetting = ""
                 AllUser.EditActive = False
-                Dim f = DRAVOTRA.My.MyProject.Forms.Frm_Log_List
-                f.MdiParent = DRAVOTRA.My.MyProject.Forms.FrmAP_Main
-                f.WindowState = FormWindowState.Maximized
-                f.Show()
+                Dim f = Open(DRAVOTRA.My.MyProject.Forms.Frm_Log_List)
                 Dim row = Function() Enumerable.Range(1, f.Fg2.Rows - 1).FirstOrDefault(Function(r) f.Fg2.TextMatrix(r, 5) = certify)
                 Assert.NotEqual(0, row())
                 Assert.Equal("admin", f.Fg2.TextMatrix(row(), 3))
