@@ -45,11 +45,6 @@ Public Class AdjustmentTests
         Raise(g, "mGrid_KeyUp", New KeyEventArgs(Keys.Enter))
     End Sub
 
-    ' A key pressed in a box.
-    Private Shared Sub Press(ByVal c As Control, ByVal k As Keys)
-        GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {New KeyEventArgs(k)})
-    End Sub
-
     ' A voucher of two lines through the form, as a user types it: the amount, the debit account and
     ' its amount, the credit account and its amount; the last Enter finds it balanced and saves it.
     Private Shared Function EnterVoucher(ByVal amount As String, ByVal dr As String, ByVal cr As String) As Frm_Acc_Adjust
@@ -135,8 +130,8 @@ Public Class AdjustmentTests
         f.txtAcc_code.Text = code
         f.txtAcc_nm.Text = "ບັນຊີ " & code
         f.txtamt_Dr.Text = dr
-        Press(f.txtamt_Dr, Keys.Enter)
-        Press(f.txtamt_Cr, Keys.Enter)
+        Key(f.txtamt_Dr, Keys.Enter)
+        Key(f.txtamt_Cr, Keys.Enter)
         f.Close()
     End Sub
 
@@ -172,8 +167,8 @@ Public Class AdjustmentTests
                    Assert.Equal("1111", f.txtAcc_code.Text)
                    Assert.Equal("5,000.00", f.txtamt_Dr.Text)
                    f.txtamt_Dr.Text = "7000"
-                   Press(f.txtamt_Dr, Keys.Enter)
-                   Press(f.txtamt_Cr, Keys.Enter)
+                   Key(f.txtamt_Dr, Keys.Enter)
+                   Key(f.txtamt_Cr, Keys.Enter)
                    f.Close()
                    row = Q("SELECT * FROM Opening WHERE com_ID = '010101' AND acc_code = '1111'")
                    Assert.Equal(1, row.RecordCount)

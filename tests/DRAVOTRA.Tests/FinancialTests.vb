@@ -75,9 +75,7 @@ Public Class FinancialTests
 
     ''' <summary>Closes the report form and its previews, and takes away the test's offices and user.</summary>
     Private Shared Sub Done(ByVal f As Form)
-        For Each p In Application.OpenForms.OfType(Of FrmPreview)().ToList()
-            p.Close()
-        Next
+        ClosePreviews()
         f.Close()
         Q("DELETE FROM AP_Office WHERE off_id LIKE '0101%'")
         Q("DELETE FROM AP_Users WHERE usr_id = 'fin'")

@@ -31,9 +31,7 @@ Public Class LedgerTests
                        SignIn("admin", "admin")
                        steps()
                    Finally
-                       For Each p In Application.OpenForms.OfType(Of FrmPreview).ToList()
-                           p.Close()
-                       Next
+                       ClosePreviews()
                    End Try
                End Sub)
     End Sub

@@ -6,12 +6,6 @@ Imports DRAVOTRA
 ''' these screens yet, so each is opened inside the main window as the menus open theirs.
 ''' </summary>
 Public Class OtherScreenTests
-    ' A key as the keyboard gives it: KeyDown, and KeyPress for Enter.
-    Private Shared Sub Key(ByVal c As Control, ByVal k As Keys)
-        Raise(c, "OnKeyDown", New KeyEventArgs(k))
-        If k = Keys.Enter Then Raise(c, "OnKeyPress", New KeyPressEventArgs(ChrW(13)))
-    End Sub
-
     Private Shared Sub Project(ByVal id As String)
         Q("INSERT INTO AP_K (K_id, K_Nm) VALUES (?, ?)", id, "ໂຄງການ " & id)
         Q("INSERT INTO AP_Unit (Unit_id, U_name, K_id) VALUES (?, ?, ?)", id & "-1", "ໜ່ວຍ ກ", id)

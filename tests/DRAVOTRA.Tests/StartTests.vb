@@ -36,7 +36,7 @@ Public Class StartTests
     Public Sub ClosingTheMainWindowWritesItsHistoryRow()
         Ui.Run(Sub()
                    SignIn("admin", "admin")
-                   Dim count = Function() CInt(MDConnection.Query("SELECT count(*) AS n FROM AP_History WHERE Usr_id = ? AND Action LIKE ?", "admin", "ອອກ%").Fields("n").Value)
+                   Dim count = Function() CInt(Q("SELECT count(*) AS n FROM AP_History WHERE Usr_id = ? AND Action LIKE ?", "admin", "ອອກ%").Fields("n").Value)
                    Dim before = count()
                    DRAVOTRA.My.MyProject.Forms.FrmAP_Main.Close()
                    Assert.Equal(before + 1, count())

@@ -151,6 +151,12 @@ Public Module Steps
         c.GetType().GetMethod(method, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, New Object() {e})
     End Sub
 
+    ''' <summary>A key as the keyboard gives it in a box: KeyDown, and KeyPress for Enter.</summary>
+    Public Sub Key(ByVal c As Control, ByVal k As Keys)
+        Raise(c, "OnKeyDown", New KeyEventArgs(k))
+        If k = Keys.Enter Then Raise(c, "OnKeyPress", New KeyPressEventArgs(ChrW(13)))
+    End Sub
+
     ''' <summary>
     ''' Runs opens, and the step in the dialog of type T it opens as soon as it shows; the dialog is
     ''' closed if the step left it open, and disposed, as Mono fails to finalize a dialog that still
@@ -186,6 +192,12 @@ Public Module Steps
                                                                               d.txtSearch.Text = code
                                                                               ClickCell(d.Fg, 1, 1, True)
                                                                           End Sub)
+    End Sub
+
+    Public Sub ClosePreviews()
+        For Each p In Application.OpenForms.OfType(Of DRAVOTRA.FrmPreview)().ToList()
+            p.Close()
+        Next
     End Sub
 
     ''' <summary>The viewer of the newest preview window, Nothing when none is open.</summary>

@@ -53,11 +53,6 @@ Public Class VoucherTests
         Raise(d, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
     End Sub
 
-    ''' <summary>Presses Enter in a text box.</summary>
-    Private Shared Sub Enter(ByVal box As TextBox)
-        Raise(box, "OnKeyDown", New KeyEventArgs(Keys.Enter))
-    End Sub
-
     ''' <summary>Opens the voucher list as the main window's menu does and lists March 2026.</summary>
     Private Shared Function OpenList() As Frm_Acc_Gen_List
         Dim f = DRAVOTRA.My.MyProject.Forms.Frm_Acc_Gen_List
@@ -143,7 +138,7 @@ Public Class VoucherTests
                 Assert.NotEqual(0, Pick(f, certify))
                 Assert.NotEqual(0, Pick(f, other))
                 f.txtIn_no.Text = certify
-                Enter(f.txtIn_no)
+                Key(f.txtIn_no, Keys.Enter)
                 Assert.Equal(2, f.Fg1.Rows)
                 Assert.Equal("25/03/2026", f.Fg1.TextMatrix(1, 1))
                 Assert.Equal("700.00", f.Fg1.TextMatrix(1, 11))
@@ -363,7 +358,7 @@ Public Class VoucherTests
                 Assert.Equal("ເງິນສົດ", f.Fg1.TextMatrix(debit, 5))
                 Assert.Equal("1,400.00", f.Fg1.TextMatrix(debit, 6))
                 f.txtac_code.Text = "4111"
-                Enter(f.txtac_code)
+                Key(f.txtac_code, Keys.Enter)
                 Assert.Equal(1, mine().Count)
                 Assert.Equal("1,400.00", f.Fg1.TextMatrix(mine()(0), 7))
                 f.Button3.PerformClick()
@@ -389,10 +384,10 @@ Public Class VoucherTests
                 Assert.Equal("Insert GENERAL JOURNAL", f.Fg2.TextMatrix(row(), 6))
                 Assert.Equal("1,600.00", f.Fg2.TextMatrix(row(), 7))
                 f.txtIn_no.Text = "nobody"
-                Enter(f.txtIn_no)
+                Key(f.txtIn_no, Keys.Enter)
                 Assert.Equal(0, row())
                 f.txtIn_no.Text = "admin"
-                Enter(f.txtIn_no)
+                Key(f.txtIn_no, Keys.Enter)
                 Assert.NotEqual(0, row())
                 f.Button3.PerformClick()
                 Dim report = Preview()
