@@ -251,9 +251,7 @@ Public Class MainWindowTests
                    m.ປຽນຜໃຊToolStripMenuItem.PerformClick()
                    Dim login = DRAVOTRA.My.MyProject.Forms.FrmLogin
                    Assert.True(login.Visible)
-                   login.txtUserID.Text = "clerk2"
-                   login.txtPassword.Text = "pw"
-                   login.BtnOK.PerformClick()
+                   SignIn("clerk2", "pw")
                    Assert.False(login.Visible)
                    Assert.True(m.Visible)
                    Assert.Equal("clerk2", AllUser.MUserID)

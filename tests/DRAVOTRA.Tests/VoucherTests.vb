@@ -23,10 +23,7 @@ Public Class VoucherTests
     End Sub
 
     Private Shared Function Cells(ByVal g As AxVSFlex8U.AxVSFlexGrid) As DataGridView
-        For Each c As Control In g.Controls
-            If TypeOf c Is DataGridView Then Return CType(c, DataGridView)
-        Next
-        Return Nothing
+        Return CType(g.Controls(0), DataGridView)
     End Function
 
     ''' <summary>Types text into a cell as a user does: the cell is chosen, edited and left.</summary>
