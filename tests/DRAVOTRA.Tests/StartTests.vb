@@ -47,8 +47,8 @@ Public Class StartTests
     Public Sub AUserSeesNeitherTheMenusTheirSectionRowsForbidNorTheAdminItems()
         Ui.Run(Sub()
                    CloseMain()
-                   MDConnection.Conn.Execute("delete from AP_Users where Usr_id='clerk' delete from Ap_Section_Item where Usr_Id='clerk' " &
-                       "insert into AP_Users (Usr_id, Usr_nm, Usr_pwd, Usr_status, Permiss, Off_id, Depart_id, Company, Section, Usr_write, Usr_edit, Usr_delete) values ('clerk', N'ພະນັກງານ', 'pw', 'User', 'User', '01', '1', '01', '', 1, 0, 0) " &
+                   AddUser("clerk", "ພະນັກງານ", "pw", "0")
+                   MDConnection.Conn.Execute("delete from Ap_Section_Item where Usr_Id='clerk' " &
                        "insert into Ap_Section_Item (Usr_Id, Menu_Nm, Ints) values ('clerk', 'ToolStripMenuItem14', 0)")
                    SignIn("clerk", "pw")
                    Dim main = DRAVOTRA.My.MyProject.Forms.FrmAP_Main

@@ -100,6 +100,12 @@ Public Module Steps
         Return Q(sql, values).Fields(0).Value
     End Function
 
+    ''' <summary>A user of office 01 who may write, and edit where edit is "1", but not delete.</summary>
+    Public Sub AddUser(ByVal id As String, ByVal name As String, ByVal password As String, ByVal edit As String)
+        Q("DELETE FROM AP_Users WHERE Usr_id = ?", id)
+        Q("INSERT INTO AP_Users (Usr_id, Usr_nm, Usr_pwd, Usr_status, Permiss, Off_id, Depart_id, Company, Section, Usr_write, Usr_edit, Usr_delete) VALUES (?, ?, ?, 'User', 'User', '01', '1', '01', '', 1, ?, 0)", id, name, password, edit)
+    End Sub
+
     ''' <summary>Opens a form inside the main window as its menu does.</summary>
     Public Function Open(Of T As Form)(ByVal f As T) As T
         f.MdiParent = DRAVOTRA.My.MyProject.Forms.FrmAP_Main

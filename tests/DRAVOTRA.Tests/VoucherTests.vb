@@ -397,8 +397,7 @@ Public Class VoucherTests
     <Fact>
     Public Sub TheListGivesAUserOnlyTheButtonsOfTheirRights()
         Ui.Run(Sub()
-                   Q("DELETE FROM AP_Users WHERE Usr_id = 'clerk2'")
-                   Q("INSERT INTO AP_Users (Usr_id, Usr_nm, Usr_pwd, Usr_status, Permiss, Off_id, Depart_id, Company, Section, Usr_write, Usr_edit, Usr_delete) VALUES ('clerk2', ?, 'pw', 'User', 'User', '01', '1', '01', '', 1, 0, 0)", "ພະນັກງານ")
+                   AddUser("clerk2", "ພະນັກງານ", "pw", "0")
                    SignIn("clerk2", "pw")
                    Dim f = OpenList()
                    Assert.True(f.BtnAddNew.Enabled)
