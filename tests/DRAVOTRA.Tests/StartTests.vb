@@ -2,14 +2,6 @@ Imports DRAVOTRA
 
 ''' <summary>Signing in, the main window and leaving the program.</summary>
 Public Class StartTests
-    Friend Shared Sub SignIn(ByVal user As String, ByVal password As String)
-        Dim login = DRAVOTRA.My.MyProject.Forms.FrmLogin
-        login.Show()
-        login.txtUserID.Text = user
-        login.txtPassword.Text = password
-        login.BtnOK.PerformClick()
-    End Sub
-
     <Fact>
     Public Sub SigningInOpensTheMainWindowWithTheUserInTheStatusBar()
         Ui.Run(Sub()
@@ -44,29 +36,19 @@ Public Class StartTests
     Public Sub ClosingTheMainWindowWritesItsHistoryRow()
         Ui.Run(Sub()
                    SignIn("admin", "admin")
-                   Dim count = Function() CInt(MDConnection.Query("SELECT count(*) AS n FROM AP_History WHERE Usr_id = ? AND Action LIKE ?", "admin", "ອອກ%").Fields("n").Value)
+                   Dim count = Function() CInt(Q("SELECT count(*) AS n FROM AP_History WHERE Usr_id = ? AND Action LIKE ?", "admin", "ອອກ%").Fields("n").Value)
                    Dim before = count()
                    DRAVOTRA.My.MyProject.Forms.FrmAP_Main.Close()
                    Assert.Equal(before + 1, count())
                End Sub)
     End Sub
 
-    ''' <summary>Closes the main window if a test left it open, so the next sign-in loads it anew.</summary>
-    Friend Shared Sub CloseMain()
-        For Each f As Form In Application.OpenForms
-            If f.Name = "FrmAP_Main" Then
-                f.Close()
-                Exit For
-            End If
-        Next
-    End Sub
-
     <Fact>
     Public Sub AUserSeesNeitherTheMenusTheirSectionRowsForbidNorTheAdminItems()
         Ui.Run(Sub()
                    CloseMain()
-                   MDConnection.Conn.Execute("delete from AP_Users where Usr_id='clerk' delete from Ap_Section_Item where Usr_Id='clerk' " &
-                       "insert into AP_Users (Usr_id, Usr_nm, Usr_pwd, Usr_status, Permiss, Off_id, Depart_id, Company, Section, Usr_write, Usr_edit, Usr_delete) values ('clerk', N'ພະນັກງານ', 'pw', 'User', 'User', '01', '1', '01', '', 1, 0, 0) " &
+                   AddUser("clerk", "ພະນັກງານ", "pw", "0")
+                   MDConnection.Conn.Execute("delete from Ap_Section_Item where Usr_Id='clerk' " &
                        "insert into Ap_Section_Item (Usr_Id, Menu_Nm, Ints) values ('clerk', 'ToolStripMenuItem14', 0)")
                    SignIn("clerk", "pw")
                    Dim main = DRAVOTRA.My.MyProject.Forms.FrmAP_Main
