@@ -29,6 +29,7 @@ Partial Class FrmAcc_Code
         Me.BtnAddNew = New System.Windows.Forms.Button()
         Me.BtnEdit = New System.Windows.Forms.Button()
         Me.BtnDel = New System.Windows.Forms.Button()
+        Me.Button1 = New System.Windows.Forms.Button()
         Me.Fg1 = New AxVSFlex8U.AxVSFlexGrid()
         CType(Me.Fg1, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
@@ -103,6 +104,18 @@ Partial Class FrmAcc_Code
         Me.BtnDel.TextAlign = System.Drawing.ContentAlignment.MiddleRight
         Me.BtnDel.UseVisualStyleBackColor = True
         '
+        'Button1
+        '
+        Me.Button1.Image = Global.DRAVOTRA.My.Resources.Resources.Edit
+        Me.Button1.ImageAlign = System.Drawing.ContentAlignment.MiddleLeft
+        Me.Button1.Location = New System.Drawing.Point(820, 40)
+        Me.Button1.Name = "Button1"
+        Me.Button1.Size = New System.Drawing.Size(100, 31)
+        Me.Button1.TabIndex = 8
+        Me.Button1.Text = "ປ່ຽນລະຫັດ"
+        Me.Button1.TextAlign = System.Drawing.ContentAlignment.MiddleRight
+        Me.Button1.UseVisualStyleBackColor = True
+        '
         'Fg1
         '
         Me.Fg1.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
@@ -118,9 +131,10 @@ Partial Class FrmAcc_Code
         Me.AutoScaleDimensions = New System.Drawing.SizeF(8.0!, 21.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.BackColor = System.Drawing.Color.FromArgb(CType(CType(187, Byte), Integer), CType(CType(211, Byte), Integer), CType(CType(249, Byte), Integer))
-        Me.ClientSize = New System.Drawing.Size(900, 520)
+        Me.ClientSize = New System.Drawing.Size(928, 520)
         Me.Controls.Add(Me.Fg1)
         Me.Controls.Add(Me.BtnDel)
+        Me.Controls.Add(Me.Button1)
         Me.Controls.Add(Me.BtnEdit)
         Me.Controls.Add(Me.BtnAddNew)
         Me.Controls.Add(Me.Button6)
@@ -142,5 +156,6 @@ Partial Class FrmAcc_Code
     Friend WithEvents BtnAddNew As System.Windows.Forms.Button
     Friend WithEvents BtnEdit As System.Windows.Forms.Button
     Friend WithEvents BtnDel As System.Windows.Forms.Button
+    Friend WithEvents Button1 As System.Windows.Forms.Button
     Friend WithEvents Fg1 As AxVSFlex8U.AxVSFlexGrid
 End Class

@@ -2,7 +2,8 @@
 ''' The chart of accounts (ACC_CODE), opened from the main window's account list menu and button.
 ''' Search lists the accounts whose code or name holds the text typed (all when empty). New opens
 ''' Frm_NewAcc blank; Edit (or a double click) hands the chosen account to Frm_NewAcc through the
-''' AllUser fields it reads; Delete removes the account from ACC_CODE and ACC_CODE2.
+''' AllUser fields it reads; Delete removes the account from ACC_CODE and ACC_CODE2; the change-id
+''' button hands the chosen code to Frm_ChangeAcc.
 ''' </summary>
 Public Class FrmAcc_Code
     Dim rs As ADODB.Recordset
@@ -77,5 +78,19 @@ Public Class FrmAcc_Code
             MDConnection.Query("DELETE FROM ACC_CODE2 WHERE AC_CODE = ?", Fg1.TextMatrix(Fg1.Row, 1))
             LoadData()
         End If
+    End Sub
+
+    ''' <summary>
+    ''' Frm_ChangeAcc loads the account named by Acc_Code when EditActive is set; it is let go once
+    ''' closed, so the next change loads the account chosen then.
+    ''' </summary>
+    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+        If Fg1.Rows = 1 Or Fg1.Row < 1 Then Exit Sub
+        AllUser.EditActive = True
+        AllUser.Acc_Code = Fg1.TextMatrix(Fg1.Row, 1)
+        Frm_ChangeAcc.ShowDialog()
+        Frm_ChangeAcc.Dispose()
+        AllUser.EditActive = False
+        LoadData()
     End Sub
 End Class

@@ -2,7 +2,7 @@
 ''' The unit (office) picker of the vouchers. It lists the offices of AP_Office whose id has more
 ''' than five characters (the units a voucher is booked to), searched from the text box. A double
 ''' click hands the unit back through AllUser.Cat_id (id) and AllUser.Cat_nm (name); closing
-''' without a pick leaves Cat_id empty.
+''' without a pick leaves Cat_id empty. The donors' change-id button is hidden here.
 ''' </summary>
 Public Class Frm_Of_component_Item
     Inherits Frm_Donnor_item
@@ -10,6 +10,7 @@ Public Class Frm_Of_component_Item
     Public Sub New()
         Head = "ລ/ດ|<ລະຫັດ       |<ຊື່ໜ່ວຍງານ                              "
         Text = "ໜ່ວຍງານ"
+        Button1.Visible = False
     End Sub
 
     Protected Overrides Function Rows(ByVal s As String) As ADODB.Recordset
