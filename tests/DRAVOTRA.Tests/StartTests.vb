@@ -62,6 +62,24 @@ Public Class StartTests
     End Sub
 
     <Fact>
+    Public Sub ChangingFromAClerkToTheAdminShowsTheItemsHiddenForTheClerk()
+        Ui.Run(Sub()
+                   CloseMain()
+                   AddUser("clerk", "ພະນັກງານ", "pw", "0")
+                   MDConnection.Conn.Execute("delete from Ap_Section_Item where Usr_Id='clerk' " &
+                       "insert into Ap_Section_Item (Usr_Id, Menu_Nm, Ints) values ('clerk', 'ToolStripMenuItem6', 0), ('clerk', 'ToolStripMenuItem8', 0)")
+                   SignIn("clerk", "pw")
+                   Dim main = DRAVOTRA.My.MyProject.Forms.FrmAP_Main
+                   Assert.False(main.ToolStripMenuItem6.Available)
+                   main.ປຽນຜໃຊToolStripMenuItem.PerformClick()
+                   SignIn("admin", "admin")
+                   Assert.True(main.ToolStripMenuItem6.Available)
+                   Assert.False(main.ToolStripMenuItem8.Available)
+                   CloseMain()
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub SigningInShowsTheNoticeOfTheDayForTheOffice()
         Ui.Run(Sub()
                    CloseMain()
