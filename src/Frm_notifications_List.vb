@@ -39,10 +39,11 @@ Public Class Frm_notifications_List
         LoadData()
     End Sub
 
-    ''' <summary>Frm_notifications_Show reads EditActive and SaleID when it loads, so an open one is closed first.</summary>
+    ''' <summary>Frm_notifications_Show reads EditActive, SaleID and MD_FROM (opened from here, it is editable) when it loads, so an open one is closed first.</summary>
     Private Sub OpenNotice(ByVal edit As Boolean)
         If Frm_notifications_Show.Visible Then Frm_notifications_Show.Close()
         AllUser.EditActive = edit
+        AllUser.MD_FROM = Me.Name
         Frm_notifications_Show.MdiParent = FrmAP_Main
         Frm_notifications_Show.WindowState = FormWindowState.Maximized
         Frm_notifications_Show.Show()

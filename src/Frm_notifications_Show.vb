@@ -48,7 +48,7 @@ Public Class Frm_notifications_Show
         For k = 0 To FG1.Rows - 1
             If FG1.get_TextMatrix(k, 0) <> "0" Then
 
-                Office_code = "  and  left(AP_Office.off_id,'" & Len(FG1.get_TextMatrix(k, 1)) & "')>='" & Apostrophe(FG1.get_TextMatrix(k, 1)) & "' and  left(AP_Office.off_id,'" & Len(FG1.get_TextMatrix(k, 1)) & "')<='" & Apostrophe(FG1.get_TextMatrix(k, 1)) & "' and  len(AP_Office.off_id)=6 or len(AP_Office.off_id)=8   "
+                Office_code = "  and  left(AP_Office.off_id,'" & Len(FG1.get_TextMatrix(k, 1)) & "')>='" & Apostrophe(FG1.get_TextMatrix(k, 1)) & "' and  left(AP_Office.off_id,'" & Len(FG1.get_TextMatrix(k, 1)) & "')<='" & Apostrophe(FG1.get_TextMatrix(k, 1)) & "' and  (len(AP_Office.off_id)=6 or len(AP_Office.off_id)=8)   "
 
                 Dim B As String = "UPDATE AP_Office Set Ck=1 WHERE  1=1 " & Office_code & ""
                 Conn.Execute(B)
@@ -124,6 +124,21 @@ Public Class Frm_notifications_Show
         If MD_STUSER = "Visitor" Then
             BtnEdit.Enabled = False
             Button9.Enabled = False
+        End If
+        ' Opened from the notices list (MD_FROM), the notice is written here: its text (moved
+        ' beside its label, off the rows above and the branches), dates, reference, branches
+        ' (FG1) and save show on top. Opened at sign-in, it stays a read-only view.
+        If MD_FROM = "Frm_notifications_List" Then
+            MD_FROM = ""
+            txt_descrip.ReadOnly = False
+            txt_descrip.SetBounds(153, 142, Panel2.Left - 160, txt_descrip.Bottom - 142)
+            txt_descrip.Anchor = AnchorStyles.Top Or AnchorStyles.Bottom Or AnchorStyles.Left
+            For Each c As Control In New Control() {Label19, Txt_Referno, Label21, txtFdate, txtTdate, Label3, Label5, Panel2, Button9}
+                c.Visible = True
+                c.BringToFront()
+            Next
+            Call Load_Main_CUS()
+            If EditActive = True Then Call LoadData_item()
         End If
         ' EditActive and SaleID are set by the opening screen. SaleID is the certify number to
         ' load.

@@ -212,6 +212,36 @@ Public Class ListFormTests
     End Sub
 
     <Fact>
+    Public Sub ANoticeIsAddedAndEditedFromTheListWithItsBranches()
+        Ui.Run(Sub()
+                   SignIn("admin", "admin")
+                   Q("INSERT INTO AP_Office (off_id, off_nm) VALUES ('0102', 'ສາຂາ ໄຊທານີ')")
+                   Dim l = Open(DRAVOTRA.My.MyProject.Forms.Frm_notifications_List)
+                   Dim write = Sub(text As String, office As String)
+                                   Dim s = DRAVOTRA.My.MyProject.Forms.Frm_notifications_Show
+                                   s.txt_descrip.Text = text
+                                   s.txtTdate.Value = Today.AddDays(2)
+                                   For r As Integer = 0 To s.FG1.Rows - 1
+                                       If s.FG1.TextMatrix(r, 1) = office Then s.FG1.TextMatrix(r, 0) = "-1"
+                                   Next
+                                   s.Button9.PerformClick()
+                                   s.Close()
+                               End Sub
+                   l.BtnAddNew.PerformClick()
+                   write("ປະຊຸມ", "01")
+                   Dim id = CStr(Scalar("SELECT certify FROM Notifications WHERE descrip = ?", "ປະຊຸມ"))
+                   l.BtnSearch.PerformClick()
+                   ClickRow(l.Fg1, 1, id)
+                   l.BtnEdit.PerformClick()
+                   write("ປະຊຸມ ວັນສຸກ", "0102")
+                   l.Close()
+                   Assert.Equal("ປະຊຸມ ວັນສຸກ", Scalar("SELECT descrip FROM Notifications WHERE certify = ?", id))
+                   Assert.Equal("01,0102", Scalar("SELECT string_agg(off_id, ',') FROM Notifications_Item WHERE certify = ?", id))
+                   AllUser.EditActive = False
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub AccountsAreAddedFromTheChartEditedThroughItAndDeleted()
         Ui.Run(Sub()
                    SignIn("admin", "admin")

@@ -70,7 +70,8 @@ Public Class StartTests
                        "insert into Notifications_Item (certify, off_id) values ('N-TODAY', '01')")
                    SignIn("admin", "admin")
                    Assert.Equal("N-TODAY", AllUser.SaleID)
-                   Assert.True(DRAVOTRA.My.MyProject.Forms.Frm_notifications_Show.Visible)
+                   Dim shown = DRAVOTRA.My.MyProject.Forms.Frm_notifications_Show
+                   Assert.True(shown.Visible And shown.txt_descrip.ReadOnly And Not shown.Button9.Visible)
                    MDConnection.Conn.Execute("delete from Notifications where certify='N-TODAY' delete from Notifications_Item where certify='N-TODAY'")
                End Sub)
     End Sub
