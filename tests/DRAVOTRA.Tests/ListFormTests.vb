@@ -236,7 +236,8 @@ Public Class ListFormTests
                    write("ປະຊຸມ ວັນສຸກ", "0102")
                    l.Close()
                    Assert.Equal("ປະຊຸມ ວັນສຸກ", Scalar("SELECT descrip FROM Notifications WHERE certify = ?", id))
-                   Assert.Equal("01,0102", Scalar("SELECT string_agg(off_id, ',') FROM Notifications_Item WHERE certify = ?", id))
+                   Assert.Equal("2", CStr(Scalar("SELECT count(*) FROM Notifications_Item WHERE certify = ?", id)))
+                   Assert.Equal("2", CStr(Scalar("SELECT count(*) FROM Notifications_Item WHERE certify = ? AND off_id IN ('01', '0102')", id)))
                    AllUser.EditActive = False
                End Sub)
     End Sub
