@@ -202,6 +202,8 @@ Partial Public Class Frm_Acc_Gen
                     MD_FROM = Me.Name
                     If AccId <> "" Then MD_KH = AccId
                     Frm_Acccode_items.ShowDialog()
+                    ' The code picked there fills the row as a typed one does.
+                    If MD_ACCODE <> "" Then load_Ac()
                 End If
             End If
             If FG.Col = 2 Then
@@ -221,6 +223,7 @@ Partial Public Class Frm_Acc_Gen
                     MD_FROM = Me.Name
                     If AccId <> "" Then MD_KH = AccId
                     Frm_Acccode_items.ShowDialog()
+                    If MD_ACCODE <> "" Then load_Ac2()
                 End If
             End If
             Call Load_Calculate()

@@ -146,6 +146,10 @@ Partial Public Class Frm_Acc_Gen
         End If
     End Sub
 
+    Private Sub txtAmount_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtAmount.TextChanged
+        Call Amount_Later()
+    End Sub
+
     Public Function Letter_amt(ByVal Txt As TextBox, Optional ByVal CurrKIP As Boolean = False) As String
         ' Val returns 0 for empty or non-numeric text, so those give an empty string instead of
         ' words.
@@ -164,6 +168,11 @@ Partial Public Class Frm_Acc_Gen
         AllUser.MD_FROM = Me.Name
         AllUser.MD_KH = ""
         Frm_Acccode_items.ShowDialog()
+        ' A picked code fills its row (amounts, currency, rate) as a typed one does.
+        If AllUser.MD_ACCODE <> "" Then
+            R = FG.Row : L = FG.Col
+            If L = "1" Then load_Ac() Else load_Ac2()
+        End If
         ''============================
         Button3_Click(sender, e)
         FG.Focus()

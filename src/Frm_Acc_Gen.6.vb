@@ -231,6 +231,8 @@ Partial Public Class Frm_Acc_Gen
         Else
             txt_Component_id.Text = Cat_id
             txt_Component_nm.Text = Cat_nm
+            ' As Enter in the id box does: the combo sets txt_Component_id2, the unit saved and numbered.
+            Cmb_Component.Text = Trim(Cat_id) + Space(11 - Len(Trim(Cat_id))) + " " + Trim(Cat_nm)
         End If
     End Sub
 

@@ -214,7 +214,6 @@ Partial Public Class Frm_Acc_Gen
         Me.txtAmount.Location = New System.Drawing.Point(90, 100)
         Me.txtAmount.Size = New System.Drawing.Size(130, 24)
         Me.txtAmount.Name = "txtAmount"
-        Me.txtAmount.Text = "0.00"
         Me.txtAmount.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         Me.Controls.Add(Me.txtAmount)
         Me.CMB_Curr.Location = New System.Drawing.Point(225, 100)
@@ -307,7 +306,7 @@ Partial Public Class Frm_Acc_Gen
         Me.BtnSearch.Name = "BtnSearch"
         Me.BtnSearch.Text = "..."
         Me.BtnSearch.Visible = False
-        Me.Controls.Add(Me.BtnSearch)
+        Me.Controls.Add(Me.BtnSearch) : Me.BtnSearch.BringToFront()
         Me.Label30.Location = New System.Drawing.Point(10, 567)
         Me.Label30.Size = New System.Drawing.Size(80, 22)
         Me.Label30.Name = "Label30"

@@ -194,7 +194,7 @@ Public Module Steps
 
     ''' <summary>Clicks the button and, in the account list it opens, finds code and double-clicks it.</summary>
     Public Sub PickAccount(ByVal opens As Button, ByVal code As String)
-        InDialog(Of DRAVOTRA.Frm_Acccode_items2)(AddressOf opens.PerformClick, Sub(d)
+        InDialog(Of DRAVOTRA.Frm_Acccode_items)(AddressOf opens.PerformClick, Sub(d)
                                                                               d.txtSearch.Text = code
                                                                               ClickCell(d.Fg, 1, 1, True)
                                                                           End Sub)

@@ -125,6 +125,60 @@ Public Class VoucherTests
     End Sub
 
     <Fact>
+    Public Sub TheUnitPickedIsTheUnitTheVoucherIsNumberedAndSavedUnder()
+        Ui.Run(Sub()
+                   Dim f = OpenEntry()
+                   InDialog(Sub() f.Button4.PerformClick(), Sub(d As Frm_Of_component_Item)
+                                                               d.txtSearch.Text = "010204"
+                                                               ClickCell(d.Fg, 1, 1, True)
+                                                           End Sub)
+                   Dim certify = EnterVoucher(f, "250")
+                   Assert.StartsWith("GL-2026-010204-", certify)
+                   Assert.Equal("010204", Scalar("SELECT Com_id FROM AP_ACC_Gen WHERE certify = ?", certify).ToString)
+                   f.Close()
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AccountsPickedWithTheButtonTakeTheLinesCurrencyAndRate()
+        Ui.Run(Sub()
+                   Dim f = OpenEntry()
+                   f.CMB_Curr.SelectedIndex = 2
+                   f.RadioButton3.Checked = True
+                   ' A USD debit line of 100, then a kip credit line of 2,100,000 (the seeded rate is 21,000).
+                   For Each line As String() In {New String() {"1", "1111", "100"}, New String() {"2", "4111", "2100000"}}
+                       Click(f.FG, CInt(line(0)), CInt(line(0)))
+                       ' The mouse going down on a code cell shows its "..." button.
+                       f.BtnSearch.Visible = True
+                       PickAccount(f.BtnSearch, line(1))
+                       Type(f.FG, CInt(line(0)), CInt(line(0)) + 3, line(2))
+                       Press(f.FG, Keys.Enter)
+                       f.CMB_Curr.SelectedIndex = 0
+                       f.RadioButton1.Checked = True
+                   Next
+                   Dim certify = f.txtBill_no.Text
+                   f.Button9.PerformClick()
+                   Assert.Equal(2100000, N("SELECT amt_dr FROM gen_jn WHERE certify = ? AND code_dr = '1111' AND Curr_i = 'USD' AND Rate_i = 21000", certify))
+                   Assert.Equal(2100000, N("SELECT amt_cr FROM gen_jn WHERE certify = ? AND code_cr = '4111' AND Curr_i = 'LAK' AND Rate_i = 1", certify))
+                   f.Close()
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub TheVoucherKeepsItsKipTotalAndAmountInWords()
+        Ui.Run(Sub()
+                   Dim certify = EnterVoucher(OpenEntry(), "1700")
+                   DRAVOTRA.My.MyProject.Forms.Frm_Acc_Gen.Close()
+                   Dim rs = Q("SELECT net_amt, Amount_Later FROM AP_ACC_Gen WHERE certify = ?", certify)
+                   Assert.Equal(1700, CDbl(rs.Fields("net_amt").Value))
+                   Assert.Equal("ໜຶ່ງພັນເຈັດຮ້ອຍ ກີບ", rs.Fields("Amount_Later").Value.ToString)
+                   Dim f = OpenList()
+                   Assert.Equal("1,700.00", f.Fg1.TextMatrix(Pick(f, certify), 14))
+                   f.Close()
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub TheListShowsThePeriodsVouchersAndFindsOneByNumberWithItsLines()
         Ui.Run(Sub()
                 Dim certify = EnterVoucher(OpenEntry(), "700")
