@@ -306,7 +306,8 @@ Partial Public Class Frm_Acc_Gen
         Me.BtnSearch.Name = "BtnSearch"
         Me.BtnSearch.Text = "..."
         Me.BtnSearch.Visible = False
-        Me.Controls.Add(Me.BtnSearch) : Me.BtnSearch.BringToFront()
+        Me.Controls.Add(Me.BtnSearch)
+        Me.BtnSearch.BringToFront()
         Me.Label30.Location = New System.Drawing.Point(10, 567)
         Me.Label30.Size = New System.Drawing.Size(80, 22)
         Me.Label30.Name = "Label30"
