@@ -184,7 +184,7 @@ Partial Public Class FrmAP_Main
     End Sub
 
 
-    Private Sub ລາຍການຂມນລາຍຮບToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ລາຍການຂມນລາຍຮບToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ລາຍການຂມນລາຍຮບToolStripMenuItem.Click
 
         Frm_InList_InRe.MdiParent = Me
         Frm_InList_InRe.WindowState = FormWindowState.Maximized
@@ -192,7 +192,7 @@ Partial Public Class FrmAP_Main
         Frm_InList_InRe.Show()
     End Sub
 
-    Private Sub ລາຍການຂມນລາຍຈາຍToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ລາຍການຂມນລາຍຈາຍToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ລາຍການຂມນລາຍຈາຍToolStripMenuItem.Click
 
         Frm_InList_PAYMENT.MdiParent = Me
         Frm_InList_PAYMENT.WindowState = FormWindowState.Maximized
@@ -200,7 +200,7 @@ Partial Public Class FrmAP_Main
         Frm_InList_PAYMENT.Show()
     End Sub
 
-    Private Sub ລາຍການໜວຍງານToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ລາຍການໜວຍງານToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ລາຍການໜວຍງານToolStripMenuItem.Click
 
         Frm_UnitS.MdiParent = Me
         Frm_UnitS.WindowState = FormWindowState.Maximized
@@ -208,7 +208,7 @@ Partial Public Class FrmAP_Main
         Frm_UnitS.Show()
     End Sub
 
-    Private Sub ລາຍການທະນາຄານToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ລາຍການທະນາຄານToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ລາຍການທະນາຄານToolStripMenuItem.Click
         ' Edit_Quotation is reset to 0 along with EditActive before the bank list opens.
         Edit_Quotation = 0
         EditActive = False
@@ -218,7 +218,7 @@ Partial Public Class FrmAP_Main
         Frm_BANK.Show()
     End Sub
 
-    Private Sub ລາຍການບນຊເງນຝາກToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ລາຍການບນຊເງນຝາກToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ລາຍການບນຊເງນຝາກToolStripMenuItem.Click
         Frm_Bank_Account.MdiParent = Me
         Frm_Bank_Account.WindowState = FormWindowState.Maximized
 
@@ -631,7 +631,7 @@ Partial Public Class FrmAP_Main
         FrmRpt_Barnce.Show()
     End Sub
 
-    Private Sub ຕາຕະລາງຄາເສອມມນຄແລະເງນແຮToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ຕາຕະລາງຄາເສອມມນຄແລະເງນແຮToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ຕາຕະລາງຄາເສອມມນຄແລະເງນແຮToolStripMenuItem.Click
         Panel2.Visible = False
         Apimage = False
         Frm_Declining_Porvision.MdiParent = Me
@@ -639,7 +639,7 @@ Partial Public Class FrmAP_Main
         Frm_Declining_Porvision.Show()
     End Sub
 
-    Private Sub ຕາຕະລາງກຳນດເວລາໜຕອງຮບແລະToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ຕາຕະລາງກຳນດເວລາໜຕອງຮບແລະToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ຕາຕະລາງກຳນດເວລາໜຕອງຮບແລະToolStripMenuItem.Click
         Panel2.Visible = False
         Apimage = False
         Frm_Acount_payable_Receivable.MdiParent = Me
@@ -653,6 +653,94 @@ Partial Public Class FrmAP_Main
         FrmRpt_Barnce_10Col.MdiParent = Me
         FrmRpt_Barnce_10Col.WindowState = FormWindowState.Maximized
         FrmRpt_Barnce_10Col.Show()
+    End Sub
+
+    Private Sub ລາຍການລງບນຊທວໄປToolStripMenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ລາຍການລງບນຊທວໄປToolStripMenuItem1.Click
+        Panel2.Visible = False
+        EditActive = False
+        Frm_General_Jurnal_List.MdiParent = Me
+        Frm_General_Jurnal_List.WindowState = FormWindowState.Maximized
+        Frm_General_Jurnal_List.Show()
+    End Sub
+
+    Private Sub ບນທກລາຍການບລມາດນຳToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ບນທກລາຍການບລມາດນຳToolStripMenuItem.Click
+        Panel2.Visible = False
+        EditActive = False
+        Frm_Monthly_water.MdiParent = Me
+        Frm_Monthly_water.WindowState = FormWindowState.Maximized
+        Frm_Monthly_water.Show()
+    End Sub
+
+    Private Sub ໃບດນດຽງບນຊToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ໃບດນດຽງບນຊToolStripMenuItem.Click
+        Panel2.Visible = False
+        EditActive = False
+        FrmRpt_Barnce2.MdiParent = Me
+        FrmRpt_Barnce2.WindowState = FormWindowState.Maximized
+        FrmRpt_Barnce2.Show()
+    End Sub
+
+    Private Sub ໃບລາຍງານຜນໄດຮບຕາມແຜນການToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ໃບລາຍງານຜນໄດຮບຕາມແຜນການToolStripMenuItem.Click
+        Panel2.Visible = False
+        EditActive = False
+        FrmRpt_In_come_budget.MdiParent = Me
+        FrmRpt_In_come_budget.WindowState = FormWindowState.Maximized
+        FrmRpt_In_come_budget.Show()
+    End Sub
+
+    Private Sub ໃບລາຍງານຜນໄດຮບໃນທລະກດToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ໃບລາຍງານຜນໄດຮບໃນທລະກດToolStripMenuItem.Click
+        Panel2.Visible = False
+        EditActive = False
+        FrmRpt_In_come_Core_in.MdiParent = Me
+        FrmRpt_In_come_Core_in.WindowState = FormWindowState.Maximized
+        FrmRpt_In_come_Core_in.Show()
+    End Sub
+
+    Private Sub ໃບລາຍງານຜນໄດຮບນອກທລະກດToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ໃບລາຍງານຜນໄດຮບນອກທລະກດToolStripMenuItem.Click
+        Panel2.Visible = False
+        EditActive = False
+        FrmRpt_In_come_Core_Out.MdiParent = Me
+        FrmRpt_In_come_Core_Out.WindowState = FormWindowState.Maximized
+        FrmRpt_In_come_Core_Out.Show()
+    End Sub
+
+    Private Sub ຕາຕະລາງຕວຊວດທາງດານການເງນKPIToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ຕາຕະລາງຕວຊວດທາງດານການເງນKPIToolStripMenuItem.Click
+        Panel2.Visible = False
+        EditActive = False
+        FrmRpt_Table_money.MdiParent = Me
+        FrmRpt_Table_money.WindowState = FormWindowState.Maximized
+        FrmRpt_Table_money.Show()
+    End Sub
+
+    Private Sub ຕາຕະລາງCVMToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ຕາຕະລາງCVMToolStripMenuItem.Click
+        Panel2.Visible = False
+        EditActive = False
+        FrmRpt_CVM.MdiParent = Me
+        FrmRpt_CVM.WindowState = FormWindowState.Maximized
+        FrmRpt_CVM.Show()
+    End Sub
+
+    Private Sub ລາຄາສຳເລດຮບນຳToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ລາຄາສຳເລດຮບນຳToolStripMenuItem.Click
+        Panel2.Visible = False
+        EditActive = False
+        FrmRpt_water_volume.MdiParent = Me
+        FrmRpt_water_volume.WindowState = FormWindowState.Maximized
+        FrmRpt_water_volume.Show()
+    End Sub
+
+    Private Sub ລາຄາສຳເລດຮບຕດຕງToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ລາຄາສຳເລດຮບຕດຕງToolStripMenuItem.Click
+        Panel2.Visible = False
+        EditActive = False
+        FrmRpt_water_install.MdiParent = Me
+        FrmRpt_water_install.WindowState = FormWindowState.Maximized
+        FrmRpt_water_install.Show()
+    End Sub
+
+    Private Sub ໃບລາຍງານກະແສເງນສດທາງກງToolStripMenuItem2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ໃບລາຍງານກະແສເງນສດທາງກງToolStripMenuItem2.Click
+        Panel2.Visible = False
+        EditActive = False
+        FrmRpt_Statement_of_cash_flows1.MdiParent = Me
+        FrmRpt_Statement_of_cash_flows1.WindowState = FormWindowState.Maximized
+        FrmRpt_Statement_of_cash_flows1.Show()
     End Sub
 
 End Class

@@ -43,4 +43,22 @@ Partial Class FrmAP_Main
     Friend WithEvents ແຜນລາຍຈຍToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ຂມນທຖກລບToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ປມບນຊປະຈຳວນທວໄປToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ລາຍການໜວຍງານToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ລາຍການທະນາຄານToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ລາຍການບນຊເງນຝາກToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ລາຍການລງບນຊທວໄປToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ລາຍການຂມນລາຍຮບToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ລາຍການຂມນລາຍຈາຍToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ບນທກລາຍການບລມາດນຳToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ຕາຕະລາງຄາເສອມມນຄແລະເງນແຮToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ຕາຕະລາງກຳນດເວລາໜຕອງຮບແລະToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ໃບດນດຽງບນຊToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ໃບລາຍງານຜນໄດຮບຕາມແຜນການToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ໃບລາຍງານຜນໄດຮບໃນທລະກດToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ໃບລາຍງານຜນໄດຮບນອກທລະກດToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ຕາຕະລາງຕວຊວດທາງດານການເງນKPIToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ຕາຕະລາງCVMToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ລາຄາສຳເລດຮບນຳToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ລາຄາສຳເລດຮບຕດຕງToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ໃບລາຍງານກະແສເງນສດທາງກງToolStripMenuItem2 As System.Windows.Forms.ToolStripMenuItem
 End Class

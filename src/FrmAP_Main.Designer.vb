@@ -137,6 +137,9 @@ Partial Class FrmAP_Main
         Me.ປດບນຊປະຈໍາເດອນToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolStripSeparator35 = New System.Windows.Forms.ToolStripSeparator()
         Me.ToolStripMenuItem6 = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ລາຍການໜວຍງານToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ລາຍການທະນາຄານToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ລາຍການບນຊເງນຝາກToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolStripSeparator52 = New System.Windows.Forms.ToolStripSeparator()
         Me.ToolStripMenuItem11 = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolStripMenuItem12 = New System.Windows.Forms.ToolStripMenuItem()
@@ -149,6 +152,9 @@ Partial Class FrmAP_Main
         Me.ToolStripMenuItem18 = New System.Windows.Forms.ToolStripMenuItem()
         Me.ຂມນກຽວຂອງToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ລາຍການຜໃຫທນToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ລາຍການລງບນຊທວໄປToolStripMenuItem1 = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ລາຍການຂມນລາຍຮບToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ລາຍການຂມນລາຍຈາຍToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ລາຍການຂມນໝວດບນຊToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ລາຍການຂມນສາລະບານບນຊToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolStripSeparator41 = New System.Windows.Forms.ToolStripSeparator()
@@ -159,6 +165,9 @@ Partial Class FrmAP_Main
         Me.ToolStripSeparator48 = New System.Windows.Forms.ToolStripSeparator()
         Me.ລາຍການຍອກຍກປະຈໍາເດອນToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ແຜນລາຍຈຍToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ບນທກລາຍການບລມາດນຳToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ຕາຕະລາງຄາເສອມມນຄແລະເງນແຮToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ຕາຕະລາງກຳນດເວລາໜຕອງຮບແລະToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ຂມນທຖກລບToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ປມບນຊປະຈຳວນທວໄປToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ຂມນການເຄອນໄຫວToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
@@ -170,6 +179,7 @@ Partial Class FrmAP_Main
         Me.ລາຍການປບປງເງນຕາToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolStripSeparator36 = New System.Windows.Forms.ToolStripSeparator()
         Me.ໃບດນດຽງປະຈຳວນToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ໃບດນດຽງບນຊToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolStripSeparator45 = New System.Windows.Forms.ToolStripSeparator()
         Me.ໃບດນດຽງປະຈຳເດອນ10ຫອງToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolStripSeparator100 = New System.Windows.Forms.ToolStripSeparator()
@@ -182,6 +192,9 @@ Partial Class FrmAP_Main
         Me.ToolStripSeparator53 = New System.Windows.Forms.ToolStripSeparator()
         Me.ໃບລາຍງານຜນໄດຮບຕາມເນອໃນToolStripMenuItem1 = New System.Windows.Forms.ToolStripMenuItem()
         Me.ໃບລາຍງານຜນໄດຮບຕາມຄອດວຽກToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ໃບລາຍງານຜນໄດຮບຕາມແຜນການToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ໃບລາຍງານຜນໄດຮບໃນທລະກດToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ໃບລາຍງານຜນໄດຮບນອກທລະກດToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolStripSeparator54 = New System.Windows.Forms.ToolStripSeparator()
         Me.ToolStripMenuItem8 = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolStripSeparator67 = New System.Windows.Forms.ToolStripSeparator()
@@ -197,10 +210,15 @@ Partial Class FrmAP_Main
         Me.ToolStripMenuItem20 = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolStripMenuItem21 = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolStripMenuItem22 = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ຕາຕະລາງຕວຊວດທາງດານການເງນKPIToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ຕາຕະລາງCVMToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ລາຄາສຳເລດຮບນຳToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ລາຄາສຳເລດຮບຕດຕງToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolStripSeparator72 = New System.Windows.Forms.ToolStripSeparator()
         Me.ໃບສະຫລບເຄອນໄຫວທລະກດToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ໃບລາຍງານກະແສເງນສດທາງກງToolStripMenuItem1 = New System.Windows.Forms.ToolStripMenuItem()
         Me.ໃບລາຍງານກະແສເງນສດທາງອອມToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ໃບລາຍງານກະແສເງນສດທາງກງToolStripMenuItem2 = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolStripMenuItem45 = New System.Windows.Forms.ToolStripMenuItem()
         Me.ປຽນຜໃຊToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolStripSeparator101 = New System.Windows.Forms.ToolStripSeparator()
@@ -1025,7 +1043,7 @@ Partial Class FrmAP_Main
         '
         'ToolStripMenuItem2
         '
-        Me.ToolStripMenuItem2.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ToolStripMenuItem3, Me.ToolStripSeparator49, Me.ສາລະບານບນຊToolStripMenuItem, Me.ToolStripSeparator32, Me.ToolStripMenuItem4, Me.ToolStripMenuItem23, Me.ToolStripMenuItem5, Me.ToolStripSeparator50, Me.ToolStripMenuItem17, Me.ToolStripSeparator39, Me.ປດບນຊປະຈໍາເດອນToolStripMenuItem, Me.ToolStripSeparator35, Me.ToolStripMenuItem6, Me.ToolStripSeparator52, Me.ToolStripMenuItem11, Me.ToolStripSeparator33, Me.ລບຂມນທງໝດToolStripMenuItem, Me.ToolStripSeparator66, Me.ແຈງການToolStripMenuItem, Me.ToolStripSeparator74, Me.ToolStripMenuItem18})
+        Me.ToolStripMenuItem2.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ToolStripMenuItem3, Me.ToolStripSeparator49, Me.ສາລະບານບນຊToolStripMenuItem, Me.ToolStripSeparator32, Me.ToolStripMenuItem4, Me.ToolStripMenuItem23, Me.ToolStripMenuItem5, Me.ToolStripSeparator50, Me.ToolStripMenuItem17, Me.ToolStripSeparator39, Me.ປດບນຊປະຈໍາເດອນToolStripMenuItem, Me.ToolStripSeparator35, Me.ToolStripMenuItem6, Me.ລາຍການໜວຍງານToolStripMenuItem, Me.ລາຍການທະນາຄານToolStripMenuItem, Me.ລາຍການບນຊເງນຝາກToolStripMenuItem, Me.ToolStripSeparator52, Me.ToolStripMenuItem11, Me.ToolStripSeparator33, Me.ລບຂມນທງໝດToolStripMenuItem, Me.ToolStripSeparator66, Me.ແຈງການToolStripMenuItem, Me.ToolStripSeparator74, Me.ToolStripMenuItem18})
         Me.ToolStripMenuItem2.Font = New System.Drawing.Font("Saysettha OT", 14.0!)
         Me.ToolStripMenuItem2.ForeColor = System.Drawing.Color.Black
         Me.ToolStripMenuItem2.Name = "ToolStripMenuItem2"
@@ -1146,6 +1164,30 @@ Partial Class FrmAP_Main
         Me.ToolStripMenuItem6.Tag = "1103"
         Me.ToolStripMenuItem6.Text = "ລາຍການພະນັກງານ..."
         '
+        'ລາຍການໜວຍງານToolStripMenuItem
+        '
+        Me.ລາຍການໜວຍງານToolStripMenuItem.BackColor = System.Drawing.Color.LightSkyBlue
+        Me.ລາຍການໜວຍງານToolStripMenuItem.ForeColor = System.Drawing.Color.Black
+        Me.ລາຍການໜວຍງານToolStripMenuItem.Name = "ລາຍການໜວຍງານToolStripMenuItem"
+        Me.ລາຍການໜວຍງານToolStripMenuItem.Size = New System.Drawing.Size(335, 36)
+        Me.ລາຍການໜວຍງານToolStripMenuItem.Text = "ລາຍການໜ່ວຍງານ"
+        '
+        'ລາຍການທະນາຄານToolStripMenuItem
+        '
+        Me.ລາຍການທະນາຄານToolStripMenuItem.BackColor = System.Drawing.Color.LightSkyBlue
+        Me.ລາຍການທະນາຄານToolStripMenuItem.ForeColor = System.Drawing.Color.Black
+        Me.ລາຍການທະນາຄານToolStripMenuItem.Name = "ລາຍການທະນາຄານToolStripMenuItem"
+        Me.ລາຍການທະນາຄານToolStripMenuItem.Size = New System.Drawing.Size(335, 36)
+        Me.ລາຍການທະນາຄານToolStripMenuItem.Text = "ລາຍການທະນາຄານ"
+        '
+        'ລາຍການບນຊເງນຝາກToolStripMenuItem
+        '
+        Me.ລາຍການບນຊເງນຝາກToolStripMenuItem.BackColor = System.Drawing.Color.LightSkyBlue
+        Me.ລາຍການບນຊເງນຝາກToolStripMenuItem.ForeColor = System.Drawing.Color.Black
+        Me.ລາຍການບນຊເງນຝາກToolStripMenuItem.Name = "ລາຍການບນຊເງນຝາກToolStripMenuItem"
+        Me.ລາຍການບນຊເງນຝາກToolStripMenuItem.Size = New System.Drawing.Size(335, 36)
+        Me.ລາຍການບນຊເງນຝາກToolStripMenuItem.Text = "ລາຍການບັນຊີເງິນຝາກ"
+        '
         'ToolStripSeparator52
         '
         Me.ToolStripSeparator52.BackColor = System.Drawing.Color.Blue
@@ -1230,7 +1272,7 @@ Partial Class FrmAP_Main
         '
         'ຂມນກຽວຂອງToolStripMenuItem
         '
-        Me.ຂມນກຽວຂອງToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ລາຍການຜໃຫທນToolStripMenuItem, Me.ລາຍການຂມນໝວດບນຊToolStripMenuItem, Me.ລາຍການຂມນສາລະບານບນຊToolStripMenuItem, Me.ToolStripSeparator41, Me.ລາຍການຂມນປມບນຊທະນາຄານToolStripMenuItem, Me.ລາຍການບນຊງບປະມານToolStripMenuItem, Me.ToolStripSeparator47, Me.ລາຍການປບປງງບປະມານToolStripMenuItem, Me.ToolStripSeparator48, Me.ລາຍການຍອກຍກປະຈໍາເດອນToolStripMenuItem, Me.ແຜນລາຍຈຍToolStripMenuItem, Me.ຂມນທຖກລບToolStripMenuItem})
+        Me.ຂມນກຽວຂອງToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ລາຍການຜໃຫທນToolStripMenuItem, Me.ລາຍການລງບນຊທວໄປToolStripMenuItem1, Me.ລາຍການຂມນລາຍຮບToolStripMenuItem, Me.ລາຍການຂມນລາຍຈາຍToolStripMenuItem, Me.ລາຍການຂມນໝວດບນຊToolStripMenuItem, Me.ລາຍການຂມນສາລະບານບນຊToolStripMenuItem, Me.ToolStripSeparator41, Me.ລາຍການຂມນປມບນຊທະນາຄານToolStripMenuItem, Me.ລາຍການບນຊງບປະມານToolStripMenuItem, Me.ToolStripSeparator47, Me.ລາຍການປບປງງບປະມານToolStripMenuItem, Me.ToolStripSeparator48, Me.ລາຍການຍອກຍກປະຈໍາເດອນToolStripMenuItem, Me.ແຜນລາຍຈຍToolStripMenuItem, Me.ບນທກລາຍການບລມາດນຳToolStripMenuItem, Me.ຕາຕະລາງຄາເສອມມນຄແລະເງນແຮToolStripMenuItem, Me.ຕາຕະລາງກຳນດເວລາໜຕອງຮບແລະToolStripMenuItem, Me.ຂມນທຖກລບToolStripMenuItem})
         Me.ຂມນກຽວຂອງToolStripMenuItem.ForeColor = System.Drawing.Color.Black
         Me.ຂມນກຽວຂອງToolStripMenuItem.Name = "ຂມນກຽວຂອງToolStripMenuItem"
         Me.ຂມນກຽວຂອງToolStripMenuItem.Size = New System.Drawing.Size(151, 30)
@@ -1245,6 +1287,30 @@ Partial Class FrmAP_Main
         Me.ລາຍການຜໃຫທນToolStripMenuItem.Size = New System.Drawing.Size(336, 36)
         Me.ລາຍການຜໃຫທນToolStripMenuItem.Tag = "9081"
         Me.ລາຍການຜໃຫທນToolStripMenuItem.Text = "ປຶ້ມບັນຊີປະຈຳວັນທົ່ວໄປ"
+        '
+        'ລາຍການລງບນຊທວໄປToolStripMenuItem1
+        '
+        Me.ລາຍການລງບນຊທວໄປToolStripMenuItem1.BackColor = System.Drawing.Color.LightSkyBlue
+        Me.ລາຍການລງບນຊທວໄປToolStripMenuItem1.ForeColor = System.Drawing.Color.Black
+        Me.ລາຍການລງບນຊທວໄປToolStripMenuItem1.Name = "ລາຍການລງບນຊທວໄປToolStripMenuItem1"
+        Me.ລາຍການລງບນຊທວໄປToolStripMenuItem1.Size = New System.Drawing.Size(336, 36)
+        Me.ລາຍການລງບນຊທວໄປToolStripMenuItem1.Text = "ລາຍການລົງບັນຊີທົ່ວໄປ"
+        '
+        'ລາຍການຂມນລາຍຮບToolStripMenuItem
+        '
+        Me.ລາຍການຂມນລາຍຮບToolStripMenuItem.BackColor = System.Drawing.Color.LightSkyBlue
+        Me.ລາຍການຂມນລາຍຮບToolStripMenuItem.ForeColor = System.Drawing.Color.Black
+        Me.ລາຍການຂມນລາຍຮບToolStripMenuItem.Name = "ລາຍການຂມນລາຍຮບToolStripMenuItem"
+        Me.ລາຍການຂມນລາຍຮບToolStripMenuItem.Size = New System.Drawing.Size(336, 36)
+        Me.ລາຍການຂມນລາຍຮບToolStripMenuItem.Text = "ລາຍການຂໍ້ມູນລາຍຮັບ"
+        '
+        'ລາຍການຂມນລາຍຈາຍToolStripMenuItem
+        '
+        Me.ລາຍການຂມນລາຍຈາຍToolStripMenuItem.BackColor = System.Drawing.Color.LightSkyBlue
+        Me.ລາຍການຂມນລາຍຈາຍToolStripMenuItem.ForeColor = System.Drawing.Color.Black
+        Me.ລາຍການຂມນລາຍຈາຍToolStripMenuItem.Name = "ລາຍການຂມນລາຍຈາຍToolStripMenuItem"
+        Me.ລາຍການຂມນລາຍຈາຍToolStripMenuItem.Size = New System.Drawing.Size(336, 36)
+        Me.ລາຍການຂມນລາຍຈາຍToolStripMenuItem.Text = "ລາຍການຂໍ້ມູນລາຍຈ່າຍ"
         '
         'ລາຍການຂມນໝວດບນຊToolStripMenuItem
         '
@@ -1329,6 +1395,30 @@ Partial Class FrmAP_Main
         Me.ແຜນລາຍຈຍToolStripMenuItem.Tag = "9088"
         Me.ແຜນລາຍຈຍToolStripMenuItem.Text = "ແຜນລາຍຈ່າຍ"
         '
+        'ບນທກລາຍການບລມາດນຳToolStripMenuItem
+        '
+        Me.ບນທກລາຍການບລມາດນຳToolStripMenuItem.BackColor = System.Drawing.Color.LightSkyBlue
+        Me.ບນທກລາຍການບລມາດນຳToolStripMenuItem.ForeColor = System.Drawing.Color.Black
+        Me.ບນທກລາຍການບລມາດນຳToolStripMenuItem.Name = "ບນທກລາຍການບລມາດນຳToolStripMenuItem"
+        Me.ບນທກລາຍການບລມາດນຳToolStripMenuItem.Size = New System.Drawing.Size(336, 36)
+        Me.ບນທກລາຍການບລມາດນຳToolStripMenuItem.Text = "ບັນທຶກລາຍການບໍລິມາດນ້ຳ"
+        '
+        'ຕາຕະລາງຄາເສອມມນຄແລະເງນແຮToolStripMenuItem
+        '
+        Me.ຕາຕະລາງຄາເສອມມນຄແລະເງນແຮToolStripMenuItem.BackColor = System.Drawing.Color.LightSkyBlue
+        Me.ຕາຕະລາງຄາເສອມມນຄແລະເງນແຮToolStripMenuItem.ForeColor = System.Drawing.Color.Black
+        Me.ຕາຕະລາງຄາເສອມມນຄແລະເງນແຮToolStripMenuItem.Name = "ຕາຕະລາງຄາເສອມມນຄແລະເງນແຮToolStripMenuItem"
+        Me.ຕາຕະລາງຄາເສອມມນຄແລະເງນແຮToolStripMenuItem.Size = New System.Drawing.Size(336, 36)
+        Me.ຕາຕະລາງຄາເສອມມນຄແລະເງນແຮToolStripMenuItem.Text = "ຕາຕະລາງຄ່າເສື່ອມມູນຄ່າ ແລະ ເງິນແຮ"
+        '
+        'ຕາຕະລາງກຳນດເວລາໜຕອງຮບແລະToolStripMenuItem
+        '
+        Me.ຕາຕະລາງກຳນດເວລາໜຕອງຮບແລະToolStripMenuItem.BackColor = System.Drawing.Color.LightSkyBlue
+        Me.ຕາຕະລາງກຳນດເວລາໜຕອງຮບແລະToolStripMenuItem.ForeColor = System.Drawing.Color.Black
+        Me.ຕາຕະລາງກຳນດເວລາໜຕອງຮບແລະToolStripMenuItem.Name = "ຕາຕະລາງກຳນດເວລາໜຕອງຮບແລະToolStripMenuItem"
+        Me.ຕາຕະລາງກຳນດເວລາໜຕອງຮບແລະToolStripMenuItem.Size = New System.Drawing.Size(336, 36)
+        Me.ຕາຕະລາງກຳນດເວລາໜຕອງຮບແລະToolStripMenuItem.Text = "ຕາຕະລາງກຳນົດເວລາ ໜີ້ຕ້ອງຮັບ ແລະ ໜີ້ຕ້ອງສົ່ງ"
+        '
         'ຂມນທຖກລບToolStripMenuItem
         '
         Me.ຂມນທຖກລບToolStripMenuItem.BackColor = System.Drawing.Color.LightSkyBlue
@@ -1349,7 +1439,7 @@ Partial Class FrmAP_Main
         '
         'ຂມນການເຄອນໄຫວToolStripMenuItem
         '
-        Me.ຂມນການເຄອນໄຫວToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ລາຍການລງບນຊທວໄປToolStripMenuItem, Me.ToolStripSeparator73, Me.ປມບນຊປະຈາວນທວໄປToolStripMenuItem, Me.ToolStripMenuItem24, Me.ລາຍການປບປງToolStripMenuItem, Me.ລາຍການປບປງເງນຕາToolStripMenuItem, Me.ToolStripSeparator36, Me.ໃບດນດຽງປະຈຳວນToolStripMenuItem, Me.ToolStripSeparator45, Me.ໃບດນດຽງປະຈຳເດອນ10ຫອງToolStripMenuItem, Me.ToolStripSeparator100, Me.ໃບດນດຽງປະຈຳf6ຫອງToolStripMenuItem, Me.ToolStripSeparator40, Me.ໃບດນດຽງປະຈຳປToolStripMenuItem})
+        Me.ຂມນການເຄອນໄຫວToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ລາຍການລງບນຊທວໄປToolStripMenuItem, Me.ToolStripSeparator73, Me.ປມບນຊປະຈາວນທວໄປToolStripMenuItem, Me.ToolStripMenuItem24, Me.ລາຍການປບປງToolStripMenuItem, Me.ລາຍການປບປງເງນຕາToolStripMenuItem, Me.ToolStripSeparator36, Me.ໃບດນດຽງປະຈຳວນToolStripMenuItem, Me.ໃບດນດຽງບນຊToolStripMenuItem, Me.ToolStripSeparator45, Me.ໃບດນດຽງປະຈຳເດອນ10ຫອງToolStripMenuItem, Me.ToolStripSeparator100, Me.ໃບດນດຽງປະຈຳf6ຫອງToolStripMenuItem, Me.ToolStripSeparator40, Me.ໃບດນດຽງປະຈຳປToolStripMenuItem})
         Me.ຂມນການເຄອນໄຫວToolStripMenuItem.ForeColor = System.Drawing.Color.Black
         Me.ຂມນການເຄອນໄຫວToolStripMenuItem.Name = "ຂມນການເຄອນໄຫວToolStripMenuItem"
         Me.ຂມນການເຄອນໄຫວToolStripMenuItem.Size = New System.Drawing.Size(199, 30)
@@ -1422,6 +1512,14 @@ Partial Class FrmAP_Main
         Me.ໃບດນດຽງປະຈຳວນToolStripMenuItem.Tag = "9096"
         Me.ໃບດນດຽງປະຈຳວນToolStripMenuItem.Text = "ໃບດູນດ່ຽງປະຈຳວັນ"
         '
+        'ໃບດນດຽງບນຊToolStripMenuItem
+        '
+        Me.ໃບດນດຽງບນຊToolStripMenuItem.BackColor = System.Drawing.Color.LightSkyBlue
+        Me.ໃບດນດຽງບນຊToolStripMenuItem.ForeColor = System.Drawing.Color.Black
+        Me.ໃບດນດຽງບນຊToolStripMenuItem.Name = "ໃບດນດຽງບນຊToolStripMenuItem"
+        Me.ໃບດນດຽງບນຊToolStripMenuItem.Size = New System.Drawing.Size(386, 36)
+        Me.ໃບດນດຽງບນຊToolStripMenuItem.Text = "ໃບດູນດ່ຽງບັນຊີ"
+        '
         'ToolStripSeparator45
         '
         Me.ToolStripSeparator45.Name = "ToolStripSeparator45"
@@ -1465,7 +1563,7 @@ Partial Class FrmAP_Main
         '
         'ລາຍງານການເງນToolStripMenuItem
         '
-        Me.ລາຍງານການເງນToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ໃບສະຫບຊບສມບດToolStripMenuItem1, Me.ໃບສະຫບຊບສມບດຊບສນToolStripMenuItem, Me.ToolStripSeparator53, Me.ໃບລາຍງານຜນໄດຮບຕາມເນອໃນToolStripMenuItem1, Me.ໃບລາຍງານຜນໄດຮບຕາມຄອດວຽກToolStripMenuItem, Me.ToolStripSeparator54, Me.ToolStripMenuItem8, Me.ToolStripSeparator67, Me.ToolStripMenuItem9, Me.ToolStripSeparator57, Me.ToolStripMenuItem10, Me.ToolStripSeparator63, Me.ToolStripMenuItem19, Me.ToolStripSeparator68, Me.ToolStripMenuItem20, Me.ToolStripMenuItem21, Me.ToolStripMenuItem22, Me.ToolStripSeparator72, Me.ໃບສະຫລບເຄອນໄຫວທລະກດToolStripMenuItem, Me.ໃບລາຍງານກະແສເງນສດທາງກງToolStripMenuItem1, Me.ໃບລາຍງານກະແສເງນສດທາງອອມToolStripMenuItem})
+        Me.ລາຍງານການເງນToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ໃບສະຫບຊບສມບດToolStripMenuItem1, Me.ໃບສະຫບຊບສມບດຊບສນToolStripMenuItem, Me.ToolStripSeparator53, Me.ໃບລາຍງານຜນໄດຮບຕາມເນອໃນToolStripMenuItem1, Me.ໃບລາຍງານຜນໄດຮບຕາມຄອດວຽກToolStripMenuItem, Me.ໃບລາຍງານຜນໄດຮບຕາມແຜນການToolStripMenuItem, Me.ໃບລາຍງານຜນໄດຮບໃນທລະກດToolStripMenuItem, Me.ໃບລາຍງານຜນໄດຮບນອກທລະກດToolStripMenuItem, Me.ToolStripSeparator54, Me.ToolStripMenuItem8, Me.ToolStripSeparator67, Me.ToolStripMenuItem9, Me.ToolStripSeparator57, Me.ToolStripMenuItem10, Me.ToolStripSeparator63, Me.ToolStripMenuItem19, Me.ToolStripSeparator68, Me.ToolStripMenuItem20, Me.ToolStripMenuItem21, Me.ToolStripMenuItem22, Me.ຕາຕະລາງຕວຊວດທາງດານການເງນKPIToolStripMenuItem, Me.ຕາຕະລາງCVMToolStripMenuItem, Me.ລາຄາສຳເລດຮບນຳToolStripMenuItem, Me.ລາຄາສຳເລດຮບຕດຕງToolStripMenuItem, Me.ToolStripSeparator72, Me.ໃບສະຫລບເຄອນໄຫວທລະກດToolStripMenuItem, Me.ໃບລາຍງານກະແສເງນສດທາງກງToolStripMenuItem1, Me.ໃບລາຍງານກະແສເງນສດທາງອອມToolStripMenuItem, Me.ໃບລາຍງານກະແສເງນສດທາງກງToolStripMenuItem2})
         Me.ລາຍງານການເງນToolStripMenuItem.Name = "ລາຍງານການເງນToolStripMenuItem"
         Me.ລາຍງານການເງນToolStripMenuItem.Size = New System.Drawing.Size(224, 30)
         Me.ລາຍງານການເງນToolStripMenuItem.Tag = "9105"
@@ -1513,6 +1611,30 @@ Partial Class FrmAP_Main
         Me.ໃບລາຍງານຜນໄດຮບຕາມຄອດວຽກToolStripMenuItem.Size = New System.Drawing.Size(469, 36)
         Me.ໃບລາຍງານຜນໄດຮບຕາມຄອດວຽກToolStripMenuItem.Tag = "1313"
         Me.ໃບລາຍງານຜນໄດຮບຕາມຄອດວຽກToolStripMenuItem.Text = "ໃບລາຍງານຜົນໄດ້ຮັບ (ແບບທົ່ວໄປ)"
+        '
+        'ໃບລາຍງານຜນໄດຮບຕາມແຜນການToolStripMenuItem
+        '
+        Me.ໃບລາຍງານຜນໄດຮບຕາມແຜນການToolStripMenuItem.BackColor = System.Drawing.Color.LightSkyBlue
+        Me.ໃບລາຍງານຜນໄດຮບຕາມແຜນການToolStripMenuItem.ForeColor = System.Drawing.Color.Black
+        Me.ໃບລາຍງານຜນໄດຮບຕາມແຜນການToolStripMenuItem.Name = "ໃບລາຍງານຜນໄດຮບຕາມແຜນການToolStripMenuItem"
+        Me.ໃບລາຍງານຜນໄດຮບຕາມແຜນການToolStripMenuItem.Size = New System.Drawing.Size(469, 36)
+        Me.ໃບລາຍງານຜນໄດຮບຕາມແຜນການToolStripMenuItem.Text = "ໃບລາຍງານຜົນໄດ້ຮັບ (ຕາມແຜນການ)"
+        '
+        'ໃບລາຍງານຜນໄດຮບໃນທລະກດToolStripMenuItem
+        '
+        Me.ໃບລາຍງານຜນໄດຮບໃນທລະກດToolStripMenuItem.BackColor = System.Drawing.Color.LightSkyBlue
+        Me.ໃບລາຍງານຜນໄດຮບໃນທລະກດToolStripMenuItem.ForeColor = System.Drawing.Color.Black
+        Me.ໃບລາຍງານຜນໄດຮບໃນທລະກດToolStripMenuItem.Name = "ໃບລາຍງານຜນໄດຮບໃນທລະກດToolStripMenuItem"
+        Me.ໃບລາຍງານຜນໄດຮບໃນທລະກດToolStripMenuItem.Size = New System.Drawing.Size(469, 36)
+        Me.ໃບລາຍງານຜນໄດຮບໃນທລະກດToolStripMenuItem.Text = "ໃບລາຍງານຜົນໄດ້ຮັບ (ໃນທຸລະກິດ)"
+        '
+        'ໃບລາຍງານຜນໄດຮບນອກທລະກດToolStripMenuItem
+        '
+        Me.ໃບລາຍງານຜນໄດຮບນອກທລະກດToolStripMenuItem.BackColor = System.Drawing.Color.LightSkyBlue
+        Me.ໃບລາຍງານຜນໄດຮບນອກທລະກດToolStripMenuItem.ForeColor = System.Drawing.Color.Black
+        Me.ໃບລາຍງານຜນໄດຮບນອກທລະກດToolStripMenuItem.Name = "ໃບລາຍງານຜນໄດຮບນອກທລະກດToolStripMenuItem"
+        Me.ໃບລາຍງານຜນໄດຮບນອກທລະກດToolStripMenuItem.Size = New System.Drawing.Size(469, 36)
+        Me.ໃບລາຍງານຜນໄດຮບນອກທລະກດToolStripMenuItem.Text = "ໃບລາຍງານຜົນໄດ້ຮັບ (ນອກທຸລະກິດ)"
         '
         'ToolStripSeparator54
         '
@@ -1635,6 +1757,38 @@ Partial Class FrmAP_Main
         Me.ToolStripMenuItem22.Tag = "9116"
         Me.ToolStripMenuItem22.Text = "ໃບສະຫຼຸບລາຍຈ່າຍ ທຽບກັບແຜນການ"
         '
+        'ຕາຕະລາງຕວຊວດທາງດານການເງນKPIToolStripMenuItem
+        '
+        Me.ຕາຕະລາງຕວຊວດທາງດານການເງນKPIToolStripMenuItem.BackColor = System.Drawing.Color.LightSkyBlue
+        Me.ຕາຕະລາງຕວຊວດທາງດານການເງນKPIToolStripMenuItem.ForeColor = System.Drawing.Color.Black
+        Me.ຕາຕະລາງຕວຊວດທາງດານການເງນKPIToolStripMenuItem.Name = "ຕາຕະລາງຕວຊວດທາງດານການເງນKPIToolStripMenuItem"
+        Me.ຕາຕະລາງຕວຊວດທາງດານການເງນKPIToolStripMenuItem.Size = New System.Drawing.Size(469, 36)
+        Me.ຕາຕະລາງຕວຊວດທາງດານການເງນKPIToolStripMenuItem.Text = "ຕາຕະລາງຕົວຊີ້ວັດທາງດ້ານການເງິນ (KPI)"
+        '
+        'ຕາຕະລາງCVMToolStripMenuItem
+        '
+        Me.ຕາຕະລາງCVMToolStripMenuItem.BackColor = System.Drawing.Color.LightSkyBlue
+        Me.ຕາຕະລາງCVMToolStripMenuItem.ForeColor = System.Drawing.Color.Black
+        Me.ຕາຕະລາງCVMToolStripMenuItem.Name = "ຕາຕະລາງCVMToolStripMenuItem"
+        Me.ຕາຕະລາງCVMToolStripMenuItem.Size = New System.Drawing.Size(469, 36)
+        Me.ຕາຕະລາງCVMToolStripMenuItem.Text = "ຕາຕະລາງ CVM"
+        '
+        'ລາຄາສຳເລດຮບນຳToolStripMenuItem
+        '
+        Me.ລາຄາສຳເລດຮບນຳToolStripMenuItem.BackColor = System.Drawing.Color.LightSkyBlue
+        Me.ລາຄາສຳເລດຮບນຳToolStripMenuItem.ForeColor = System.Drawing.Color.Black
+        Me.ລາຄາສຳເລດຮບນຳToolStripMenuItem.Name = "ລາຄາສຳເລດຮບນຳToolStripMenuItem"
+        Me.ລາຄາສຳເລດຮບນຳToolStripMenuItem.Size = New System.Drawing.Size(469, 36)
+        Me.ລາຄາສຳເລດຮບນຳToolStripMenuItem.Text = "ລາຄາສຳເລັດຮູບນ້ຳ"
+        '
+        'ລາຄາສຳເລດຮບຕດຕງToolStripMenuItem
+        '
+        Me.ລາຄາສຳເລດຮບຕດຕງToolStripMenuItem.BackColor = System.Drawing.Color.LightSkyBlue
+        Me.ລາຄາສຳເລດຮບຕດຕງToolStripMenuItem.ForeColor = System.Drawing.Color.Black
+        Me.ລາຄາສຳເລດຮບຕດຕງToolStripMenuItem.Name = "ລາຄາສຳເລດຮບຕດຕງToolStripMenuItem"
+        Me.ລາຄາສຳເລດຮບຕດຕງToolStripMenuItem.Size = New System.Drawing.Size(469, 36)
+        Me.ລາຄາສຳເລດຮບຕດຕງToolStripMenuItem.Text = "ລາຄາສຳເລັດຮູບຕິດຕັ້ງ"
+        '
         'ToolStripSeparator72
         '
         Me.ToolStripSeparator72.BackColor = System.Drawing.Color.Blue
@@ -1671,6 +1825,14 @@ Partial Class FrmAP_Main
         Me.ໃບລາຍງານກະແສເງນສດທາງອອມToolStripMenuItem.Tag = "1315"
         Me.ໃບລາຍງານກະແສເງນສດທາງອອມToolStripMenuItem.Text = "ໃບລາຍງານກະແສເງິນສົດ (ທາງອ້ອມ)"
         Me.ໃບລາຍງານກະແສເງນສດທາງອອມToolStripMenuItem.Visible = False
+        '
+        'ໃບລາຍງານກະແສເງນສດທາງກງToolStripMenuItem2
+        '
+        Me.ໃບລາຍງານກະແສເງນສດທາງກງToolStripMenuItem2.BackColor = System.Drawing.Color.LightSkyBlue
+        Me.ໃບລາຍງານກະແສເງນສດທາງກງToolStripMenuItem2.ForeColor = System.Drawing.Color.Black
+        Me.ໃບລາຍງານກະແສເງນສດທາງກງToolStripMenuItem2.Name = "ໃບລາຍງານກະແສເງນສດທາງກງToolStripMenuItem2"
+        Me.ໃບລາຍງານກະແສເງນສດທາງກງToolStripMenuItem2.Size = New System.Drawing.Size(469, 36)
+        Me.ໃບລາຍງານກະແສເງນສດທາງກງToolStripMenuItem2.Text = "ໃບລາຍງານກະແສເງິນສົດ (ທາງກົງ)"
         '
         'ToolStripMenuItem45
         '

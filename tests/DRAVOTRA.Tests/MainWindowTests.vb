@@ -47,7 +47,15 @@ Public Class MainWindowTests
                        {m.ToolStripMenuItem15, "FrmRpt_Financial_Table2"}, {m.ToolStripMenuItem16, "FrmRpt_Financial_Table3"},
                        {m.ToolStripMenuItem19, "FrmRpt_Fixacc"}, {m.ToolStripMenuItem20, "FrmRpt_Declining"}, {m.ToolStripMenuItem21, "FrmRpt_Acc_payable"},
                        {m.ToolStripMenuItem22, "FrmRpt_Budget_Expence"}, {m.ໃບສະຫລບເຄອນໄຫວທລະກດToolStripMenuItem, "FrmRpt_business"},
-                       {m.ໃບລາຍງານກະແສເງນສດທາງກງToolStripMenuItem1, "FrmRpt_flows_kong"}, {m.ໃບລາຍງານກະແສເງນສດທາງອອມToolStripMenuItem, "FrmRpt_flows_aom"}}
+                       {m.ໃບລາຍງານກະແສເງນສດທາງກງToolStripMenuItem1, "FrmRpt_flows_kong"}, {m.ໃບລາຍງານກະແສເງນສດທາງອອມToolStripMenuItem, "FrmRpt_flows_aom"},
+                       {m.ລາຍການໜວຍງານToolStripMenuItem, "Frm_UnitS"}, {m.ລາຍການທະນາຄານToolStripMenuItem, "Frm_BANK"}, {m.ລາຍການບນຊເງນຝາກToolStripMenuItem, "Frm_Bank_Account"},
+                       {m.ລາຍການລງບນຊທວໄປToolStripMenuItem1, "Frm_General_Jurnal_List"}, {m.ລາຍການຂມນລາຍຮບToolStripMenuItem, "Frm_InList_InRe"}, {m.ລາຍການຂມນລາຍຈາຍToolStripMenuItem, "Frm_InList_PAYMENT"},
+                       {m.ບນທກລາຍການບລມາດນຳToolStripMenuItem, "Frm_Monthly_water"}, {m.ຕາຕະລາງຄາເສອມມນຄແລະເງນແຮToolStripMenuItem, "Frm_Declining_Porvision"},
+                       {m.ຕາຕະລາງກຳນດເວລາໜຕອງຮບແລະToolStripMenuItem, "Frm_Acount_payable_Receivable"}, {m.ໃບດນດຽງບນຊToolStripMenuItem, "FrmRpt_Barnce2"},
+                       {m.ໃບລາຍງານຜນໄດຮບຕາມແຜນການToolStripMenuItem, "FrmRpt_In_come_budget"}, {m.ໃບລາຍງານຜນໄດຮບໃນທລະກດToolStripMenuItem, "FrmRpt_In_come_Core_in"},
+                       {m.ໃບລາຍງານຜນໄດຮບນອກທລະກດToolStripMenuItem, "FrmRpt_In_come_Core_Out"}, {m.ຕາຕະລາງຕວຊວດທາງດານການເງນKPIToolStripMenuItem, "FrmRpt_Table_money"},
+                       {m.ຕາຕະລາງCVMToolStripMenuItem, "FrmRpt_CVM"}, {m.ລາຄາສຳເລດຮບນຳToolStripMenuItem, "FrmRpt_water_volume"},
+                       {m.ລາຄາສຳເລດຮບຕດຕງToolStripMenuItem, "FrmRpt_water_install"}, {m.ໃບລາຍງານກະແສເງນສດທາງກງToolStripMenuItem2, "FrmRpt_Statement_of_cash_flows1"}}
                    For Each kv In items
                        kv.Key.PerformClick()
                        Dim f As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) x.GetType().Name = kv.Value)

@@ -2,8 +2,8 @@ Imports DRAVOTRA
 
 ''' <summary>
 ''' Budget entry, account code changes, donor and group id changes, a new account, payments and
-''' receipts with their pickers, the monthly water entry and the staff picker. No menu opens
-''' these screens yet, so each is opened inside the main window as the menus open theirs.
+''' receipts with their pickers, the monthly water entry and the staff picker. Each is opened
+''' inside the main window as the menus open theirs.
 ''' </summary>
 Public Class OtherScreenTests
     Private Shared Sub Project(ByVal id As String)
