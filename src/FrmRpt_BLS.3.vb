@@ -22,7 +22,7 @@ Partial Public Class FrmRpt_BLS
                 ' Matches the code in column 1 as a prefix of off_id by comparing the leading
                 ' Len(code) characters both ways. For example, code 0102 takes office 010203.
                 ' Quotes are doubled before the code goes into the SQL text.
-                Office_code = "  and  left(AP_Office.off_id,'" & Len(FG1.TextMatrix(I, 1)) & "')>='" & Replace(FG1.TextMatrix(I, 1), "'", "''") & "' and  left(AP_Office.off_id,'" & Len(FG1.TextMatrix(I, 1)) & "')<='" & Replace(FG1.TextMatrix(I, 1), "'", "''") & "' and  len(AP_Office.off_id)=6 or len(AP_Office.off_id)=8   "
+                Office_code = "  and  left(AP_Office.off_id,'" & Len(FG1.TextMatrix(I, 1)) & "')>='" & Replace(FG1.TextMatrix(I, 1), "'", "''") & "' and  left(AP_Office.off_id,'" & Len(FG1.TextMatrix(I, 1)) & "')<='" & Replace(FG1.TextMatrix(I, 1), "'", "''") & "' and  (len(AP_Office.off_id)=6 or len(AP_Office.off_id)=8)   "
                 S = "UPDATE AP_Office Set Ck=1 WHERE  1=1 " & Office_code & ""
                 MDConnection.Conn.Execute(S)
             End If

@@ -27,7 +27,7 @@ Partial Public Class FrmRpt_BLS_liability
             If FG1.get_TextMatrix(I, 0) <> "0" Then
                 ' Single quotes in the grid code are doubled so the value stays inside the SQL
                 ' string literal.
-                AllUser.Office_code = "  and  left(AP_Office.off_id,'" & Len(FG1.get_TextMatrix(I, 1)) & "')>='" & Replace(FG1.get_TextMatrix(I, 1), "'", "''") & "' and  left(AP_Office.off_id,'" & Len(FG1.get_TextMatrix(I, 1)) & "')<='" & Replace(FG1.get_TextMatrix(I, 1), "'", "''") & "' and  len(AP_Office.off_id)=6 or len(AP_Office.off_id)=8   "
+                AllUser.Office_code = "  and  left(AP_Office.off_id,'" & Len(FG1.get_TextMatrix(I, 1)) & "')>='" & Replace(FG1.get_TextMatrix(I, 1), "'", "''") & "' and  left(AP_Office.off_id,'" & Len(FG1.get_TextMatrix(I, 1)) & "')<='" & Replace(FG1.get_TextMatrix(I, 1), "'", "''") & "' and  (len(AP_Office.off_id)=6 or len(AP_Office.off_id)=8)   "
                 S = "UPDATE AP_Office Set Ck=1 WHERE  1=1 " & AllUser.Office_code & ""
                 ' Each picked row runs its own UPDATE. The marks add up across rows and are never
                 ' reset inside the loop.

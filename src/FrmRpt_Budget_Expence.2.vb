@@ -99,7 +99,7 @@ Partial Public Class FrmRpt_Budget_Expence
                 ' The >= and <= tests use the same value, so together they require an equal
                 ' prefix. For example, "01" matches "010203". Each ticked row overwrites
                 ' AllUser.Office_code, so after the loop it holds the last row's filter.
-                AllUser.Office_code = "  and  left(AP_Office.off_id,'" & Len(FG1.TextMatrix(F, 1)) & "')>='" & OffValue & "' and  left(AP_Office.off_id,'" & Len(FG1.TextMatrix(F, 1)) & "')<='" & OffValue & "' and  len(AP_Office.off_id)=6 or len(AP_Office.off_id)=8   "
+                AllUser.Office_code = "  and  left(AP_Office.off_id,'" & Len(FG1.TextMatrix(F, 1)) & "')>='" & OffValue & "' and  left(AP_Office.off_id,'" & Len(FG1.TextMatrix(F, 1)) & "')<='" & OffValue & "' and  (len(AP_Office.off_id)=6 or len(AP_Office.off_id)=8)   "
                 SqlOff = "UPDATE AP_Office Set Ck=1 WHERE  1=1 " & AllUser.Office_code & ""
                 MDConnection.Conn.Execute(SqlOff)
             End If

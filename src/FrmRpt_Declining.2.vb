@@ -103,7 +103,7 @@ Partial Public Class FrmRpt_Declining
                     ' starts with "01". The length comes from the raw text, before quotes are
                     ' doubled for the SQL literal.
                     AllUser.Office_code = "  and  left(AP_Office.off_id,'" & Len(FG1.TextMatrix(i, 1)) & "')>='" & Replace(FG1.TextMatrix(i, 1), "'", "''") & "'" & _
-                    " and  left(AP_Office.off_id,'" & Len(FG1.TextMatrix(i, 1)) & "')<='" & Replace(FG1.TextMatrix(i, 1), "'", "''") & "' and  len(AP_Office.off_id)=6 or len(AP_Office.off_id)=8   "
+                    " and  left(AP_Office.off_id,'" & Len(FG1.TextMatrix(i, 1)) & "')<='" & Replace(FG1.TextMatrix(i, 1), "'", "''") & "' and  (len(AP_Office.off_id)=6 or len(AP_Office.off_id)=8)   "
 
                     sqlf = "UPDATE AP_Office Set Ck=1 WHERE  1=1 " + AllUser.Office_code + ""
 

@@ -89,7 +89,7 @@ Partial Public Class FrmRpt_Financial_Table1
                 ' Both bounds compare the same prefix length against the same grid code, so
                 ' together they match any off_id that starts with that code. Single quotes in the
                 ' code are doubled before it goes into the SQL text.
-                Office_code = "  and  left(AP_Office.off_id,'" & Len(FG1.TextMatrix(i, 1)) & "')>='" & Replace(FG1.TextMatrix(i, 1), "'", "''") & "' and  left(AP_Office.off_id,'" & Len(FG1.TextMatrix(i, 1)) & "')<='" & Replace(FG1.TextMatrix(i, 1), "'", "''") & "' and  len(AP_Office.off_id)=6 or len(AP_Office.off_id)=8   "
+                Office_code = "  and  left(AP_Office.off_id,'" & Len(FG1.TextMatrix(i, 1)) & "')>='" & Replace(FG1.TextMatrix(i, 1), "'", "''") & "' and  left(AP_Office.off_id,'" & Len(FG1.TextMatrix(i, 1)) & "')<='" & Replace(FG1.TextMatrix(i, 1), "'", "''") & "' and  (len(AP_Office.off_id)=6 or len(AP_Office.off_id)=8)   "
                 Sql_s = "UPDATE AP_Office Set Ck=1 WHERE  1=1 " & Office_code & ""
                 Conn.Execute(Sql_s)
             End If

@@ -95,7 +95,7 @@ Partial Public Class FrmRpt_Financial_Table2
                 ' Comparing the first Len(code) characters with >= and <= against the same value
                 ' means the off_id prefix must equal the code. AllUser.Office_code still holds the
                 ' filter of the last ticked row after the loop ends.
-                AllUser.Office_code = "  and  left(AP_Office.off_id,'" & Len(FG1.TextMatrix(i, 1)) & "')>='" & Replace(FG1.TextMatrix(i, 1), "'", "''") & "' and  left(AP_Office.off_id,'" & Len(FG1.TextMatrix(i, 1)) & "')<='" & Replace(FG1.TextMatrix(i, 1), "'", "''") & "' and  len(AP_Office.off_id)=6 or len(AP_Office.off_id)=8   "
+                AllUser.Office_code = "  and  left(AP_Office.off_id,'" & Len(FG1.TextMatrix(i, 1)) & "')>='" & Replace(FG1.TextMatrix(i, 1), "'", "''") & "' and  left(AP_Office.off_id,'" & Len(FG1.TextMatrix(i, 1)) & "')<='" & Replace(FG1.TextMatrix(i, 1), "'", "''") & "' and  (len(AP_Office.off_id)=6 or len(AP_Office.off_id)=8)   "
                 str_update = "UPDATE AP_Office Set Ck=1 WHERE  1=1 " & AllUser.Office_code & ""
                 MDConnection.Conn.Execute(str_update)
             End If

@@ -106,7 +106,7 @@ Partial Public Class FrmRpt_Financial_Table3
                 ' The >= and <= bounds use the same value, so together they keep offices whose id
                 ' starts with the code in column 1. Quotes are doubled so a code holding an
                 ' apostrophe stays a literal.
-                AllUser.Office_code = "  and  left(AP_Office.off_id,'" & Len(FG1.TextMatrix(r, 1)) & "')>='" & Replace(FG1.TextMatrix(r, 1), "'", "''") & "' and  left(AP_Office.off_id,'" & Len(FG1.TextMatrix(r, 1)) & "')<='" & Replace(FG1.TextMatrix(r, 1), "'", "''") & "' and  len(AP_Office.off_id)=6 or len(AP_Office.off_id)=8   "
+                AllUser.Office_code = "  and  left(AP_Office.off_id,'" & Len(FG1.TextMatrix(r, 1)) & "')>='" & Replace(FG1.TextMatrix(r, 1), "'", "''") & "' and  left(AP_Office.off_id,'" & Len(FG1.TextMatrix(r, 1)) & "')<='" & Replace(FG1.TextMatrix(r, 1), "'", "''") & "' and  (len(AP_Office.off_id)=6 or len(AP_Office.off_id)=8)   "
                 Dim SQLOffice As String = "UPDATE AP_Office Set Ck=1 WHERE  1=1 " & AllUser.Office_code & ""
                 Conn.Execute(SQLOffice)
             End If

@@ -108,7 +108,7 @@ Partial Public Class FrmRpt_Fixacc
                 ' Compares the leading characters of off_id, cut to the length of the typed code,
                 ' so code "01" flags every office whose id starts with "01". The length is taken
                 ' from the unescaped text.
-                AllUser.Office_code = "  and  left(AP_Office.off_id,'" & Len(FG1.TextMatrix(I, 1)) & "')>='" & offCode & "' and  left(AP_Office.off_id,'" & Len(FG1.TextMatrix(I, 1)) & "')<='" & offCode & "' and  len(AP_Office.off_id)=6 or len(AP_Office.off_id)=8   "
+                AllUser.Office_code = "  and  left(AP_Office.off_id,'" & Len(FG1.TextMatrix(I, 1)) & "')>='" & offCode & "' and  left(AP_Office.off_id,'" & Len(FG1.TextMatrix(I, 1)) & "')<='" & offCode & "' and  (len(AP_Office.off_id)=6 or len(AP_Office.off_id)=8)   "
                 str_Midl = "UPDATE AP_Office Set Ck=1 WHERE  1=1 " & AllUser.Office_code & ""
                 Conn.Execute(str_Midl)
             End If

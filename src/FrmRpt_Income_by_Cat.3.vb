@@ -21,7 +21,7 @@ Partial Public Class FrmRpt_Income_by_Cat
             If FG1.TextMatrix(i, 0) <> "0" Then
                 ' Both LEFT bounds use the same code, so they act as a prefix match. With code
                 ' "01", any off_id that begins with "01" passes both LEFT tests.
-                Office_code = "  and  left(AP_Office.off_id,'" & Len(FG1.TextMatrix(i, 1)) & "')>='" & Replace(FG1.TextMatrix(i, 1), "'", "''") & "' and  left(AP_Office.off_id,'" & Len(FG1.TextMatrix(i, 1)) & "')<='" & Replace(FG1.TextMatrix(i, 1), "'", "''") & "' and  len(AP_Office.off_id)=6 or len(AP_Office.off_id)=8   "
+                Office_code = "  and  left(AP_Office.off_id,'" & Len(FG1.TextMatrix(i, 1)) & "')>='" & Replace(FG1.TextMatrix(i, 1), "'", "''") & "' and  left(AP_Office.off_id,'" & Len(FG1.TextMatrix(i, 1)) & "')<='" & Replace(FG1.TextMatrix(i, 1), "'", "''") & "' and  (len(AP_Office.off_id)=6 or len(AP_Office.off_id)=8)   "
 
                 Sqloffice = "UPDATE AP_Office Set Ck=1 WHERE  1=1 " + Office_code + ""
                 Conn.Execute(Sqloffice)

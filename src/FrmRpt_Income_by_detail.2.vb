@@ -17,7 +17,7 @@ Partial Public Class FrmRpt_Income_by_detail
 
         For i = 0 To FG1.Rows - 1
             If FG1.get_TextMatrix(i, 0) <> "0" Then
-                Office_code = "  and  left(AP_Office.off_id,'" & Len(FG1.get_TextMatrix(i, 1)) & "')>='" & FG1.get_TextMatrix(i, 1) & "' and  left(AP_Office.off_id,'" & Len(FG1.get_TextMatrix(i, 1)) & "')<='" & FG1.get_TextMatrix(i, 1) & "' and  len(AP_Office.off_id)=6 or len(AP_Office.off_id)=8   "
+                Office_code = "  and  left(AP_Office.off_id,'" & Len(FG1.get_TextMatrix(i, 1)) & "')>='" & FG1.get_TextMatrix(i, 1) & "' and  left(AP_Office.off_id,'" & Len(FG1.get_TextMatrix(i, 1)) & "')<='" & FG1.get_TextMatrix(i, 1) & "' and  (len(AP_Office.off_id)=6 or len(AP_Office.off_id)=8)   "
                 Sql_dr = "UPDATE AP_Office Set Ck=1 WHERE  1=1 " & Office_code & ""
                 Conn.Execute(Sql_dr)
             End If

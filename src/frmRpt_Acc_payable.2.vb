@@ -114,7 +114,7 @@ Partial Public Class FrmRpt_Acc_payable
                 ' office code prefix. The two comparisons on left(off_id, n) together match off_id
                 ' values that start with exactly that prefix. Apostrophes are doubled so a code
                 ' containing one does not end the SQL literal.
-                Office_code = "  and  left(AP_Office.off_id,'" & Len(FG1.TextMatrix(X, 1)) & "')>='" & Replace(FG1.TextMatrix(X, 1), "'", "''") & "' and  left(AP_Office.off_id,'" & Len(FG1.TextMatrix(X, 1)) & "')<='" & Replace(FG1.TextMatrix(X, 1), "'", "''") & "' and  len(AP_Office.off_id)=6 or len(AP_Office.off_id)=8   "
+                Office_code = "  and  left(AP_Office.off_id,'" & Len(FG1.TextMatrix(X, 1)) & "')>='" & Replace(FG1.TextMatrix(X, 1), "'", "''") & "' and  left(AP_Office.off_id,'" & Len(FG1.TextMatrix(X, 1)) & "')<='" & Replace(FG1.TextMatrix(X, 1), "'", "''") & "' and  (len(AP_Office.off_id)=6 or len(AP_Office.off_id)=8)   "
 
                 str2 = "UPDATE AP_Office Set Ck=1 WHERE  1=1 " & Office_code & ""
 
