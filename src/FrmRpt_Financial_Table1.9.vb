@@ -154,7 +154,7 @@ Partial Public Class FrmRpt_Financial_Table1
                     Apostrophe(FG_AC_Book.TextMatrix(i, 2)) & "', N'" & _
                     Apostrophe(FG_AC_Book.TextMatrix(i, 3)) & "', N'" & _
                     Apostrophe(FG_AC_Book.TextMatrix(i, 4)) & "', N'" & _
-                    Apostrophe(FG_AC_Book.TextMatrix(i, 4)) & "',  N'" & _
+                    Apostrophe(FG_AC_Book.TextMatrix(i, 5)) & "',  N'" & _
                     Apostrophe(Off_Id) & "', Getdate(), N'" & _
                     Apostrophe(MUserName) & "', N'" & _
                     Apostrophe(MDServerName) & "') "

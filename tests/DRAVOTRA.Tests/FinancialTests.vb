@@ -241,8 +241,13 @@ Public Class FinancialTests
                    Dim f = Open(New FrmRpt_Financial_Table1)
                    Journal(f.dpFromDate.Value.AddDays(5))
                    SetUp(f, "01.1,01.2")
-                   ' Line 01 is marked Grp: it takes 01.1 (1500) + 01.2 (1500); line 02 has no group.
-                   Q("INSERT INTO Fnc_Table1 (SF_id, No, SF_nm, grp) VALUES ('01', '0', 'ລວມ', 'Grp'), ('02', '3', 'ອື່ນ', '')")
+                   ' Line 01 is marked Grp in its Status column: it takes 01.1 (1500) + 01.2 (1500); line 02
+                   ' has no group.
+                   f.FG_AC_Book.AddItem("3" & vbTab & "01" & vbTab & "0" & vbTab & "ລວມ" & vbTab & "Total" & vbTab & "")
+                   f.FG_AC_Book.AddItem("4" & vbTab & "02" & vbTab & "3" & vbTab & "ອື່ນ" & vbTab & "Other" & vbTab & "")
+                   ClickCell(f.FG_AC_Book, 3, 5)
+                   f.Cmb_Status.SelectedIndex = f.Cmb_Status.FindStringExact("Grp")
+                   f.BtnSave.PerformClick()
                    Run(f)
                    Assert.Equal(3000D, CDec(Scalar("SELECT amt FROM RPT_In_come_by_cat WHERE SF_id = '01'")))
                    Assert.Equal(1500D, CDec(Scalar("SELECT amt FROM RPT_In_come_by_cat WHERE SF_id = '01.1'")))
