@@ -2384,12 +2384,14 @@ CREATE TABLE dbo.gen_sig (
     last_user varchar(100), pc_nm varchar(100));
 
 -- The rows the program needs before anyone can sign in: the office, a department for the
--- sign-in list (it leaves out department 00), the administrator (password admin) and the
--- current exchange rates that MDRateSetting.RateSetting reads (the row with status 1).
+-- sign-in list (it leaves out department 00), the administrator (password admin) with the staff
+-- row that receipts and payments join on the signed-in user's id, and the current exchange rates
+-- that MDRateSetting.RateSetting reads (the row with status 1).
 INSERT INTO AP_Office (off_id, off_nm, off_nmE) VALUES ('01', 'ສຳນັກງານໃຫຍ່', 'Head office');
 INSERT INTO Depart (Depart_id, Depart_nm) VALUES (1, 'ພະແນກບັນຊີ');
 INSERT INTO AP_Users (Usr_id, Usr_nm, Usr_pwd, Usr_status, Permiss, Off_id, Depart_id, Company, Section, Usr_write, Usr_edit, Usr_delete)
     VALUES ('admin', 'ຜູ້ບໍລິຫານລະບົບ', 'admin', 'Admin', 'ຜູ້ບໍລິຫານລະບົບ', '01', '1', '00', '', 1, 1, 1);
+INSERT INTO AP_Staffs (Stff_Id, Stff_nmL) VALUES ('admin', 'ຜູ້ບໍລິຫານລະບົບ');
 INSERT INTO AP_Rate (Curr_Report, Rate_Report, LAK, THB, USD, EUR, THB_LAK, USD_LAK, EUR_LAK, CNY_LAK, VND_LAK, SGD_LAK,
                      KRW_LAK, CHF_LAK, JPY_LAK, EUR_THB, USD_THB, EUR_USD, Curr, status)
     VALUES ('LAK', 1, 1, 1, 1, 1, 600, 21000, 23000, 2900, 0.85, 16000, 15, 24000, 140, 38, 35, 1.1, 'LAK', 1);

@@ -11,9 +11,6 @@ Public Class OtherScreenTests
         Q("INSERT INTO AP_Unit (Unit_id, U_name, K_id) VALUES (?, ?, ?)", id & "-1", "ໜ່ວຍ ກ", id)
         Q("INSERT INTO AP_Unit (Unit_id, U_name, K_id) VALUES (?, ?, ?)", id & "-2", "ໜ່ວຍ ຂ", id)
         Q("INSERT INTO AP_Bank_Account (Account_id, Account_nm) VALUES (?, ?)", id & "-B", "ທະນາຄານ " & id)
-        If Q("SELECT Stff_Id FROM AP_Staffs WHERE Stff_Id = ?", AllUser.MUserID).RecordCount = 0 Then
-            Q("INSERT INTO AP_Staffs (Stff_Id, Stff_nmL) VALUES (?, ?)", AllUser.MUserID, AllUser.MUserName)
-        End If
     End Sub
 
     <Fact>
