@@ -51,11 +51,11 @@ Partial Public Class FrmAP_Main
 
     ''' <summary>
     ''' Shows the picture whose path the TblImage row '00001' holds, as the picture menu item
-    ''' stores it. Without that row the window keeps its plain background.
+    ''' stores it. Without a path in that row the window keeps its plain background.
     ''' </summary>
     Private Sub LoadBackground()
         Dim rs As New ADODB.Recordset
-        MDConnection.LoadRs("select * from TblImage where BackID='00001'", rs)
+        MDConnection.LoadRs("select * from TblImage where BackID='00001' and FileAddress<>''", rs)
         Do While rs.EOF = False
             Me.BackgroundImage = Image.FromFile(rs.Fields("FileAddress").Value.ToString())
             Me.BackgroundImageLayout = ImageLayout.Stretch

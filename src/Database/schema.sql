@@ -2398,3 +2398,5 @@ INSERT INTO AP_Rate (Curr_Report, Rate_Report, LAK, THB, USD, EUR, THB_LAK, USD_
 -- The one row the water reports update for their averages (their code never inserts it).
 INSERT INTO RPT_water_Install_AVG DEFAULT VALUES;
 INSERT INTO RPT_water_volume_AVG DEFAULT VALUES;
+-- The background picture row that the picture item of the main window updates (it inserts none).
+INSERT INTO TblImage (BackID) VALUES ('00001');

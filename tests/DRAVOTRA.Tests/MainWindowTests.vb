@@ -129,6 +129,26 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
+    Public Sub TheChosenBackgroundPictureIsShownAtTheNextStart()
+        Ui.Run(Sub()
+                   Dim m = Main()
+                   Dim pic = IO.Path.Combine(IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "background")).FullName, "background.png")
+                   Using b As New Bitmap(8, 6)
+                       b.Save(pic, Imaging.ImageFormat.Png)
+                   End Using
+                   ' The file dialog opens on the picture's own small folder with its path in the name box;
+                   ' Open takes it.
+                   m.OpenFileDialog1.FileName = pic
+                   Dim tm As New System.Windows.Forms.Timer With {.Interval = 50}
+                   AddHandler tm.Tick, Sub() Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) x.Visible AndAlso x.GetType().Name = "DialogForm")?.AcceptButton?.PerformClick()
+                   tm.Start() : m.ToolStripMenuItem48.PerformClick() : tm.Dispose()
+                   Assert.Equal(pic, Scalar("SELECT FileAddress FROM TblImage WHERE BackID = '00001'"))
+                   CloseMain()
+                   Assert.Equal(8, Main().BackgroundImage.Width)
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub TheWorkingDateIsWhereTheReportsStart()
         Ui.Run(Sub()
                    Dim m = Main()
