@@ -111,6 +111,8 @@ Partial Public Class FrmAP_Main
         ' Only the first row, the lowest certify, goes into SaleID and opens the notices form.
         ' Later matches are not opened here.
         If RS.RecordCount <> 0 Then
+            ' One still open (from the list, or an earlier sign-in) is closed, so this one loads as a view.
+            If Frm_notifications_Show.Visible Then Frm_notifications_Show.Close()
             AllUser.EditActive = True
             AllUser.SaleID = RS.Fields("certify").Value.ToString
             Frm_notifications_Show.MdiParent = Me
