@@ -17,11 +17,13 @@ Public Class MainWindowTests
 
     ''' <summary>
     ''' A main window closed by an earlier test ends with Application.Exit, whose quit message would
-    ''' end the next dialog at once: a dialog that closes itself takes it up.
+    ''' end the next dialog at once: a dialog that closes itself on a timer takes it up. A timer
+    ''' ticks only once the messages queued before it are handled, so the quit is never left behind.
     ''' </summary>
     Private Shared Sub TakeUpQuit()
-        Using f As New Form With {.ShowInTaskbar = False}
-            AddHandler f.Shown, Sub() f.Close()
+        Using f As New Form With {.ShowInTaskbar = False}, tm As New System.Windows.Forms.Timer With {.Interval = 50}
+            AddHandler tm.Tick, Sub() f.Close()
+            tm.Start()
             f.ShowDialog()
         End Using
     End Sub
@@ -326,7 +328,15 @@ Public Class MainWindowTests
                        Environment.SetEnvironmentVariable("PATH", path)
                    End Try
                    Threading.Thread.Sleep(1000)
-                   Dim started = Process.GetProcesses().Where(Function(p) Not before.Contains(p.Id) AndAlso IO.File.ReadAllText("/proc/" & p.Id & "/cmdline").Contains("calc.exe")).ToList()
+                   ' A process that ended meanwhile has no command line left to read.
+                   Dim cmdline = Function(id As Integer)
+                                     Try
+                                         Return IO.File.ReadAllText("/proc/" & id & "/cmdline")
+                                     Catch ex As IO.IOException
+                                         Return ""
+                                     End Try
+                                 End Function
+                   Dim started = Process.GetProcesses().Where(Function(p) Not before.Contains(p.Id) AndAlso cmdline(p.Id).Contains("calc.exe")).ToList()
                    Assert.Equal(1, started.Count)
                    started(0).Kill()
                End Sub)
