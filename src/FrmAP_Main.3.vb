@@ -110,9 +110,10 @@ Partial Public Class FrmAP_Main
         MDConnection.LoadRs(sqlview, AllUser.RSC)
         ' Only the first row, the lowest certify, goes into SaleID and opens the notices form.
         ' Later matches are not opened here.
+        ' One still open (an earlier user's, or one from the list) is closed, whether or not this
+        ' user has one; this user's then loads as a view.
+        If Frm_notifications_Show.Visible Then Frm_notifications_Show.Close()
         If RS.RecordCount <> 0 Then
-            ' One still open (from the list, or an earlier sign-in) is closed, so this one loads as a view.
-            If Frm_notifications_Show.Visible Then Frm_notifications_Show.Close()
             AllUser.EditActive = True
             AllUser.SaleID = RS.Fields("certify").Value.ToString
             Frm_notifications_Show.MdiParent = Me

@@ -80,6 +80,8 @@ Partial Public Class Frm_Acc_Adjust
                         AllUser.MD_FROM = Me.Name
                         If AllUser.AccId <> "" Then AllUser.MD_KH = AllUser.AccId
                         Frm_Acccode_items.ShowDialog()
+                        ' The code picked there fills the row as a typed one does.
+                        If AllUser.MD_ACCODE <> "" Then load_Ac()
                     End If
                 End If
             End If
@@ -102,6 +104,7 @@ Partial Public Class Frm_Acc_Adjust
                         AllUser.MD_FROM = Me.Name
                         If AllUser.AccId <> "" Then AllUser.MD_KH = AllUser.AccId
                         Frm_Acccode_items.ShowDialog()
+                        If AllUser.MD_ACCODE <> "" Then load_Ac2()
                     End If
 
                 End If

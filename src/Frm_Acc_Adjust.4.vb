@@ -17,6 +17,11 @@ Partial Class Frm_Acc_Adjust
         MD_KH = ""
 
         Frm_Acccode_items.ShowDialog()
+        ' A picked code fills its row (amounts, currency, rate) as a typed one does.
+        If MD_ACCODE <> "" Then
+            R = FG.Row : L = FG.Col
+            If L = "1" Then load_Ac() Else load_Ac2()
+        End If
 
         Button3_Click(sender, e)
 

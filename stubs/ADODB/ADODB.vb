@@ -103,21 +103,29 @@ Namespace ADODB
             Next
         End Sub
 
+        Private Shared ReadOnly EmptyInteger As New Text.RegularExpressions.Regex("type (smallint|integer|bigint): """"$")
+
         Private Sub RunOne(ByVal stmt As String, ByVal params As List(Of Parameter), ByVal rs As Recordset)
-            Using c As New NpgsqlCommand(stmt, Db, Tx)
-                If params IsNot Nothing Then
-                    For i As Integer = 0 To params.Count - 1
-                        Dim v As Object = If(params(i).Value, DBNull.Value)
-                        Dim p As New NpgsqlParameter("p" & (i + 1), v)
-                        ' Strings go as untyped text: the server converts them to the column's type, as SQL Server does.
-                        If TypeOf v Is String Then p.NpgsqlDbType = NpgsqlTypes.NpgsqlDbType.Unknown
-                        c.Parameters.Add(p)
-                    Next
-                End If
-                Using r As NpgsqlDataReader = c.ExecuteReader()
-                    If r.FieldCount > 0 AndAlso rs.State = 0 Then rs.Load(r)
+            Try
+                Using c As New NpgsqlCommand(stmt, Db, Tx)
+                    If params IsNot Nothing Then
+                        For i As Integer = 0 To params.Count - 1
+                            Dim v As Object = If(params(i).Value, DBNull.Value)
+                            Dim p As New NpgsqlParameter("p" & (i + 1), v)
+                            ' Strings go as untyped text: the server converts them to the column's type, as SQL Server does.
+                            If TypeOf v Is String Then p.NpgsqlDbType = NpgsqlTypes.NpgsqlDbType.Unknown
+                            c.Parameters.Add(p)
+                        Next
+                    End If
+                    Using r As NpgsqlDataReader = c.ExecuteReader()
+                        If r.FieldCount > 0 AndAlso rs.State = 0 Then rs.Load(r)
+                    End Using
                 End Using
-            End Using
+            Catch ex As PostgresException When ex.SqlState = "22P02" AndAlso Tx Is Nothing AndAlso EmptyInteger.IsMatch(ex.MessageText) AndAlso ex.Position > 0 AndAlso Mid(stmt, ex.Position, 2) = "''"
+                ' SQL Server reads '' as 0 where an integer is wanted (List_id = ''); PostgreSQL refuses it and
+                ' points at the literal, which becomes 0 before the statement runs again.
+                RunOne(stmt.Remove(ex.Position - 1, 2).Insert(ex.Position - 1, "0"), params, rs)
+            End Try
         End Sub
     End Class
 

@@ -363,6 +363,36 @@ Public Class AdjustmentTests
     End Sub
 
     <Fact>
+    Public Sub AnAccountPickedFromTheListFillsItsLineAsATypedOne()
+        Ui.Run(Sub()
+                   SignIn("admin", "admin")
+                   MakeData()
+                   AllUser.EditActive = False
+                   Dim f = Open(Forms.Frm_Acc_Adjust)
+                   f.txtAmount.Text = "100"
+                   f.CMB_Curr.SelectedIndex = 2
+                   ' The debit line with its "..." button, shown when the mouse goes down on a code cell.
+                   Click(f.FG, 1, 1)
+                   f.BtnSearch.Visible = True
+                   PickAccount(f.BtnSearch, "6111")
+                   ' The credit line typed with a code the chart lacks: the list opens, and 1111 is chosen.
+                   Dim dgv = CType(f.FG.Controls(0), DataGridView)
+                   Click(f.FG, 2, 2)
+                   InDialog(Sub()
+                                dgv.BeginEdit(True) : dgv.EditingControl.Text = "9" : dgv.EndEdit()
+                            End Sub, Sub(d As Frm_Acccode_items)
+                                         d.txtSearch.Text = "1111"
+                                         ClickCell(d.Fg, 1, 1, True)
+                                     End Sub)
+                   Dim line = Function(r As Integer) String.Join("|", {1, 2, 4, 5, 8, 9, 10, 11}.Select(Function(c) f.FG.TextMatrix(r, c)))
+                   Assert.Equal("6111||100.00|0.00|USD|21,000.00|2,100,000.00|0.00", line(1))
+                   Assert.Equal("|1111|0.00|100.00|USD|21,000.00|0.00|2,100,000.00", line(2))
+                   Assert.Equal(4, f.FG.Rows)
+                   f.Close()
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub TheUnitAndDonorPickersHandTheirChoiceToTheVoucher()
         Ui.Run(Sub()
                    SignIn("admin", "admin")

@@ -90,6 +90,12 @@ Public Class StartTests
                    Assert.Equal("N-TODAY", AllUser.SaleID)
                    Dim shown = DRAVOTRA.My.MyProject.Forms.Frm_notifications_Show
                    Assert.True(shown.Visible And shown.txt_descrip.ReadOnly And Not shown.Button9.Visible)
+                   ' A user of an office without a notice, changed to next, no longer sees it.
+                   AddUser("clerk3", "ພະນັກງານ", "pw", "0")
+                   Q("UPDATE AP_Users SET Off_id = '03' WHERE Usr_id = 'clerk3'")
+                   DRAVOTRA.My.MyProject.Forms.FrmAP_Main.ປຽນຜໃຊToolStripMenuItem.PerformClick()
+                   SignIn("clerk3", "pw")
+                   Assert.False(shown.Visible)
                    MDConnection.Conn.Execute("delete from Notifications where certify='N-TODAY' delete from Notifications_Item where certify='N-TODAY'")
                End Sub)
     End Sub

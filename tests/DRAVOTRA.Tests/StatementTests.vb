@@ -177,6 +177,26 @@ Public Class StatementTests
     End Sub
 
     <Fact>
+    Public Sub AnAccountLeftAtTheFirstListEntryIsSavedAsABalanceRow()
+        Ui.Run(Sub()
+                   Dim f = Open("FrmRpt_BLS")
+                   Journal(f)
+                   Lines(f, "BLS_Item", "12|1|ຊັບສິນ|Assets|;4191 CR")
+                   ' Cash on a new row whose list combo is left untouched, and a blank row after it.
+                   Dim fgac = C(f, "FG_AC"), chk As ComboBox = C(f, "cmb_chek")
+                   fgac.Rows = 1
+                   Click(f, "Button5") : Click(f, "Button5")
+                   ClickCell(fgac, 1, 4)
+                   fgac.TextMatrix(1, 2) = "1191"
+                   chk.SelectedIndex = chk.FindStringExact("DR")
+                   Click(f, "Button6")
+                   Assert.Equal(0, CInt(Scalar("SELECT List_id FROM BLS_Item WHERE SF_id = '12' AND AC_code = '1191'")))
+                   Run(f, "ໃບສະຫຼຸບຊັບສົມບັດ")
+                   Assert.Equal(1700D, CDec(Scalar("SELECT amt FROM RPT_BLS WHERE SF_id = '12'")))
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub DeletingAnAccountOfALineRemovesItAndItsSubAccounts()
         Ui.Run(Sub()
                    Dim f = Open("FrmRpt_BLS")
