@@ -108,11 +108,11 @@ Partial Public Class FrmAP_Main
                     "  FROM         Notifications INNER JOIN     Notifications_Item ON Notifications.certify = Notifications_Item.certify " & _
                     "    where 1=1 and  Notifications_Item.off_id ='" & Replace(AllUser.Off_Id, "'", "''") & "' " & Sql & "    ORDER BY    Notifications.certify  "
         MDConnection.LoadRs(sqlview, AllUser.RSC)
-        ' Only the first row, the lowest certify, goes into SaleID and opens the notices form.
-        ' Later matches are not opened here.
         ' One still open (an earlier user's, or one from the list) is closed, whether or not this
         ' user has one; this user's then loads as a view.
         If Frm_notifications_Show.Visible Then Frm_notifications_Show.Close()
+        ' Only the first row, the lowest certify, goes into SaleID and opens the notices form.
+        ' Later matches are not opened here.
         If RS.RecordCount <> 0 Then
             AllUser.EditActive = True
             AllUser.SaleID = RS.Fields("certify").Value.ToString

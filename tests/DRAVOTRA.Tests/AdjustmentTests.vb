@@ -45,12 +45,18 @@ Public Class AdjustmentTests
         Raise(g, "mGrid_KeyUp", New KeyEventArgs(Keys.Enter))
     End Sub
 
-    ' A voucher of two lines through the form, as a user types it: the amount, the debit account and
-    ' its amount, the credit account and its amount; the last Enter finds it balanced and saves it.
-    Private Shared Function EnterVoucher(ByVal amount As String, ByVal dr As String, ByVal cr As String) As Frm_Acc_Adjust
+    ' A new voucher opened as the menu opens it, with its amount typed.
+    Private Shared Function NewVoucher(ByVal amount As String) As Frm_Acc_Adjust
         AllUser.EditActive = False
         Dim f = Open(Forms.Frm_Acc_Adjust)
         f.txtAmount.Text = amount
+        Return f
+    End Function
+
+    ' A voucher of two lines through the form, as a user types it: the amount, the debit account and
+    ' its amount, the credit account and its amount; the last Enter finds it balanced and saves it.
+    Private Shared Function EnterVoucher(ByVal amount As String, ByVal dr As String, ByVal cr As String) As Frm_Acc_Adjust
+        Dim f = NewVoucher(amount)
         f.txt_descrip.Text = "ປັບປຸງ " & dr
         Type(f.FG, 1, 1, dr)
         Type(f.FG, 1, 4, Nothing)
@@ -323,9 +329,7 @@ Public Class AdjustmentTests
         Ui.Run(Sub()
                    SignIn("admin", "admin")
                    MakeData()
-                   AllUser.EditActive = False
-                   Dim f = Open(Forms.Frm_Acc_Adjust)
-                   f.txtAmount.Text = "500"
+                   Dim f = NewVoucher("500")
                    Type(f.FG, 1, 1, "6111")
                    Type(f.FG, 1, 4, Nothing)
                    Dim count = Function() CInt(Q("SELECT count(*) AS n FROM AP_ACC_Adjust WHERE certify = ?", f.txtBill_no.Text).Fields("n").Value)
@@ -367,9 +371,7 @@ Public Class AdjustmentTests
         Ui.Run(Sub()
                    SignIn("admin", "admin")
                    MakeData()
-                   AllUser.EditActive = False
-                   Dim f = Open(Forms.Frm_Acc_Adjust)
-                   f.txtAmount.Text = "100"
+                   Dim f = NewVoucher("100")
                    f.CMB_Curr.SelectedIndex = 2
                    ' The debit line with its "..." button, shown when the mouse goes down on a code cell.
                    Click(f.FG, 1, 1)
