@@ -40,6 +40,7 @@ Partial Public Class FrmRpt_In_come_Core_Out
         If rs.RecordCount > 0 Then
             txtdonner_ID.Text = Trim(rs("Don_ID").Value)
         End If
+        If rs.State = 1 Then rs.Close()
         ' Index 0 means all donors and clears the filter. Otherwise shr_cuntry holds a clause that
         ' starts with AND, so it has to follow an existing WHERE condition.
         If Cmb_donner.SelectedIndex = 0 Then
@@ -127,6 +128,8 @@ Partial Public Class FrmRpt_In_come_Core_Out
     Private Sub BtnSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnSave.Click
         ' Saving replaces the whole heading list: the table is emptied first, so the grid becomes
         ' the full saved list and rows removed from the grid are gone from the table too.
+        Conn.BeginTrans()
+        Try
         Conn.Execute("DELETE FROM In_come_by_Core_out  ")
         Dim rs As New ADODB.Recordset
         Dim sSql As String, sSql1 As String
@@ -144,7 +147,13 @@ Partial Public Class FrmRpt_In_come_Core_Out
 
             End If
         Next
+        Conn.CommitTrans()
+        rs.Close()
         rs = Nothing
+        Catch
+            Conn.RollbackTrans()
+            Throw
+        End Try
         MsgBox("Save complete!")
     End Sub
 
@@ -235,6 +244,7 @@ Partial Public Class FrmRpt_In_come_Core_Out
             End If
 
         Next
+        rs.Close()
         rs = Nothing
         MsgBox("Save complete!")
     End Sub

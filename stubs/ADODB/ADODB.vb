@@ -80,6 +80,11 @@ Namespace ADODB
             Tx = Nothing
         End Sub
 
+        Public Sub RollbackTrans()
+            Tx.Rollback()
+            Tx = Nothing
+        End Sub
+
         Private Shared ReadOnly YearAlone As New Text.RegularExpressions.Regex("type timestamp[^""]*""(\d{4})""$")
 
         ''' Runs each statement of the rewritten batch; the first one that returns rows fills rs.
