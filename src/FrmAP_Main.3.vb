@@ -173,6 +173,7 @@ Partial Public Class FrmAP_Main
             If .RecordCount <> 0 Then
                 AllUser.MDCurr = .Fields("Curr").Value
             End If
+            .Close()
         End With
 
     End Sub
