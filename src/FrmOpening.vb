@@ -820,7 +820,7 @@ Public Class FrmOpening
         Me.txt_cat_id.Text = "I.1"
 
         If AllUser.EditActive = False Then
-            MDConnection.LoadRs("SELECT acc_code FROM Opening WHERE com_ID=N'" & Functions.Apostrophe(txt_Component_id.Text) & "' and cat_id=N'" & Functions.Apostrophe(txt_Component_id.Text) & "' and   month(Opening.date_work) ='" & Month(dpFromDate.Value) & "' and year(Opening.date_work) ='" & Year(dpFromDate.Value) & "'  ", rs)
+            MDConnection.LoadRs("SELECT acc_code FROM Opening WHERE com_ID=N'" & Functions.Apostrophe(txt_Component_id.Text) & "' and acc_code=N'" & Functions.Apostrophe(Me.txtAcc_code.Text) & "' and   month(Opening.date_work) ='" & Month(dpFromDate.Value) & "' and year(Opening.date_work) ='" & Year(dpFromDate.Value) & "'  ", rs)
             If rs.RecordCount > 0 Then
                 MsgBox("ບັນຊີ : " & Me.txtAcc_code.Text & " " & Trim(Me.txtAcc_nm.Text) & "! ນີ້  ໃນເດືອນ:" & Format(dpFromDate.Value, "MM/yyyy") & " ມີແລ້ວ")
                 txtAcc_nm.Focus()
