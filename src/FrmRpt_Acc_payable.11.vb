@@ -18,11 +18,14 @@ Partial Public Class FrmRpt_Acc_payable
                 Do While Not .EOF
                     Acc_Code = .Fields("Ac_code").Value.ToString
                     frist_s = .Fields("ac").Value.ToString
-                    If Acc_Code = "" Then Exit Sub
+                    If Acc_Code = "" Then Exit Do
                     For i = 1 To FG_AC.Rows - 1
-                        ' A code already in the grid ends the whole load, so the rows after it are
-                        ' not added either.
-                        If Acc_Code = FG_AC.TextMatrix(i, 2) Then Exit Sub
+                        ' A code already in the grid is skipped, and the rows after it are
+                        ' still added.
+                        If Acc_Code = FG_AC.TextMatrix(i, 2) Then
+                            .MoveNext()
+                            Continue Do
+                        End If
                     Next
 
                     FG_AC.AddItem(rs.AbsolutePosition & vbTab & Trim(txtSF_id.Text) & vbTab & _
@@ -32,6 +35,7 @@ Partial Public Class FrmRpt_Acc_payable
                 Loop
             End If
         End With
+        rs.Close()
     End Sub
     Private Sub load_any_ac()
         Dim i As Integer
