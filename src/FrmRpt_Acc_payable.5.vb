@@ -202,7 +202,7 @@ Partial Public Class FrmRpt_Acc_payable
                 MDConnection.Conn.Execute(SQLb)
                 SQLb = "  update  RPT_In_come_by_detail_Cal set Total = amt+open_amt "
                 MDConnection.Conn.Execute(SQLb)
-                SQLb = "  update rpt_In_come_by_cat set Total =RPT_In_come_by_detail_Cal.Total from RPT_In_come_by_detail_Cal   where LEFT(rpt_In_come_by_cat.sf_id,2) =LEFT(rpt_In_come_by_cat.sf_id,2)  and rpt_In_come_by_cat.Grp='Cal' "
+                SQLb = "  update rpt_In_come_by_cat set Total =RPT_In_come_by_detail_Cal.Total from RPT_In_come_by_detail_Cal   where LEFT(rpt_In_come_by_cat.sf_id,2) =LEFT(RPT_In_come_by_detail_Cal.sf_id,2)  and rpt_In_come_by_cat.Grp='Cal' "
                 MDConnection.Conn.Execute(SQLb)
                 ' Only Cal rows whose first two characters match '01', the single row left in
                 ' RPT_In_come_by_detail_Cal, receive its values.
