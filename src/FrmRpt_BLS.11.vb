@@ -32,6 +32,7 @@ Partial Public Class FrmRpt_BLS
         If Rs28.RecordCount > 0 Then
             txtdonner_ID.Text = Trim(Rs28("Don_ID").Value)
         End If
+        Rs28.Close()
         ' Index 0 means no donor filter, so the fragment is empty. Otherwise it is an AND clause
         ' on AP_Donnor.Don_ID that is added to report queries.
         If Cmb_donner.SelectedIndex = 0 Then
@@ -142,6 +143,7 @@ Partial Public Class FrmRpt_BLS
             End If
         Next
 
+        Rs32.Close()
         Rs32 = Nothing
         MsgBox("Save complete!")
     End Sub
@@ -244,6 +246,7 @@ Partial Public Class FrmRpt_BLS
             Else
             End If
         Next
+        Rs32.Close()
         Rs32 = Nothing
         MsgBox("Save complete!")
 
