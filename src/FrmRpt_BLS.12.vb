@@ -16,10 +16,11 @@ Partial Public Class FrmRpt_BLS
                 AllUser.Acc_Code = rsa.Fields("Ac_code").Value.ToString
                 str_a = rsa.Fields("ac").Value.ToString
                 ' An empty code stops the load.
-                If AllUser.Acc_Code = "" Then Exit Sub
+                If AllUser.Acc_Code = "" Then rsa.Close() : Exit Sub
                 For a = 1 To FG_AC.Rows - 1
                     ' A code already in the grid ends the whole load, so later rows are not added.
                     If AllUser.Acc_Code = FG_AC.TextMatrix(a, 2) Then
+                        rsa.Close()
                         Exit Sub
                     End If
                 Next
@@ -31,6 +32,7 @@ Partial Public Class FrmRpt_BLS
                 rsa.MoveNext()
             End While
         End If
+        If rsa.State = 1 Then rsa.Close()
         rsa = Nothing
     End Sub
     Private Sub load_any_ac()
