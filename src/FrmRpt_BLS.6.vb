@@ -244,14 +244,14 @@ Partial Public Class FrmRpt_BLS
                 X = "delete RPT_BLS_item where lck=0"
                 MDConnection.Conn.Execute(X)
 
-                X = "  update RPT_BLS set amt_fix=RPT_BLS_item.amt_fix  from RPT_BLS_item " &
-                     " where RPT_BLS.SF_id= RPT_BLS_item.SF_id   "
+                X = "  update RPT_BLS set amt_fix=(select sum(RPT_BLS_item.amt_fix) from RPT_BLS_item " &
+                     " where RPT_BLS.SF_id= RPT_BLS_item.SF_id)   "
                 MDConnection.Conn.Execute(X)
-                X = "  update RPT_BLS set amt=RPT_BLS_item.Total_amt  from RPT_BLS_item " &
-                    " where RPT_BLS.SF_id= RPT_BLS_item.SF_id   "
+                X = "  update RPT_BLS set amt=(select sum(RPT_BLS_item.Total_amt) from RPT_BLS_item " &
+                    " where RPT_BLS.SF_id= RPT_BLS_item.SF_id)   "
                 MDConnection.Conn.Execute(X)
-                X = "  update RPT_BLS set open_amt=RPT_BLS_item.Total_amt2  from RPT_BLS_item " &
-                    " where RPT_BLS.SF_id= RPT_BLS_item.SF_id   "
+                X = "  update RPT_BLS set open_amt=(select sum(RPT_BLS_item.Total_amt2)  from RPT_BLS_item " &
+                    " where RPT_BLS.SF_id= RPT_BLS_item.SF_id)   "
                 MDConnection.Conn.Execute(X)
 
                 ' amt and amt_fix must be non-null before Total is computed. In SQL, adding null
@@ -464,7 +464,7 @@ AllUser.Shr_Donnor & "   " & AllUser.Office_com & "  "
                 MDConnection.Conn.Execute(X)
             End If
 
-            X = "  update RPT_Barande set open_amt_dr=0    update RPT_Barande_ set open_amt_cr=0  "
+            X = "  update RPT_Barande set open_amt_dr=0    update RPT_Barande set open_amt_cr=0  "
             MDConnection.Conn.Execute(X)
 
             ' Each source fills only some columns, so the rest start as null. Zeroing them makes
