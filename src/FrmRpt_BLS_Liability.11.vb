@@ -20,11 +20,18 @@ Partial Public Class FrmRpt_BLS_liability
                 Acc_Code = Rs.Fields("Ac_code").Value.ToString
                 Acc_Bill = Rs.Fields("ac").Value.ToString
 
-                ' An empty code or a code already in column 2 ends the whole load, so no later
-                ' rows are added.
-                If Acc_Code = "" Then Exit Sub
+                ' An empty code ends the whole load, so no later rows are added; a code already
+                ' in column 2 is skipped.
+                If Acc_Code = "" Then
+                    Rs.Close()
+                    Rs = Nothing
+                    Exit Sub
+                End If
                 For i = 1 To FG_AC.Rows - 1
-                    If Acc_Code = FG_AC.TextMatrix(i, 2) Then Exit Sub
+                    If Acc_Code = FG_AC.TextMatrix(i, 2) Then
+                        Rs.MoveNext()
+                        Continue While
+                    End If
                 Next
 
                 ' Column 2 must hold Ac_code for the duplicate check above.
@@ -32,6 +39,7 @@ Partial Public Class FrmRpt_BLS_liability
                 Rs.MoveNext()
             End While
         End If
+        If Rs.State = 1 Then Rs.Close()
         Rs = Nothing
     End Sub
 
