@@ -286,8 +286,7 @@ Partial Public Class FrmRpt_Barnce2
                 End If
                 '********************************************************************************************************
                 ReDim MyARr(10)
-                ' This probe checks gen_jn only. Its row count also decides how AP_ACC_adjust_Item
-                ' is read below.
+                ' This probe checks gen_jn only. Its row count decides how gen_jn is read below.
                 MyARr(0) = "SELECT ac_code " & _
                       " FROM gen_jn  where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & _
                       AllUser.shr_Department & "  " & AllUser.Shr_Donnor & "  " & AllUser.Office_com2 & ""
@@ -330,8 +329,17 @@ Partial Public Class FrmRpt_Barnce2
                     SSQL = Join(MyARr, "")
                     Conn.Execute((SSQL))
                 Else
-                    ' This branch reads only entries dated before the From date, from both gen_jn
-                    ' and AP_ACC_adjust_Item. No amt_ values are inserted here.
+                    ' This branch reads gen_jn only for entries dated before the From date.
+                    ' AP_ACC_adjust_Item movement inside the range still goes to amt_, and its
+                    ' earlier entries go to open_.
+                    ReDim MyARr(8)
+                    MyARr(0) = "     insert into  RPT_Barande_1 (ac_code,amt_dr,amt_cr) " & _
+                                " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr) " & _
+                                " from  AP_ACC_adjust_Item  where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'  " & AllUser.Shr_Donnor & " " & AllUser.Office_com2 & " " & _
+                                "  group by  ac_code   "
+                    SSQL = Join(MyARr, "")
+                    Conn.Execute((SSQL))
+
                     ReDim MyARr(6)
                     MyARr(0) = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr) " & _
                            " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr) " & _
@@ -473,7 +481,7 @@ Partial Public Class FrmRpt_Barnce2
             End If
 
             SSQL2 = "  update RPT_Barande set open_amt_dr=0  " & _
-                   "  update RPT_Barande_ set open_amt_cr=0  "
+                   "  update RPT_Barande set open_amt_cr=0  "
             Conn.Execute((SSQL2))
             SSQL2 = "  update RPT_Barande_1 set open_amt_dr=0 where open_amt_dr is null  " & _
                        " update RPT_Barande_1 set open_amt_cr=0 where open_amt_cr is null  " & _
