@@ -65,7 +65,9 @@ Partial Public Class FrmRpt_Barnce_Yearly
             " update RPT_Barande_S set S_open_amt_dr =0 where  S_open_amt_dr is null " & _
                    " update RPT_Barande_S set S_open_amt_cr =0 where  S_open_amt_cr is null " & _
                    " update RPT_Barande_S set amt_dr =0 where  amt_dr is null   " & _
-                   " update RPT_Barande_S set amt_cr =0 where  amt_cr is null  "
+                   " update RPT_Barande_S set amt_cr =0 where  amt_cr is null  " & _
+                   " update RPT_Barande_S set S_amt_dr =0 where  S_amt_dr is null   " & _
+                   " update RPT_Barande_S set S_amt_cr =0 where  S_amt_cr is null  "
 
             Conn.Execute(r)
 
