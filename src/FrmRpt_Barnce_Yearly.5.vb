@@ -191,7 +191,6 @@ Partial Public Class FrmRpt_Barnce_Yearly
         ElseIf FG1.Col <> 0 Then
             FG1.Editable = VSFlex8U.EditableSettings.flexEDNone
         End If
-        FG1.Editable = VSFlex8U.EditableSettings.flexEDKbdMouse
     End Sub
 
     Private Sub FG1_SelChange(ByVal sender As Object, ByVal e As System.EventArgs) Handles FG1.SelChange
