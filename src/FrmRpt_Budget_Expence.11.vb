@@ -22,6 +22,7 @@ Partial Public Class FrmRpt_Budget_Expence
                 Ac = rs("Ac").Value.ToString
 
                 If AllUser.Acc_Code = "" Then
+                    rs.Close()
                     Exit Sub
                 End If
                 ' The first account already in column 2, or with an empty code, ends the whole
@@ -36,6 +37,7 @@ Partial Public Class FrmRpt_Budget_Expence
                 rs.MoveNext()
             End While
         End If
+        If rs.State = 1 Then rs.Close()
         rs = Nothing
     End Sub
     ''' <summary>
