@@ -34,7 +34,7 @@ Partial Public Class FrmRpt_Budget_Expence
                 ' Only accounts with a budget row for an office with ck='1' in the from-date's
                 ' year get a report line.
                 Conn.Execute(sqlReceive)
-                sqlReceive = " update RPT_Budget_Expence set open_ton= RPT_Barande.amt_dr from " & _
+                sqlReceive = " update RPT_Budget_Expence set open_ton= RPT_Barande.open_amt_dr from " & _
                 " RPT_Barande where RPT_Budget_Expence.ac_code=RPT_Barande.ac_code "
                 Conn.Execute(sqlReceive)
                 sqlReceive = " update RPT_Budget_Expence set open_thay= RPT_Barande.close_amt_dr from " & _
@@ -338,7 +338,7 @@ Partial Public Class FrmRpt_Budget_Expence
             '----------End Current amt-----
             '--------- update data to zero before assing
             sql = "  update RPT_Barande set open_amt_dr=0  " & _
-            "  update RPT_Barande_ set open_amt_cr=0  "
+            "  update RPT_Barande set open_amt_cr=0  "
             Conn.Execute(sql)
 
             'update 
