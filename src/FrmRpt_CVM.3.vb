@@ -7,6 +7,10 @@ Partial Public Class FrmRpt_CVM
     Inherits System.Windows.Forms.Form
 
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
+        If chk_kip.Checked = True AndAlso CheckBox5.Checked = False AndAlso (Not IsNumeric(txtQty_lit.Text) OrElse Not IsNumeric(txtQty.Text)) Then
+            MsgBox("Quantity must be a number", MsgBoxStyle.Information, "Check")
+            Exit Sub
+        End If
         ADD_Header()
         ' SUM_OPENSUPP rebuilds the CVM figures the query below reads, so it must run before
         ' LoadRs or the preview shows the previous run's numbers.
@@ -280,7 +284,7 @@ Partial Public Class FrmRpt_CVM
 
 
                 ' SF_id 01 takes its quantity from txtQty_lit and 02 from txtQty. Empty or
-                ' non-numeric text makes CDbl throw, leaving the updates already run in place.
+                ' non-numeric text is refused in Button3_Click before any update runs.
                 STR = "  update CVM set Quantity=  " & CDbl(txtQty_lit.Text) & "  where SF_id='01'   "
                 Conn.Execute(STR)
                 STR = "  update CVM set Quantity=  " & CDbl(txtQty.Text) & "  where SF_id='02'   "
