@@ -379,9 +379,11 @@ Partial Public Class FrmRpt_CVM
         Dim J As Integer
         Dim RsCVM As Recordset
         Dim msSQL As String
-        ' The whole CVM table is replaced by the grid contents, not only this office's rows. There
-        ' is no transaction: if an insert fails, the deleted rows stay deleted and only rows
-        ' inserted before the failure remain.
+        ' The whole CVM table is replaced by the grid contents, not only this office's rows. The
+        ' delete and the inserts run in one transaction: if an insert fails, the previous rows
+        ' are restored.
+        MDConnection.Conn.BeginTrans()
+        Try
         MDConnection.Conn.Execute("DELETE FROM CVM  ")
         RsCVM = New Recordset
         Call LoadRs("Select * FROM CVM  ", RsCVM)
@@ -405,6 +407,11 @@ Partial Public Class FrmRpt_CVM
             Else
             End If
         Next
+        MDConnection.Conn.CommitTrans()
+        Catch
+            MDConnection.Conn.RollbackTrans()
+            Throw
+        End Try
 
         RsCVM = Nothing
         MsgBox("Save complete!")
