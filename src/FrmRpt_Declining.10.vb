@@ -37,6 +37,7 @@ Partial Public Class FrmRpt_Declining
         ' When no donor matches, txtdonner_ID keeps its previous value and that id goes into the
         ' filter below.
         If Rs.RecordCount > 0 Then txtdonner_ID.Text = Trim(Rs.Fields("Don_ID").Value)
+        Rs.Close()
         ' Index 0 means all donors. shr_cuntry is left empty, so no donor condition is added to
         ' the report query.
         If Cmb_donner.SelectedIndex = 0 Then
@@ -141,6 +142,7 @@ Partial Public Class FrmRpt_Declining
 
                 End If
         Next
+        rs.Close()
         End With
         MsgBox("Save complete!")
     End Sub
@@ -229,6 +231,7 @@ Partial Public Class FrmRpt_Declining
 
                 End If
             Next
+            rs.Close()
         End With
         MsgBox("Save complete!")
     End Sub
