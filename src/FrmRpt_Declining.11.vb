@@ -20,18 +20,19 @@ Partial Public Class FrmRpt_Declining
 
                     ac = .Fields("ac").Value.ToString
                     ' An empty code stops loading, so later rows are not added.
-                    If AllUser.Acc_Code = "" Then Exit Sub
+                    If AllUser.Acc_Code = "" Then Exit While
 
                     For i = 1 To FG_AC.Rows - 1
 
-                        ' A code already in column 2 ends the whole load, not just this row.
-                        If AllUser.Acc_Code = FG_AC.TextMatrix(i, 2) Then Exit Sub
+                        ' A code already in column 2 skips only this row.
+                        If AllUser.Acc_Code = FG_AC.TextMatrix(i, 2) Then Exit For
                     Next
-                    FG_AC.AddItem(.AbsolutePosition & vbTab & Trim(txtSF_id.Text) & vbTab & .Fields("Ac_code").Value.ToString & vbTab & .Fields("Name_L").Value.ToString & vbTab & AllUser.chk & vbTab & 0 & vbTab & 0 & vbTab & AllUser.list & vbTab & AllUser.list_id)
+                    If i > FG_AC.Rows - 1 Then FG_AC.AddItem(.AbsolutePosition & vbTab & Trim(txtSF_id.Text) & vbTab & .Fields("Ac_code").Value.ToString & vbTab & .Fields("Name_L").Value.ToString & vbTab & AllUser.chk & vbTab & 0 & vbTab & 0 & vbTab & AllUser.list & vbTab & AllUser.list_id)
                     .MoveNext()
                 End While
             End If
         End With
+        If rs.State = 1 Then rs.Close()
 
     End Sub
     ''' <summary>
