@@ -257,7 +257,7 @@ Partial Public Class FrmRpt_Declining
             End If
 
 
-            ssql = "  update RPT_Barande set open_amt_dr=0    update RPT_Barande_ set open_amt_cr=0  "
+            ssql = "  update RPT_Barande set open_amt_dr=0    update RPT_Barande set open_amt_cr=0  "
             MDConnection.Conn.Execute(ssql)
 
             ' Each insert fills only some columns, so the others are NULL until zeroed here.
