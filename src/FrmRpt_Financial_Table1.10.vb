@@ -27,6 +27,7 @@ Partial Public Class FrmRpt_Financial_Table1
                 X = ExceptApostrof(Rs.Fields("ac").Value)
 
                 If AllUser.Acc_Code = "" Then
+                    Rs.Close()
                     Exit Sub
                 End If
 
@@ -35,6 +36,7 @@ Partial Public Class FrmRpt_Financial_Table1
 
                     ' An account code already in the grid ends the whole load, not just this row.
                     If AllUser.Acc_Code = FG_AC.TextMatrix(i, 2) Then
+                        Rs.Close()
                         Exit Sub
                     End If
 
@@ -51,6 +53,7 @@ Partial Public Class FrmRpt_Financial_Table1
 
 
         End If
+        If Rs.State = 1 Then Rs.Close()
         Rs = Nothing
 
     End Sub
