@@ -305,7 +305,7 @@ Partial Public Class FrmRpt_Financial_Table1
             End If
 
             st = "  update RPT_Barande set open_amt_dr=0   " & _
-               " update RPT_Barande_ set open_amt_cr=0  "
+               " update RPT_Barande set open_amt_cr=0  "
             MDConnection.Conn.Execute(st)
             ' Each insert into RPT_Barande_1 fills only the opening pair or only the period pair
             ' and leaves the other columns null. Zeroing them makes an account with only one kind
