@@ -47,6 +47,7 @@ Partial Public Class FrmRpt_Financial_Table2
         If rs_1.RecordCount > 0 Then
             txtdonner_ID.Text = Trim(rs_1("Don_ID").Value)
         End If
+        rs_1.Close()
 
         ' Index 0 means all donors, and an empty shr_cuntry applies no filter. Any other entry is
         ' an AND clause, so it must be appended after a WHERE.
@@ -170,6 +171,7 @@ Partial Public Class FrmRpt_Financial_Table2
                     Conn.Execute(Mysql2)
                 End If
             Next
+            rs.Close()
         End With
         MsgBox("Save complete!")
 
@@ -291,6 +293,7 @@ go_city:
                     End If
                 End If
             Next
+            rs.Close()
         End With
         MsgBox("Save complete!")
 
