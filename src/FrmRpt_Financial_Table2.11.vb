@@ -15,14 +15,15 @@ Partial Public Class FrmRpt_Financial_Table2
                 Acc_Code = rs.Fields("Ac_code").Value.ToString
                 _table = rs.Fields("ac").Value.ToString
                 ' An empty code also ends the load, leaving later rows out.
-                If Acc_Code = "" Then Exit Sub
+                If Acc_Code = "" Then rs.Close() : Exit Sub
 
                 Dim rr As Integer
                 For rr = 1 To FG_AC.Rows - 1
                     If Acc_Code = FG_AC.TextMatrix(rr, 2) Then
-                        ' Column 2 holds the account code; the first code already in the grid ends
-                        ' the whole load, not just this row.
-                        Exit Sub
+                        ' Column 2 holds the account code; a code already in the grid skips
+                        ' just this row.
+                        rs.MoveNext()
+                        Continue Do
                     End If
                 Next
 
@@ -32,6 +33,7 @@ Partial Public Class FrmRpt_Financial_Table2
                 rs.MoveNext()
             Loop
         End If
+        rs.Close()
         rs = Nothing
     End Sub
 
