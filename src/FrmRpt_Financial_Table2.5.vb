@@ -424,7 +424,7 @@ Partial Public Class FrmRpt_Financial_Table2
             End If
 
             SQLQuery = "  update RPT_Barande set open_amt_dr=0  " & _
-                  "  update RPT_Barande_ set open_amt_cr=0  "
+                  "  update RPT_Barande set open_amt_cr=0  "
             MDConnection.Conn.Execute(SQLQuery)
 
             ' Zeroing NULLs before the sums below means an account found only in movement rows
