@@ -12,16 +12,17 @@ Partial Public Class FrmRpt_Financial_Table3
                 AllUser.Acc_Code = rs.Fields("Ac_code").Value.ToString
                 OrderBy = rs.Fields("ac").Value.ToString
                 ' An empty code stops loading at this row.
-                If AllUser.Acc_Code = "" Then Exit Sub
+                If AllUser.Acc_Code = "" Then Exit Do
                 For i As Integer = 1 To FG_AC.Rows - 1
-                    ' A code already in the grid ends the whole load, so the rows after it are not
-                    ' added either.
-                    If AllUser.Acc_Code = FG_AC.TextMatrix(i, 2) Then Exit Sub
+                    ' A code already in the grid is skipped, and loading goes on with the rows after
+                    ' it.
+                    If AllUser.Acc_Code = FG_AC.TextMatrix(i, 2) Then rs.MoveNext() : Continue Do
                 Next
                 FG_AC.AddItem(rs.AbsolutePosition & vbTab & LTrim(txtSF_id.Text) & vbTab & rs.Fields("Ac_code").Value.ToString & vbTab & rs.Fields("Name_L").Value.ToString & vbTab & AllUser.chk & vbTab & 0 & vbTab & 0 & vbTab & AllUser.list & vbTab & AllUser.list_id)
                 rs.MoveNext()
             Loop
         End If
+        If rs.State = 1 Then rs.Close()
         rs = Nothing
     End Sub
     Private Sub load_any_ac()
