@@ -337,7 +337,7 @@ Partial Public Class FrmRpt_Financial_Table3
                 MDConnection.Conn.Execute(SQL)
 
             End If
-            SQL = "  update RPT_Barande set open_amt_dr=0  " & "  update RPT_Barande_ set open_amt_cr=0  "
+            SQL = "  update RPT_Barande set open_amt_dr=0  " & "  update RPT_Barande set open_amt_cr=0  "
             MDConnection.Conn.Execute(SQL)
             ' Each insert above fills only some columns and leaves the rest null. Zeroing them
             ' makes the grouped sums and the arithmetic below give numbers.
