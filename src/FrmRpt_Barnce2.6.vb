@@ -80,7 +80,7 @@ Partial Public Class FrmRpt_Barnce2
 
     Private Sub dpAllYear_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dpAllYear.ValueChanged
         Dim DATENOW As Date = Now
-        DATENOW = Format(Date.Now, "dd/MM/" & Year(dpAllYear.Value) - 1 & " hh:mm:ss tt")
+        DATENOW = Today.AddYears(Year(dpAllYear.Value) - 1 - Today.Year)
         dpYear.Value = DATENOW
         dpFromDate.Value = "1/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy")
         DTmonth_from.Value = dpMonth.Value
@@ -171,7 +171,7 @@ Partial Public Class FrmRpt_Barnce2
 
     Private Sub dpYear_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dpYear.ValueChanged
         Dim DATENOW As Date = Now
-        DATENOW = Format(Date.Now, "dd/MM/" & Year(dpYear.Value) + 1 & " hh:mm:ss tt")
+        DATENOW = Today.AddYears(Year(dpYear.Value) + 1 - Today.Year)
         dpAllYear.Value = DATENOW
         dpFromDate.Value = "1/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy")
         DTmonth_from.Value = dpMonth.Value
