@@ -8,7 +8,7 @@ Partial Public Class FrmRpt_Barnce2
         ' Builds a date from today's day and month with the year of DT6month plus one, so
         ' DT6month2 always ends one year after DT6month; DT6month2's own handler writes back its
         ' year minus one, keeping the pair in step.
-        DT = Format(System.DateTime.Now, "dd/MM/" & (DT6month.Text) + 1 & " hh:mm:ss tt")
+        DT = Today.AddYears(Year(DT6month.Value) + 1 - Today.Year)
         DT6month2.Value = DT
         ' Index 0 is the first half, from 1 October to the end of March of the next year; for 2023
         ' that is 01/10/2023 to 31/03/2024, since six months on is 01/04/2024 and one day back is
@@ -268,7 +268,7 @@ Partial Public Class FrmRpt_Barnce2
 
         Dim DT As Date
         DT = Now
-        DT = Format(System.DateTime.Now, "dd/MM/" & (DateTimePicker1.Text) + 1 & " hh:mm:ss tt")
+        DT = Today.AddYears(Year(DateTimePicker1.Value) + 1 - Today.Year)
         DateTimePicker2.Value = DT
         ' The month range starts on day 1 of the month in dpMonth, in the year from dpYear.
         dpFromDate.Value = CDate("1" & "/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy"))
@@ -278,7 +278,7 @@ Partial Public Class FrmRpt_Barnce2
     Private Sub DateTimePicker2_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DateTimePicker2.ValueChanged
         Dim DT As Date
         DT = Now
-        DT = Format(System.DateTime.Now, "dd/MM/" & (DateTimePicker2.Text) - 1 & " hh:mm:ss tt")
+        DT = Today.AddYears(Year(DateTimePicker2.Value) - 1 - Today.Year)
         DateTimePicker1.Value = DT
     End Sub
 
@@ -303,7 +303,7 @@ Partial Public Class FrmRpt_Barnce2
     Private Sub DT6month2_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DT6month2.ValueChanged
         Dim DT As Date
         DT = Now
-        DT = Format(System.DateTime.Now, "dd/MM/" & (DT6month2.Text) - 1 & " hh:mm:ss tt")
+        DT = Today.AddYears(Year(DT6month2.Value) - 1 - Today.Year)
         DT6month.Value = DT
 
         ' Same half-year split as in DT6month_ValueChanged; both handlers have to keep the same
