@@ -370,9 +370,9 @@ Partial Public Class Frm_General_Jurnal_List
             If chk_department.Checked = True Then
                 Cmb_Depart_sub.Items.Clear()
                 Functions.load_Cmb("select  *  from Depart_sub   where Depart_id=N'" & Replace(Trim(txtdepart_ID.Text), "'", "''") & "' ", "Depart_sub_nm", Cmb_Depart_sub)
-                ' The colon puts both statements after Else into the Else branch, so an empty list
-                ' also clears txt_Depart_sub_id.
-                If Cmb_Depart_sub.Items.Count > 0 Then Cmb_Depart_sub.SelectedIndex = 0 Else Cmb_Depart_sub.Text = "" : txt_Depart_sub_id.Text = ""
+                ' The colons put every statement after Else into the Else branch, so an empty list
+                ' also clears txt_Depart_sub_id and the sub-department filter.
+                If Cmb_Depart_sub.Items.Count > 0 Then Cmb_Depart_sub.SelectedIndex = 0 Else Cmb_Depart_sub.Text = "" : txt_Depart_sub_id.Text = "" : AllUser.shr_Department = ""
             End If
         End If
         P = 1
