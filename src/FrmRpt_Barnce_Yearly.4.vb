@@ -182,14 +182,15 @@ Partial Public Class FrmRpt_Barnce_Yearly
                              "  where AP_Office.ck ='1' and " & _
                              "  year(date_work) = '" & Format(DT_Yearly.Value, "yyyy") & "'  " & " " & Shr_Donnor & " " & S_code & "   group by  ac_code   "
                     Conn.Execute(strSQL)
-                    ' Adjustment totals are inserted only inside the journal branch. When the
-                    ' probe finds no journal rows for the year, no adjustment rows are added
-                    ' either.
+                    ' Adjustment totals for the year are inserted in both branches, so they count
+                    ' even when the probe finds no journal rows.
                     strSQL = "     insert into  RPT_Barande_1 (ac_code,amt_dr,amt_cr) " & " " & _
                              " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  from  AP_ACC_adjust_Item  where   year(date_work) = '" & Format(DT_Yearly.Value, "yyyy") & "'  " & " " & Shr_Donnor & " " & Adj_code & "   group by  ac_code   "
                     Conn.Execute(strSQL)
                 Else
-
+                    strSQL = "     insert into  RPT_Barande_1 (ac_code,amt_dr,amt_cr) " & " " & _
+                             " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  from  AP_ACC_adjust_Item  where   year(date_work) = '" & Format(DT_Yearly.Value, "yyyy") & "'  " & " " & Shr_Donnor & " " & Adj_code & "   group by  ac_code   "
+                    Conn.Execute(strSQL)
                 End If
 
                 strSQL = "  update RPT_Barande_1 set open_amt_dr=0 where open_amt_dr is null  " & " " & _
@@ -310,7 +311,10 @@ Partial Public Class FrmRpt_Barnce_Yearly
                              "  year(date_work) = '" & Format(DT_Yearly.Value, "yyyy") & "' " & " " & Shr_Donnor & " " & Adj_code & "  " & StrAC & "     group by  ac_code   "
                     Conn.Execute(strSQL)
                 Else
-
+                    strSQL = "     insert into  RPT_Barande_1 (ac_code,amt_dr,amt_cr) " & " " & _
+                             " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  from  AP_ACC_adjust_Item  where   " & _
+                             "  year(date_work) = '" & Format(DT_Yearly.Value, "yyyy") & "' " & " " & Shr_Donnor & " " & Adj_code & "  " & StrAC & "     group by  ac_code   "
+                    Conn.Execute(strSQL)
                 End If
 
                 strSQL = "  update RPT_Barande_1 set open_amt_dr=0 where open_amt_dr is null  " & " " & _
@@ -373,7 +377,10 @@ Partial Public Class FrmRpt_Barnce_Yearly
                              "  year(date_work) = '" & Format(DT_Yearly.Value, "yyyy") & "' " & " " & Shr_Donnor & " " & Adj_code & "   group by  ac_code,com_id   "
                     Conn.Execute(strSQL)
                 Else
-
+                    strSQL = "     insert into  RPT_Barande_1 (ac_code,amt_dr,amt_cr,com_id) " & " " & _
+                             " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr),com_id  from  AP_ACC_adjust_Item  where   " & _
+                             "  year(date_work) = '" & Format(DT_Yearly.Value, "yyyy") & "' " & " " & Shr_Donnor & " " & Adj_code & "   group by  ac_code,com_id   "
+                    Conn.Execute(strSQL)
                 End If
 
                 strSQL = "  update RPT_Barande_1 set open_amt_dr=0 where open_amt_dr is null  " & " " & _
