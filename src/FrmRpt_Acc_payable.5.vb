@@ -119,9 +119,9 @@ Partial Public Class FrmRpt_Acc_payable
                 MDConnection.Conn.Execute(SQLb)
                 SQLb = "delete RPT_In_come_by_cat_item where lck=0"
                 MDConnection.Conn.Execute(SQLb)
-                SQLb = "  update RPT_In_come_by_cat set amt=RPT_In_come_by_cat_item.Total_amt  from RPT_In_come_by_cat_item  where RPT_In_come_by_cat.SF_id= RPT_In_come_by_cat_item.SF_id   "
+                SQLb = "  update RPT_In_come_by_cat set amt=(select sum(RPT_In_come_by_cat_item.Total_amt)  from RPT_In_come_by_cat_item  where RPT_In_come_by_cat.SF_id= RPT_In_come_by_cat_item.SF_id)   "
                 MDConnection.Conn.Execute(SQLb)
-                SQLb = "  update RPT_In_come_by_cat set open_amt=RPT_In_come_by_cat_item.Total_amt2  from RPT_In_come_by_cat_item  where RPT_In_come_by_cat.SF_id= RPT_In_come_by_cat_item.SF_id   "
+                SQLb = "  update RPT_In_come_by_cat set open_amt=(select sum(RPT_In_come_by_cat_item.Total_amt2)  from RPT_In_come_by_cat_item  where RPT_In_come_by_cat.SF_id= RPT_In_come_by_cat_item.SF_id)   "
                 MDConnection.Conn.Execute(SQLb)
                 ' Several updates run in one batch. Nulls become 0 before Total is added,
                 ' because amt+open_amt is null when either side is null, as for categories
@@ -250,7 +250,7 @@ Partial Public Class FrmRpt_Acc_payable
                 SQLb = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr)  SELECT  ac_code,SUM (amt_USD_dr),SUM (amt_USD_cr)  from  gen_jn  where  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'  and   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "' " & AllUser.Shr_Donnor & "    " & AllUser.Office_com & "    group by  ac_code   "
                 MDConnection.Conn.Execute(SQLb)
             End If
-            SQLb = "  update RPT_Barande set open_amt_dr=0    update RPT_Barande_ set open_amt_cr=0  "
+            SQLb = "  update RPT_Barande set open_amt_dr=0    update RPT_Barande set open_amt_cr=0  "
             MDConnection.Conn.Execute(SQLb)
             ' Each staging insert fills only some columns. Zeroing the rest keeps the
             ' per-account sums and the comparisons below free of nulls.
