@@ -254,12 +254,12 @@ Partial Public Class FrmRpt_BLS_liability
 
                 ' After the collapse, amt takes the summed Total_amt and open_amt takes the summed
                 ' Total_amt2 for each SF_id.
-                StrSql = "  update RPT_BLS_liability set amt=RPT_BLS_liability_item.Total_amt  from RPT_BLS_liability_item  where RPT_BLS_liability.SF_id= " & _
-                    "RPT_BLS_liability_item.SF_id   "
+                StrSql = "  update RPT_BLS_liability set amt=(select sum(RPT_BLS_liability_item.Total_amt)  from RPT_BLS_liability_item  where RPT_BLS_liability.SF_id= " & _
+                    "RPT_BLS_liability_item.SF_id)   "
                 MDConnection.Conn.Execute(StrSql)
 
-                StrSql = "  update RPT_BLS_liability set open_amt=RPT_BLS_liability_item.Total_amt2  from RPT_BLS_liability_item  where RPT_BLS_liability.SF_id= " & _
-                "RPT_BLS_liability_item.SF_id   "
+                StrSql = "  update RPT_BLS_liability set open_amt=(select sum(RPT_BLS_liability_item.Total_amt2)  from RPT_BLS_liability_item  where RPT_BLS_liability.SF_id= " & _
+                "RPT_BLS_liability_item.SF_id)   "
                 MDConnection.Conn.Execute(StrSql)
 
                 ' A report row with no item rows keeps a null amt and open_amt, so its Total is
@@ -541,7 +541,7 @@ Partial Public Class FrmRpt_BLS_liability
 
                 MDConnection.Conn.Execute(StrSql)
             End If
-            StrSql = "  update RPT_Barande set open_amt_dr=0    update RPT_Barande_ set open_amt_cr=0  "
+            StrSql = "  update RPT_Barande set open_amt_dr=0    update RPT_Barande set open_amt_cr=0  "
 
             MDConnection.Conn.Execute(StrSql)
             ' Zeroing before the grouping matters. SUM over an account's rows gives null when
