@@ -165,7 +165,7 @@ Partial Public Class FrmRpt_Barnce
             End If
 
 
-            STRSQL = "  update RPT_Barande set open_amt_dr=0    update RPT_Barande_ set open_amt_cr=0  "
+            STRSQL = "  update RPT_Barande set open_amt_dr=0    update RPT_Barande set open_amt_cr=0  "
             MDConnection.Conn.Execute(STRSQL)
 
             STRSQL = "  update RPT_Barande_1 set open_amt_dr=0 where open_amt_dr is null   update RPT_Barande_1 set open_amt_cr=0 where open_amt_cr is null   update RPT_Barande_1 set amt_dr=0 where amt_dr is null    update RPT_Barande_1 set amt_cr=0 where amt_cr is null  update RPT_Barande_1 set close_amt_dr=0 where close_amt_dr is null    update RPT_Barande_1 set close_amt_cr=0 where close_amt_cr is null"
