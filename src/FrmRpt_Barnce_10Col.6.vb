@@ -172,7 +172,7 @@ Partial Public Class FrmRpt_Barnce_10Col
             End If
 
             strSQL = "  update RPT_Barande set open_amt_dr=0  " & _
-                        "  update RPT_Barande_ set open_amt_cr=0  "
+                        "  update RPT_Barande set open_amt_cr=0  "
             Conn.Execute(strSQL)
 
             ' Fills the null columns left by the partial inserts before summing.
