@@ -144,10 +144,10 @@ Partial Public Class FrmRpt_Declining
                 ssql = "delete RPT_In_come_by_cat_item where lck=0"
                 MDConnection.Conn.Execute(ssql)
 
-                ssql = "  update RPT_In_come_by_cat set amt=RPT_In_come_by_cat_item.Total_amt  from RPT_In_come_by_cat_item  where RPT_In_come_by_cat.SF_id= RPT_In_come_by_cat_item.SF_id   "
+                ssql = "  update RPT_In_come_by_cat set amt=(select sum(RPT_In_come_by_cat_item.Total_amt)  from RPT_In_come_by_cat_item  where RPT_In_come_by_cat.SF_id= RPT_In_come_by_cat_item.SF_id)   "
                 MDConnection.Conn.Execute(ssql)
 
-                ssql = "  update RPT_In_come_by_cat set open_amt=RPT_In_come_by_cat_item.Total_amt2  from RPT_In_come_by_cat_item  where RPT_In_come_by_cat.SF_id= RPT_In_come_by_cat_item.SF_id   "
+                ssql = "  update RPT_In_come_by_cat set open_amt=(select sum(RPT_In_come_by_cat_item.Total_amt2)  from RPT_In_come_by_cat_item  where RPT_In_come_by_cat.SF_id= RPT_In_come_by_cat_item.SF_id)   "
                 MDConnection.Conn.Execute(ssql)
 
                 ' NULLs are zeroed first because in SQL NULL plus a number is NULL, and
