@@ -208,13 +208,13 @@ Partial Public Class FrmRpt_Financial_Table1
                 ' Removes the copied detail rows. From here on each SF_id has only its total rows.
                 st = "delete RPT_In_come_by_cat_item where lck=0"
                 MDConnection.Conn.Execute(st)
-                st = "  update RPT_In_come_by_cat set amt=RPT_In_come_by_cat_item.Total_amt  " & _
+                st = "  update RPT_In_come_by_cat set amt=(select sum(RPT_In_come_by_cat_item.Total_amt)  " & _
                        "from RPT_In_come_by_cat_item " & _
-                       " where RPT_In_come_by_cat.SF_id= RPT_In_come_by_cat_item.SF_id   "
+                       " where RPT_In_come_by_cat.SF_id= RPT_In_come_by_cat_item.SF_id)   "
                 MDConnection.Conn.Execute(st)
-                st = "  update RPT_In_come_by_cat set open_amt=RPT_In_come_by_cat_item.Total_amt2  " & _
+                st = "  update RPT_In_come_by_cat set open_amt=(select sum(RPT_In_come_by_cat_item.Total_amt2)  " & _
                         "from RPT_In_come_by_cat_item " & _
-                        " where RPT_In_come_by_cat.SF_id= RPT_In_come_by_cat_item.SF_id   "
+                        " where RPT_In_come_by_cat.SF_id= RPT_In_come_by_cat_item.SF_id)   "
                 MDConnection.Conn.Execute(st)
                 ' Total is opening plus the mapped amount. A null in either makes Total null until
                 ' the zeroing pass below.
