@@ -265,17 +265,16 @@ Partial Public Class FrmRpt_Financial_Table2
                 MDConnection.Conn.Execute(SQLQuery)
 
 
-                ' These updates assume one summary row per SF_id. An SF_id with several kong/phk
-                ' combinations has several matching rows, and the row taken is not defined by the
-                ' statement.
-                SQLQuery = "  update RPT_In_come_by_cat set amt=RPT_In_come_by_cat_item.Total_amt " & _
+                ' An SF_id with several kong/phk combinations has several summary rows, and these
+                ' updates add them up.
+                SQLQuery = "  update RPT_In_come_by_cat set amt=(select sum(RPT_In_come_by_cat_item.Total_amt) " & _
                                " from RPT_In_come_by_cat_item  " & _
-                               " where RPT_In_come_by_cat.SF_id= RPT_In_come_by_cat_item.SF_id  "
+                               " where RPT_In_come_by_cat.SF_id= RPT_In_come_by_cat_item.SF_id)  "
                 MDConnection.Conn.Execute(SQLQuery)
 
-                SQLQuery = "  update RPT_In_come_by_cat set open_amt=RPT_In_come_by_cat_item.Total_amt2 " & _
+                SQLQuery = "  update RPT_In_come_by_cat set open_amt=(select sum(RPT_In_come_by_cat_item.Total_amt2) " & _
                               " from RPT_In_come_by_cat_item  " & _
-                              " where RPT_In_come_by_cat.SF_id= RPT_In_come_by_cat_item.SF_id  "
+                              " where RPT_In_come_by_cat.SF_id= RPT_In_come_by_cat_item.SF_id)  "
                 MDConnection.Conn.Execute(SQLQuery)
 
                 ' Total is NULL when either part is NULL. Such rows become 0 only in the null
