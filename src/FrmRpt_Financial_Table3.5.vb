@@ -194,13 +194,13 @@ Partial Public Class FrmRpt_Financial_Table3
                 MDConnection.Conn.Execute(SQL)
                 ' The summary rows carry no AC_code or chk, so from here on only SF_id links them
                 ' to the report lines.
-                SQL = "  update RPT_In_come_by_cat set amt=RPT_In_come_by_cat_item.Total_amt " &
+                SQL = "  update RPT_In_come_by_cat set amt=(select sum(RPT_In_come_by_cat_item.Total_amt) " &
 " from RPT_In_come_by_cat_item " &
-" where RPT_In_come_by_cat.SF_id= RPT_In_come_by_cat_item.SF_id  " & " "
+" where RPT_In_come_by_cat.SF_id= RPT_In_come_by_cat_item.SF_id)  " & " "
                 MDConnection.Conn.Execute(SQL)
-                SQL = "  update RPT_In_come_by_cat set open_amt=RPT_In_come_by_cat_item.Total_amt2 " &
+                SQL = "  update RPT_In_come_by_cat set open_amt=(select sum(RPT_In_come_by_cat_item.Total_amt2) " &
 " from RPT_In_come_by_cat_item " &
-" where RPT_In_come_by_cat.SF_id= RPT_In_come_by_cat_item.SF_id  " & " "
+" where RPT_In_come_by_cat.SF_id= RPT_In_come_by_cat_item.SF_id)  " & " "
                 MDConnection.Conn.Execute(SQL)
                 ' NULL plus a number is NULL in SQL, so nulls are set to 0 before Total is
                 ' computed from amt and open_amt.
