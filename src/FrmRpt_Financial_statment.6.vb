@@ -274,14 +274,14 @@ Partial Public Class FrmRpt_Financial_statment
 
                 ' Only lck=1 summary rows remain at this point, so amt and open_amt are set from
                 ' the per-SF_id sums. Lines with no item rows keep a null amt and open_amt.
-                str_month1 = "  update RPT_BLS_liability set amt=RPT_BLS_liability_item.Total_amt " & _
+                str_month1 = "  update RPT_BLS_liability set amt=(select sum(RPT_BLS_liability_item.Total_amt) " & _
                     " from RPT_BLS_liability_item " & _
-                 " where RPT_BLS_liability.SF_id= RPT_BLS_liability_item.SF_id   "
+                 " where RPT_BLS_liability.SF_id= RPT_BLS_liability_item.SF_id)   "
                 Conn.Execute(str_month1)
 
-                str_month1 = "  update RPT_BLS_liability set open_amt=RPT_BLS_liability_item.Total_amt2 " & _
+                str_month1 = "  update RPT_BLS_liability set open_amt=(select sum(RPT_BLS_liability_item.Total_amt2) " & _
                     " from RPT_BLS_liability_item " & _
-                 " where RPT_BLS_liability.SF_id= RPT_BLS_liability_item.SF_id   "
+                 " where RPT_BLS_liability.SF_id= RPT_BLS_liability_item.SF_id)   "
                 Conn.Execute(str_month1)
                 ' For example, amt 300 and open_amt 1200 give Total 1500. The result is null if
                 ' either part is null.
@@ -400,7 +400,7 @@ Partial Public Class FrmRpt_Financial_statment
             End If
 
 
-            str_month1 = "  update RPT_Barande set open_amt_dr=0    update RPT_Barande_ set open_amt_cr=0  "
+            str_month1 = "  update RPT_Barande set open_amt_dr=0    update RPT_Barande set open_amt_cr=0  "
 
             Conn.Execute(str_month1)
 
