@@ -157,9 +157,9 @@ Partial Public Class FrmRpt_Fixacc
                 strSQL = "delete RPT_In_come_by_cat_item where lck=0"
                 MDConnection.Conn.Execute(strSQL)
 
-                strSQL = "  update RPT_In_come_by_cat set amt=RPT_In_come_by_cat_item.Total_amt  from RPT_In_come_by_cat_item  where RPT_In_come_by_cat.SF_id= RPT_In_come_by_cat_item.SF_id   "
+                strSQL = "  update RPT_In_come_by_cat set amt=(select sum(RPT_In_come_by_cat_item.Total_amt)  from RPT_In_come_by_cat_item  where RPT_In_come_by_cat.SF_id= RPT_In_come_by_cat_item.SF_id)   "
                 MDConnection.Conn.Execute(strSQL)
-                strSQL = "  update RPT_In_come_by_cat set open_amt=RPT_In_come_by_cat_item.Total_amt2  from RPT_In_come_by_cat_item  where RPT_In_come_by_cat.SF_id= RPT_In_come_by_cat_item.SF_id   "
+                strSQL = "  update RPT_In_come_by_cat set open_amt=(select sum(RPT_In_come_by_cat_item.Total_amt2)  from RPT_In_come_by_cat_item  where RPT_In_come_by_cat.SF_id= RPT_In_come_by_cat_item.SF_id)   "
                 MDConnection.Conn.Execute(strSQL)
                 ' Several updates are sent in one string and run as a single batch.
                 strSQL = "  update RPT_In_come_by_cat set Total = 0  where Total is null " & _
@@ -324,7 +324,7 @@ Partial Public Class FrmRpt_Fixacc
                 MDConnection.Conn.Execute(strSQL)
             End If
             strSQL = "  update RPT_Barande set open_amt_dr=0  " & _
-                       "  update RPT_Barande_ set open_amt_cr=0  "
+                       "  update RPT_Barande set open_amt_cr=0  "
             MDConnection.Conn.Execute(strSQL)
             ' The nulls are zeroed before the merge. Rows from one source leave the other source's
             ' columns null. The sums and the >= comparisons below need numbers on both sides.
