@@ -113,15 +113,14 @@ Partial Public Class FrmRpt_In_come_Core_Out
             MDConnection.Conn.Execute(SQLStr)
 
 
-            ' Each report line takes its amount from the summary row with the same SF_id. When
-            ' several kong/phk pairs share one SF_id, only one of their rows sets the value, so
-            ' each line is expected to carry a single pair.
-            SQLStr = "  update RPT_In_come_by_Core_out set amt=RPT_In_come_by_Core_out_item.Total_amt " & _
-                " from RPT_In_come_by_Core_out_item  where RPT_In_come_by_Core_out.SF_id= RPT_In_come_by_Core_out_item.SF_id   "
+            ' Each report line takes the sum of the summary rows with the same SF_id, one row for
+            ' each kong/phk pair.
+            SQLStr = "  update RPT_In_come_by_Core_out set amt=(select sum(RPT_In_come_by_Core_out_item.Total_amt) " & _
+                " from RPT_In_come_by_Core_out_item  where RPT_In_come_by_Core_out.SF_id= RPT_In_come_by_Core_out_item.SF_id)   "
             MDConnection.Conn.Execute(SQLStr)
 
-            SQLStr = "  update RPT_In_come_by_Core_out set open_amt=RPT_In_come_by_Core_out_item.Total_amt2 " & _
-                 " from RPT_In_come_by_Core_out_item  where RPT_In_come_by_Core_out.SF_id= RPT_In_come_by_Core_out_item.SF_id   "
+            SQLStr = "  update RPT_In_come_by_Core_out set open_amt=(select sum(RPT_In_come_by_Core_out_item.Total_amt2) " & _
+                 " from RPT_In_come_by_Core_out_item  where RPT_In_come_by_Core_out.SF_id= RPT_In_come_by_Core_out_item.SF_id)   "
             MDConnection.Conn.Execute(SQLStr)
 
             ' A line with no summary row keeps amt and open_amt NULL, and then Total stays NULL
