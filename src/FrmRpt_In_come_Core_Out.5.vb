@@ -91,15 +91,15 @@ Partial Public Class FrmRpt_In_come_Core_Out
                    "     SELECT  SF_id,sum(Total_amt),sum(Total_amt2),1,kong,phk from   RPT_In_come_by_Core_out_item  group by  SF_id,kong,phk "
             MDConnection.Conn.Execute(sql1)
             ' Only the lck=1 summary rows remain after this, and their AC_code, chk and List
-            ' columns are NULL. The updates below take one row per SF_id. If several kong/phk
-            ' groups share an SF_id, SQL Server takes the value from any one of the matching rows.
+            ' columns are NULL. The updates below add up the rows of each SF_id, one row for
+            ' each kong/phk group.
             sql1 = "delete RPT_In_come_by_Core_out_item where lck=0"
             MDConnection.Conn.Execute(sql1)
-            sql1 = "  update RPT_In_come_by_Core_out set amt=RPT_In_come_by_Core_out_item.Total_amt " & _
-                " from RPT_In_come_by_Core_out_item  where RPT_In_come_by_Core_out.SF_id= RPT_In_come_by_Core_out_item.SF_id   "
+            sql1 = "  update RPT_In_come_by_Core_out set amt=(select sum(RPT_In_come_by_Core_out_item.Total_amt) " & _
+                " from RPT_In_come_by_Core_out_item  where RPT_In_come_by_Core_out.SF_id= RPT_In_come_by_Core_out_item.SF_id)   "
             MDConnection.Conn.Execute(sql1)
-            sql1 = "  update RPT_In_come_by_Core_out set open_amt=RPT_In_come_by_Core_out_item.Total_amt2 " & _
-                " from RPT_In_come_by_Core_out_item  where RPT_In_come_by_Core_out.SF_id= RPT_In_come_by_Core_out_item.SF_id   "
+            sql1 = "  update RPT_In_come_by_Core_out set open_amt=(select sum(RPT_In_come_by_Core_out_item.Total_amt2) " & _
+                " from RPT_In_come_by_Core_out_item  where RPT_In_come_by_Core_out.SF_id= RPT_In_come_by_Core_out_item.SF_id)   "
             MDConnection.Conn.Execute(sql1)
             ' Example: amt 1200 and open_amt 300 give Total 1500. A line that got no value from
             ' the items keeps NULL, and NULL plus anything is NULL.
