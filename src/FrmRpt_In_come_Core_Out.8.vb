@@ -82,13 +82,13 @@ Partial Public Class FrmRpt_In_come_Core_Out
             MDConnection.Conn.Execute(SQLStr)
             SQLStr = "delete RPT_In_come_by_Core_out_item where lck=0"
             MDConnection.Conn.Execute(SQLStr)
-            SQLStr = "  update RPT_In_come_by_Core_out set amt=RPT_In_come_by_Core_out_item.Total_amt " &
+            SQLStr = "  update RPT_In_come_by_Core_out set amt=(select sum(RPT_In_come_by_Core_out_item.Total_amt) " &
                         " from RPT_In_come_by_Core_out_item " &
-                        " where RPT_In_come_by_Core_out.SF_id= RPT_In_come_by_Core_out_item.SF_id   "
+                        " where RPT_In_come_by_Core_out.SF_id= RPT_In_come_by_Core_out_item.SF_id)   "
             MDConnection.Conn.Execute(SQLStr)
-            SQLStr = "  update RPT_In_come_by_Core_out set open_amt=RPT_In_come_by_Core_out_item.Total_amt2 " &
+            SQLStr = "  update RPT_In_come_by_Core_out set open_amt=(select sum(RPT_In_come_by_Core_out_item.Total_amt2) " &
                         " from RPT_In_come_by_Core_out_item " &
-                        " where RPT_In_come_by_Core_out.SF_id= RPT_In_come_by_Core_out_item.SF_id   "
+                        " where RPT_In_come_by_Core_out.SF_id= RPT_In_come_by_Core_out_item.SF_id)   "
             MDConnection.Conn.Execute(SQLStr)
             ' In SQL a NULL amt or open_amt makes Total NULL, which is what a section with no item
             ' rows gets.
