@@ -128,16 +128,16 @@ Partial Public Class FrmRpt_In_come_Core_in
             SQL = "delete RPT_In_come_by_Core_in_item where lck=0"
             MDConnection.Conn.Execute(SQL)
 
-            SQL = "  update RPT_In_come_by_Core_in set amt=RPT_In_come_by_Core_in_item.Total_amt " & _
+            SQL = "  update RPT_In_come_by_Core_in set amt=(select sum(RPT_In_come_by_Core_in_item.Total_amt) " & _
                   " from RPT_In_come_by_Core_in_item " & _
-                  " where RPT_In_come_by_Core_in.SF_id= RPT_In_come_by_Core_in_item.SF_id   "
+                  " where RPT_In_come_by_Core_in.SF_id= RPT_In_come_by_Core_in_item.SF_id)   "
             ' Each header row takes amt and open_amt from the summed item rows with the same
-            ' SF_id. Header rows with no items are left as inserted.
+            ' SF_id. Header rows with no items get NULL, as inserted.
             MDConnection.Conn.Execute(SQL)
 
-            SQL = "  update RPT_In_come_by_Core_in set open_amt=RPT_In_come_by_Core_in_item.Total_amt2 " & _
+            SQL = "  update RPT_In_come_by_Core_in set open_amt=(select sum(RPT_In_come_by_Core_in_item.Total_amt2) " & _
                   " from RPT_In_come_by_Core_in_item " & _
-                  " where RPT_In_come_by_Core_in.SF_id= RPT_In_come_by_Core_in_item.SF_id   "
+                  " where RPT_In_come_by_Core_in.SF_id= RPT_In_come_by_Core_in_item.SF_id)   "
             MDConnection.Conn.Execute(SQL)
 
             ' Total is amt plus open_amt, for example 300 + 1200 = 1500. In SQL the result is NULL
