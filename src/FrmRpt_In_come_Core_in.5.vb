@@ -126,15 +126,14 @@ Partial Public Class FrmRpt_In_come_Core_in
             Conn.Execute(strSQL)
 
 
-            ' This joins on SF_id alone, so it gives one definite value per line only while each
-            ' SF_id has a single kong and phk pair among the collapsed rows. Lines with no items
-            ' keep amt and open_amt NULL.
-            strSQL = "  update RPT_In_come_by_Core_in set amt=RPT_In_come_by_Core_in_item.Total_amt  " _
-                   & "from RPT_In_come_by_Core_in_item  where RPT_In_come_by_Core_in.SF_id= RPT_In_come_by_Core_in_item.SF_id   "
+            ' This sums the collapsed rows of each SF_id, one for each kong and phk pair. Lines
+            ' with no items keep amt and open_amt NULL.
+            strSQL = "  update RPT_In_come_by_Core_in set amt=(select sum(RPT_In_come_by_Core_in_item.Total_amt)  " _
+                   & "from RPT_In_come_by_Core_in_item  where RPT_In_come_by_Core_in.SF_id= RPT_In_come_by_Core_in_item.SF_id)   "
             Conn.Execute(strSQL)
 
-            strSQL = "  update RPT_In_come_by_Core_in set open_amt=RPT_In_come_by_Core_in_item.Total_amt2 " _
-                    & " from RPT_In_come_by_Core_in_item  where RPT_In_come_by_Core_in.SF_id= RPT_In_come_by_Core_in_item.SF_id   "
+            strSQL = "  update RPT_In_come_by_Core_in set open_amt=(select sum(RPT_In_come_by_Core_in_item.Total_amt2) " _
+                    & " from RPT_In_come_by_Core_in_item  where RPT_In_come_by_Core_in.SF_id= RPT_In_come_by_Core_in_item.SF_id)   "
             Conn.Execute(strSQL)
 
             ' Example: amt 300 and open_amt 200 give Total 500. If either side is NULL, Total is
