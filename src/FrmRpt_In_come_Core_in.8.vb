@@ -59,10 +59,10 @@ Partial Public Class FrmRpt_In_come_Core_in
             Sql = "delete RPT_In_come_by_Core_in_item where lck=0"
             MDConnection.Conn.Execute(Sql)
 
-            Sql = "  update RPT_In_come_by_Core_in set amt=RPT_In_come_by_Core_in_item.Total_amt  from RPT_In_come_by_Core_in_item  where RPT_In_come_by_Core_in.SF_id= RPT_In_come_by_Core_in_item.SF_id   "
+            Sql = "  update RPT_In_come_by_Core_in set amt=(select sum(RPT_In_come_by_Core_in_item.Total_amt)  from RPT_In_come_by_Core_in_item  where RPT_In_come_by_Core_in.SF_id= RPT_In_come_by_Core_in_item.SF_id)   "
             MDConnection.Conn.Execute(Sql)
 
-            Sql = "  update RPT_In_come_by_Core_in set open_amt=RPT_In_come_by_Core_in_item.Total_amt2  from RPT_In_come_by_Core_in_item  where RPT_In_come_by_Core_in.SF_id= RPT_In_come_by_Core_in_item.SF_id   "
+            Sql = "  update RPT_In_come_by_Core_in set open_amt=(select sum(RPT_In_come_by_Core_in_item.Total_amt2)  from RPT_In_come_by_Core_in_item  where RPT_In_come_by_Core_in.SF_id= RPT_In_come_by_Core_in_item.SF_id)   "
             MDConnection.Conn.Execute(Sql)
             Sql = "  update RPT_In_come_by_Core_in set Total=amt+open_amt  "
             MDConnection.Conn.Execute(Sql)
