@@ -151,14 +151,14 @@ Partial Public Class FrmRpt_In_come_budget
 
             ' Header amounts come from the collapsed item rows, matched on SF_id alone.
             SQL = " " & _
-            " update RPT_In_come_by_Budget set amt=RPT_In_come_by_Budget_item.Total_amt  " & _
-            " from RPT_In_come_by_Budget_item  where RPT_In_come_by_Budget.SF_id= RPT_In_come_by_Budget_item.SF_id   " & _
+            " update RPT_In_come_by_Budget set amt=(select sum(RPT_In_come_by_Budget_item.Total_amt)  " & _
+            " from RPT_In_come_by_Budget_item  where RPT_In_come_by_Budget.SF_id= RPT_In_come_by_Budget_item.SF_id)   " & _
             " "
             Conn.Execute(SQL)
 
             SQL = " " & _
-            " update RPT_In_come_by_Budget set open_amt=RPT_In_come_by_Budget_item.Total_amt2  " & _
-            " from RPT_In_come_by_Budget_item  where RPT_In_come_by_Budget.SF_id= RPT_In_come_by_Budget_item.SF_id   " & _
+            " update RPT_In_come_by_Budget set open_amt=(select sum(RPT_In_come_by_Budget_item.Total_amt2)  " & _
+            " from RPT_In_come_by_Budget_item  where RPT_In_come_by_Budget.SF_id= RPT_In_come_by_Budget_item.SF_id)   " & _
             " "
             Conn.Execute(SQL)
 
