@@ -135,15 +135,15 @@ Partial Public Class FrmRpt_In_come_budget
             StrSQL1 = "delete RPT_In_come_by_Budget_item where lck=0"
             MDConnection.Conn.Execute(StrSQL1)
 
-            ' SF_id rows with no item rows are not matched and keep amt and open_amt NULL.
-            StrSQL1 = "  update RPT_In_come_by_Budget set amt=RPT_In_come_by_Budget_item.Total_amt " & _
+            ' SF_id rows with no item rows keep amt and open_amt NULL.
+            StrSQL1 = "  update RPT_In_come_by_Budget set amt=(select sum(RPT_In_come_by_Budget_item.Total_amt) " & _
                       " from RPT_In_come_by_Budget_item " & _
-                      " where RPT_In_come_by_Budget.SF_id= RPT_In_come_by_Budget_item.SF_id   "
+                      " where RPT_In_come_by_Budget.SF_id= RPT_In_come_by_Budget_item.SF_id)   "
             MDConnection.Conn.Execute(StrSQL1)
 
-            StrSQL1 = "  update RPT_In_come_by_Budget set open_amt=RPT_In_come_by_Budget_item.Total_amt2 " & _
+            StrSQL1 = "  update RPT_In_come_by_Budget set open_amt=(select sum(RPT_In_come_by_Budget_item.Total_amt2) " & _
                      " from RPT_In_come_by_Budget_item " & _
-                     " where RPT_In_come_by_Budget.SF_id= RPT_In_come_by_Budget_item.SF_id   "
+                     " where RPT_In_come_by_Budget.SF_id= RPT_In_come_by_Budget_item.SF_id)   "
             MDConnection.Conn.Execute(StrSQL1)
 
             ' In SQL, NULL plus a number is NULL, so Total stays NULL unless both parts are set.
