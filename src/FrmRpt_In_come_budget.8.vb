@@ -110,12 +110,12 @@ Partial Public Class FrmRpt_In_come_budget
             str = "delete RPT_In_come_by_Budget_item where lck=0"
 
             Conn.Execute(str)
-            ' Headers with no item rows are not matched, so they keep amt and open_amt null. That
+            ' Headers with no item rows keep amt and open_amt null. That
             ' also makes Total null below.
-            str = "  update RPT_In_come_by_Budget set amt=RPT_In_come_by_Budget_item.Total_amt  from RPT_In_come_by_Budget_item  where RPT_In_come_by_Budget.SF_id= RPT_In_come_by_Budget_item.SF_id   "
+            str = "  update RPT_In_come_by_Budget set amt=(select sum(RPT_In_come_by_Budget_item.Total_amt)  from RPT_In_come_by_Budget_item  where RPT_In_come_by_Budget.SF_id= RPT_In_come_by_Budget_item.SF_id)   "
             Conn.Execute(str)
             'insert Year
-            str = "  update RPT_In_come_by_Budget set open_amt=RPT_In_come_by_Budget_item.Total_amt2  from RPT_In_come_by_Budget_item  where RPT_In_come_by_Budget.SF_id= RPT_In_come_by_Budget_item.SF_id   "
+            str = "  update RPT_In_come_by_Budget set open_amt=(select sum(RPT_In_come_by_Budget_item.Total_amt2)  from RPT_In_come_by_Budget_item  where RPT_In_come_by_Budget.SF_id= RPT_In_come_by_Budget_item.SF_id)   "
             Conn.Execute(str)
             ' Example: amt 500 and open_amt 200 give Total 700. A null on either side gives null.
             str = "  update RPT_In_come_by_Budget set Total=amt+open_amt  "
