@@ -212,14 +212,14 @@ Partial Public Class FrmRpt_Income_by_Cat
                 sql = "delete RPT_In_come_by_cat_item where lck=0"
                 Conn.Execute(sql)
 
-                ' This joins on SF_id alone, so each line expects a single summary row. That holds
-                ' when all items of an SF_id share the same kong and phk.
-                sql = "  update RPT_In_come_by_cat set amt=RPT_In_come_by_cat_item.Total_amt  " &
-                    "from RPT_In_come_by_cat_item  where RPT_In_come_by_cat.SF_id= RPT_In_come_by_cat_item.SF_id   "
+                ' This sums the summary rows of each SF_id, one for each kong and phk its items
+                ' carry.
+                sql = "  update RPT_In_come_by_cat set amt=(select sum(RPT_In_come_by_cat_item.Total_amt)  " &
+                    "from RPT_In_come_by_cat_item  where RPT_In_come_by_cat.SF_id= RPT_In_come_by_cat_item.SF_id)   "
                 Conn.Execute(sql)
 
-                sql = "  update RPT_In_come_by_cat set open_amt=RPT_In_come_by_cat_item.Total_amt2  " &
-                    "from RPT_In_come_by_cat_item  where RPT_In_come_by_cat.SF_id= RPT_In_come_by_cat_item.SF_id   "
+                sql = "  update RPT_In_come_by_cat set open_amt=(select sum(RPT_In_come_by_cat_item.Total_amt2)  " &
+                    "from RPT_In_come_by_cat_item  where RPT_In_come_by_cat.SF_id= RPT_In_come_by_cat_item.SF_id)   "
                 Conn.Execute(sql)
                 ' A null amt or open_amt makes Total null, and the zero fill below then sets it to
                 ' 0, not to the other operand. For example, amt 100 with a null open_amt ends with
@@ -572,7 +572,7 @@ Partial Public Class FrmRpt_Income_by_Cat
             End If
 
 
-            sql = "  update RPT_Barande set open_amt_dr=0    update RPT_Barande_ set open_amt_cr=0  "
+            sql = "  update RPT_Barande set open_amt_dr=0    update RPT_Barande set open_amt_cr=0  "
             Conn.Execute(sql)
 
             ' Each insert fills only its own pair of columns. Zeroing the rest before the
