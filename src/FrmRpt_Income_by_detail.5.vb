@@ -131,14 +131,14 @@ Partial Public Class FrmRpt_Income_by_detail
 
 				' A line with no item row left after grouping keeps amt NULL until the zeroing
 				' pass below.
-				StrSql = "  update RPT_In_come_by_detail set amt=RPT_In_come_by_detail_item.Total_amt " & _
+				StrSql = "  update RPT_In_come_by_detail set amt=(select sum(RPT_In_come_by_detail_item.Total_amt) " & _
 						 " from RPT_In_come_by_detail_item " & _
-						 " where RPT_In_come_by_detail.SF_id= RPT_In_come_by_detail_item.SF_id   "
+						 " where RPT_In_come_by_detail.SF_id= RPT_In_come_by_detail_item.SF_id)   "
 				MDConnection.Conn.Execute(StrSql)
 				
-				StrSql = "  update RPT_In_come_by_detail set open_amt=RPT_In_come_by_detail_item.Total_amt2 " & _
+				StrSql = "  update RPT_In_come_by_detail set open_amt=(select sum(RPT_In_come_by_detail_item.Total_amt2) " & _
 						 " from RPT_In_come_by_detail_item " & _
-						 " where RPT_In_come_by_detail.SF_id= RPT_In_come_by_detail_item.SF_id   "
+						 " where RPT_In_come_by_detail.SF_id= RPT_In_come_by_detail_item.SF_id)   "
 				MDConnection.Conn.Execute(StrSql)
 				
 				' Total is computed before the NULL-to-zero pass below. A line whose amt or
