@@ -258,23 +258,23 @@ Partial Public Class FrmRpt_Statement_of_cash_flows1
             S = "delete RPT_Cash_flow_item where lck=0"
             Conn.Execute(S)
 
-            ' Every column is taken from the grouped row flagged kong=1. A line with no such row
-            ' keeps amt unchanged.
-            S = "  update RPT_Cash_flow set amt=RPT_Cash_flow_item.Total_amt " & _
+            ' amt sums the grouped rows flagged kong=1. A line with no such row keeps amt null,
+            ' as inserted.
+            S = "  update RPT_Cash_flow set amt=(select sum(RPT_Cash_flow_item.Total_amt) " & _
                 " from RPT_Cash_flow_item " & _
                 " where RPT_Cash_flow.SF_id= RPT_Cash_flow_item.SF_id " & _
-                 " and RPT_Cash_flow_item.kong=1 "
+                 " and RPT_Cash_flow_item.kong=1) "
             Conn.Execute(S)
 
-            S = "  update RPT_Cash_flow set amt2=RPT_Cash_flow_item.Total_amt2 " & _
+            S = "  update RPT_Cash_flow set amt2=(select sum(RPT_Cash_flow_item.Total_amt2) " & _
                 " from RPT_Cash_flow_item " & _
                 " where RPT_Cash_flow.SF_id= RPT_Cash_flow_item.SF_id " & _
-                  " and RPT_Cash_flow_item.phk=1 "
+                  " and RPT_Cash_flow_item.phk=1) "
             Conn.Execute(S)
 
 
-            ' SQL addition gives null if either amt or amt2 is null.
-            S = "  update RPT_Cash_flow set close_amt=amt+amt2 " & _
+            ' SQL addition gives null if either amt or amt2 is null, so a null one counts as 0.
+            S = "  update RPT_Cash_flow set close_amt=isnull(amt,0)+isnull(amt2,0) " & _
                " "
             Conn.Execute(S)
 
@@ -371,7 +371,7 @@ Partial Public Class FrmRpt_Statement_of_cash_flows1
 
             End If
 
-            S = "  update RPT_Barande set open_amt_dr=0    update RPT_Barande_ set open_amt_cr=0  "
+            S = "  update RPT_Barande set open_amt_dr=0    update RPT_Barande set open_amt_cr=0  "
             Conn.Execute(S)
 
 
