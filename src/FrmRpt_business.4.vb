@@ -253,7 +253,7 @@ Partial Public Class FrmRpt_business
                 MDConnection.Conn.Execute(sqlStringCom)
             End If
             sqlStringCom = "  update RPT_Barande set open_amt_dr=0    " & _
-               "update RPT_Barande_ set open_amt_cr=0  "
+               "update RPT_Barande set open_amt_cr=0  "
             MDConnection.Conn.Execute(sqlStringCom)
 
             sqlStringCom = "  update RPT_Barande_1 set open_amt_dr=0 where open_amt_dr is null   " & _
