@@ -433,7 +433,7 @@ Partial Public Class FrmRpt_flows_aom
 
             End If
 
-            strSQL = "  update RPT_Barande set open_amt_dr=0    update RPT_Barande_ set open_amt_cr=0  "
+            strSQL = "  update RPT_Barande set open_amt_dr=0    update RPT_Barande set open_amt_cr=0  "
             Conn.Execute(strSQL)
 
             strSQL = "  update RPT_Barande_1 set open_amt_dr=0 where open_amt_dr is null " & _
