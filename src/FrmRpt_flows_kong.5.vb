@@ -284,7 +284,7 @@ Partial Public Class FrmRpt_flows_kong
                 Conn.Execute(Str_1)
 
             End If
-            Str_1 = "  update RPT_Barande set open_amt_dr=0    update RPT_Barande_ set open_amt_cr=0  "
+            Str_1 = "  update RPT_Barande set open_amt_dr=0    update RPT_Barande set open_amt_cr=0  "
             Conn.Execute(Str_1)
 
             ' Each insert above fills only some columns of a row. Zeroing the rest before the
