@@ -173,11 +173,11 @@ Partial Public Class FrmRpt_water_install
                 ' rows remain.
                 SQLStr = "delete RPT_water_Install_item where lck=0"
                 Conn.Execute(SQLStr)
-                SQLStr = "  update RPT_water_Install set amt=RPT_water_Install_item.Total_amt " & _
-                         " from RPT_water_Install_item  where RPT_water_Install.SF_id= RPT_water_Install_item.SF_id   "
+                SQLStr = "  update RPT_water_Install set amt=(select sum(RPT_water_Install_item.Total_amt) " & _
+                         " from RPT_water_Install_item  where RPT_water_Install.SF_id= RPT_water_Install_item.SF_id)   "
                 Conn.Execute(SQLStr)
-                SQLStr = "  update RPT_water_Install set open_amt=RPT_water_Install_item.Total_amt2 " & _
-                         " from RPT_water_Install_item  where RPT_water_Install.SF_id= RPT_water_Install_item.SF_id   "
+                SQLStr = "  update RPT_water_Install set open_amt=(select sum(RPT_water_Install_item.Total_amt2) " & _
+                         " from RPT_water_Install_item  where RPT_water_Install.SF_id= RPT_water_Install_item.SF_id)   "
                 Conn.Execute(SQLStr)
                 ' Total comes out null when amt or open_amt is null, for example for a line with
                 ' no items.
