@@ -213,14 +213,14 @@ Partial Public Class FrmRpt_water_volume
                 Conn.Execute(Sql)
 
                 Sql =
-                    "  update RPT_water_volume set amt=RPT_water_volume_item.Total_amt " _
+                    "  update RPT_water_volume set amt=(select sum(RPT_water_volume_item.Total_amt) " _
                     & " from RPT_water_volume_item " _
-                    & " where RPT_water_volume.SF_id= RPT_water_volume_item.SF_id   "
+                    & " where RPT_water_volume.SF_id= RPT_water_volume_item.SF_id)   "
                 Conn.Execute(Sql)
                 Sql =
-                    "  update RPT_water_volume set open_amt=RPT_water_volume_item.Total_amt2 " _
+                    "  update RPT_water_volume set open_amt=(select sum(RPT_water_volume_item.Total_amt2) " _
                     & " from RPT_water_volume_item " _
-                    & " where RPT_water_volume.SF_id= RPT_water_volume_item.SF_id   "
+                    & " where RPT_water_volume.SF_id= RPT_water_volume_item.SF_id)   "
                 Conn.Execute(Sql)
 
                 ' Total is null for any row where amt or open_amt stayed null, for example an
