@@ -1401,10 +1401,6 @@ CREATE TABLE RPT_Barande2 (
     lck integer
 );
 
-CREATE TABLE RPT_Barande_ (
-    open_amt_cr numeric
-);
-
 CREATE TABLE RPT_Barande_1 (
     ac_code varchar,
     open_amt_dr numeric,
