@@ -14,11 +14,12 @@ Partial Public Class FrmRpt_Financial_statment
                 Do While Not .EOF
                     AllUser.Acc_Code = .Fields("Ac_code").Value.ToString
                     item = .Fields("ac").Value.ToString
-                    If AllUser.Acc_Code = "" Then Exit Sub
+                    If AllUser.Acc_Code = "" Then rs.Close() : Exit Sub
                     ' A match ends the whole load, not just this account, so accounts after the
                     ' first already-listed one are not added.
                     For r1 = 1 To FG_AC.Rows - 1
                         If AllUser.Acc_Code = FG_AC.TextMatrix(r1, 2) Then
+                            rs.Close()
                             Exit Sub
                         End If
                     Next
@@ -33,6 +34,7 @@ Partial Public Class FrmRpt_Financial_statment
                 Loop
             End If
         End With
+        rs.Close()
     End Sub
     Private Sub load_any_ac()
         ac_A = ""
