@@ -19,12 +19,14 @@ Partial Public Class FrmRpt_Fixacc
                 AllUser.Acc_Code = rs.Fields("Ac_code").Value.ToString
                 S_Sign = rs.Fields("ac").Value.ToString
                 If AllUser.Acc_Code = "" Then
+                    rs.Close()
                     Return
                 End If
                 For i = 1 To FG_AC.Rows - 1
                     If AllUser.Acc_Code = FG_AC.TextMatrix(i, 2) Then
                         ' Hitting a code already in column 2 ends the whole load, so later rows
                         ' are not added.
+                        rs.Close()
                         Return
                     End If
                 Next
@@ -32,6 +34,7 @@ Partial Public Class FrmRpt_Fixacc
                 rs.MoveNext()
             Loop
         End If
+        rs.Close()
         rs = Nothing
     End Sub
     Private Sub load_any_ac()
