@@ -21,9 +21,10 @@ Partial Public Class FrmRpt_Income_by_Cat
                     ASC_ = .Fields("ac").Value.ToString
                     ' An empty code, or one already in the grid, ends the whole load, so later
                     ' rows are not added.
-                    If AllUser.Acc_Code = "" Then Exit Sub
+                    If AllUser.Acc_Code = "" Then rs.Close() : Exit Sub
                     For J As Integer = 1 To FG_AC.Rows - 1
                         If AllUser.Acc_Code = FG_AC.TextMatrix(J, 2) Then
+                            rs.Close()
                             Exit Sub
                         End If
                     Next J
@@ -42,6 +43,7 @@ Partial Public Class FrmRpt_Income_by_Cat
                 End While
             End If
         End With
+        rs.Close()
 
     End Sub
     ''' <summary>
