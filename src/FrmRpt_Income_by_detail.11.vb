@@ -19,12 +19,14 @@ Partial Public Class FrmRpt_Income_by_detail
                 AllUser.Acc_Code = rs.Fields("Ac_code").value.ToString
                 str = rs.Fields("ac").value.ToString
                 If AllUser.Acc_Code = "" Then
+                    rs.Close()
                     Exit Sub
                 End If
                 For RowGrid = 1 To Me.FG_AC.Rows - 1
                     ' A code already in grid column 2 ends the whole load, so later rows in this
                     ' result are skipped too.
                     If AllUser.Acc_Code = Me.FG_AC.get_TextMatrix(RowGrid, 2) Then
+                        rs.Close()
                         Exit Sub
                     End If
                 Next
@@ -32,6 +34,7 @@ Partial Public Class FrmRpt_Income_by_detail
                 rs.MoveNext()
             Loop
         End If
+        rs.Close()
         rs = Nothing
     End Sub
     Private Sub load_any_ac()
