@@ -37,6 +37,7 @@ Partial Public Class FrmRpt_Acc_payable
         ' built from that.
         LoadRs("Select * From AP_Donnor Where Don_Sym=N'" & Apostrophe(Trim(Cmb_donner.Text)) & "'   ", Rsdonner)
         If Rsdonner.RecordCount > 0 Then txtdonner_ID.Text = Trim(Rsdonner.Fields("Don_ID").Value)
+        Rsdonner.Close()
 
         ' Index 0 clears the donor condition in shr_cuntry. Any other index adds a Don_ID match.
         If Cmb_donner.SelectedIndex = 0 Then
@@ -126,8 +127,10 @@ Partial Public Class FrmRpt_Acc_payable
         Dim L As Integer
         Dim RA As ADODB.Recordset
         Dim Sql As String, SSQL As String
-        ' Every group row is deleted first and the whole grid is written back. No transaction is
-        ' used, so an error during the inserts leaves only the rows inserted before it.
+        ' Every group row is deleted first and the whole grid is written back. Both run in one
+        ' transaction, so an error during the inserts brings the earlier rows back.
+        MDConnection.Conn.BeginTrans()
+        Try
         MDConnection.Conn.Execute("DELETE FROM Acc_payable  ")
         RA = New ADODB.Recordset
         With RA
@@ -146,7 +149,13 @@ Partial Public Class FrmRpt_Acc_payable
 
                 End If
             Next
+            RA.Close()
         End With
+        MDConnection.Conn.CommitTrans()
+        Catch
+            MDConnection.Conn.RollbackTrans()
+            Throw
+        End Try
         MsgBox("Save complete!")
     End Sub
 
@@ -256,6 +265,7 @@ Partial Public Class FrmRpt_Acc_payable
 
                 End If
             Next
+            RA.Close()
         End With
         MsgBox("Save complete!")
     End Sub
