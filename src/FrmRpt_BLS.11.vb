@@ -127,6 +127,8 @@ Partial Public Class FrmRpt_BLS
         Dim I As Integer
         ' Saving rebuilds the whole BLS table from the grid, so rows removed by double-click are
         ' gone from the database only after this runs.
+        MDConnection.Conn.BeginTrans()
+        Try
         MDConnection.Conn.Execute("DELETE FROM BLS  ")
 
         sql32 = "Select * FROM BLS  "
@@ -142,6 +144,11 @@ Partial Public Class FrmRpt_BLS
             Else
             End If
         Next
+        MDConnection.Conn.CommitTrans()
+        Catch
+            MDConnection.Conn.RollbackTrans()
+            Throw
+        End Try
 
         Rs32.Close()
         Rs32 = Nothing
