@@ -37,6 +37,7 @@ Partial Public Class FrmRpt_BLS_liability
         If RsTmp.RecordCount > 0 Then
             txtdonner_ID.Text = Trim(RsTmp.Fields("Don_ID").Value)
         End If
+        RsTmp.Close()
         ' Index 0 means all donors, so no filter fragment is set. Otherwise shr_cuntry holds an
         ' AND condition on the donor id.
         If Cmb_donner.SelectedIndex = 0 Then
@@ -121,8 +122,10 @@ Partial Public Class FrmRpt_BLS_liability
         Dim strSQL As String
         Dim StrLonginsert As String
         ' The whole table is emptied and rebuilt from the grid, so a line removed from the grid is
-        ' gone from the database after saving. If an insert fails part way, the deleted rows are
-        ' not put back here.
+        ' gone from the database after saving. Delete and inserts share one transaction, so an
+        ' insert that fails part way puts the deleted rows back.
+        Conn.BeginTrans()
+        Try
         Conn.Execute("DELETE FROM BLS_liability  ")
         Rs = New ADODB.Recordset
         Rs2 = Rs
@@ -140,6 +143,12 @@ Partial Public Class FrmRpt_BLS_liability
             Else
             End If
         Next
+        Rs2.Close()
+        Conn.CommitTrans()
+        Catch
+            Conn.RollbackTrans()
+            Throw
+        End Try
         Rs = Nothing
         MsgBox("Save complete!")
     End Sub
@@ -245,6 +254,7 @@ Partial Public Class FrmRpt_BLS_liability
             Else
             End If
         Next
+        Rs2.Close()
         Rs = Nothing
         MsgBox("Save complete!")
     End Sub
