@@ -262,6 +262,7 @@ Partial Public Class FrmRpt_Barnce
         If RsDonner.RecordCount > 0 Then
             txtdonner_ID.Text = Trim(RsDonner.Fields("Don_ID").Value)
         End If
+        RsDonner.Close()
 
         ' Index 0 is the first donor-list entry and always clears both donor filters.
         If Cmb_donner.SelectedIndex = 0 Then
