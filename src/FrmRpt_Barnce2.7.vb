@@ -288,6 +288,7 @@ Partial Public Class FrmRpt_Barnce2
         If rs.RecordCount > 0 Then
             txtdonner_ID.Text = Trim(rs.Fields("Don_ID").Value)
         End If
+        rs.Close()
 
         ' The first entry removes the donor filter; any other entry filters both queries by its
         ' Don_ID.
