@@ -266,6 +266,7 @@ Partial Public Class FrmRpt_Barnce_10Col
         If oRs.RecordCount > 0 Then
             txtdonner_ID.Text = Trim(oRs.Fields("Don_ID").Value)
         End If
+        oRs.Close()
         ' Index 0 means no donor filter. shr_cuntry uses the AP_Donnor table name; Shr_Donnor uses
         ' the bare column.
         If Cmb_donner.SelectedIndex = 0 Then
