@@ -102,6 +102,7 @@ Partial Public Class FrmRpt_Barnce_Yearly
         Dim rs As New ADODB.Recordset
         Call LoadRs("Select * From AP_Donnor Where Don_nm_L=N'" & Replace(Trim(Cmb_donner.Text), "'", "''") & "'   ", rs)
         If rs.RecordCount > 0 Then txtdonner_ID.Text = Trim(rs.Fields("Don_ID").Value)
+        rs.Close()
         ' The first item, added in Load, means all donors, so no filter is applied. Any other item
         ' filters on the id looked up above. If that lookup finds no row, txtdonner_ID keeps its
         ' previous value.
