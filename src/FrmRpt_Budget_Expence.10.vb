@@ -37,6 +37,7 @@ Partial Public Class FrmRpt_Budget_Expence
         If Rs.RecordCount > 0 Then
             Me.txtdonner_ID.Text = Trim(Rs!Don_ID)
         End If
+        Rs.Close()
         ' Index 0 clears the donor filter. Any other index restricts shr_cuntry to the looked-up
         ' Don_ID.
         If Me.Cmb_donner.SelectedIndex = 0 Then
@@ -150,6 +151,7 @@ Partial Public Class FrmRpt_Budget_Expence
                 Conn.Execute(sSQL)
             End If
         Next I
+        Rs.Close()
 
         MsgBox("Save complete!")
 
@@ -251,6 +253,7 @@ Partial Public Class FrmRpt_Budget_Expence
                 End If
             End If
         Next I
+        Rs.Close()
 
         MsgBox("Save complete!")
 
