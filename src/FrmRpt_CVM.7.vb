@@ -261,6 +261,7 @@ Partial Public Class FrmRpt_CVM
         If RsDon.RecordCount > 0 Then
             txtdonner_ID.Text = Trim(RsDon.Fields("Don_ID").Value)
         End If
+        RsDon.Close()
         ' The first donor entry clears the donor filter instead of filtering by its id.
         If Cmb_donner.SelectedIndex = 0 Then
             shr_cuntry = ""
@@ -413,6 +414,7 @@ Partial Public Class FrmRpt_CVM
             Throw
         End Try
 
+        RsCVM.Close()
         RsCVM = Nothing
         MsgBox("Save complete!")
     End Sub
