@@ -119,6 +119,7 @@ Partial Public Class FrmRpt_CVM
 
             End If
         Next
+        rsn.Close()
         rsn = Nothing
         MsgBox("Save complete!")
 
