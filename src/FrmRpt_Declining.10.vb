@@ -124,6 +124,8 @@ Partial Public Class FrmRpt_Declining
     Private Sub BtnSave_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnSave.Click
         ' Declining is rewritten as a whole. Every row, for all offices, is deleted and the grid
         ' is written back, so a row removed from FG_AC_Book leaves the table only on this save.
+        Conn.BeginTrans()
+        Try
         Conn.Execute("DELETE FROM Declining  ")
         Dim rs As New Recordset
         Dim Sql, Rs_sql As String
@@ -144,6 +146,11 @@ Partial Public Class FrmRpt_Declining
         Next
         rs.Close()
         End With
+        Conn.CommitTrans()
+        Catch
+            Conn.RollbackTrans()
+            Throw
+        End Try
         MsgBox("Save complete!")
     End Sub
 
