@@ -46,6 +46,7 @@ Partial Public Class FrmRpt_Financial_Table1
         LoadRs("Select * From AP_Donnor Where Don_Sym=N'" & Apostrophe(Trim(Cmb_donner.Text)) & "'   ", MRs)
         ' If no donor matches, txtdonner_ID keeps its previous value.
         If MRs.RecordCount > 0 Then txtdonner_ID.Text = Trim(MRs("Don_ID").Value)
+        MRs.Close()
         ' shr_cuntry holds a SQL fragment that begins with AND. Index 0 leaves it empty, which
         ' means no donor filter.
         If Cmb_donner.SelectedIndex = 0 Then
@@ -139,6 +140,8 @@ Partial Public Class FrmRpt_Financial_Table1
     Private Sub BtnSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnSave.Click
         ' The whole table is emptied first, so the grid replaces every stored report line, not
         ' only the edited ones.
+        Conn.BeginTrans()
+        Try
         Conn.Execute("DELETE FROM Fnc_Table1  ")
         Dim MRs As Recordset
         Dim sql As String
@@ -162,7 +165,13 @@ Partial Public Class FrmRpt_Financial_Table1
             Else
             End If
         Next
+        MRs.Close()
         MRs = Nothing
+        Conn.CommitTrans()
+        Catch
+            Conn.RollbackTrans()
+            Throw
+        End Try
         MsgBox("Save complete!")
     End Sub
 
@@ -292,6 +301,7 @@ Partial Public Class FrmRpt_Financial_Table1
             Else
             End If
         Next
+        MRs.Close()
         MRs = Nothing
         MsgBox("Save complete!")
 
