@@ -147,6 +147,8 @@ Partial Public Class FrmRpt_Financial_Table2
     Private Sub BtnSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnSave.Click
         ' Every row of Fnc_Table2 is deleted, with no office filter, and the whole heading grid is
         ' written back. Rows removed in the grid disappear from the table only here.
+        Conn.BeginTrans()
+        Try
         Conn.Execute("DELETE FROM Fnc_Table2  ")
 
 
@@ -173,6 +175,11 @@ Partial Public Class FrmRpt_Financial_Table2
             Next
             rs.Close()
         End With
+        Conn.CommitTrans()
+        Catch
+            Conn.RollbackTrans()
+            Throw
+        End Try
         MsgBox("Save complete!")
 
     End Sub
