@@ -39,6 +39,7 @@ Partial Public Class FrmRpt_Financial_Table3
         If rs.RecordCount > 0 Then
             txtdonner_ID.Text = Trim(rs.Fields("Don_ID").Value)
         End If
+        rs.Close()
 
         ' Index 0 clears the donor filter. Any other choice builds an AND clause on
         ' AP_Donnor.Don_ID for later queries.
@@ -147,6 +148,8 @@ Partial Public Class FrmRpt_Financial_Table3
 
         Dim FSTR As String
         Dim ACTION_Desc As String
+        MDConnection.Conn.BeginTrans()
+        Try
         MDConnection.Conn.Execute("DELETE FROM Fnc_Table3  ")
         rsToc2 = New ADODB.Recordset
         FSTR = "Select * FROM Fnc_Table3  "
@@ -168,7 +171,13 @@ Partial Public Class FrmRpt_Financial_Table3
             End If
 
         Next
+        rsToc2.Close()
         rsToc2 = Nothing
+        MDConnection.Conn.CommitTrans()
+        Catch
+            MDConnection.Conn.RollbackTrans()
+            Throw
+        End Try
         MsgBox("Save complete!")
     End Sub
 
@@ -288,6 +297,7 @@ Partial Public Class FrmRpt_Financial_Table3
             End If
 
         Next
+        rs.Close()
         rs = Nothing
         MsgBox("Save complete!")
     End Sub
