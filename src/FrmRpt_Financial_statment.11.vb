@@ -36,6 +36,7 @@ Partial Public Class FrmRpt_Financial_statment
         If MRs.RecordCount > 0 Then
             txtdonner_ID.Text = Trim(MRs.Fields("Don_ID").Value)
         End If
+        MRs.Close()
         ' Index 0 means all donors, so the filter is left empty. Otherwise shr_cuntry is a
         ' fragment starting with " AND", to be appended to a report WHERE clause.
         If Cmb_donner.SelectedIndex = 0 Then
@@ -124,9 +125,11 @@ Partial Public Class FrmRpt_Financial_statment
     End Sub
 
     Private Sub BtnSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnSave.Click
-        ' Saving replaces the whole Financ table with the grid's contents. The delete and each
-        ' insert are separate statements, so a failure partway leaves only the rows inserted
-        ' before it.
+        ' Saving replaces the whole Financ table with the grid's contents. The delete and the
+        ' inserts run in one transaction, so a failure partway brings back the rows there were
+        ' before the save.
+        Conn.BeginTrans()
+        Try
         Conn.Execute("DELETE FROM Financ  ")
         Dim RsMain As New ADODB.Recordset
         Dim RsCode As String
@@ -148,6 +151,12 @@ Partial Public Class FrmRpt_Financial_statment
 
             End If
         Next
+        RsMain.Close()
+        Conn.CommitTrans()
+        Catch
+            Conn.RollbackTrans()
+            Throw
+        End Try
 
         MsgBox("Save complete!")
     End Sub
@@ -251,6 +260,7 @@ Partial Public Class FrmRpt_Financial_statment
 
             End If
         Next
+        RsMain.Close()
 
         MsgBox("Save complete!")
     End Sub
