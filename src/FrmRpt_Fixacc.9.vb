@@ -26,6 +26,7 @@ Partial Public Class FrmRpt_Fixacc
         ' When no AP_Donnor row matches, txtdonner_ID keeps its previous value.
         MDConnection.LoadRs("Select * From AP_Donnor Where Don_Sym=N'" & Apostrophe(Trim(Cmb_donner.Text)) & "'   ", Rec)
         If Rec.RecordCount > 0 Then txtdonner_ID.Text = Trim(Rec.Fields("Don_ID").Value)
+        Rec.Close()
         ' Index 0 means all donors, so the filter is empty. Any other index adds a clause on
         ' AP_Donnor.Don_ID for the chosen donor.
         If Cmb_donner.SelectedIndex = 0 Then shr_cuntry = ""
@@ -105,8 +106,10 @@ Partial Public Class FrmRpt_Fixacc
     End Sub
 
     Private Sub BtnSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnSave.Click
-        ' Every Fixacc row is deleted and the whole grid is written back with no transaction. An
-        ' error partway leaves only the rows inserted up to that point.
+        ' Every Fixacc row is deleted and the whole grid is written back in one transaction. An
+        ' error partway brings back the rows there were before the save.
+        MDConnection.Conn.BeginTrans()
+        Try
         MDConnection.Conn.Execute("DELETE FROM Fixacc  ")
         Dim SumRec As ADODB.Recordset
         Dim iRows As Integer
@@ -124,7 +127,13 @@ Partial Public Class FrmRpt_Fixacc
                 MDConnection.Conn.Execute(SqlStr)
             End If
         Next iRows
+        SumRec.Close()
         SumRec = Nothing
+        MDConnection.Conn.CommitTrans()
+        Catch
+            MDConnection.Conn.RollbackTrans()
+            Throw
+        End Try
         MsgBox("Save complete!")
     End Sub
 
@@ -222,6 +231,7 @@ Partial Public Class FrmRpt_Fixacc
                 End If
             End If
         Next iRows
+        SumRec.Close()
         SumRec = Nothing
         MsgBox("Save complete!")
     End Sub
