@@ -410,6 +410,7 @@ Partial Public Class FrmRpt_Gen_jurnal
             txtdonner_ID.Text = Trim(RsLoad.Fields("Don_ID").Value)
 
         End If
+        RsLoad.Close()
         ' Index 0 means no donor filter; choosing it clears shr_cuntry, including any
         ' sub-department condition it held.
         If Cmb_donner.SelectedIndex = 0 Then
