@@ -106,6 +106,7 @@ Partial Public Class FrmRpt_Gen_jurnal
 
             End If
         Next I
+        RsTemp.Close()
         RsTemp = Nothing
         MsgBox("Save complete!")
     End Sub
@@ -197,6 +198,7 @@ Partial Public Class FrmRpt_Gen_jurnal
 
             End If
         Next I
+        RsTemp.Close()
         RsTemp = Nothing
         MsgBox("Save complete!")
     End Sub
