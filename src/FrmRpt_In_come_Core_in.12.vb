@@ -36,6 +36,7 @@ Partial Public Class FrmRpt_In_come_Core_in
         If Rs_cate.RecordCount > 0 Then
             txtdonner_ID.Text = Trim(Rs_cate.Fields("Don_ID").Value)
         End If
+        Rs_cate.Close()
         ' Index 0 clears the donor filter. Otherwise shr_cuntry holds an SQL fragment starting
         ' with AND that limits rows to this donor.
         If Cmb_donner.SelectedIndex = 0 Then
@@ -129,6 +130,8 @@ Partial Public Class FrmRpt_In_come_Core_in
         ' Saving replaces the whole category table with the grid. Every stored category is deleted
         ' first, then each grid row from 1 to Rows-1 is inserted. A row removed from the grid
         ' disappears from the table here.
+        Conn.BeginTrans()
+        Try
         Conn.Execute("DELETE FROM In_come_by_Core_in  ")
         Dim Rs_cate As Recordset = New Recordset
         Dim MySqlCmd As String
@@ -147,6 +150,12 @@ Partial Public Class FrmRpt_In_come_Core_in
             Else
             End If
         Next
+        Rs_cate.Close()
+        Conn.CommitTrans()
+        Catch
+            Conn.RollbackTrans()
+            Throw
+        End Try
         MsgBox("Save complete!")
     End Sub
     Private Sub FG_AC_ClickEvent(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FG_AC.ClickEvent
@@ -236,6 +245,7 @@ Partial Public Class FrmRpt_In_come_Core_in
             Else
             End If
         Next
+        Rs_cate.Close()
         MsgBox("Save complete!")
     End Sub
 
