@@ -57,6 +57,7 @@ Partial Public Class FrmRpt_In_come_budget
         If RsP.RecordCount > 0 Then
             txtdonner_ID.Text = Trim(RsP.Fields("Don_ID").Value)
         End If
+        RsP.Close()
         ' Index 0 means all donors, so the filter is empty. Otherwise shr_cuntry is a SQL fragment
         ' that joins on AP_Donnor. When no donor row matches, txtdonner_ID keeps its earlier
         ' value, and that value is used here.
@@ -162,8 +163,10 @@ Partial Public Class FrmRpt_In_come_budget
         Dim RsBUD As ADODB.Recordset
 
         ' This clears every row of In_come_by_Budget, with no office or key filter, and then
-        ' reinserts each grid row. The statements run one by one, so if an insert fails, the
-        ' deleted rows stay deleted and only the earlier rows are back.
+        ' reinserts each grid row. The delete and the inserts run in one transaction, so if an
+        ' insert fails, the deleted rows are all back.
+        Conn.BeginTrans()
+        Try
         Conn.Execute("DELETE FROM In_come_by_Budget  ")
         RsBUD = New ADODB.Recordset
         Dim ss As String = "Select * FROM In_come_by_Budget  "
@@ -185,7 +188,13 @@ Partial Public Class FrmRpt_In_come_budget
 
         Next I
 
+        RsBUD.Close()
         RsBUD = Nothing
+        Conn.CommitTrans()
+        Catch
+            Conn.RollbackTrans()
+            Throw
+        End Try
         MsgBox("Save complete!")
 
     End Sub
@@ -287,6 +296,7 @@ Partial Public Class FrmRpt_In_come_budget
 
         Next I
 
+        RsBUD.Close()
         RsBUD = Nothing
         MsgBox("Save complete!")
     End Sub
