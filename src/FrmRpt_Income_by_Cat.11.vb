@@ -37,6 +37,7 @@ Partial Public Class FrmRpt_Income_by_Cat
         ' When the symbol matches no donor, txtdonner_ID keeps its previous value, and the filter
         ' below uses that value.
         If rs.RecordCount > 0 Then txtdonner_ID.Text = Trim(rs!Don_ID)
+        rs.Close()
 
         ' Index 0 clears the filter so no donor restriction applies. Otherwise the filter is kept
         ' as an SQL fragment starting with AND, to be appended to an existing WHERE clause.
@@ -128,6 +129,8 @@ Partial Public Class FrmRpt_Income_by_Cat
     Private Sub BtnSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnSave.Click
         ' Saving replaces the whole table: every category row is deleted first, then each grid row
         ' is inserted again, so a row removed from the grid disappears from the table only here.
+        MDConnection.Conn.BeginTrans()
+        Try
         MDConnection.Conn.Execute("DELETE FROM In_come_by_cat  ")
 
         Dim I As Integer
@@ -151,7 +154,13 @@ Partial Public Class FrmRpt_Income_by_Cat
                 Else
             End If
         Next
+        rs.Close()
         rdRS = Nothing
+        MDConnection.Conn.CommitTrans()
+        Catch
+            MDConnection.Conn.RollbackTrans()
+            Throw
+        End Try
         MsgBox("Save complete!")
     End Sub
     Private Sub FG_AC_ClickEvent(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FG_AC.ClickEvent
@@ -269,6 +278,7 @@ Partial Public Class FrmRpt_Income_by_Cat
             Else
             End If
         Next
+        rs.Close()
         rdRS = Nothing
         MsgBox("Save complete!")
     End Sub
