@@ -40,6 +40,7 @@ Partial Public Class FrmRpt_Income_by_detail
         If rs.RecordCount > 0 Then
             txtdonner_ID.Text = Trim(rs.Fields("Don_ID").Value)
         End If
+        rs.Close()
 
         ' Index 0 means every donor, so the filter is empty. Any other choice adds a Don_ID clause
         ' on AP_Donnor to shr_cuntry.
@@ -140,6 +141,8 @@ Partial Public Class FrmRpt_Income_by_detail
 
         ' Saving replaces the whole table with the grid. Every line not in FG_AC_Book is gone
         ' after this, whatever its office or user.
+        Conn.BeginTrans()
+        Try
         Conn.Execute("DELETE FROM In_come_by_detail  ")
         Dim rssf As ADODB.Recordset
         Dim sql As String
@@ -163,7 +166,13 @@ Partial Public Class FrmRpt_Income_by_detail
 
                 End If
             Next
+            rssf.Close()
         End With
+        Conn.CommitTrans()
+        Catch
+            Conn.RollbackTrans()
+            Throw
+        End Try
         MsgBox("Save complete!")
     End Sub
 
@@ -284,6 +293,7 @@ Partial Public Class FrmRpt_Income_by_detail
 
                 End If
             Next
+            rssf.Close()
         End With
         MsgBox("Save complete!")
     End Sub
