@@ -288,6 +288,7 @@ Partial Public Class FrmRpt_Statement_of_cash_flows1
         If rs.RecordCount > 0 Then
             txtdonner_ID.Text = Trim(rs("Don_ID").Value)
         End If
+        rs.Close()
         ' The first item clears the donor filter. If the lookup above finds nothing, txtdonner_ID
         ' keeps its earlier value.
         If Cmb_donner.SelectedIndex = 0 Then
@@ -368,6 +369,8 @@ Partial Public Class FrmRpt_Statement_of_cash_flows1
         Dim i As Integer
         Dim rs As Recordset
         Dim DT As String
+        conn.BeginTrans()
+        Try
         conn.Execute("DELETE FROM Cash_flow  ")
         rs = New Recordset : LoadRs("Select * FROM Cash_flow  ", rs)
         ' Row 0 is never saved. Blank rows added by Button4 are saved too, as empty SF_id and
@@ -389,6 +392,12 @@ Partial Public Class FrmRpt_Statement_of_cash_flows1
 
             End If
         Next i
+        rs.Close()
+        conn.CommitTrans()
+        Catch
+            conn.RollbackTrans()
+            Throw
+        End Try
         MsgBox("Save complete!")
     End Sub
 
