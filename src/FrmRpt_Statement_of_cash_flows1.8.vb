@@ -98,6 +98,7 @@ Partial Public Class FrmRpt_Statement_of_cash_flows1
             End If
 
         Next
+        RsData.Close()
         RsData = Nothing
         MsgBox("Save complete!")
     End Sub
