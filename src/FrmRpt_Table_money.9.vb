@@ -351,6 +351,7 @@ Partial Public Class FrmRpt_Table_money
         If rsDonner.RecordCount > 0 Then
             txtdonner_ID.Text = Trim(rsDonner.Fields.Item("Don_ID").Value)
         End If
+        rsDonner.Close()
         ' Index 0 means no donor filter.
         If Cmb_donner.SelectedIndex = 0 Then
             shr_cuntry = ""
