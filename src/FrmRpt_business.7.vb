@@ -324,6 +324,7 @@ Partial Public Class FrmRpt_business
         If rs.RecordCount > 0 Then
             txtdonner_ID.Text = Trim(rs!Don_ID)
         End If
+        rs.Close()
         ' The first entry removes the donor filter. Any other entry filters by the looked-up
         ' Don_ID, which keeps its previous value if no row matches.
         If Cmb_donner.SelectedIndex = 0 Then
