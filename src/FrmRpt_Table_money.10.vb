@@ -85,9 +85,11 @@ Partial Public Class FrmRpt_Table_money
     End Sub
     Private Sub BtnSave_Click(sender As Object, e As EventArgs) Handles BtnSave.Click
         ' Every row of KPI_Table is deleted, with no office filter, and the grid is written back
-        ' in full. Rows removed from the grid by double-click are gone after this save. No
-        ' transaction wraps the delete and the inserts, so a failing insert leaves only the rows
-        ' written before it.
+        ' in full. Rows removed from the grid by double-click are gone after this save. One
+        ' transaction wraps the delete and the inserts, so a failing insert brings back the rows
+        ' there were before the save.
+        MDConnection.Conn.BeginTrans()
+        Try
         MDConnection.Conn.Execute(("DELETE FROM KPI_Table  "))
 
         Dim RsKpi As New ADODB.Recordset
@@ -116,7 +118,13 @@ Partial Public Class FrmRpt_Table_money
             End If
         Next
 
+        RsKpi.Close()
         RsKpi = Nothing
+        MDConnection.Conn.CommitTrans()
+        Catch
+            MDConnection.Conn.RollbackTrans()
+            Throw
+        End Try
         MsgBox("Save complete!")
     End Sub
 
@@ -220,6 +228,7 @@ Partial Public Class FrmRpt_Table_money
             End If
         Next
 
+        RsItem.Close()
         RsItem = Nothing
         MsgBox("Save complete!")
     End Sub
