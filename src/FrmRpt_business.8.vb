@@ -27,6 +27,7 @@ Partial Public Class FrmRpt_business
             Else
             End If
         Next
+        Rs.Close()
         Rs = Nothing
         MsgBox("Save complete!")
     End Sub
@@ -126,6 +127,7 @@ Partial Public Class FrmRpt_business
             Else
             End If
         Next
+        Rs.Close()
         Rs = Nothing
         MsgBox("Save complete!")
     End Sub
