@@ -362,6 +362,7 @@ Partial Public Class FrmRpt_flows_aom
 
             txtdonner_ID.Text = Trim(rsDonor.Fields("Don_ID").Value)
         End If
+        rsDonor.Close()
 
         ' The first entry removes the donor condition and any other entry adds a Don_ID match. The
         ' id comes from Don_Sym, not the display index.
