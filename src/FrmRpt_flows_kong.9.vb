@@ -339,6 +339,7 @@ Partial Public Class FrmRpt_flows_kong
         Dim rs As New Recordset
         Call LoadRs("Select * From AP_Donnor Where Don_Sym=N'" & Replace(Trim(Cmb_donner.Text), "'", "''") & "'   ", rs)
         If rs.RecordCount > 0 Then txtdonner_ID.Text = Trim(rs.Fields("Don_ID").Value)
+        rs.Close()
         ' The first entry sets no donor filter. Any other entry filters on the id looked up just
         ' above.
         If Cmb_donner.SelectedIndex = 0 Then
