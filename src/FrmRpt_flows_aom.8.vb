@@ -31,6 +31,7 @@ Partial Public Class FrmRpt_flows_aom
             End If
 
         Next
+        rs.Close()
         rs = Nothing
         MsgBox("Save complete!")
 
@@ -148,6 +149,7 @@ Partial Public Class FrmRpt_flows_aom
             End If
 
         Next
+        rs.Close()
         rs = Nothing
         MsgBox("Save complete!")
 
