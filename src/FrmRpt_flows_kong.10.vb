@@ -28,6 +28,7 @@ Partial Public Class FrmRpt_flows_kong
             End If
 
         Next
+        rs.Close()
         rs = Nothing
 
         MsgBox("Save complete!")
@@ -138,6 +139,7 @@ Partial Public Class FrmRpt_flows_kong
                 End If
             End If
         Next
+        rs.Close()
         rs = Nothing
         MsgBox("Save complete!")
 
