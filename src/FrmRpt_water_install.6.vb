@@ -253,6 +253,7 @@ Partial Public Class FrmRpt_water_install
             txtdonner_ID.Text = Trim(rs1.Fields("Don_ID").Value)
 
         End If
+        rs1.Close()
         If Cmb_donner.SelectedIndex = 0 Then
             shr_cuntry = ""
         Else
@@ -339,6 +340,8 @@ Partial Public Class FrmRpt_water_install
     Private Sub BtnSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnSave.Click
         ' Saving replaces the whole water_Install table with the grid contents: every stored row
         ' is deleted first and the table is rebuilt from FG_AC_Book. Rows are not matched by key.
+        MDConnection.Conn.BeginTrans()
+        Try
         MDConnection.Conn.Execute("DELETE FROM water_Install  ")
         Dim RStudent As New ADODB.Recordset
         Dim i As Integer
@@ -374,7 +377,13 @@ Partial Public Class FrmRpt_water_install
 
 
         Next
+        RStudent.Close()
         RStudent = Nothing
+        MDConnection.Conn.CommitTrans()
+        Catch
+            MDConnection.Conn.RollbackTrans()
+            Throw
+        End Try
         MsgBox("Save complete!")
 
 
