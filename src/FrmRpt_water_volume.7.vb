@@ -286,6 +286,7 @@ Partial Public Class FrmRpt_water_volume
             txtdonner_ID.Text = Trim(Rs_Common("Don_ID").Value)
 
         End If
+        Rs_Common.Close()
         ' The first donor entry means no donor filter.
         If Cmb_donner.SelectedIndex = 0 Then
             shr_cuntry = ""
@@ -371,6 +372,8 @@ Partial Public Class FrmRpt_water_volume
 
         ' Save replaces the whole table. Every existing row is deleted first, so the table ends up
         ' holding exactly the rows now in FG_AC_Book. An empty grid leaves the table empty.
+        MDConnection.Conn.BeginTrans()
+        Try
         MDConnection.Conn.Execute("DELETE FROM water_volume  ")
 
         Rs = New Recordset
@@ -396,7 +399,13 @@ Partial Public Class FrmRpt_water_volume
             End If
 
         Next
+        Rs.Close()
         Rs = Nothing
+        MDConnection.Conn.CommitTrans()
+        Catch
+            MDConnection.Conn.RollbackTrans()
+            Throw
+        End Try
 
         MsgBox("Save complete!")
 
