@@ -59,6 +59,7 @@ Partial Public Class FrmRpt_water_install
 
         Next
 
+        Rs_Pl.Close()
         Rs_Pl = Nothing
 
         MsgBox("Save complete!")
