@@ -53,6 +53,7 @@ Partial Public Class FrmRpt_water_volume
             Else
             End If
         Next
+        Rs2.Close()
         Rs2 = Nothing
         MsgBox("Save complete!")
     End Sub
