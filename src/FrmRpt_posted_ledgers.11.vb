@@ -9,6 +9,7 @@ Partial Public Class FrmRpt_posted_ledgers
         If rs.RecordCount > 0 Then
             Me.txtdonner_ID.Text = Trim(rs.Fields("Don_ID").Value)
         End If
+        rs.Close()
         ' Index 0 clears the donor filter, so the report covers every donor.
         If Me.Cmb_donner.SelectedIndex = 0 Then
             Shr_cuntry = ""
