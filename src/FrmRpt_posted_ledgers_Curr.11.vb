@@ -432,6 +432,7 @@ Partial Public Class FrmRpt_posted_ledgers_Curr
         If rs.RecordCount > 0 Then
             txtdonner_ID.Text = Trim(rs.Fields("Don_ID").Value)
         End If
+        rs.Close()
         ' Index 0 removes the ledger donor filter. Otherwise two filters are set, one for
         ' RPT_Bank_Book and one for RPT_Ledgers.
         If Cmb_donner.SelectedIndex = 0 Then
