@@ -386,6 +386,7 @@ Partial Public Class FrmRpt_posted_ledgers_Form2
         If rs.RecordCount > 0 Then
             txtdonner_ID.Text = Trim(rs.Fields!Don_ID.Value)
         End If
+        rs.Close()
         ' Index 0 is treated as "no donor" and clears the ledger filter. The lookup above still
         ' runs for it.
         If Cmb_donner.SelectedIndex = 0 Then
