@@ -415,6 +415,7 @@ Partial Public Class FrmRpt_posted_ledgers_Form2_Original
         If rs.RecordCount > 0 Then
             txtdonner_ID.Text = Trim(rs.Fields("Don_ID").Value)
         End If
+        rs.Close()
         ' Index 0 drops the ledger donor filter.
         If Cmb_donner.SelectedIndex = 0 Then
             shr_cuntry = ""
