@@ -259,6 +259,8 @@ Public Class Frm_Acount_payable_Receivable
 
         ' Every group is deleted first and the whole grid is rewritten. Rows removed from the grid
         ' are gone from the table after this.
+        MDConnection.Conn.BeginTrans()
+        Try
         Call MDConnection.Conn.Execute("DELETE FROM Acc_payable  ")
 
         Dim i As Integer
@@ -291,7 +293,13 @@ Public Class Frm_Acount_payable_Receivable
 
 
             Next
+            rs.Close()
         End With
+        MDConnection.Conn.CommitTrans()
+        Catch
+            MDConnection.Conn.RollbackTrans()
+            Throw
+        End Try
 
         MsgBox("Save complete!")
     End Sub
@@ -344,6 +352,7 @@ Public Class Frm_Acount_payable_Receivable
 
 
             Next
+            rs.Close()
         End With
 
         MsgBox("Save complete!")
