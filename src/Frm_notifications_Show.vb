@@ -836,6 +836,7 @@ Public Class Frm_notifications_Show
 
                 End If
             Next
+            rs.Close()
         End With
         MsgBox("Save complete!")
     End Sub
@@ -932,6 +933,7 @@ Public Class Frm_notifications_Show
 
                 End If
             Next
+            rs.Close()
         End With
         MsgBox("Save complete!")
     End Sub
