@@ -230,6 +230,8 @@ Public Class Frm_Declining_Porvision
         Dim row As Integer
         ' The whole group table is cleared first, so every group missing from the grid is gone
         ' after saving.
+        MDConnection.Conn.BeginTrans()
+        Try
         MDConnection.Conn.Execute("DELETE FROM Declining_provision  ")
         Dim rs As New ADODB.Recordset
         Dim sqlSelect As String
@@ -251,7 +253,13 @@ Public Class Frm_Declining_Porvision
                 End If
 
             Next row
+            rs.Close()
         End With
+        MDConnection.Conn.CommitTrans()
+        Catch
+            MDConnection.Conn.RollbackTrans()
+            Throw
+        End Try
 
         MsgBox("Save complete!")
     End Sub
@@ -297,6 +305,7 @@ Public Class Frm_Declining_Porvision
                 End If
 
             Next row
+            rs.Close()
         End With
 
         MsgBox("Save complete!")
