@@ -18,10 +18,10 @@ Partial Public Class FrmRpt_BLS
                 ' An empty code stops the load.
                 If AllUser.Acc_Code = "" Then rsa.Close() : Exit Sub
                 For a = 1 To FG_AC.Rows - 1
-                    ' A code already in the grid ends the whole load, so later rows are not added.
+                    ' A code already in the grid is skipped, and the rows after it are still added.
                     If AllUser.Acc_Code = FG_AC.TextMatrix(a, 2) Then
-                        rsa.Close()
-                        Exit Sub
+                        rsa.MoveNext()
+                        Continue While
                     End If
                 Next
                 FG_AC.AddItem(rsa.AbsolutePosition & vbTab & Trim(txtSF_id.Text) _
