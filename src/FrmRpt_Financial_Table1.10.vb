@@ -34,10 +34,10 @@ Partial Public Class FrmRpt_Financial_Table1
                 ' Starts at row 1 so row 0 is not compared; column 2 holds the account code.
                 For i = 1 To FG_AC.Rows - 1
 
-                    ' An account code already in the grid ends the whole load, not just this row.
+                    ' An account code already in the grid skips just this row.
                     If AllUser.Acc_Code = FG_AC.TextMatrix(i, 2) Then
-                        Rs.Close()
-                        Exit Sub
+                        Rs.MoveNext()
+                        Continue Do
                     End If
 
                 Next
