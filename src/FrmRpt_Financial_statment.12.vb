@@ -15,12 +15,12 @@ Partial Public Class FrmRpt_Financial_statment
                     AllUser.Acc_Code = .Fields("Ac_code").Value.ToString
                     item = .Fields("ac").Value.ToString
                     If AllUser.Acc_Code = "" Then rs.Close() : Exit Sub
-                    ' A match ends the whole load, not just this account, so accounts after the
-                    ' first already-listed one are not added.
+                    ' A match skips just this account, so accounts after an already-listed one
+                    ' are still added.
                     For r1 = 1 To FG_AC.Rows - 1
                         If AllUser.Acc_Code = FG_AC.TextMatrix(r1, 2) Then
-                            rs.Close()
-                            Exit Sub
+                            .MoveNext()
+                            Continue Do
                         End If
                     Next
 
