@@ -24,10 +24,10 @@ Partial Public Class FrmRpt_Fixacc
                 End If
                 For i = 1 To FG_AC.Rows - 1
                     If AllUser.Acc_Code = FG_AC.TextMatrix(i, 2) Then
-                        ' Hitting a code already in column 2 ends the whole load, so later rows
-                        ' are not added.
-                        rs.Close()
-                        Return
+                        ' A code already in column 2 is skipped, and later rows are still
+                        ' added.
+                        rs.MoveNext()
+                        Continue Do
                     End If
                 Next
                 FG_AC.AddItem(rs.AbsolutePosition & vbTab & Trim(txtSF_id.Text) & vbTab & rs.Fields("Ac_code").Value.ToString & vbTab & rs.Fields("name_L").Value.ToString & vbTab & AllUser.chk & vbTab & 0 & vbTab & 0 & vbTab & AllUser.list & vbTab & AllUser.list_id)
