@@ -3,8 +3,8 @@ Partial Public Class FrmRpt_Income_by_Cat
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' Appends every account whose code starts with txtac_code_P, skipping none. Column 2 holds
-    ''' Ac_code, which the duplicate check compares against.
+    ''' Appends every account whose code starts with txtac_code_P, skipping those already in the
+    ''' grid. Column 2 holds Ac_code, which the duplicate check compares against.
     ''' </summary>
     Private Sub load_add_FG()
         Dim rs As New Recordset
@@ -19,13 +19,13 @@ Partial Public Class FrmRpt_Income_by_Cat
                     AllUser.Acc_Code = .Fields("Ac_code").Value.ToString
 
                     ASC_ = .Fields("ac").Value.ToString
-                    ' An empty code, or one already in the grid, ends the whole load, so later
-                    ' rows are not added.
+                    ' An empty code ends the whole load, so later rows are not added; one already
+                    ' in the grid is skipped.
                     If AllUser.Acc_Code = "" Then rs.Close() : Exit Sub
                     For J As Integer = 1 To FG_AC.Rows - 1
                         If AllUser.Acc_Code = FG_AC.TextMatrix(J, 2) Then
-                            rs.Close()
-                            Exit Sub
+                            .MoveNext()
+                            Continue While
                         End If
                     Next J
 
