@@ -23,11 +23,11 @@ Partial Public Class FrmRpt_Income_by_detail
                     Exit Sub
                 End If
                 For RowGrid = 1 To Me.FG_AC.Rows - 1
-                    ' A code already in grid column 2 ends the whole load, so later rows in this
-                    ' result are skipped too.
+                    ' A code already in grid column 2 is skipped, and later rows in this result
+                    ' are still added.
                     If AllUser.Acc_Code = Me.FG_AC.get_TextMatrix(RowGrid, 2) Then
-                        rs.Close()
-                        Exit Sub
+                        rs.MoveNext()
+                        Continue Do
                     End If
                 Next
                 Me.FG_AC.AddItem(CInt(rs.AbsolutePosition).ToString & vbTab & Trim(Me.txtSF_id.Text) & vbTab & rs.Fields("Ac_code").value.ToString & vbTab & rs.Fields("Name_L").value.ToString & vbTab & AllUser.chk & vbTab & 0 & vbTab & 0 & vbTab & AllUser.list & vbTab & AllUser.list_id)
