@@ -51,6 +51,10 @@ Partial Public Class FrmRpt_water_install
     End Sub
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
         Dim sql_up As String
+        If CheckBox5.Checked = False AndAlso Not IsNumeric(txtQty.Text) Then
+            MsgBox("Quantity must be a number", MsgBoxStyle.Information, "Check")
+            Exit Sub
+        End If
 
         ' Both steps must run before RPT_water_Install is read below, because the reports select
         ' from it.
@@ -58,8 +62,8 @@ Partial Public Class FrmRpt_water_install
         SUM_OPENSUPP()
         ' Unchecked prints the summary report, checked prints the report broken down by account.
         If CheckBox5.Checked = False Then
-            ' CDbl throws if txtQty is empty or not numeric. Only row '01.2' takes the typed
-            ' value.
+            ' An empty or non-numeric txtQty is refused at the top of this handler. Only row '01.2'
+            ' takes the typed value.
             sql_up = " update RPT_water_Install set  amt =" & CDbl(txtQty.Text) & " where sf_id='01.2' "
             Conn.Execute(sql_up)
             sql_up = "  update RPT_water_Install set amt=0 where amt is null "
