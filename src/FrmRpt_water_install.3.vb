@@ -199,9 +199,8 @@ Partial Public Class FrmRpt_water_install
                 " and RPT_water_Install.Grp='Grp' "
                 Conn.Execute(SQLStr)
                 ' The "01.2" line is overwritten with the entered quantity only after the group
-                ' sums. So group "01" still holds its ledger amount, not the quantity. CDbl throws
-                ' on empty or non-numeric text, and by then the earlier tables are already
-                ' rewritten.
+                ' sums. So group "01" still holds its ledger amount, not the quantity. Empty or
+                ' non-numeric text is refused in Button3_Click before any table is rewritten.
                 SQLStr = " update RPT_water_Install set  amt =" & CDbl(txtQty.Text) & " where sf_id='01.2' "
                 Conn.Execute(SQLStr)
                 SQLStr = " update RPT_water_Install set  Qty_install =" & CDbl(txtQty.Text) & "  "
