@@ -93,13 +93,17 @@ Partial Public Class FrmRpt_water_volume
 
 
     Private Sub Button3_Click(sender As System.Object, e As System.EventArgs) Handles Button3.Click
+        If Not IsNumeric(txtQty_lit.Text) Then
+            MsgBox("Quantity must be a number", MsgBoxStyle.Information, "Check")
+            Exit Sub
+        End If
 
         ' The header and SUM_OPENSUPP run before the litre updates below.
         Call ADD_Header()
         Call SUM_OPENSUPP()
 
         Dim strUpS As String
-        ' CDbl throws on an empty or non-numeric entry, and then none of the updates below run.
+        ' An empty or non-numeric entry is refused at the top of this handler.
         strUpS = " update RPT_water_volume set  amt =" & CDbl(Me.txtQty_lit.Text) & " where sf_id='01.01' "
         Conn.Execute(strUpS)
         ' Null amounts are set to 0 first, so the amt>0 filter in the next step compares numbers.
