@@ -268,8 +268,8 @@ Partial Public Class FrmRpt_water_volume
                     " and RPT_water_volume.Grp='Grp' "
                 Conn.Execute(Sql)
                 ' This runs after both group passes, so the entered quantity replaces the computed
-                ' amt of '01.01' but is not part of any group total. CDbl throws when the text is
-                ' not a number.
+                ' amt of '01.01' but is not part of any group total. Text that is not a number is
+                ' refused in Button3_Click before any table is rewritten.
                 Sql = " update RPT_water_volume set  amt =" & CDbl(txtQty_lit.Text) & " where sf_id='01.01' "
                 Conn.Execute(Sql)
 
