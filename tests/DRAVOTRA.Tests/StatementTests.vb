@@ -41,7 +41,7 @@ Public Class StatementTests
     Private Shared Sub Journal(ByVal f As Form, ByVal ParamArray more() As String)
         Dim first As Date = CType(C(f, "dpFromDate"), DateTimePicker).Value
         Dim d0 = Format(first, "yyyy-MM-dd"), d = Format(first.AddDays(35), "yyyy-MM-dd")
-        Dim codes = "('1191', '1191.01', '4191', '6191', '7191')"
+        Dim codes = "('1191', '1191.01', '1191.02', '4191', '6191', '7191')"
         Q("DELETE FROM gen_jn WHERE ac_code IN " & codes) : Q("DELETE FROM Opening WHERE acc_code IN " & codes)
         Q("DELETE FROM Acc_code WHERE ac_code IN " & codes) : Q("DELETE FROM AP_ACC_adjust_Item WHERE ac_code IN " & codes)
         Q("INSERT INTO Acc_code (ac_code, Name_L, Name_E) VALUES ('1191', 'ເງິນສົດ', 'Cash'), ('1191.01', 'ເງິນສົດ 1', 'Cash 1'), ('4191', 'ທຶນ', 'Capital')")
@@ -224,6 +224,13 @@ Public Class StatementTests
                    Assert.Equal("ເງິນສົດ 1", fgac.TextMatrix(3, 3))
                    Click(f, "Button6")
                    Assert.Equal("1191,1191.01,4191", Scalar("SELECT string_agg(AC_code, ',' ORDER BY AC_code) FROM BLS_Item WHERE SF_id = '12'"))
+                   ' A sub-account opened later: adding the parent again skips the accounts the line
+                   ' already has and brings the new one.
+                   Q("INSERT INTO Acc_code (ac_code, Name_L, Name_E) VALUES ('1191.02', 'ເງິນສົດ 2', 'Cash 2')")
+                   PickAccount(C(f, "BtnAdd"), "1191")
+                   Assert.Equal("4191;1191;1191.01;1191.02;", Column(fgac, 2))
+                   Click(f, "Button6")
+                   Assert.Equal("1191,1191.01,1191.02,4191", Scalar("SELECT string_agg(AC_code, ',' ORDER BY AC_code) FROM BLS_Item WHERE SF_id = '12'"))
                End Sub)
     End Sub
 
