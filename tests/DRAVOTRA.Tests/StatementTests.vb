@@ -111,20 +111,24 @@ Public Class StatementTests
     Public Sub BalanceSheetTotalsTheLinesAccountsForTheTickedOffices()
         Ui.Run(Sub()
                    Dim f = Open("FrmRpt_BLS")
-                   Journal(f)
+                   Journal(f, "1191.01,40,0")
                    Q("INSERT INTO AP_Office (off_id, off_nm) VALUES ('01070101', 'ໜ່ວຍ 4')")
                    Q("INSERT INTO gen_jn (ac_code, date_work, com_id, amt_dr, amt_cr) VALUES ('1191', ?, '01070101', 7, 0)", Format(CType(C(f, "dpFromDate"), DateTimePicker).Value.AddDays(35), "yyyy-MM-dd"))
-                   Lines(f, "BLS_Item", "12|1|ຊັບສິນ|Assets|;1191 DR", "13|2|ທຶນ|Capital|;4191 CR")
+                   Lines(f, "BLS_Item", "12|1|ຊັບສິນ|Assets|;1191 DR,1191.01 DR-CR+", "13|2|ທຶນ|Capital|;4191 CR")
                    Assert.Equal("CR", Scalar("SELECT chk FROM BLS_Item WHERE SF_id = '13' AND AC_code = '4191'"))
                    Dim v = Run(f, "ໃບສະຫຼຸບຊັບສົມບັດ")
                    ' Opening 200 plus 1000 and 500 of the ticked branch's units; 9999 of 010701 and 7 of
                    ' 01070101 (of the unticked branch 0107) left out.
                    Assert.Equal(1700D, CDec(Scalar("SELECT amt FROM RPT_BLS WHERE SF_id = '12'")))
                    Assert.Equal(1700D, CDec(Scalar("SELECT amt FROM RPT_BLS WHERE SF_id = '13'")))
+                   ' 1191.01 has the depreciation box ticked: its 40 is kept apart from amt, and the
+                   ' line's total holds both accounts.
+                   Assert.Equal(40D, CDec(Scalar("SELECT amt_fix FROM RPT_BLS WHERE SF_id = '12'")))
                    Assert.Equal("ໃບສະຫຼຸບຊັບສົມບັດ", Scalar("SELECT Header_name FROM Header WHERE ID = '18' AND off_id = '01'"))
                    Assert.Contains("CrystalReport_BLS" & vbCrLf, v.Text)
                    Assert.Contains("Text24: ໃບສະຫຼຸບຊັບສົມບັດ", v.Text)
                    Assert.Equal(2, v.Grid.Rows.Count)
+                   Assert.Equal(1740D, CDec(Cell(v, 0, "total")))
                    Assert.Equal("ທຶນ", Cell(v, 1, "sf_nm"))
                End Sub)
     End Sub
