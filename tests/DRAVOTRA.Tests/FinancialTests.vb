@@ -175,6 +175,13 @@ Public Class FinancialTests
                    Assert.Equal(100D, CDec(Scalar("SELECT Quantity FROM CVM WHERE SF_id = '01'")))
                    Assert.Contains("CrystalReport_CVM", Preview().Text)
                    Assert.Equal(2, Preview().Grid.Rows.Count)
+                   ' An empty quantity is refused before the rebuild, so the figures saved above stay.
+                   f.txtQty_lit.Text = ""
+                   Ui.Shown.Clear()
+                   f.Button3.PerformClick()
+                   Assert.Equal({"Quantity must be a number"}, Ui.Shown.ToArray())
+                   Assert.Equal(11499D, CDec(Scalar("SELECT Income FROM CVM WHERE SF_id = '01'")))
+                   Assert.Equal(100D, CDec(Scalar("SELECT Quantity FROM CVM WHERE SF_id = '01'")))
                    Done(f)
                End Sub)
     End Sub
