@@ -155,6 +155,11 @@ Public Class FinancialTests
                    Dim v = Preview()
                    Assert.Contains("CrystalReport_Budget_Expence", v.Text)
                    Assert.Equal(1, v.Grid.Rows.Count)
+                   ' An opening of 200 at a ticked office: the opening column shows it, not the period debit.
+                   Q("INSERT INTO Opening (com_ID, acc_code, date_work, amt_dr, amt_cr) VALUES ('010101', '1101', ?, 200, 0)", y)
+                   f.Button3.PerformClick()
+                   Assert.Equal(200D, CDec(Scalar("SELECT open_ton FROM RPT_Budget_Expence WHERE ac_code = '1101'")))
+                   Assert.Equal(1500D, CDec(Scalar("SELECT Curr_ton FROM RPT_Budget_Expence WHERE ac_code = '1101'")))
                    Done(f)
                End Sub)
     End Sub
