@@ -284,6 +284,10 @@ Public Class LedgerTests
                 f.Button3.PerformClick()
                 Assert.Equal("1000 0 550 300 1250 0", Balance("11102040"))
                 Assert.Equal("0 0 0 550 0 550", Balance("71102040"))
+                f.dpFromDate.Value = #7/1/2040#
+                f.Button3.PerformClick()
+                Assert.Equal("1200 0 50 0 1250 0", Balance("11102040"))
+                Assert.Equal("0 500 0 50 0 550", Balance("71102040"))
                 f.Close()
             End Sub)
     End Sub
