@@ -476,21 +476,21 @@ Partial Public Class FrmRpt_In_come_Core_Out
             ElseIf Format(dpMonth.Value, "MM") = "12" Then
 
                 SQLStr = "     insert into  RPT_In_come_by_Core_out_Item_ac (ac_code,amt1,lck) " & _
-                     " SELECT  ac_code,SUM (T1),0 from  AP_Budget  where year(DT_year1)= '" & Format(dpFromDate.Value, "yyyy") & "'  " & _
+                     " SELECT  ac_code,SUM (T1),0 from  AP_Budget  where year(DT_year1)= '" & Format(CDate(txty4.Text), "yyyy") & "'  " & _
                      AllUser.Shr_Donnor & "    " & AllUser.Office_com2 & "  " & _
                     "  group by  ac_code   "
                 MDConnection.Conn.Execute(SQLStr)
 
 
                 SQLStr = "     insert into  RPT_In_come_by_Core_out_Item_ac (ac_code,amt2,lck) " & _
-                        " SELECT  ac_code,SUM (T2),0 from  AP_Budget  where year(DT_year1)= '" & Format(dpFromDate.Value, "yyyy") & "'  " & _
+                        " SELECT  ac_code,SUM (T2),0 from  AP_Budget  where year(DT_year1)= '" & Format(CDate(txty4.Text), "yyyy") & "'  " & _
                         AllUser.Shr_Donnor & "    " & AllUser.Office_com2 & "  " & _
                         "  group by  ac_code   "
                 MDConnection.Conn.Execute(SQLStr)
 
 
                 SQLStr = "     insert into  RPT_In_come_by_Core_out_Item_ac (ac_code,amt3,lck) " & _
-                      " SELECT  ac_code,SUM (T3),0 from  AP_Budget  where year(DT_year1)= '" & Format(dpFromDate.Value, "yyyy") & "'  " & _
+                      " SELECT  ac_code,SUM (T3),0 from  AP_Budget  where year(DT_year1)= '" & Format(CDate(txty4.Text), "yyyy") & "'  " & _
                      AllUser.Shr_Donnor & "    " & AllUser.Office_com2 & "  " & _
                     "  group by  ac_code   "
                 MDConnection.Conn.Execute(SQLStr)
@@ -511,8 +511,11 @@ Partial Public Class FrmRpt_In_come_Core_Out
             MDConnection.Conn.Execute(SQLStr)
 
             ' This writes into the source table In_come_by_Core_out_Item, not a report table, so
-            ' the values stay after the run. An item whose ac_code has no row in the work table
-            ' keeps whatever plan amounts it held before.
+            ' the values stay after the run. The three plan columns are cleared first, so an item
+            ' whose ac_code has no row in the work table gets zero.
+            SQLStr = "  update In_come_by_Core_out_Item set amt_plan_year1=0 , amt_plan_year2=0 , amt_plan_year3=0  "
+            MDConnection.Conn.Execute(SQLStr)
+
             SQLStr = "  update In_come_by_Core_out_Item set amt_plan_year1=RPT_In_come_by_Core_out_Item_ac.amt1 from RPT_In_come_by_Core_out_Item_ac  " & _
                 " where In_come_by_Core_out_Item.ac_code= RPT_In_come_by_Core_out_Item_ac.ac_code      "
             MDConnection.Conn.Execute(SQLStr)
