@@ -186,6 +186,8 @@ Partial Public Class FrmRpt_In_come_Core_Out
             sql1 = " update  RPT_In_come_by_Core_out_item set  amt_plan_this_year=0 ," & _
                                                         "      amt_plan_year1=0 ,  amt_plan_year2=0 ,    amt_plan_year3=0   "
             MDConnection.Conn.Execute(sql1)
+            sql1 = " update  In_come_by_Core_out_Item set   amt_plan_this_year=0 , amt_plan_year1=0 , amt_plan_year2=0 , amt_plan_year3=0  "
+            MDConnection.Conn.Execute(sql1)
 
             sql1 = "  delete  RPT_In_come_by_Core_out_item_ac "
             MDConnection.Conn.Execute(sql1)
@@ -211,7 +213,7 @@ Partial Public Class FrmRpt_In_come_Core_Out
 
             ' These updates write into the source table In_come_by_Core_out_Item, not the RPT
             ' copy, so plan figures stay there between runs. An item whose ac_code has no budget
-            ' row this time keeps whatever plan values an earlier run left in it.
+            ' row this time keeps the 0 set above.
             sql1 = "  update In_come_by_Core_out_Item set amt_plan_this_year=RPT_In_come_by_Core_out_item_ac.amt1 from RPT_In_come_by_Core_out_item_ac  " & _
               " where In_come_by_Core_out_Item.ac_code= RPT_In_come_by_Core_out_item_ac.ac_code      "
             MDConnection.Conn.Execute(sql1)
@@ -319,6 +321,14 @@ Partial Public Class FrmRpt_In_come_Core_Out
             MDConnection.Conn.Execute(sql1)
 
             sql1 = "  update  RPT_In_come_by_Core_out_Cal set amt_plan_year2_2=0 where amt_plan_year2_2 is null "
+            MDConnection.Conn.Execute(sql1)
+            sql1 = "  update  RPT_In_come_by_Core_out_Cal set amt_plan_year1_1=0 where amt_plan_year1_1 is null "
+            MDConnection.Conn.Execute(sql1)
+            sql1 = "  update  RPT_In_come_by_Core_out_Cal set amt_plan_year1_2=0 where amt_plan_year1_2 is null "
+            MDConnection.Conn.Execute(sql1)
+            sql1 = "  update  RPT_In_come_by_Core_out_Cal set amt_plan_year3_1=0 where amt_plan_year3_1 is null "
+            MDConnection.Conn.Execute(sql1)
+            sql1 = "  update  RPT_In_come_by_Core_out_Cal set amt_plan_year3_2=0 where amt_plan_year3_2 is null "
             MDConnection.Conn.Execute(sql1)
 
             ' Example: '01' this-year plan 5000 and '02' plan 3200 give '03' a value of 1800.
