@@ -114,7 +114,7 @@ Partial Public Class FrmRpt_In_come_Core_Out
         MDConnection.Conn.Execute(Str)
 
         ' In year mode, the opening balances come from Opening for the from-date's year. If that
-        ' year has no rows, they come from Opening rows whose date_work equals txty0. Journal
+        ' year has no rows, they come from Opening rows dated in the year in txty0. Journal
         ' totals from the year in txty0 are then added as further opening amounts.
         If OptYear.Checked = True Then
             MDConnection.LoadRs("SELECT acc_code " _
@@ -137,7 +137,7 @@ Partial Public Class FrmRpt_In_come_Core_Out
                 Str = "    delete RPT_Barande_1 " _
                           & " insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr) " _
                           & "     SELECT  acc_code,amt_dr,amt_cr  from  Opening   " _
-                          & " where  date_work = '" & txty0.Text.Replace("'", "''") & "'" & AllUser.shr_Department & "  " & AllUser.Shr_Donnor & "   " & AllUser.Office_Open & " " _
+                          & " where  year(date_work) = '" & txty0.Text.Replace("'", "''") & "'" & AllUser.shr_Department & "  " & AllUser.Shr_Donnor & "   " & AllUser.Office_Open & " " _
                           & ""
                 MDConnection.Conn.Execute(Str)
 
