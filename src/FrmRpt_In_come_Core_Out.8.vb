@@ -180,6 +180,8 @@ Partial Public Class FrmRpt_In_come_Core_Out
                      " amt_plan_year2=0 , " &
                      "   amt_plan_year3=0   "
             MDConnection.Conn.Execute(SQLStr)
+            SQLStr = " update  In_come_by_Core_out_Item set  amt_plan_this_year=0 , amt_plan_year1=0 , amt_plan_year2=0 , amt_plan_year3=0  "
+            MDConnection.Conn.Execute(SQLStr)
 
 
             SQLStr = "  delete  RPT_In_come_by_Core_out_Item_ac "
