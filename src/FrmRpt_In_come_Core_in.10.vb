@@ -5,8 +5,8 @@ Partial Public Class FrmRpt_In_come_Core_in
         Enable_Search_Data()
 
 
-        If Cmbgrp.Text = "" Then Cmbgrp.SelectedIndex = 0
         DateTimePicker1.Value = MWorkSetting
+        If Cmbgrp.Text = "" Then Cmbgrp.SelectedIndex = 0
 
 
         If Cmbgrp.SelectedIndex = 0 Then
@@ -128,7 +128,7 @@ Partial Public Class FrmRpt_In_come_Core_in
     Private Sub Cmbgrp_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cmbgrp.SelectedIndexChanged
         Enable_Search_Data()
         If Cmbgrp.Text = "" Then Cmbgrp.SelectedIndex = 0
-        DateTimePicker1.Value = MWorkSetting
+        If Not DateTimePicker1.Enabled Then DateTimePicker1.Value = MWorkSetting
         If Cmbgrp.SelectedIndex = 0 Then
             dpFromDate.Text = CDate("01/01/" & Year(DateTimePicker1.Value))
             dpToDate.Text = DateAdd("d", -1, DateAdd("m", 3, CDate("01/01/" & Year(DateTimePicker1.Value))))
