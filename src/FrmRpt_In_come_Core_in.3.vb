@@ -506,25 +506,25 @@ Partial Public Class FrmRpt_In_come_Core_in
 
             ElseIf Format(dpMonth.Value, "MM") = "12" Then
 
-                ' For "12", the columns are T1, T2 and T3, and the year filter stays on dpFromDate
-                ' rather than txty4.
+                ' For "12", the columns are T1, T2 and T3, and the year filter uses txty4
+                ' rather than dpFromDate.
                 SQL = "     insert into  RPT_In_come_by_Core_in_Item_ac (ac_code,amt1,lck) " & _
                              " SELECT  ac_code,SUM (T1),0 from  AP_Budget " & _
-                             " where year(DT_year1)= '" & Format(dpFromDate.Value, "yyyy") & "'  " & _
+                             " where year(DT_year1)= '" & Format(CDate(txty4.Text), "yyyy") & "'  " & _
                              " " & AllUser.Shr_Donnor & "   " & AllUser.Office_com2 & "    group by  ac_code   "
 
                 MDConnection.Conn.Execute(SQL)
 
                 SQL = "     insert into  RPT_In_come_by_Core_in_Item_ac (ac_code,amt2,lck) " & _
                          " SELECT  ac_code,SUM (T2),0 from  AP_Budget " & _
-                         " where year(DT_year1)= '" & Format(dpFromDate.Value, "yyyy") & "'  " & _
+                         " where year(DT_year1)= '" & Format(CDate(txty4.Text), "yyyy") & "'  " & _
                          " " & AllUser.Shr_Donnor & "   " & AllUser.Office_com2 & "    group by  ac_code   "
 
                 MDConnection.Conn.Execute(SQL)
 
                 SQL = "     insert into  RPT_In_come_by_Core_in_Item_ac (ac_code,amt3,lck) " & _
                           " SELECT  ac_code,SUM (T3),0 from  AP_Budget " & _
-                          " where year(DT_year1)= '" & Format(dpFromDate.Value, "yyyy") & "'  " & _
+                          " where year(DT_year1)= '" & Format(CDate(txty4.Text), "yyyy") & "'  " & _
                           " " & AllUser.Shr_Donnor & "   " & AllUser.Office_com2 & "    group by  ac_code   "
 
                 MDConnection.Conn.Execute(SQL)
@@ -548,9 +548,12 @@ Partial Public Class FrmRpt_In_come_Core_in
             MDConnection.Conn.Execute(SQL)
 
             ' These updates write into the definition table In_come_by_Core_in_Item, not a report
-            ' table, so the plan values stay stored between runs. Only items whose ac_code has a
-            ' budget row are changed; the others keep the plan values they already hold.
+            ' table, so the plan values stay stored between runs. The three plan columns are first
+            ' set to 0, then filled for items whose ac_code has a budget row.
             ' amt_plan_this_year is not written here and is read as stored.
+            SQL = "  update In_come_by_Core_in_Item set amt_plan_year1=0 , amt_plan_year2=0 , amt_plan_year3=0 "
+            MDConnection.Conn.Execute(SQL)
+
             SQL = "  update In_come_by_Core_in_Item set amt_plan_year1=RPT_In_come_by_Core_in_Item_ac.amt1 " & _
                   "from RPT_In_come_by_Core_in_Item_ac   where In_come_by_Core_in_Item.ac_code= RPT_In_come_by_Core_in_Item_ac.ac_code      "
             MDConnection.Conn.Execute(SQL)
