@@ -245,9 +245,11 @@ Partial Public Class FrmRpt_In_come_Core_in
             strSQL = "delete RPT_In_come_by_Core_in_item_ac where lck=0"
             Conn.Execute(strSQL)
 
-            ' These write to the chart table In_come_by_Core_in_Item, not to an RPT copy. Account
-            ' codes with no matching row are not touched and keep whatever plan values they
-            ' already hold.
+            ' These write to the chart table In_come_by_Core_in_Item, not to an RPT copy. Plan
+            ' values are first reset to 0, so account codes with no matching row read 0.
+            strSQL = " update  In_come_by_Core_in_Item set  amt_plan_this_year=0 , amt_plan_year1=0 , amt_plan_year2=0 , amt_plan_year3=0  "
+            Conn.Execute(strSQL)
+
             strSQL = "  update In_come_by_Core_in_Item set amt_plan_this_year=RPT_In_come_by_Core_in_item_ac.amt1" _
                 & " from RPT_In_come_by_Core_in_item_ac   where In_come_by_Core_in_Item.ac_code= RPT_In_come_by_Core_in_item_ac.ac_code      "
             Conn.Execute(strSQL)
