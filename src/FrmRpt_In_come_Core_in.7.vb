@@ -84,12 +84,12 @@ Partial Public Class FrmRpt_In_come_Core_in
                                     "   where   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "' " & AllUser.shr_Department & "  " & AllUser.Shr_Donnor & "   " & AllUser.Office_Open & " ")
             Else
                 ' When no Opening rows exist for the from-date's year, opening rows are taken by
-                ' matching date_work to txty0. Single quotes in txty0 are doubled so the text
+                ' matching the year of date_work to txty0. Single quotes in txty0 are doubled so the text
                 ' stays one SQL string literal.
                 MDConnection.Conn.Execute("    delete RPT_Barande_1 " & _
                                     " insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr)   " & _
                                     "   SELECT  acc_code,amt_dr,amt_cr  from  Opening " & _
-                                    "   where  date_work = '" & txty0.Text.Replace("'", "''") & "'" + AllUser.shr_Department + "  " + AllUser.Shr_Donnor + "   " + AllUser.Office_Open + " ")
+                                    "   where  year(date_work) = '" & txty0.Text.Replace("'", "''") & "'" + AllUser.shr_Department + "  " + AllUser.Shr_Donnor + "   " + AllUser.Office_Open + " ")
             End If
 
             MDConnection.LoadRs("SELECT ac_code " & _
