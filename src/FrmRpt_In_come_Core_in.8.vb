@@ -104,7 +104,7 @@ Partial Public Class FrmRpt_In_come_Core_in
             'PLAN
             Sql = " update  RPT_In_come_by_Core_in set   amt_plan_this_year=0 , amt_plan_year1=0 , amt_plan_year2=0 , amt_plan_year3=0  "
             MDConnection.Conn.Execute(Sql)
-            Sql = " update  RPT_In_come_by_Core_in_Item set  amt_plan_this_year=0 ,      amt_plan_year1=0 ,  amt_plan_year2=0 ,    amt_plan_year3=0   "
+            Sql = " update  In_come_by_Core_in_Item set  amt_plan_this_year=0 ,      amt_plan_year1=0 ,  amt_plan_year2=0 ,    amt_plan_year3=0   "
             MDConnection.Conn.Execute(Sql)
             Sql = "  delete  RPT_In_come_by_Core_in_Item_ac "
             MDConnection.Conn.Execute(Sql)
