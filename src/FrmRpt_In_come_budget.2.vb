@@ -249,8 +249,8 @@ Partial Public Class FrmRpt_In_come_budget
 
 
                 text = Rpt.ReportDefinition.ReportObjects.Item("Text20")
-                ' CDbl throws if txty1 is empty or not numeric.
-                text.Text = (CDbl(txty1.Text)) - 1
+                ' Val reads the leading number of txty1, and an empty box gives zero.
+                text.Text = (Val(txty1.Text)) - 1
 
 
                 text = Rpt.ReportDefinition.ReportObjects.Item("Text13")
