@@ -76,7 +76,7 @@ Partial Public Class FrmRpt_In_come_budget
                                        "where  date_work < '" & _
                                         Format(dpFromDate.Value, "yyyy-MM-dd") & _
                                         "'  " & (AllUser.Shr_Donnor) & _
-                                        "   " & (AllUser.Office_com2) & _
+                                        "  and   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "'   " & (AllUser.Office_com2) & _
                                        "    group by  ac_code   "
                 MDConnection.Conn.Execute(SSQL)
             Else
