@@ -534,7 +534,7 @@ Partial Public Class FrmRpt_In_come_budget
 
                 ' From month 10 the window runs past T12 and wraps to T1, which is read for the
                 ' year in txty4 rather than dpFromDate. CDate throws if txty4 does not hold a
-                ' date, so months 10 and 11 need it filled.
+                ' date, so months 10 to 12 need it filled.
                 StrSQL1 = "     insert into  RPT_In_come_by_Budget_Item_ac (ac_code,amt3,lck) " & _
                   " SELECT  ac_code,SUM (T1),0 from  AP_Budget" & _
                   "  where year(DT_year1)= '" & Format(CDate(Me.txty4.Text), "yyyy") & "'  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com2 & "    group by  ac_code   "
@@ -560,16 +560,16 @@ Partial Public Class FrmRpt_In_come_budget
 
                 StrSQL1 = "     insert into  RPT_In_come_by_Budget_Item_ac (ac_code,amt1,lck) " & _
                           " SELECT  ac_code,SUM (T1),0 from  AP_Budget" & _
-                          "  where year(DT_year1)= '" & Format(Me.dpFromDate.Value, "yyyy") & "'  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com2 & "    group by  ac_code   "
+                          "  where year(DT_year1)= '" & Format(CDate(Me.txty4.Text), "yyyy") & "'  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com2 & "    group by  ac_code   "
                 MDConnection.Conn.Execute(StrSQL1)
                 StrSQL1 = "     insert into  RPT_In_come_by_Budget_Item_ac (ac_code,amt2,lck) " & _
                      " SELECT  ac_code,SUM (T2),0 from  AP_Budget" & _
-                     "  where year(DT_year1)= '" & Format(Me.dpFromDate.Value, "yyyy") & "'  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com2 & "    group by  ac_code   "
+                     "  where year(DT_year1)= '" & Format(CDate(Me.txty4.Text), "yyyy") & "'  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com2 & "    group by  ac_code   "
                 MDConnection.Conn.Execute(StrSQL1)
 
                 StrSQL1 = "     insert into  RPT_In_come_by_Budget_Item_ac (ac_code,amt3,lck) " & _
                    " SELECT  ac_code,SUM (T3),0 from  AP_Budget" & _
-                   "  where year(DT_year1)= '" & Format(Me.dpFromDate.Value, "yyyy") & "'  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com2 & "    group by  ac_code   "
+                   "  where year(DT_year1)= '" & Format(CDate(Me.txty4.Text), "yyyy") & "'  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com2 & "    group by  ac_code   "
                 MDConnection.Conn.Execute(StrSQL1)
 
             End If
