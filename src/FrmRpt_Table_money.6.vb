@@ -88,11 +88,19 @@ Partial Public Class FrmRpt_Table_money
                 Shr_Donnor & "    " & Office_com2 & "    group by  ac_code   "
                 Conn.Execute(Sql)
             End If
-            LoadRs("SELECT *  FROM AP_Budget  where  year(DT_year1)='" & Format(CDate(txty2.Text), "yyyy") & "'  " & _
+            LoadRs("SELECT *  FROM AP_Budget  where  year(DT_year1)='" & Format(CDate(txty3.Text), "yyyy") & "'  " & _
          shr_Department & "   " & Shr_Donnor & _
         "     " & Office_com2 & "   ", RSC)
             If RSC.RecordCount > 0 Then
-                Sql = "     insert into  RPT_KPI_Table_item_ac (ac_code,amt3,lck)  SELECT  ac_code,SUM (amt),0 from  AP_Budget  where year(DT_year1)='" & Format(CDate(txty2.Text), "yyyy") & "' " & _
+                Sql = "     insert into  RPT_KPI_Table_item_ac (ac_code,amt3,lck)  SELECT  ac_code,SUM (amt),0 from  AP_Budget  where year(DT_year1)='" & Format(CDate(txty3.Text), "yyyy") & "' " & _
+                Shr_Donnor & "    " & Office_com2 & "    group by  ac_code   "
+                Conn.Execute(Sql)
+            End If
+            LoadRs("SELECT *  FROM AP_Budget  where  year(DT_year1)='" & Format(CDate(txty4.Text), "yyyy") & "'  " & _
+         shr_Department & "   " & Shr_Donnor & _
+        "     " & Office_com2 & "   ", RSC)
+            If RSC.RecordCount > 0 Then
+                Sql = "     insert into  RPT_KPI_Table_item_ac (ac_code,amt4,lck)  SELECT  ac_code,SUM (amt),0 from  AP_Budget  where year(DT_year1)='" & Format(CDate(txty4.Text), "yyyy") & "' " & _
                 Shr_Donnor & "    " & Office_com2 & "    group by  ac_code   "
                 Conn.Execute(Sql)
             End If
@@ -248,12 +256,12 @@ Partial Public Class FrmRpt_Table_money
         Conn.Execute(Sql)
         ' This is the ratio of the status '0' total to the status '1' total per K_id, e.g. 450,000
         ' / 1,500,000 = 0.3. When either total is zero, negative or absent, amt3 is not set here,
-        ' and the update below copies whatever amt3 holds into KPI_Table.
+        ' and the update below writes 0 into KPI_Table for it.
         Sql = " update RPT_KPI_Table_item_ac set amt3= amt1/amt2  where amt2>0 and amt1>0 "
         Conn.Execute(Sql)
         Sql = " update RPT_KPI_Table_item_ac set amt3= amt1/amt2  where amt2>0 and amt1>0 "
         Conn.Execute(Sql)
-        Sql = " update KPI_Table set amt =  RPT_KPI_Table_item_ac.amt3 from RPT_KPI_Table_item_ac where KPI_Table.k_id=RPT_KPI_Table_item_ac.ac_code "
+        Sql = " update KPI_Table set amt =  ISNULL(RPT_KPI_Table_item_ac.amt3,0) from RPT_KPI_Table_item_ac where KPI_Table.k_id=RPT_KPI_Table_item_ac.ac_code "
         Conn.Execute(Sql)
 
         '----ปีนี้พยากรณ์(03,04)-----
@@ -272,7 +280,7 @@ Partial Public Class FrmRpt_Table_money
         Conn.Execute(Sql)
         Sql = " update RPT_KPI_Table_item_ac set amt3= amt1/amt2  where amt2>0 and amt1>0 "
         Conn.Execute(Sql)
-        Sql = " update KPI_Table set amt_plan_this_year =  RPT_KPI_Table_item_ac.amt3 from RPT_KPI_Table_item_ac where KPI_Table.k_id=RPT_KPI_Table_item_ac.ac_code "
+        Sql = " update KPI_Table set amt_plan_this_year =  ISNULL(RPT_KPI_Table_item_ac.amt3,0) from RPT_KPI_Table_item_ac where KPI_Table.k_id=RPT_KPI_Table_item_ac.ac_code "
         Conn.Execute(Sql)
         '-----------------------------------------------
         '----ปีหน้าพยากรณ์(05,06)-----
@@ -290,7 +298,7 @@ Partial Public Class FrmRpt_Table_money
         Conn.Execute(Sql)
         Sql = " update RPT_KPI_Table_item_ac set amt3= amt1/amt2  where amt2>0 and amt1>0 "
         Conn.Execute(Sql)
-        Sql = " update KPI_Table set amt_plan_year1 =  RPT_KPI_Table_item_ac.amt3 from RPT_KPI_Table_item_ac where KPI_Table.k_id=RPT_KPI_Table_item_ac.ac_code "
+        Sql = " update KPI_Table set amt_plan_year1 =  ISNULL(RPT_KPI_Table_item_ac.amt3,0) from RPT_KPI_Table_item_ac where KPI_Table.k_id=RPT_KPI_Table_item_ac.ac_code "
         Conn.Execute(Sql)
         '----------------------------------
         Sql = " delete RPT_KPI_Table_item_ac   "
@@ -307,7 +315,7 @@ Partial Public Class FrmRpt_Table_money
         Conn.Execute(Sql)
         Sql = " update RPT_KPI_Table_item_ac set amt3= amt1/amt2  where amt2>0 and amt1>0 "
         Conn.Execute(Sql)
-        Sql = " update KPI_Table set amt_plan_year2 =  RPT_KPI_Table_item_ac.amt3 from RPT_KPI_Table_item_ac where KPI_Table.k_id=RPT_KPI_Table_item_ac.ac_code "
+        Sql = " update KPI_Table set amt_plan_year2 =  ISNULL(RPT_KPI_Table_item_ac.amt3,0) from RPT_KPI_Table_item_ac where KPI_Table.k_id=RPT_KPI_Table_item_ac.ac_code "
         Conn.Execute(Sql)
         '-------------------------------------
         Sql = " delete RPT_KPI_Table_item_ac   "
@@ -324,7 +332,7 @@ Partial Public Class FrmRpt_Table_money
         Conn.Execute(Sql)
         Sql = " update RPT_KPI_Table_item_ac set amt3= amt1/amt2  where amt2>0 and amt1>0 "
         Conn.Execute(Sql)
-        Sql = " update KPI_Table set amt_plan_year3 =  RPT_KPI_Table_item_ac.amt3 from RPT_KPI_Table_item_ac where KPI_Table.k_id=RPT_KPI_Table_item_ac.ac_code "
+        Sql = " update KPI_Table set amt_plan_year3 =  ISNULL(RPT_KPI_Table_item_ac.amt3,0) from RPT_KPI_Table_item_ac where KPI_Table.k_id=RPT_KPI_Table_item_ac.ac_code "
         Conn.Execute(Sql)
         '-----------------------------------
         Sql = " delete RPT_KPI_Table_item_ac   "
@@ -341,12 +349,12 @@ Partial Public Class FrmRpt_Table_money
         Conn.Execute(Sql)
         ' The divisor is a flat 30 days whatever the month, e.g. 900,000 / 30 = 30,000. Only the
         ' status '0' total is used. Where it is not positive amt3 is not set, and the update below
-        ' copies whatever amt3 holds.
+        ' writes 0.
         Sql = " update RPT_KPI_Table_item_ac set amt3= amt1/30  where   amt1>0 "
         Conn.Execute(Sql)
         Sql = " update RPT_KPI_Table_item_ac set amt3= amt1/30  where   amt1>0 "
         Conn.Execute(Sql)
-        Sql = " update KPI_Table set amt =  RPT_KPI_Table_item_ac.amt3 from RPT_KPI_Table_item_ac where KPI_Table.k_id=RPT_KPI_Table_item_ac.ac_code "
+        Sql = " update KPI_Table set amt =  ISNULL(RPT_KPI_Table_item_ac.amt3,0) from RPT_KPI_Table_item_ac where KPI_Table.k_id=RPT_KPI_Table_item_ac.ac_code "
         Conn.Execute(Sql)
 
         Sql = " delete RPT_KPI_Table_item_ac   "
@@ -363,7 +371,7 @@ Partial Public Class FrmRpt_Table_money
         Conn.Execute(Sql)
         Sql = " update RPT_KPI_Table_item_ac set amt3= amt1/30  where   amt1>0 "
         Conn.Execute(Sql)
-        Sql = " update KPI_Table set amt_plan_this_year =  RPT_KPI_Table_item_ac.amt3 from RPT_KPI_Table_item_ac where KPI_Table.k_id=RPT_KPI_Table_item_ac.ac_code "
+        Sql = " update KPI_Table set amt_plan_this_year =  ISNULL(RPT_KPI_Table_item_ac.amt3,0) from RPT_KPI_Table_item_ac where KPI_Table.k_id=RPT_KPI_Table_item_ac.ac_code "
         Conn.Execute(Sql)
 
 
