@@ -270,6 +270,38 @@ Public Class StatementTests
     End Sub
 
     <Fact>
+    Public Sub AnOutsideIncomeStatementWithoutThisYearsOpeningsTakesAllOfLastYearsOnes()
+        Ui.Run(Sub()
+                   Dim f = Open("FrmRpt_In_come_Core_Out")
+                   Journal(f)
+                   Dim year As Integer = CType(C(f, "dpFromDate"), DateTimePicker).Value.Year
+                   Q("DELETE FROM Opening WHERE year(date_work) = " & year)
+                   Q("INSERT INTO Opening (acc_code, date_work, com_id, amt_dr, amt_cr) VALUES ('1191', ?, '010601', 200, 0)", year - 1 & "-03-01")
+                   Lines(f, "In_come_by_Core_out_Item", "12|ເງິນສົດ|Cash|;1191 DR")
+                   Run(f, "ໃບລາຍງານ")
+                   Assert.Equal(200D, CDec(Scalar("SELECT open_amt FROM RPT_In_come_by_Core_out WHERE SF_id = '12'")))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AnOutsideIncomeStatementsPlanIsThisRunsBudget()
+        Ui.Run(Sub()
+                   Dim f = Open("FrmRpt_In_come_Core_Out")
+                   Journal(f)
+                   Dim year As Integer = CType(C(f, "dpFromDate"), DateTimePicker).Value.Year
+                   Q("DELETE FROM AP_Budget WHERE ac_code = '1191'")
+                   Q("INSERT INTO AP_Budget (ac_code, DT_year1, com_ID, amt) VALUES ('1191', ?, '010601', 300)", year & "-01-01")
+                   Lines(f, "In_come_by_Core_out_Item", "12|ເງິນສົດ|Cash|;1191 DR")
+                   Run(f, "ໃບລາຍງານ")
+                   Assert.Equal(300D, CDec(Scalar("SELECT amt_plan_this_year FROM RPT_In_come_by_Core_out WHERE SF_id = '12'")))
+                   ' The budget withdrawn, the next run shows no plan rather than the last run's.
+                   Q("DELETE FROM AP_Budget WHERE ac_code = '1191'")
+                   Run(f, "ໃບລາຍງານ")
+                   Assert.Equal(0D, CDec(Scalar("SELECT amt_plan_this_year FROM RPT_In_come_by_Core_out WHERE SF_id = '12'")))
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub SavingALinesAccountsAgainKeepsTheirDirectFlowTick()
         Ui.Run(Sub()
                    Dim f = Open("FrmRpt_Statement_of_cash_flows1")
