@@ -613,10 +613,10 @@ Partial Public Class FrmRpt_In_come_Core_Out
             MDConnection.Conn.Execute(SQLStr)
 
 
-            ' The plan NULLs were already zeroed before this step. So a difference below is NULL
-            ' only when row '01' or '02' is missing altogether.
+            ' The plan NULLs were already zeroed before this step, and a row '01' or '02' that is
+            ' missing altogether counts as 0.
             SQLStr = "  insert into  RPT_In_come_by_Core_out_Cal (sf_id,amt_plan_this_yea_1,amt_plan_year1_1,amt_plan_year2_1,amt_plan_year3_1,amt_plan_this_yea_2,amt_plan_year1_2,amt_plan_year2_2,amt_plan_year3_2, lck) " & _
-               "      select '03' ,sum(amt_plan_this_yea_1),sum(amt_plan_year1_1), sum(amt_plan_year2_1) , sum(amt_plan_year3_1),sum(amt_plan_this_yea_2),sum(amt_plan_year1_2), sum(amt_plan_year2_2) , sum(amt_plan_year3_2) ,1  from RPT_In_come_by_Core_out_Cal    "
+               "      select '03' ,isnull(sum(amt_plan_this_yea_1),0),isnull(sum(amt_plan_year1_1),0), isnull(sum(amt_plan_year2_1),0) , isnull(sum(amt_plan_year3_1),0),isnull(sum(amt_plan_this_yea_2),0),isnull(sum(amt_plan_year1_2),0), isnull(sum(amt_plan_year2_2),0) , isnull(sum(amt_plan_year3_2),0) ,1  from RPT_In_come_by_Core_out_Cal    "
             MDConnection.Conn.Execute(SQLStr)
 
             SQLStr = "  delete RPT_In_come_by_Core_out_Cal where lck=0 "
