@@ -286,9 +286,8 @@ Partial Public Class FrmRpt_In_come_Core_Out
                        " where RPT_In_come_by_Core_out.SF_id= RPT_In_come_by_Core_out_Item1.k_id     "
             MDConnection.Conn.Execute(SQLStr)
 
-            ' The four UPDATE statements run as one batch. Zeroing here matters because the '03'
-            ' plan subtraction further down has no NULL step of its own, so a NULL plan on section
-            ' '01' or '02' would make the matching '03' plan NULL.
+            ' The four UPDATE statements run as one batch. They replace the NULL that a SUM over
+            ' all-NULL item values leaves on a matched line.
             SQLStr = "  update RPT_In_come_by_Core_out set amt_plan_this_year=0 where amt_plan_this_year is null  " &
                       " update RPT_In_come_by_Core_out set amt_plan_year1=0 where amt_plan_year1 is null  " &
                       " update RPT_In_come_by_Core_out set amt_plan_year2=0 where amt_plan_year2 is null   " &
@@ -335,7 +334,7 @@ Partial Public Class FrmRpt_In_come_Core_Out
             MDConnection.Conn.Execute(SQLStr)
 
             SQLStr = "  insert into  RPT_In_come_by_Core_out_Cal (sf_id,amt_plan_this_yea_1,amt_plan_year1_1,amt_plan_year2_1,amt_plan_year3_1,amt_plan_this_yea_2,amt_plan_year1_2,amt_plan_year2_2,amt_plan_year3_2, lck)  " &
-                    "     select '03' ,sum(amt_plan_this_yea_1),sum(amt_plan_year1_1), sum(amt_plan_year2_1) , sum(amt_plan_year3_1),sum(amt_plan_this_yea_2),sum(amt_plan_year1_2), sum(amt_plan_year2_2) , sum(amt_plan_year3_2) ,1  from RPT_In_come_by_Core_out_Cal    "
+                    "     select '03' ,isnull(sum(amt_plan_this_yea_1),0),isnull(sum(amt_plan_year1_1),0), isnull(sum(amt_plan_year2_1),0) , isnull(sum(amt_plan_year3_1),0),isnull(sum(amt_plan_this_yea_2),0),isnull(sum(amt_plan_year1_2),0), isnull(sum(amt_plan_year2_2),0) , isnull(sum(amt_plan_year3_2),0) ,1  from RPT_In_come_by_Core_out_Cal    "
             MDConnection.Conn.Execute(SQLStr)
 
             SQLStr = "  delete RPT_In_come_by_Core_out_Cal where lck=0 "
