@@ -647,8 +647,7 @@ Partial Public Class FrmRpt_In_come_Core_in
 
             ' This uses the same '01' minus '02' rule as the balances, with the plan columns
             ' suffixed _1 and _2; amt_plan_this_yea_1 is spelled as in the table. With '01' year1
-            ' plan 800 and '02' 300, row '03' gets 500. If row '02' is missing, the differences
-            ' are NULL.
+            ' plan 800 and '02' 300, row '03' gets 500. A missing row '02' counts as 0.
             SQL = "  insert into  RPT_In_come_by_Core_in_Cal (sf_id,amt_plan_this_yea_1,amt_plan_year1_1,amt_plan_year2_1,amt_plan_year3_1, lck)  " & _
                   "     select  (sf_id) ,(amt_plan_this_year), (amt_plan_year1),amt_plan_year2,amt_plan_year3,0  from RPT_In_come_by_Core_in where  sf_id='01' "
             MDConnection.Conn.Execute(SQL)
@@ -659,7 +658,7 @@ Partial Public Class FrmRpt_In_come_Core_in
 
 
             SQL = "  insert into  RPT_In_come_by_Core_in_Cal (sf_id,amt_plan_this_yea_1,amt_plan_year1_1,amt_plan_year2_1,amt_plan_year3_1,amt_plan_this_yea_2,amt_plan_year1_2,amt_plan_year2_2,amt_plan_year3_2, lck)  " & _
-                          "    select '03' ,sum(amt_plan_this_yea_1),sum(amt_plan_year1_1), sum(amt_plan_year2_1) , sum(amt_plan_year3_1),sum(amt_plan_this_yea_2),sum(amt_plan_year1_2), sum(amt_plan_year2_2) , sum(amt_plan_year3_2) ,1 " & _
+                          "    select '03' ,isnull(sum(amt_plan_this_yea_1),0),isnull(sum(amt_plan_year1_1),0), isnull(sum(amt_plan_year2_1),0) , isnull(sum(amt_plan_year3_1),0),isnull(sum(amt_plan_this_yea_2),0),isnull(sum(amt_plan_year1_2),0), isnull(sum(amt_plan_year2_2),0) , isnull(sum(amt_plan_year3_2),0) ,1 " & _
                           " from RPT_In_come_by_Core_in_Cal    "
             MDConnection.Conn.Execute(SQL)
 
