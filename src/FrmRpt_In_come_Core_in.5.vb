@@ -349,8 +349,8 @@ Partial Public Class FrmRpt_In_come_Core_in
 
             strSQL = "  insert into  RPT_In_come_by_Core_in_Cal (sf_id,amt_plan_this_yea_1,amt_plan_year1_1,amt_plan_year2_1,amt_plan_year3_1" _
                   & ",amt_plan_this_yea_2,amt_plan_year1_2,amt_plan_year2_2,amt_plan_year3_2, lck)  " _
-                  & "     select '03' ,sum(amt_plan_this_yea_1),sum(amt_plan_year1_1), sum(amt_plan_year2_1) , sum(amt_plan_year3_1)" _
-                  & ",sum(amt_plan_this_yea_2),sum(amt_plan_year1_2), sum(amt_plan_year2_2) , sum(amt_plan_year3_2) ,1  from RPT_In_come_by_Core_in_Cal    "
+                  & "     select '03' ,isnull(sum(amt_plan_this_yea_1),0),isnull(sum(amt_plan_year1_1),0), isnull(sum(amt_plan_year2_1),0) , isnull(sum(amt_plan_year3_1),0)" _
+                  & ",isnull(sum(amt_plan_this_yea_2),0),isnull(sum(amt_plan_year1_2),0), isnull(sum(amt_plan_year2_2),0) , isnull(sum(amt_plan_year3_2),0) ,1  from RPT_In_come_by_Core_in_Cal    "
             Conn.Execute(strSQL)
 
             strSQL = "  delete RPT_In_come_by_Core_in_Cal where lck=0 "
