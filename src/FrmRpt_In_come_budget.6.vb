@@ -643,8 +643,8 @@ Partial Public Class FrmRpt_In_come_budget
             Conn.Execute(SQL)
 
             ' Only row 03 is calculated for the plan columns, as 01 minus 02. Columns ending in _1
-            ' hold 01 and those ending in _2 hold 02. Because nulls were zeroed above, a
-            ' difference is null only when row 01 or 02 is absent.
+            ' hold 01 and those ending in _2 hold 02. Nulls were zeroed above, and a row 01 or 02
+            ' that is absent counts as 0.
             SQL = "  insert into  RPT_In_come_by_Budget_Cal (sf_id,amt_plan_this_yea_1,amt_plan_year1_1,amt_plan_year2_1,amt_plan_year3_1, lck) " & _
                   "      select  (sf_id) ,(amt_plan_this_year), (amt_plan_year1),amt_plan_year2,amt_plan_year3,0  from RPT_In_come_by_Budget where  sf_id='01' "
             Conn.Execute(SQL)
@@ -655,7 +655,7 @@ Partial Public Class FrmRpt_In_come_budget
 
             SQL = " " & _
                 " insert into  RPT_In_come_by_Budget_Cal (sf_id,amt_plan_this_yea_1,amt_plan_year1_1,amt_plan_year2_1,amt_plan_year3_1,amt_plan_this_yea_2,amt_plan_year1_2,amt_plan_year2_2,amt_plan_year3_2, lck) " & _
-                "      select '03' ,sum(amt_plan_this_yea_1),sum(amt_plan_year1_1), sum(amt_plan_year2_1) , sum(amt_plan_year3_1),sum(amt_plan_this_yea_2),sum(amt_plan_year1_2), sum(amt_plan_year2_2) , sum(amt_plan_year3_2) ,1  from RPT_In_come_by_Budget_Cal   " & _
+                "      select '03' ,isnull(sum(amt_plan_this_yea_1),0),isnull(sum(amt_plan_year1_1),0), isnull(sum(amt_plan_year2_1),0) , isnull(sum(amt_plan_year3_1),0),isnull(sum(amt_plan_this_yea_2),0),isnull(sum(amt_plan_year1_2),0), isnull(sum(amt_plan_year2_2),0) , isnull(sum(amt_plan_year3_2),0) ,1  from RPT_In_come_by_Budget_Cal   " & _
                 " "
             Conn.Execute(SQL)
 
