@@ -685,8 +685,7 @@ Partial Public Class FrmRpt_In_come_budget
 
             ' Only calculated row '03' ('01' minus '02') receives plan figures. '05', '06' and
             ' '08' keep whatever the group roll-up and item totals gave them. NULL values were
-            ' zeroed above, but a missing '01' or '02' row still gives a NULL sum and a NULL
-            ' difference.
+            ' zeroed above, and a missing '01' or '02' row counts as 0.
             StrSQL1 = "  delete RPT_In_come_by_Budget_Cal "
             MDConnection.Conn.Execute(StrSQL1)
 
@@ -699,7 +698,7 @@ Partial Public Class FrmRpt_In_come_budget
             MDConnection.Conn.Execute(StrSQL1)
 
             StrSQL1 = "  insert into  RPT_In_come_by_Budget_Cal (sf_id,amt_plan_this_yea_1,amt_plan_year1_1,amt_plan_year2_1,amt_plan_year3_1,amt_plan_this_yea_2,amt_plan_year1_2,amt_plan_year2_2,amt_plan_year3_2, lck) " & _
-                     "      select '03' ,sum(amt_plan_this_yea_1),sum(amt_plan_year1_1), sum(amt_plan_year2_1) , sum(amt_plan_year3_1),sum(amt_plan_this_yea_2),sum(amt_plan_year1_2), sum(amt_plan_year2_2) , sum(amt_plan_year3_2) ,1  from RPT_In_come_by_Budget_Cal    "
+                     "      select '03' ,isnull(sum(amt_plan_this_yea_1),0),isnull(sum(amt_plan_year1_1),0), isnull(sum(amt_plan_year2_1),0) , isnull(sum(amt_plan_year3_1),0),isnull(sum(amt_plan_this_yea_2),0),isnull(sum(amt_plan_year1_2),0), isnull(sum(amt_plan_year2_2),0) , isnull(sum(amt_plan_year3_2),0) ,1  from RPT_In_come_by_Budget_Cal    "
             MDConnection.Conn.Execute(StrSQL1)
 
             StrSQL1 = "  delete RPT_In_come_by_Budget_Cal where lck=0 "
