@@ -501,6 +501,8 @@ Partial Public Class FrmRpt_In_come_budget
             SQL = "delete RPT_In_come_by_Budget_Item_ac where lck=0"
             Conn.Execute(SQL)
 
+            SQL = " update In_come_by_Budget_Item set amt_plan_this_year=0 ,amt_plan_year1=0 ,amt_plan_year2=0 ,amt_plan_year3=0 "
+            Conn.Execute(SQL)
 
             ' These updates write the plan amounts into In_come_by_Budget_Item, the table the
             ' inserts below copy from, and they match on ac_code only.
