@@ -588,10 +588,12 @@ Partial Public Class FrmRpt_In_come_budget
             StrSQL1 = "delete RPT_In_come_by_Budget_Item_ac where lck=0"
             MDConnection.Conn.Execute(StrSQL1)
 
+            StrSQL1 = " update In_come_by_Budget_Item set amt_plan_year1=0 ,amt_plan_year2=0 ,amt_plan_year3=0 "
+            MDConnection.Conn.Execute(StrSQL1)
             ' These updates write to In_come_by_Budget_Item itself, not to an RPT_ copy, so the
             ' plan values persist beyond this report. Rows whose ac_code has no AP_Budget figures
-            ' are not matched and keep the values they already held. amt_plan_this_year is not set
-            ' here; it comes from the stored row.
+            ' are not matched and keep the 0 set just above. amt_plan_this_year is not set here;
+            ' it comes from the stored row.
             StrSQL1 = "  update In_come_by_Budget_Item set amt_plan_year1=RPT_In_come_by_Budget_Item_ac.amt1 from RPT_In_come_by_Budget_Item_ac  " & _
                       " where In_come_by_Budget_Item.ac_code= RPT_In_come_by_Budget_Item_ac.ac_code      "
             MDConnection.Conn.Execute(StrSQL1)
