@@ -282,10 +282,11 @@ Partial Public Class FrmRpt_In_come_budget
             Conn.Execute(str)
             str = "delete RPT_In_come_by_Budget_Item_ac where lck=0"
             Conn.Execute(str)
-            ' This writes to In_come_by_Budget_Item, the source table, not the RPT_ copy. The
-            ' zeroing above does not touch that table. So an item whose ac_code has no row in
-            ' RPT_In_come_by_Budget_Item_ac keeps the plan values it already holds, and those
-            ' values are read back below.
+            str = " update In_come_by_Budget_Item set amt_plan_this_year=0 ,amt_plan_year1=0 ,amt_plan_year2=0 ,amt_plan_year3=0 "
+            Conn.Execute(str)
+            ' This writes to In_come_by_Budget_Item, the source table, not the RPT_ copy. Its plan
+            ' values were zeroed just above, so an item whose ac_code has no row in
+            ' RPT_In_come_by_Budget_Item_ac reads back 0 below.
             str = "  update In_come_by_Budget_Item set amt_plan_this_year=RPT_In_come_by_Budget_Item_ac.amt1 from RPT_In_come_by_Budget_Item_ac   " & _
                     "where In_come_by_Budget_Item.ac_code= RPT_In_come_by_Budget_Item_ac.ac_code      "
             Conn.Execute(str)
