@@ -284,6 +284,27 @@ Public Class StatementTests
     End Sub
 
     <Fact>
+    Public Sub AnIncomeBudgetMonthInEnglishTakesDecembersNextPlansFromTheNextYear()
+        Ui.Run(Sub()
+                   Dim f = Open("FrmRpt_In_come_budget")
+                   Journal(f)
+                   Lines(f, "In_come_by_Budget_Item", "12|ເງິນສົດ|Cash|;1191 DR")
+                   Dim y As Integer = CType(C(f, "dpFromDate"), DateTimePicker).Value.Year
+                   Q("DELETE FROM AP_Budget")
+                   Q("INSERT INTO AP_Budget (ac_code, com_ID, DT_year1, T1, T2, T3, amt) VALUES ('1191', '010601', ?, 10, 20, 30, 60), ('1191', '010601', ?, 100, 200, 300, 600)", y & "-01-01", y + 1 & "-01-01")
+                   CType(C(f, "OptMonth"), RadioButton).Checked = True
+                   CType(C(f, "dpMonth"), DateTimePicker).Value = New Date(y, 12, 1)
+                   AllUser.Lang = True
+                   Dim v = Run(f, "Report")
+                   Assert.Contains("CrystalReport_Income_by_Budget_E" & vbCrLf, v.Text)
+                   Assert.Contains("Text20: 12/" & y, v.Text)
+                   ' The three months after December are January to March of the next year.
+                   Assert.Equal(100D, CDec(Scalar("SELECT amt_plan_year1 FROM RPT_In_come_by_Budget WHERE SF_id = '12'")))
+                   Assert.Equal(300D, CDec(Scalar("SELECT amt_plan_year3 FROM RPT_In_come_by_Budget WHERE SF_id = '12'")))
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub AnOutsideIncomeStatementsPlanIsThisRunsBudget()
         Ui.Run(Sub()
                    Dim f = Open("FrmRpt_In_come_Core_Out")
@@ -298,6 +319,27 @@ Public Class StatementTests
                    Q("DELETE FROM AP_Budget WHERE ac_code = '1191'")
                    Run(f, "ໃບລາຍງານ")
                    Assert.Equal(0D, CDec(Scalar("SELECT amt_plan_this_year FROM RPT_In_come_by_Core_out WHERE SF_id = '12'")))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AnIncomeBudgetYearCountsItsOpeningsOnceAndDropsAPlanNoLongerThere()
+        Ui.Run(Sub()
+                   Dim f = Open("FrmRpt_In_come_budget")
+                   Journal(f)
+                   Dim first As Date = CType(C(f, "dpFromDate"), DateTimePicker).Value
+                   ' Last year's 300 is in this year's openings already.
+                   Q("INSERT INTO gen_jn (ac_code, date_work, com_id, amt_dr, amt_cr) VALUES ('1191', ?, '010601', 300, 0)", Format(first.AddYears(-1), "yyyy-MM-dd"))
+                   Lines(f, "In_come_by_Budget_Item", "12|ເງິນສົດ|Cash|;1191 DR")
+                   Q("DELETE FROM AP_Budget")
+                   Q("INSERT INTO AP_Budget (ac_code, com_ID, DT_year1, amt) VALUES ('1191', '010601', ?, 500)", Format(first, "yyyy-MM-dd"))
+                   Run(f, "ໃບລາຍງານ")
+                   Assert.Equal(200D, CDec(Scalar("SELECT open_amt FROM RPT_In_come_by_Budget WHERE SF_id = '12'")))
+                   Assert.Equal(11699D, CDec(Scalar("SELECT amt FROM RPT_In_come_by_Budget WHERE SF_id = '12'")))
+                   Assert.Equal(500D, CDec(Scalar("SELECT amt_plan_this_year FROM RPT_In_come_by_Budget WHERE SF_id = '12'")))
+                   Q("DELETE FROM AP_Budget")
+                   Run(f, "ໃບລາຍງານ")
+                   Assert.Equal(0D, CDec(Scalar("SELECT amt_plan_this_year FROM RPT_In_come_by_Budget WHERE SF_id = '12'")))
                End Sub)
     End Sub
 
