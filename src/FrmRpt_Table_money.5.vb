@@ -398,7 +398,7 @@ Partial Public Class FrmRpt_Table_money
             x = " update RPT_KPI_Table_item_ac set amt3= amt1/amt2  where amt2>0 and amt1>0 "
             Conn.Execute(x)
 
-            x = " update KPI_Table set amt =  RPT_KPI_Table_item_ac.amt3 from RPT_KPI_Table_item_ac where KPI_Table.k_id=RPT_KPI_Table_item_ac.ac_code "
+            x = " update KPI_Table set amt =  ISNULL(RPT_KPI_Table_item_ac.amt3,0) from RPT_KPI_Table_item_ac where KPI_Table.k_id=RPT_KPI_Table_item_ac.ac_code "
             Conn.Execute(x)
 
             x = " delete RPT_KPI_Table_item_ac   "
@@ -421,7 +421,7 @@ Partial Public Class FrmRpt_Table_money
             x = " update RPT_KPI_Table_item_ac set amt3= amt1/amt2  where amt2>0 and amt1>0 "
             Conn.Execute(x)
 
-            x = " update KPI_Table set amt_plan_this_year =  RPT_KPI_Table_item_ac.amt3 from RPT_KPI_Table_item_ac where KPI_Table.k_id=RPT_KPI_Table_item_ac.ac_code "
+            x = " update KPI_Table set amt_plan_this_year =  ISNULL(RPT_KPI_Table_item_ac.amt3,0) from RPT_KPI_Table_item_ac where KPI_Table.k_id=RPT_KPI_Table_item_ac.ac_code "
             Conn.Execute(x)
 
             x = " delete RPT_KPI_Table_item_ac   "
@@ -444,7 +444,7 @@ Partial Public Class FrmRpt_Table_money
             x = " update RPT_KPI_Table_item_ac set amt3= amt1/amt2  where amt2>0 and amt1>0 "
             Conn.Execute(x)
 
-            x = " update KPI_Table set amt_plan_year1 =  RPT_KPI_Table_item_ac.amt3 from RPT_KPI_Table_item_ac where KPI_Table.k_id=RPT_KPI_Table_item_ac.ac_code "
+            x = " update KPI_Table set amt_plan_year1 =  ISNULL(RPT_KPI_Table_item_ac.amt3,0) from RPT_KPI_Table_item_ac where KPI_Table.k_id=RPT_KPI_Table_item_ac.ac_code "
             Conn.Execute(x)
 
             x = " delete RPT_KPI_Table_item_ac   "
@@ -467,7 +467,7 @@ Partial Public Class FrmRpt_Table_money
             x = " update RPT_KPI_Table_item_ac set amt3= amt1/amt2  where amt2>0 and amt1>0 "
             Conn.Execute(x)
 
-            x = " update KPI_Table set amt_plan_year2 =  RPT_KPI_Table_item_ac.amt3 from RPT_KPI_Table_item_ac where KPI_Table.k_id=RPT_KPI_Table_item_ac.ac_code "
+            x = " update KPI_Table set amt_plan_year2 =  ISNULL(RPT_KPI_Table_item_ac.amt3,0) from RPT_KPI_Table_item_ac where KPI_Table.k_id=RPT_KPI_Table_item_ac.ac_code "
             Conn.Execute(x)
 
             x = " delete RPT_KPI_Table_item_ac   "
@@ -490,7 +490,7 @@ Partial Public Class FrmRpt_Table_money
             x = " update RPT_KPI_Table_item_ac set amt3= amt1/amt2  where amt2>0 and amt1>0 "
             Conn.Execute(x)
 
-            x = " update KPI_Table set amt_plan_year3 =  RPT_KPI_Table_item_ac.amt3 from RPT_KPI_Table_item_ac where KPI_Table.k_id=RPT_KPI_Table_item_ac.ac_code "
+            x = " update KPI_Table set amt_plan_year3 =  ISNULL(RPT_KPI_Table_item_ac.amt3,0) from RPT_KPI_Table_item_ac where KPI_Table.k_id=RPT_KPI_Table_item_ac.ac_code "
             Conn.Execute(x)
 
 
@@ -518,7 +518,7 @@ Partial Public Class FrmRpt_Table_money
             x = " update RPT_KPI_Table_item_ac set amt3= amt1/365  where   amt1>0 "
             Conn.Execute(x)
 
-            x = " update KPI_Table set amt =  RPT_KPI_Table_item_ac.amt3 from RPT_KPI_Table_item_ac where KPI_Table.k_id=RPT_KPI_Table_item_ac.ac_code "
+            x = " update KPI_Table set amt =  ISNULL(RPT_KPI_Table_item_ac.amt3,0) from RPT_KPI_Table_item_ac where KPI_Table.k_id=RPT_KPI_Table_item_ac.ac_code "
             Conn.Execute(x)
 
             x = " delete RPT_KPI_Table_item_ac   "
@@ -541,7 +541,7 @@ Partial Public Class FrmRpt_Table_money
             x = " update RPT_KPI_Table_item_ac set amt3= amt1/365  where   amt1>0 "
             Conn.Execute(x)
 
-            x = " update KPI_Table set amt_plan_this_year =  RPT_KPI_Table_item_ac.amt3 from RPT_KPI_Table_item_ac where KPI_Table.k_id=RPT_KPI_Table_item_ac.ac_code "
+            x = " update KPI_Table set amt_plan_this_year =  ISNULL(RPT_KPI_Table_item_ac.amt3,0) from RPT_KPI_Table_item_ac where KPI_Table.k_id=RPT_KPI_Table_item_ac.ac_code "
             Conn.Execute(x)
 
 
