@@ -209,6 +209,26 @@ Public Class FinancialTests
     End Sub
 
     <Fact>
+    Public Sub MoneyTableByMonthTakesEachPlanColumnFromItsOwnMonthsYear()
+        Ui.Run(Sub()
+                   Dim f = Open(New FrmRpt_Table_money)
+                   SetUp(f)
+                   ' Working month 11/2026: the three plan columns are 12/2026, 01/2027 and 02/2027.
+                   Dim saved = AllUser.MWorkSetting
+                   AllUser.MWorkSetting = "2026-11-15"
+                   f.OptMonth.Checked = True
+                   Q("DELETE FROM AP_Budget")
+                   Q("INSERT INTO AP_Budget (ac_code, DT_year1, com_ID, amt) VALUES ('1101', '2026-10-01', '010101', 100), ('1101', '2027-01-01', '010101', 300)")
+                   Run(f)
+                   AllUser.MWorkSetting = saved
+                   Assert.Equal(100D, CDec(Scalar("SELECT amt_plan_year1 FROM KPI_Table_Item WHERE K_id = 'I'")))
+                   Assert.Equal(300D, CDec(Scalar("SELECT amt_plan_year2 FROM KPI_Table_Item WHERE K_id = 'I'")))
+                   Assert.Equal(300D, CDec(Scalar("SELECT amt_plan_year3 FROM KPI_Table_Item WHERE K_id = 'I'")))
+                   Done(f)
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub StatementLineTakesTheClosingBalanceOrTheMovementAndAccount145TheYearsResult()
         Ui.Run(Sub()
                    Dim f = Open(New FrmRpt_Financial_statment)
