@@ -220,7 +220,7 @@ Partial Public Class FrmRpt_Fixacc
             Me.Cmbgrp.SelectedIndex = 0
         End If
 
-        DateTimePicker1.Value = AllUser.MWorkSetting
+        If Not DateTimePicker1.Enabled Then DateTimePicker1.Value = AllUser.MWorkSetting
 
         If Cmbgrp.SelectedIndex = 0 Then
             dpFromDate.Text = CDate("01/01/" & Year(DateTimePicker1.Value))
