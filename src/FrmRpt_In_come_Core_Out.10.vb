@@ -22,6 +22,7 @@ Partial Public Class FrmRpt_In_come_Core_Out
         ' Setting SelectedIndex here raises Cmbgrp_SelectedIndexChanged, which fills the same
         ' fields before this handler goes on.
         If Cmbgrp.Text = "" Then
+            DateTimePicker1.Value = CDate(MWorkSetting)
             Cmbgrp.SelectedIndex = 0
         End If
         If Cmbgrp.SelectedIndex = 0 Then
@@ -151,9 +152,9 @@ Partial Public Class FrmRpt_In_come_Core_Out
         If Cmbgrp.Text = "" Then
             Cmbgrp.SelectedIndex = 0
         End If
-        ' Unlike OptGrp_CheckedChanged, this resets the year picker to MWorkSetting before
-        ' computing the range.
-        DateTimePicker1.Value = CDate(MWorkSetting)
+        ' The year picked in the year picker is kept; OptGrp_CheckedChanged sets it to
+        ' MWorkSetting when the quarters are first chosen.
+        If Not DateTimePicker1.Enabled Then DateTimePicker1.Value = CDate(MWorkSetting)
         If Cmbgrp.SelectedIndex = 0 Then
             dpFromDate.Text = CDate("01/01/" & Year(DateTimePicker1.Value))
             dpToDate.Text = DateAdd("d", -1, DateAdd("m", 3, CDate("01/01/" & Year(DateTimePicker1.Value))))
