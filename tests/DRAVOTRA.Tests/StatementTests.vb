@@ -344,6 +344,22 @@ Public Class StatementTests
     End Sub
 
     <Fact>
+    Public Sub AnIncomeStatementsPlanDropsABudgetRemovedSinceTheLastRun()
+        Ui.Run(Sub()
+                   Dim f = Open("FrmRpt_In_come_Core_in")
+                   Journal(f)
+                   Lines(f, "In_come_by_Core_in_Item", "12|ເງິນສົດ|Cash|;1191 DR")
+                   Q("DELETE FROM AP_Budget WHERE ac_code = '1191'")
+                   Q("INSERT INTO AP_Budget (ac_code, DT_year1, amt) VALUES ('1191', ?, 300)", Format(CType(C(f, "dpFromDate"), DateTimePicker).Value, "yyyy-MM-dd"))
+                   Run(f, "ໃບລາຍງານ")
+                   Assert.Equal(300D, CDec(Scalar("SELECT amt_plan_this_year FROM RPT_In_come_by_Core_in WHERE SF_id = '12'")))
+                   Q("DELETE FROM AP_Budget WHERE ac_code = '1191'")
+                   Run(f, "ໃບລາຍງານ")
+                   Assert.Equal(0D, CDec(Scalar("SELECT amt_plan_this_year FROM RPT_In_come_by_Core_in WHERE SF_id = '12'")))
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub SavingALinesAccountsAgainKeepsTheirDirectFlowTick()
         Ui.Run(Sub()
                    Dim f = Open("FrmRpt_Statement_of_cash_flows1")
