@@ -11,9 +11,9 @@ Partial Public Class FrmRpt_Statement_of_cash_flows1
         ' An empty combo text is forced to index 0, so one of the quarter branches below always
         ' runs.
         If Cmbgrp.Text = "" Then Cmbgrp.SelectedIndex = 0
-        ' Whatever year the user put in DateTimePicker1 is overwritten here, so the quarter always
-        ' falls in the year of AllUser.MWorkSetting.
-        DateTimePicker1.Value = AllUser.MWorkSetting
+        ' Picking the option puts DateTimePicker1 on the year of AllUser.MWorkSetting; a quarter
+        ' change keeps the year the user chose.
+        If sender Is OptGrp Then DateTimePicker1.Value = AllUser.MWorkSetting
         If Cmbgrp.SelectedIndex = 0 Then
             dpFromDate.Text = CDate("01/01/" & Year(DateTimePicker1.Value))
             ' The end date is one day before the start plus three months, so the range never
