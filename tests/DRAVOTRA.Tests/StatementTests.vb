@@ -373,6 +373,30 @@ Public Class StatementTests
     End Sub
 
     ''' <summary>
+    ''' The quarter option: a year picked for it stays when the quarter is changed, and the report
+    ''' takes that quarter's lines.
+    ''' </summary>
+    <Theory>
+    <InlineData("FrmRpt_Income_by_Cat", "In_come_by_cat", "{0}|{1}|{2}|{3}|", "")>
+    <InlineData("FrmRpt_Statement_of_cash_flows1", "Cash_flow", "{0}|{2}|{3}", "+")>
+    Public Sub AQuarterChangeKeepsTheYearPickedForIt(ByVal form As String, ByVal table As String, ByVal cells As String, ByVal direct As String)
+        Ui.Run(Sub()
+                   Dim f = Open(form)
+                   CType(C(f, "OptGrp"), RadioButton).Checked = True
+                   Dim year As DateTimePicker = C(f, "DateTimePicker1")
+                   year.Value = year.Value.AddYears(-1)
+                   CType(C(f, "Cmbgrp"), ComboBox).SelectedIndex = 1
+                   Assert.Equal(CDate(AllUser.MWorkSetting).Year - 1, year.Value.Year)
+                   Assert.Equal(New Date(year.Value.Year, 4, 1), CType(C(f, "dpFromDate"), DateTimePicker).Value.Date)
+                   Assert.Equal(New Date(year.Value.Year, 6, 30), CType(C(f, "dpToDate"), DateTimePicker).Value.Date)
+                   Journal(f)
+                   Lines(f, table & "_Item", String.Format(cells, "13", "2", "ທຶນ", "Capital") & ";4191 CR" & direct)
+                   Run(f, "ໃບລາຍງານ")
+                   Assert.Equal(1700D, CDec(Scalar("SELECT amt FROM RPT_" & table & " WHERE SF_id = '13'")))
+               End Sub)
+    End Sub
+
+    ''' <summary>
     ''' Each income statement and cash flow: its lines and accounts, run in Lao and in English, the
     ''' amounts of its lines (the office ticks apply where the form marks the offices; the others
     ''' take every office's lines), the saved header and the preview.
