@@ -147,9 +147,10 @@ Public Class MainWindowTests
                        b.Save(pic, Imaging.ImageFormat.Png)
                    End Using
                    ' The file dialog opens on the picture's own small folder with its path in the name box;
-                   ' Open takes it.
+                   ' Open takes it, a second after the dialog shows: Mono's dialog makes its thumbnails on a
+                   ' thread that waits for this one, and Open clicked while they are made waits for that thread.
                    m.OpenFileDialog1.FileName = pic
-                   Dim tm As New System.Windows.Forms.Timer With {.Interval = 50}
+                   Dim tm As New System.Windows.Forms.Timer With {.Interval = 1000}
                    AddHandler tm.Tick, Sub() Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) x.Visible AndAlso x.GetType().Name = "DialogForm")?.AcceptButton?.PerformClick()
                    tm.Start() : m.ToolStripMenuItem48.PerformClick() : tm.Dispose()
                    Assert.Equal(pic, Scalar("SELECT FileAddress FROM TblImage WHERE BackID = '00001'"))
