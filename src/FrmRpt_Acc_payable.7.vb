@@ -208,7 +208,7 @@ Partial Public Class FrmRpt_Acc_payable
         If Cmbgrp.Text = "" Then
             Cmbgrp.SelectedIndex = 0
         End If
-        DateTimePicker1.Value = MWorkSetting
+        If Not DateTimePicker1.Enabled Then DateTimePicker1.Value = MWorkSetting
         If (Cmbgrp.SelectedIndex = 0) Then
             dpFromDate.Text = CDate("01/01/" & Year(DateTimePicker1.Value))
             dpToDate.Text = Microsoft.VisualBasic.DateAdd("d", -1, Microsoft.VisualBasic.DateAdd("m", 3, CDate("01/01/" & Year(DateTimePicker1.Value))))
