@@ -205,8 +205,8 @@ Partial Public Class FrmRpt_BLS
     Private Sub Cmbgrp_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cmbgrp.SelectedIndexChanged
         Call Enable_Search_Data()
         If Cmbgrp.Text = "" Then Cmbgrp.SelectedIndex = 0
-        ' The year always comes from MWorkSetting, because the picker is reset on every change.
-        DateTimePicker1.Value = MWorkSetting
+        ' A year picked in DateTimePicker1 (enabled with the quarter option) is kept.
+        If Not DateTimePicker1.Enabled Then DateTimePicker1.Value = MWorkSetting
 
         If Cmbgrp.SelectedIndex = 0 Then
             dpFromDate.Text = CDate("01/01/" & Year(DateTimePicker1.Value))
