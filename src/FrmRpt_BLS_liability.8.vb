@@ -213,7 +213,7 @@ Partial Public Class FrmRpt_BLS_liability
     Private Sub Cmbgrp_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cmbgrp.SelectedIndexChanged
         Enable_Search_Data()
         If Cmbgrp.Text = "" Then Cmbgrp.SelectedIndex = 0
-        DateTimePicker1.Value = MWorkSetting
+        If Not DateTimePicker1.Enabled Then DateTimePicker1.Value = MWorkSetting
         If Cmbgrp.SelectedIndex = 0 Then
             dpFromDate.Text = CDate("01/01/" & Year(DateTimePicker1.Value))
             dpToDate.Text = DateAdd("d", -1, DateAdd("m", 3, CDate("01/01/" & Year(DateTimePicker1.Value))))
