@@ -206,9 +206,8 @@ Partial Public Class FrmRpt_Budget_Expence
 
         Call Enable_Search_Data()
         If Cmbgrp.Text = "" Then Cmbgrp.SelectedIndex = 0
-        ' The year is reset to the work setting on every change, so any year picked in
-        ' DateTimePicker1 is replaced.
-        DateTimePicker1.Value = AllUser.MWorkSetting
+        ' A year picked in DateTimePicker1 (enabled with the quarter option) is kept.
+        If Not DateTimePicker1.Enabled Then DateTimePicker1.Value = AllUser.MWorkSetting
 
         If Cmbgrp.SelectedIndex = 0 Then
             dpFromDate.Text = CDate("01/01/" & Year(DateTimePicker1.Value))
@@ -228,7 +227,7 @@ Partial Public Class FrmRpt_Budget_Expence
     End Sub
 
     ''' <summary>
-    ''' Unlike the quarter handler, this keeps the year currently in DT6month.
+    ''' Like the quarter handler, this keeps the year currently in DT6month.
     ''' </summary>
     Private Sub Cmb6month_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cmb6month.SelectedIndexChanged
 
