@@ -121,7 +121,7 @@ Partial Public Class FrmRpt_CVM
         If Cmbgrp.Text = "" Then
             Cmbgrp.SelectedIndex = 0
         End If
-        DateTimePicker1.Value = CDate(AllUser.MWorkSetting)
+        If Not DateTimePicker1.Enabled Then DateTimePicker1.Value = CDate(AllUser.MWorkSetting)
         ' Each quarter starts on the 1st of month 1, 4, 7 or 10, and its end is three months later
         ' less one day. Example: 01/04/2024 gives 30/06/2024. These literals depend on a day-first
         ' culture, like the half-year ones.
