@@ -200,7 +200,7 @@ Partial Public Class FrmRpt_Declining
         If Cmbgrp.Text = "" Then
             Cmbgrp.SelectedIndex = 0
         End If
-        DateTimePicker1.Value = AllUser.MWorkSetting
+        If Not DateTimePicker1.Enabled Then DateTimePicker1.Value = AllUser.MWorkSetting
         If Cmbgrp.SelectedIndex = 0 Then
             dpFromDate.Text = CDate("01/01/" & Year(DateTimePicker1.Value))
             dpToDate.Text = DateAdd("d", -1, DateAdd("m", 3, CDate("01/01/" & Year(DateTimePicker1.Value))))
@@ -218,7 +218,7 @@ Partial Public Class FrmRpt_Declining
     End Sub
 
     ''' <summary>
-    ''' Unlike the quarter handler, this keeps the year already in DT6month rather than resetting it
+    ''' Like the quarter handler, this keeps the year already in DT6month rather than resetting it
     ''' to the working date.
     ''' </summary>
     Private Sub Cmb6month_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cmb6month.SelectedIndexChanged
