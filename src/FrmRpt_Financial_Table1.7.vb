@@ -186,8 +186,8 @@ Partial Public Class FrmRpt_Financial_Table1
         If Cmbgrp.Text = "" Then
             Cmbgrp.SelectedIndex = 0
         End If
-        ' As in OptGrp_CheckedChanged, the year always comes from MWorkSetting.
-        DateTimePicker1.Value = CDate(MWorkSetting)
+        ' A year picked in DateTimePicker1 (enabled with the quarter option) is kept.
+        If Not DateTimePicker1.Enabled Then DateTimePicker1.Value = CDate(MWorkSetting)
         If Cmbgrp.SelectedIndex = 0 Then
             dpFromDate.Text = CDate("01/01/" & Year(DateTimePicker1.Value))
             dpToDate.Text = DateAdd(DateInterval.Day, -1, DateAdd(DateInterval.Month, 3, CDate("01/01/" & Year(DateTimePicker1.Value))))
