@@ -226,9 +226,8 @@ Partial Public Class FrmRpt_Financial_Table2
         If Cmbgrp.Text = "" Then
             Cmbgrp.SelectedIndex = 0
         End If
-        ' The year is reset to AllUser.MWorkSetting on every quarter change, so the quarter always
-        ' falls in the working year.
-        DateTimePicker1.Value = AllUser.MWorkSetting
+        ' A year picked in DateTimePicker1 (enabled with the quarter option) is kept.
+        If Not DateTimePicker1.Enabled Then DateTimePicker1.Value = AllUser.MWorkSetting
         If Cmbgrp.SelectedIndex = 0 Then
             dpFromDate.Text = CDate("01/01/" & Year(DateTimePicker1.Value))
             dpToDate.Text = DateAdd("d", -1, DateAdd("m", 3, CDate("01/01/" & Year(DateTimePicker1.Value))))
