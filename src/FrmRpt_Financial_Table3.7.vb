@@ -205,9 +205,8 @@ Partial Public Class FrmRpt_Financial_Table3
             Cmbgrp.SelectedIndex = 0
         End If
 
-        ' This resets the picker on every quarter change, so the quarter always falls in the
-        ' working-setting year.
-        DateTimePicker1.Value = AllUser.MWorkSetting
+        ' A year picked in DateTimePicker1 (enabled with the quarter option) is kept.
+        If Not DateTimePicker1.Enabled Then DateTimePicker1.Value = AllUser.MWorkSetting
 
         If Cmbgrp.SelectedIndex = 0 Then
             dpFromDate.Text = CDate("01/01/" & Year(DateTimePicker1.Value))
