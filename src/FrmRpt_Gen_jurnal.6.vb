@@ -200,9 +200,8 @@ Partial Public Class FrmRpt_Gen_jurnal
             Cmbgrp.SelectedIndex = 0
         End If
 
-        ' The year is taken from MWorkSetting on every quarter change, not from what the picker
-        ' showed.
-        DateTimePicker1.Value = CDate(MWorkSetting)
+        ' A year picked in DateTimePicker1 (enabled with the quarter option) is kept.
+        If Not DateTimePicker1.Enabled Then DateTimePicker1.Value = CDate(MWorkSetting)
 
         If Cmbgrp.SelectedIndex = 0 Then
 
