@@ -188,7 +188,7 @@ Partial Public Class FrmRpt_Income_by_detail
     Private Sub Cmbgrp_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cmbgrp.SelectedIndexChanged
         Enable_Search_Data()
         If Cmbgrp.Text = "" Then Cmbgrp.SelectedIndex = 0
-        DateTimePicker1.Value = CDate(MWorkSetting)
+        If Not DateTimePicker1.Enabled Then DateTimePicker1.Value = CDate(MWorkSetting)
         If Cmbgrp.SelectedIndex = 0 Then
             dpFromDate.Text = CDate("01/01/" & Year(DateTimePicker1.Value))
             dpToDate.Text = DateAdd("d", -1, DateAdd("m", 3, CDate("01/01/" & Year(DateTimePicker1.Value))))
@@ -206,7 +206,7 @@ Partial Public Class FrmRpt_Income_by_detail
         Me.txtNo_id.Text = "ປະຈໍາ" & Cmbgrp.Text & "  ປິ " & Format(DateTimePicker1.Value, "yyyy")
     End Sub
     ''' <summary>
-    ''' Unlike the quarter handler, this keeps the year already in DT6month instead of resetting it
+    ''' Like the quarter handler, this keeps the year already in DT6month instead of resetting it
     ''' from MWorkSetting.
     ''' </summary>
     Private Sub Cmb6month_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cmb6month.SelectedIndexChanged
