@@ -137,7 +137,7 @@ Partial Public Class FrmRpt_posted_ledgers
         If Cmbgrp.Text = "" Then
             Cmbgrp.SelectedIndex = 0
         End If
-        DateTimePicker1.Value = CDate(MWorkSetting)
+        If Not DateTimePicker1.Enabled Then DateTimePicker1.Value = CDate(MWorkSetting)
         'set开始日期和结束日期
         If Cmbgrp.SelectedIndex = 0 Then
             dpFromDate.Text = CDate("01/01/" & Year(DateTimePicker1.Value))
