@@ -133,7 +133,7 @@ Partial Public Class FrmRpt_posted_ledgers_Form2
         If Me.Cmbgrp.Text = "" Then
             Me.Cmbgrp.SelectedIndex = 0
         End If
-        Me.DateTimePicker1.Value = MWorkSetting
+        If Not Me.DateTimePicker1.Enabled Then Me.DateTimePicker1.Value = MWorkSetting
         If Me.Cmbgrp.SelectedIndex = 0 Then
             Me.dpFromDate.Text = CDate("01/01" & "/" & VB.Year(DateTimePicker1.Value))
             Me.dpToDate.Text = VB.DateAdd("d", -1, VB.DateAdd("m", 3, CDate("01/01/" & VB.Year(DateTimePicker1.Value))))
