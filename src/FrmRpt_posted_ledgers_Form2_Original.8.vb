@@ -131,9 +131,8 @@ Partial Public Class FrmRpt_posted_ledgers_Form2_Original
     Private Sub Cmbgrp_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Cmbgrp.SelectedIndexChanged
         Enable_Search_Data()
         If Cmbgrp.Text = "" Then Cmbgrp.SelectedIndex = 0
-        ' The picker is reset to MWorkSetting here as well, so a quarter is never taken from any
-        ' other year.
-        DateTimePicker1.Value = MWorkSetting
+        ' A year picked in DateTimePicker1 (enabled with the quarter option) is kept.
+        If Not DateTimePicker1.Enabled Then DateTimePicker1.Value = MWorkSetting
         If Cmbgrp.SelectedIndex = 0 Then
             dpFromDate.Text = CDate("01/01/" & Year(DateTimePicker1.Value))
             dpToDate.Text = DateAdd("d", -1, DateAdd("m", 3, CDate("01/01/" & Year(DateTimePicker1.Value))))
@@ -151,7 +150,7 @@ Partial Public Class FrmRpt_posted_ledgers_Form2_Original
     End Sub
 
     Private Sub Cmb6month_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cmb6month.SelectedIndexChanged
-        ' Unlike the quarter handler, this does not reset DT6month, so the half-year uses the
+        ' Like the quarter handler, this does not reset DT6month, so the half-year uses the
         ' picker's current year.
         If Cmb6month.SelectedIndex = 0 Then
             dpFromDate.Text = CDate("01/01/" & Year(DT6month.Value))
