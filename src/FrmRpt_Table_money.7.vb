@@ -304,7 +304,7 @@ Partial Public Class FrmRpt_Table_money
 
         Enable_Search_Data()
         ' Cmbgrp must hold items, or setting SelectedIndex to 0 throws.
-        If Cmbgrp.Text = "" Then Cmbgrp.SelectedIndex = 0
+        If Cmbgrp.Text = "" Then DateTimePicker1.Value = MWorkSetting : Cmbgrp.SelectedIndex = 0
         ' Calendar quarters: index 0 to 3 start in January, April, July or October of
         ' DateTimePicker1's year and end a day before three months later, so index 1 in 2024 is
         ' 01/04/2024 to 30/06/2024. Any other index leaves the dates as they were.
