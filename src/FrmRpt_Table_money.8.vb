@@ -61,9 +61,8 @@ Partial Public Class FrmRpt_Table_money
 
         ' An empty quarter text falls back to the first quarter.
         If Cmbgrp.Text = "" Then Cmbgrp.SelectedIndex = 0
-        ' The quarter's year always comes from MWorkSetting, not from an earlier pick in
-        ' DateTimePicker1.
-        DateTimePicker1.Value = MWorkSetting
+        ' A year picked in DateTimePicker1 (enabled with the quarter option) is kept.
+        If Not DateTimePicker1.Enabled Then DateTimePicker1.Value = MWorkSetting
 
         If Cmbgrp.SelectedIndex = 0 Then  '---- ໄຕຣມາດທີ່ 1 
             ' The date literals are day/month/year, and CDate reads them by the current culture.
