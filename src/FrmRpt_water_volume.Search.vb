@@ -73,8 +73,8 @@ Partial Public Class FrmRpt_water_volume
 
     ''' <summary>
     ''' Setting SelectedIndex to 0 while the box is empty raises this event again. The inner call
-    ''' fills the dates, then the outer call fills them once more. DateTimePicker1 is reset to the
-    ''' work setting on every change, so the quarter always belongs to that year.
+    ''' fills the dates, then the outer call fills them once more. A year picked in DateTimePicker1
+    ''' (enabled with the quarter option) is kept, and the totals are loaded for the new quarter.
     ''' </summary>
     Private Sub Cmbgrp_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cmbgrp.SelectedIndexChanged
         Enable_Search_Data()
@@ -83,7 +83,7 @@ Partial Public Class FrmRpt_water_volume
             Cmbgrp.SelectedIndex = 0
         End If
 
-        DateTimePicker1.Value = AllUser.MWorkSetting
+        If Not DateTimePicker1.Enabled Then DateTimePicker1.Value = AllUser.MWorkSetting
 
 
         If Cmbgrp.SelectedIndex = 0 Then
@@ -101,6 +101,7 @@ Partial Public Class FrmRpt_water_volume
 
         End If
         txtNo_id.Text = "ປະຈໍາ" & Cmbgrp.Text & "  ປິ " & Format(DateTimePicker1.Value, "yyyy")
+        LoadData_WT()
     End Sub
 
     ''' <summary>
