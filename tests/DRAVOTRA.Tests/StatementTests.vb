@@ -254,32 +254,21 @@ Public Class StatementTests
                End Sub)
     End Sub
 
-    <Fact>
-    Public Sub AnIncomeStatementWithoutThisYearsOpeningsTakesLastYearsFirstOfJanuaryOnes()
+    ''' <summary>Without this year's openings, the income statements take last year's, on whatever day they stand.</summary>
+    <Theory>
+    <InlineData("FrmRpt_In_come_Core_in", "In_come_by_Core_in", "01-01")>
+    <InlineData("FrmRpt_In_come_Core_Out", "In_come_by_Core_out", "03-01")>
+    Public Sub AnIncomeStatementWithoutThisYearsOpeningsTakesLastYearsOnes(ByVal form As String, ByVal table As String, ByVal day As String)
         Ui.Run(Sub()
-                   Dim f = Open("FrmRpt_In_come_Core_in")
+                   Dim f = Open(form)
                    Journal(f)
                    Dim year As Integer = CType(C(f, "dpFromDate"), DateTimePicker).Value.Year
                    Q("DELETE FROM Opening WHERE year(date_work) = " & year)
-                   Q("INSERT INTO Opening (acc_code, date_work, com_id, amt_dr, amt_cr) VALUES ('1191', ?, '010601', 200, 0)", year - 1 & "-01-01")
-                   Lines(f, "In_come_by_Core_in_Item", "12|ເງິນສົດ|Cash|;1191 DR")
+                   Q("INSERT INTO Opening (acc_code, date_work, com_id, amt_dr, amt_cr) VALUES ('1191', ?, '010601', 200, 0)", year - 1 & "-" & day)
+                   Lines(f, table & "_Item", "12|ເງິນສົດ|Cash|;1191 DR")
                    Run(f, "ໃບລາຍງານ")
-                   Assert.Equal(200D, CDec(Scalar("SELECT open_amt FROM RPT_In_come_by_Core_in WHERE SF_id = '12'")))
-                   Assert.Equal(11699D, CDec(Scalar("SELECT amt FROM RPT_In_come_by_Core_in WHERE SF_id = '12'")))
-               End Sub)
-    End Sub
-
-    <Fact>
-    Public Sub AnOutsideIncomeStatementWithoutThisYearsOpeningsTakesAllOfLastYearsOnes()
-        Ui.Run(Sub()
-                   Dim f = Open("FrmRpt_In_come_Core_Out")
-                   Journal(f)
-                   Dim year As Integer = CType(C(f, "dpFromDate"), DateTimePicker).Value.Year
-                   Q("DELETE FROM Opening WHERE year(date_work) = " & year)
-                   Q("INSERT INTO Opening (acc_code, date_work, com_id, amt_dr, amt_cr) VALUES ('1191', ?, '010601', 200, 0)", year - 1 & "-03-01")
-                   Lines(f, "In_come_by_Core_out_Item", "12|ເງິນສົດ|Cash|;1191 DR")
-                   Run(f, "ໃບລາຍງານ")
-                   Assert.Equal(200D, CDec(Scalar("SELECT open_amt FROM RPT_In_come_by_Core_out WHERE SF_id = '12'")))
+                   Assert.Equal(200D, CDec(Scalar("SELECT open_amt FROM RPT_" & table & " WHERE SF_id = '12'")))
+                   Assert.Equal(11699D, CDec(Scalar("SELECT amt FROM RPT_" & table & " WHERE SF_id = '12'")))
                End Sub)
     End Sub
 
@@ -304,21 +293,22 @@ Public Class StatementTests
                End Sub)
     End Sub
 
-    <Fact>
-    Public Sub AnOutsideIncomeStatementsPlanIsThisRunsBudget()
+    <Theory>
+    <InlineData("FrmRpt_In_come_Core_in", "In_come_by_Core_in")>
+    <InlineData("FrmRpt_In_come_Core_Out", "In_come_by_Core_out")>
+    Public Sub AnIncomeStatementsPlanDropsABudgetRemovedSinceTheLastRun(ByVal form As String, ByVal table As String)
         Ui.Run(Sub()
-                   Dim f = Open("FrmRpt_In_come_Core_Out")
+                   Dim f = Open(form)
                    Journal(f)
-                   Dim year As Integer = CType(C(f, "dpFromDate"), DateTimePicker).Value.Year
+                   Lines(f, table & "_Item", "12|ເງິນສົດ|Cash|;1191 DR")
                    Q("DELETE FROM AP_Budget WHERE ac_code = '1191'")
-                   Q("INSERT INTO AP_Budget (ac_code, DT_year1, com_ID, amt) VALUES ('1191', ?, '010601', 300)", year & "-01-01")
-                   Lines(f, "In_come_by_Core_out_Item", "12|ເງິນສົດ|Cash|;1191 DR")
+                   Q("INSERT INTO AP_Budget (ac_code, DT_year1, com_ID, amt) VALUES ('1191', ?, '010601', 300)", Format(CType(C(f, "dpFromDate"), DateTimePicker).Value, "yyyy-MM-dd"))
                    Run(f, "ໃບລາຍງານ")
-                   Assert.Equal(300D, CDec(Scalar("SELECT amt_plan_this_year FROM RPT_In_come_by_Core_out WHERE SF_id = '12'")))
+                   Assert.Equal(300D, CDec(Scalar("SELECT amt_plan_this_year FROM RPT_" & table & " WHERE SF_id = '12'")))
                    ' The budget withdrawn, the next run shows no plan rather than the last run's.
                    Q("DELETE FROM AP_Budget WHERE ac_code = '1191'")
                    Run(f, "ໃບລາຍງານ")
-                   Assert.Equal(0D, CDec(Scalar("SELECT amt_plan_this_year FROM RPT_In_come_by_Core_out WHERE SF_id = '12'")))
+                   Assert.Equal(0D, CDec(Scalar("SELECT amt_plan_this_year FROM RPT_" & table & " WHERE SF_id = '12'")))
                End Sub)
     End Sub
 
@@ -340,22 +330,6 @@ Public Class StatementTests
                    Q("DELETE FROM AP_Budget")
                    Run(f, "ໃບລາຍງານ")
                    Assert.Equal(0D, CDec(Scalar("SELECT amt_plan_this_year FROM RPT_In_come_by_Budget WHERE SF_id = '12'")))
-               End Sub)
-    End Sub
-
-    <Fact>
-    Public Sub AnIncomeStatementsPlanDropsABudgetRemovedSinceTheLastRun()
-        Ui.Run(Sub()
-                   Dim f = Open("FrmRpt_In_come_Core_in")
-                   Journal(f)
-                   Lines(f, "In_come_by_Core_in_Item", "12|ເງິນສົດ|Cash|;1191 DR")
-                   Q("DELETE FROM AP_Budget WHERE ac_code = '1191'")
-                   Q("INSERT INTO AP_Budget (ac_code, DT_year1, amt) VALUES ('1191', ?, 300)", Format(CType(C(f, "dpFromDate"), DateTimePicker).Value, "yyyy-MM-dd"))
-                   Run(f, "ໃບລາຍງານ")
-                   Assert.Equal(300D, CDec(Scalar("SELECT amt_plan_this_year FROM RPT_In_come_by_Core_in WHERE SF_id = '12'")))
-                   Q("DELETE FROM AP_Budget WHERE ac_code = '1191'")
-                   Run(f, "ໃບລາຍງານ")
-                   Assert.Equal(0D, CDec(Scalar("SELECT amt_plan_this_year FROM RPT_In_come_by_Core_in WHERE SF_id = '12'")))
                End Sub)
     End Sub
 
