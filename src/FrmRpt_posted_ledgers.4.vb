@@ -244,6 +244,7 @@ Partial Public Class FrmRpt_posted_ledgers
 
 
             End If
+            rs.Close()
             ' In the no-data branch every group account is already in RPT_Ledgers, so this removes
             ' every group row and the insert below adds none.
             sql_ledger = " delete  RPT_Ledgers_Group  from RPT_Ledgers_Group as a ,RPT_Ledgers as b where a.ac_code =b.Ac_code "
@@ -362,6 +363,7 @@ Partial Public Class FrmRpt_posted_ledgers
                 Conn.Execute(sql_ledger)
 
             End If
+            rs1.Close()
 
             sql_ledger = " delete  RPT_Ledgers_Group  from RPT_Ledgers_Group as a ,RPT_Ledgers as b where a.ac_code =b.Ac_code "
             Conn.Execute(sql_ledger)
@@ -493,7 +495,7 @@ Partial Public Class FrmRpt_posted_ledgers
                 '**********************************************
                 sql_ledger = "  insert into   RPT_Ledgers_insert (Ac_code,opening) " & _
                       "  SELECT  Ac_code,sum(amt_dr-amt_cr) from  gen_jn  INNER JOIN AP_Office on gen_jn .com_ID = AP_Office .off_id " & _
-                         "    where AP_Office.ck ='1'  and  date_work   < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and year(date_work) <'" & Format(dpFromDate.Value, "yyyy") & "'  " & AllUser.Shr_Cat & "    " & AllUser.S_code & "   group by Ac_code "
+                         "    where AP_Office.ck ='1'  and  date_work   < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and year(date_work) ='" & Format(dpFromDate.Value, "yyyy") & "'  " & AllUser.Shr_Cat & "    " & AllUser.S_code & "   group by Ac_code "
                 Conn.Execute(sql_ledger)
 
                 sql_ledger = " insert into   RPT_Ledgers_insert (ac_code,opening) " & _
@@ -544,6 +546,7 @@ Partial Public Class FrmRpt_posted_ledgers
 
                 Conn.Execute(sql_ledger)
             End If
+            rs2.Close()
             sql_ledger = " delete  RPT_Ledgers_Group  from RPT_Ledgers_Group as a ,RPT_Ledgers as b where a.ac_code =b.Ac_code "
             Conn.Execute(sql_ledger)
 
