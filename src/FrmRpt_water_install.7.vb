@@ -6,8 +6,10 @@ Partial Public Class FrmRpt_water_install
     Private Sub Button6_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
 
         ' The sheet's whole item list is replaced: every saved row for this SF_id is deleted, then
-        ' each grid row is inserted again. No transaction wraps these statements, so an error
-        ' partway leaves only the rows inserted so far.
+        ' each grid row is inserted again. A transaction wraps these statements, so an error
+        ' partway restores the rows saved before.
+        Conn.BeginTrans()
+        Try
         Conn.Execute("DELETE FROM water_Install_Item where  SF_id=N'" & Apostrophe(txtSF_id.Text) & "'   ")
 
         Dim Rs_Pl As New Recordset
@@ -61,6 +63,11 @@ Partial Public Class FrmRpt_water_install
 
         Rs_Pl.Close()
         Rs_Pl = Nothing
+            Conn.CommitTrans()
+        Catch ex As Exception
+            Conn.RollbackTrans()
+            Throw
+        End Try
 
         MsgBox("Save complete!")
 

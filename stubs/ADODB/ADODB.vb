@@ -95,7 +95,8 @@ Namespace ADODB
                 Try
                     Try
                         RunOne(stmt, params, rs)
-                    Catch ex As PostgresException When ex.SqlState = "22007" AndAlso Tx Is Nothing AndAlso YearAlone.IsMatch(ex.MessageText)
+                    Catch ex As PostgresException When ex.SqlState = "22007" AndAlso YearAlone.IsMatch(ex.MessageText)
+                        Savepoint("ROLLBACK TO")
                         ' SQL Server reads a date given as a year alone as its 1 January (date_work = '2025'). Only the
                         ' server knows that the text meets a date (acc_code = '1191' stays a text), so it is mended once refused.
                         Dim y As String = YearAlone.Match(ex.MessageText).Groups(1).Value
@@ -110,8 +111,18 @@ Namespace ADODB
 
         Private Shared ReadOnly EmptyInteger As New Text.RegularExpressions.Regex("type (smallint|integer|bigint): """"$")
 
+        ''' Inside a transaction a refused statement aborts it: each statement runs after a savepoint, so that a
+        ''' statement mended once refused can run again.
+        Private Sub Savepoint(ByVal verb As String)
+            If Tx Is Nothing Then Return
+            Using c As New NpgsqlCommand(verb & " SAVEPOINT adodb_stmt", Db, Tx)
+                c.ExecuteNonQuery()
+            End Using
+        End Sub
+
         Private Sub RunOne(ByVal stmt As String, ByVal params As List(Of Parameter), ByVal rs As Recordset)
             Try
+                Savepoint("")
                 Using c As New NpgsqlCommand(stmt, Db, Tx)
                     If params IsNot Nothing Then
                         For i As Integer = 0 To params.Count - 1
@@ -125,10 +136,12 @@ Namespace ADODB
                     Using r As NpgsqlDataReader = c.ExecuteReader()
                         If r.FieldCount > 0 AndAlso rs.State = 0 Then rs.Load(r)
                     End Using
+                    Savepoint("RELEASE")
                 End Using
-            Catch ex As PostgresException When ex.SqlState = "22P02" AndAlso Tx Is Nothing AndAlso EmptyInteger.IsMatch(ex.MessageText) AndAlso ex.Position > 0 AndAlso Mid(stmt, ex.Position, 2) = "''"
+            Catch ex As PostgresException When ex.SqlState = "22P02" AndAlso EmptyInteger.IsMatch(ex.MessageText) AndAlso ex.Position > 0 AndAlso Mid(stmt, ex.Position, 2) = "''"
                 ' SQL Server reads '' as 0 where an integer is wanted (List_id = ''); PostgreSQL refuses it and
                 ' points at the literal, which becomes 0 before the statement runs again.
+                Savepoint("ROLLBACK TO")
                 RunOne(stmt.Remove(ex.Position - 1, 2).Insert(ex.Position - 1, "0"), params, rs)
             End Try
         End Sub
