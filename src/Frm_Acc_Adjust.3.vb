@@ -8,6 +8,7 @@ Partial Public Class Frm_Acc_Adjust
     Inherits System.Windows.Forms.Form
 
     Dim i As Integer
+    Private SaveDone As Boolean
 
     Friend WithEvents BtnSearch As System.Windows.Forms.Button
     Friend WithEvents Dr As System.Windows.Forms.TextBox
@@ -114,11 +115,13 @@ Partial Public Class Frm_Acc_Adjust
                         ' Visitor users never see the save prompt.
                         If AllUser.MD_STUSER <> "Visitor" Then
                             If MessageBox.Show(" ລາຍການເຄື່ອນໄຫວ ໜີ - ມີ ດູ່ນດ່ຽງແລ້ວ. ທ່ານຕ້ອງການບັນທຶກບໍ່?  ", "", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = System.Windows.Forms.DialogResult.Yes Then
-                                ' The steps run in order: save, reset the form, then reload the
-                                ' grid.
+                                ' Save first. The form is reset and the grid reloaded only when
+                                ' the save went through.
                                 laod_Save()
-                                Addnew()
-                                Load_fg()
+                                If SaveDone Then
+                                    Addnew()
+                                    Load_fg()
+                                End If
                             End If
                         End If
                     End If
@@ -131,6 +134,7 @@ Partial Public Class Frm_Acc_Adjust
 
 
     Private Sub laod_Save()
+        SaveDone = False
         ' This checks the kip totals (columns 10 and 11), not the entry-currency totals tested
         ' before the prompt, so an entry can pass the prompt and still be refused here. Both
         ' values were formatted to two decimals, so they are compared in whole cents.
@@ -152,12 +156,14 @@ Partial Public Class Frm_Acc_Adjust
                     ' number from AutoNumber before saving. Entries being edited keep their
                     ' number.
                     If RsTemp.RecordCount > 0 Then AutoNumber()
+                    If RsTemp.State = 1 Then RsTemp.Close()
                 End If
                 ' Save the header, then delete, then save the items. This order is kept on every
                 ' save.
                 save()
                 Load_Delete()
                 SaveItems_E()
+                SaveDone = True
             End If
         End If
     End Sub
@@ -340,7 +346,7 @@ Partial Public Class Frm_Acc_Adjust
                 If FG.Col = 1 Then
                     ' Cell positions come in twips, and dividing by 15 gives pixels at 96 DPI.
                     ' This places the search button over the clicked cell.
-                    BtnSearch.Left = Me.FG.Left + FG.CellLeft / 12 + FG.CellWidth / 21
+                    BtnSearch.Left = Me.FG.Left + FG.CellLeft / 15 + FG.CellWidth / 21
                     BtnSearch.Top = FG.CellTop / 15 + Me.FG.Top
                 End If
                 If FG.Col = 2 Then
