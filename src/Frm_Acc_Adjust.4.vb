@@ -121,7 +121,7 @@ Partial Class Frm_Acc_Adjust
         If RadioButton1.Checked = True Then
             CurrNm = "LAK"
         ElseIf RadioButton2.Checked = True Then
-            CurrNm = "SDR"
+            CurrNm = "THB"
         ElseIf RadioButton3.Checked = True Then
             CurrNm = "USD"
         Else
