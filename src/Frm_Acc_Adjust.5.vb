@@ -199,7 +199,7 @@ Partial Public Class Frm_Acc_Adjust
                     ssql1 = ssql1 & " last_update=Getdate(), "
                     ssql1 = ssql1 & " last_user=N'" & Apostrophe(AllUser.MUserName) & "', "
                     ssql1 = ssql1 & " pc_nm= N'" & Apostrophe(AllUser.MDServerName) & "'     "
-                    ssql1 = ssql1 & "WHERE 1=1 and  certify=N'" & Apostrophe(txtBill_no.Text) & "' AND ac_code='" & Apostrophe(FG.TextMatrix(r, 1)) & Apostrophe(FG.TextMatrix(r, 2)) & "'     "
+                    ssql1 = ssql1 & "WHERE 1=1 and  certify=N'" & Apostrophe(txtBill_no.Text) & "' AND ac_code='" & Apostrophe(FG.TextMatrix(r, 1)) & Apostrophe(FG.TextMatrix(r, 2)) & "' and year(AP_ACC_Adjust_Item.date_work)='" & Format(CDate(txt_dt.Text), "yyyy") & "'     "
                     conn.Execute(ssql1)
                 End If
             Next
@@ -259,7 +259,7 @@ Partial Public Class Frm_Acc_Adjust
     End Sub
 
     Private Sub txtAmount_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtAmount.LostFocus
-        txtAmount.Text = Format(CDbl(txtAmount.Text), "##,##0.00")
+        If Trim(txtAmount.Text) <> "" Then txtAmount.Text = Format(CDbl(txtAmount.Text), "##,##0.00")
     End Sub
 
 
