@@ -166,6 +166,7 @@ Partial Public Class Frm_Acc_Adjust
                 End While
             End If
         End With
+        If rssearch.State = 1 Then rssearch.Close()
     End Sub
 
 #Region "Component--------------------------------------"
