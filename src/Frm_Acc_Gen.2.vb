@@ -219,7 +219,7 @@ Partial Public Class Frm_Acc_Gen
                     End If
                 End If
                 If FG.TextMatrix(FG.Row, 3) = "" Then
-                    FG.TextMatrix(FG.Row, 1) = ""
+                    FG.TextMatrix(FG.Row, 2) = ""
                     MD_FROM = Me.Name
                     If AccId <> "" Then MD_KH = AccId
                     Frm_Acccode_items.ShowDialog()
