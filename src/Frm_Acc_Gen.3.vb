@@ -13,6 +13,7 @@ Partial Public Class Frm_Acc_Gen
     Dim i As Integer
     Dim amt2 As Double
     Private CHK_FG As Boolean
+    Private SAVE_DONE As Boolean
 
     Private Sub load_Ac2()
 
@@ -160,10 +161,10 @@ Partial Public Class Frm_Acc_Gen
                             ' Baht to dollars goes through kip: amount × rate ÷ MDUSD_LAK. Only
                             ' one side is filled: the debit when it is above zero, otherwise the
                             ' credit.
-                            FG.set_TextMatrix(FG.Row, 12, Format((MD_AMTDR * CDbl(txtRate.Text)) / MDUSD_LAK, "#,##0.00"))
+                            FG.set_TextMatrix(FG.Row, 12, Format((MD_AMTDR * CDbl(FG.get_TextMatrix(FG.Row, 9))) / MDUSD_LAK, "#,##0.00"))
                         Else
                             MD_AMTCR = CDbl(FG.get_TextMatrix(FG.Row, 5))
-                            FG.set_TextMatrix(FG.Row, 13, Format((MD_AMTCR * CDbl(txtRate.Text)) / MDUSD_LAK, "#,##0.00"))
+                            FG.set_TextMatrix(FG.Row, 13, Format((MD_AMTCR * CDbl(FG.get_TextMatrix(FG.Row, 9))) / MDUSD_LAK, "#,##0.00"))
                         End If
 
                         FG.set_TextMatrix(FG.Row, 10, Format((CDbl(FG.get_TextMatrix(FG.Row, 4)) * CDbl(FG.get_TextMatrix(FG.Row, 9))), "#,##0.00"))
@@ -229,9 +230,11 @@ Partial Public Class Frm_Acc_Gen
                                 ' Printing reads the saved rows back by bill number, so it must
                                 ' run after the save and before Addnew clears the form.
                                 Call laod_Save()
-                                Call chek_print()
-                                Call Addnew()
-                                Call Load_fg()
+                                If SAVE_DONE Then
+                                    Call chek_print()
+                                    Call Addnew()
+                                    Call Load_fg()
+                                End If
                             End If
                         End If
 
@@ -245,6 +248,7 @@ Partial Public Class Frm_Acc_Gen
         End If
     End Sub
     Private Sub laod_Save()
+        SAVE_DONE = False
         If txt_Component_id.Text = "" Then
             MsgBox("ກະລຸນາເລືອກ ໜ່ວຍງານ ກ່ອນ!")
             Exit Sub
@@ -272,6 +276,7 @@ Partial Public Class Frm_Acc_Gen
         Call Load_Delete()
         Call SaveItems_E()
         Call SaveItems()
+        SAVE_DONE = True
 
 
     End Sub
@@ -327,7 +332,7 @@ Partial Public Class Frm_Acc_Gen
                 "                      books ON AP_ACC_Gen.Book = books.bookid  INNER JOIN" & _
                 "      AP_Office ON AP_ACC_Gen.Com_id = AP_Office.off_id INNER JOIN" & _
                 "     dbo.gen_jn ON dbo.AP_ACC_Gen.certify = dbo.gen_jn.certify" & _
-                "      WHERE    AP_ACC_Gen.certify = N'" & Replace(txtBill_no.Text, "'", "''") & "'     "
+                "      WHERE    AP_ACC_Gen.certify = N'" & Replace(txtBill_no.Text, "'", "''") & "'    order by  gen_jn.cnt   "
 
 
                 Dim Rs As Recordset = RSC
