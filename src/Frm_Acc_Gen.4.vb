@@ -74,7 +74,7 @@ Partial Public Class Frm_Acc_Gen
                 If Me.FG.Col = 1 Then
                     ' The /15 turns the grid's twip positions into pixels at 96 DPI, putting the
                     ' search button over the chosen cell.
-                    Me.BtnSearch.Left = CInt(Me.FG.Left + Me.FG.CellLeft / 12 + Me.FG.CellWidth / 21)
+                    Me.BtnSearch.Left = CInt(Me.FG.Left + Me.FG.CellLeft / 15 + Me.FG.CellWidth / 21)
                     Me.BtnSearch.Top = CInt(Me.FG.CellTop / 15 + Me.FG.Top)
                 End If
                 If Me.FG.Col = 2 Then
@@ -260,7 +260,7 @@ Partial Public Class Frm_Acc_Gen
             If RadioButton1.Checked Then
                 AllUser.CurrNm = "LAK"
             ElseIf RadioButton2.Checked Then
-                AllUser.CurrNm = "SDR"
+                AllUser.CurrNm = "THB"
             ElseIf RadioButton3.Checked Then
                 AllUser.CurrNm = "USD"
             Else
@@ -323,7 +323,7 @@ Partial Public Class Frm_Acc_Gen
             ssql_ = "  and  left(off_id,'" & Len(AllUser.Off_Id) & _
                "')>='" & Replace(AllUser.Off_Id, "'", "''") & "' and  left(off_id,'" & Len(AllUser.Off_Id) & _
                "')<='" & Replace(AllUser.Off_Id, "'", "''") & _
-               "'  and LEN(off_id)=6  or LEN(off_id)=8  or LEN(off_id)=10   "
+               "'  and (LEN(off_id)=6  or LEN(off_id)=8  or LEN(off_id)=10)   "
         End If
         With AllUser.RSC
             MDConnection.LoadRs("SELECT    off_id,off_nm   from AP_Office  where  1=1 " & ssql_ & "    order by off_id  ", AllUser.RSC)
