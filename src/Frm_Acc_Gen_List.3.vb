@@ -82,7 +82,7 @@ Partial Public Class Frm_Acc_Gen_List
             Fg1.Rows = 1
             Fg1.Rows = 2
             lblpage_total.Text = "0/" & "0"
-            LbTotal.Text = " ທັງໝົດ" & (Fg1.Rows - 1) & " ລາຍການ"
+            LbTotal.Text = " ທັງໝົດ" & 0 & " ລາຍການ"
         End If
         RsDelData = Nothing
     End Sub
