@@ -19,7 +19,7 @@ Public Class Frm_Chang_Certify
 
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
-        If txtcertify_New.Text = "" Then
+        If Trim(txtcertify_New.Text) = "" Then
             MsgBox("ກະລຸນາປ້ອນເລກໃບຢັ້ງຢືນໃຫ້ຄົບຖ້ວນ")
             txtcertify_New.Focus()
         Else
