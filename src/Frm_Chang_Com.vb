@@ -58,6 +58,8 @@ Public Class Frm_Chang_Com
         Dim SQL As String
         ' The certify updates must run first: the com_id updates below find their rows by the new
         ' number.
+        Conn.BeginTrans()
+        Try
         SQL = " update AP_ACC_Gen set  certify =N'" & SqlQuote(Trim(txtcertify_New.Text)) & "'  where    certify = N'" & SqlQuote(Trim(txtcertify.Text)) & "' "
         Conn.Execute(SQL)
 
@@ -76,6 +78,11 @@ Public Class Frm_Chang_Com
 
         SQL = " update gen_jn set  com_id =N'" & SqlQuote(Trim(txt_Component_id_New.Text)) & "'  where com_id=N'" & SqlQuote(Trim(txt_Component_id.Text)) & "'  and certify = N'" & SqlQuote(Trim(txtcertify_New.Text)) & "' "
         Conn.Execute(SQL)
+        Conn.CommitTrans()
+        Catch ex As Exception
+            Conn.RollbackTrans()
+            Throw
+        End Try
 
         MsgBox("ປ່ຽນລະຫັດສຳເລັດ")
     End Sub
@@ -86,9 +93,9 @@ Public Class Frm_Chang_Com
 
     Private Sub Cmb_Component_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cmb_Component.SelectedIndexChanged
         Dim ReceiveID As String = Trim(Cmb_Component.Text)
-        ' Mid from character 11, then Trim, drops the id and its padding and leaves the name. If
-        ' two offices share a name, the first row returned wins.
-        Dim varSQL As String = "Select * From AP_Office Where off_nm=N'" & SqlQuote(Trim(Mid(Trim(ReceiveID), 11, Len(ReceiveID) - 10))) & "'   "
+        ' The first 11 characters hold the id and its padding, so Trim leaves the id and the
+        ' office is found by its id.
+        Dim varSQL As String = "Select * From AP_Office Where off_id=N'" & SqlQuote(Trim(Strings.Left(ReceiveID, 11))) & "'   "
         Call LoadRs(varSQL, RSC)
         If RSC.RecordCount > 0 Then
             txt_Component_id.Text = Trim(RSC.Fields("off_id").Value)
@@ -97,7 +104,7 @@ Public Class Frm_Chang_Com
 
     Private Sub Cmb_Component_New_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cmb_Component_New.SelectedIndexChanged
         Dim ReceiveID As String = Trim(Cmb_Component_New.Text)
-        Dim varSQL As String = "Select * From AP_Office Where off_nm=N'" & SqlQuote(Trim(Mid(Trim(ReceiveID), 11, Len(ReceiveID) - 10))) & "'   "
+        Dim varSQL As String = "Select * From AP_Office Where off_id=N'" & SqlQuote(Trim(Strings.Left(ReceiveID, 11))) & "'   "
         Call LoadRs(varSQL, RSC)
         If RSC.RecordCount > 0 Then
             txt_Component_id_New.Text = Trim(RSC.Fields("off_id").Value)
