@@ -57,6 +57,12 @@ Public Class Frm_ChangeAcc
             txtAc_code.Focus()
             Exit Sub
         End If
+        If Trim(txtAc_codenew.Text) = "" Then
+            MsgBox("ກະລຸນາໃສ່ ລະຫັດບັນຊີ ກ່ອນ!")
+            txtAc_codenew.Focus()
+            Exit Sub
+        End If
+        txtAc_codenew.Text = Trim(txtAc_codenew.Text)
         Dim i As Integer
         Dim Temp_ln As Integer
         Temp_ln = Len(Trim(txtAc_code.Text))
