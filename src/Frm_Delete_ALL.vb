@@ -135,9 +135,9 @@ Public Class Frm_Delete_ALL
 
 
             Str = Trim(Cmb_Component.Text)
-            ' Reads the name back from column 11 on, relying on the layout built at load. The id
+            ' Reads the name back from column 12 on, relying on the layout built at load. The id
             ' comes from the first row whose name matches.
-            strSQL = "Select * From AP_Office Where off_nm=N'" & Replace(Trim(Mid(Trim(Str), 11, Len(Str) - 10)), "'", "''") & "'   "
+            strSQL = "Select * From AP_Office Where off_nm=N'" & Replace(Trim(Mid(Trim(Str), 12)), "'", "''") & "'   "
             LoadRs(strSQL, RSC)
             If RSC.RecordCount > 0 Then
                 txt_Component_id.Text = Trim(RSC.Fields("off_id").Value)
