@@ -22,6 +22,7 @@ Public Class Frm_Donnor_ChangID
                     txtCat_id_Old.Text = ""
                     txtCat_id_New.Text = ""
                 End If
+                If .State = 1 Then .Close()
             End With
         End If
     End Sub
@@ -49,13 +50,21 @@ Public Class Frm_Donnor_ChangID
                 ' The history row and the key change run in one transaction, so they commit
                 ' together.
                 Conn.BeginTrans()
-                With rs
-                    Conn.Execute("INSERT INTO AP_Donnor_Change_ID (don_id_Old,don_id_New,lst_updt,lst_usr,PC_nm) VALUES(N'" & Replace(txtCat_id_Old.Text, "'", "''") & "', N'" & _
-                                   Replace(txtCat_id_New.Text, "'", "''") & "', " & _
-                                   "Getdate(), N'" & Replace(AllUser.MUserName, "'", "''") & "', N'" & Replace(AllUser.MDServerName, "'", "''") & "')")
-                    Conn.Execute("UPDATE AP_Donnor SET don_id='" & Replace(Trim(txtCat_id_New.Text), "'", "''") & "' WHERE don_id='" & Replace(Trim(txtCat_id_Old.Text), "'", "''") & "'")
-                End With
-                Conn.CommitTrans()
+                Try
+                    With rs
+                        Dim nAffected As Object = Nothing
+                        Conn.Execute("UPDATE AP_Donnor SET don_id='" & Replace(Trim(txtCat_id_New.Text), "'", "''") & "' WHERE don_id='" & Replace(Trim(txtCat_id_Old.Text), "'", "''") & "'", nAffected)
+                        If CInt(nAffected) > 0 Then
+                            Conn.Execute("INSERT INTO AP_Donnor_Change_ID (don_id_Old,don_id_New,lst_updt,lst_usr,PC_nm) VALUES(N'" & Replace(txtCat_id_Old.Text, "'", "''") & "', N'" & _
+                                           Replace(txtCat_id_New.Text, "'", "''") & "', " & _
+                                           "Getdate(), N'" & Replace(AllUser.MUserName, "'", "''") & "', N'" & Replace(AllUser.MDServerName, "'", "''") & "')")
+                        End If
+                    End With
+                    Conn.CommitTrans()
+                Catch
+                    Conn.RollbackTrans()
+                    Throw
+                End Try
             End If
         End If
     End Sub

@@ -64,9 +64,10 @@ Namespace ADODB
         End Sub
 
         ''' The rows of the batch's first row-returning statement; a closed Recordset when there are none.
-        Public Function Execute(ByVal CommandText As String) As Recordset
+        ''' RecordsAffected gets the count of rows that the batch's statements changed.
+        Public Function Execute(ByVal CommandText As String, Optional ByRef RecordsAffected As Object = Nothing) As Recordset
             Dim rs As New Recordset()
-            Run(CommandText, Nothing, rs)
+            RecordsAffected = Run(CommandText, Nothing, rs)
             Return rs
         End Function
 
@@ -88,26 +89,29 @@ Namespace ADODB
         Private Shared ReadOnly YearAlone As New Text.RegularExpressions.Regex("type timestamp[^""]*""(\d{4})""$")
 
         ''' Runs each statement of the rewritten batch; the first one that returns rows fills rs.
-        Friend Sub Run(ByVal sql As String, ByVal params As List(Of Parameter), ByVal rs As Recordset)
+        ''' Returns the count of rows that the statements changed.
+        Friend Function Run(ByVal sql As String, ByVal params As List(Of Parameter), ByVal rs As Recordset) As Integer
+            Dim n As Integer = 0
             rs.Clear()
             If params IsNot Nothing AndAlso params.Count > 0 Then sql = SqlRewriter.NameMarkers(sql)
             For Each stmt As String In SqlRewriter.Translate(sql)
                 Try
                     Try
-                        RunOne(stmt, params, rs)
+                        n += RunOne(stmt, params, rs)
                     Catch ex As PostgresException When ex.SqlState = "22007" AndAlso YearAlone.IsMatch(ex.MessageText)
                         Savepoint("ROLLBACK TO")
                         ' SQL Server reads a date given as a year alone as its 1 January (date_work = '2025'). Only the
                         ' server knows that the text meets a date (acc_code = '1191' stays a text), so it is mended once refused.
                         Dim y As String = YearAlone.Match(ex.MessageText).Groups(1).Value
                         stmt = stmt.Replace("'" & y & "'", "'" & y & "-01-01'")
-                        RunOne(stmt, params, rs)
+                        n += RunOne(stmt, params, rs)
                     End Try
                 Catch ex As NpgsqlException
                     Throw New Exception(ex.Message & vbCrLf & "SQL: " & stmt, ex)
                 End Try
             Next
-        End Sub
+            Return n
+        End Function
 
         Private Shared ReadOnly EmptyInteger As New Text.RegularExpressions.Regex("type (smallint|integer|bigint): """"$")
 
@@ -120,7 +124,7 @@ Namespace ADODB
             End Using
         End Sub
 
-        Private Sub RunOne(ByVal stmt As String, ByVal params As List(Of Parameter), ByVal rs As Recordset)
+        Private Function RunOne(ByVal stmt As String, ByVal params As List(Of Parameter), ByVal rs As Recordset) As Integer
             Try
                 Savepoint("")
                 Using c As New NpgsqlCommand(stmt, Db, Tx)
@@ -134,17 +138,22 @@ Namespace ADODB
                         Next
                     End If
                     Using r As NpgsqlDataReader = c.ExecuteReader()
-                        If r.FieldCount > 0 AndAlso rs.State = 0 Then rs.Load(r)
+                        Dim rows As Boolean = r.FieldCount > 0
+                        If rows AndAlso rs.State = 0 Then rs.Load(r)
+                        r.Close()
+                        Dim n As Integer = If(rows, 0, Math.Max(r.RecordsAffected, 0))
+                        Savepoint("RELEASE")
+                        Return n
                     End Using
-                    Savepoint("RELEASE")
                 End Using
             Catch ex As PostgresException When ex.SqlState = "22P02" AndAlso EmptyInteger.IsMatch(ex.MessageText) AndAlso ex.Position > 0 AndAlso Mid(stmt, ex.Position, 2) = "''"
                 ' SQL Server reads '' as 0 where an integer is wanted (List_id = ''); PostgreSQL refuses it and
                 ' points at the literal, which becomes 0 before the statement runs again.
                 Savepoint("ROLLBACK TO")
-                RunOne(stmt.Remove(ex.Position - 1, 2).Insert(ex.Position - 1, "0"), params, rs)
+                Return RunOne(stmt.Remove(ex.Position - 1, 2).Insert(ex.Position - 1, "0"), params, rs)
             End Try
-        End Sub
+            Return 0
+        End Function
     End Class
 
     Public Class Recordset
