@@ -390,7 +390,7 @@ Partial Public Class Frm_General_Jurnal_List
                 Cmb_Depart_sub.Items.Clear()
                 Functions.load_Cmb("select  *  from Depart_sub   where Depart_id=N'" & Replace(Trim(txtdepart_ID.Text), "'", "''") & "' ", "Depart_sub_nm", Cmb_Depart_sub)
                 If Cmb_Depart_sub.Items.Count > 0 Then Cmb_Depart_sub.SelectedIndex = 0 Else Cmb_Depart_sub.Text = "" : txt_Depart_sub_id.Text = ""
-                AllUser.shr_Department = " AND Depart_sub.Depart_sub_id = N'" & Replace(txtdepart_ID.Text, "'", "''") & "' "
+                AllUser.shr_Department = " AND Depart_sub.Depart_sub_id = N'" & Replace(txt_Depart_sub_id.Text, "'", "''") & "' "
             Else
                 Cmb_Depart_sub.Items.Clear()
                 Cmb_Depart_sub.Text = ""
