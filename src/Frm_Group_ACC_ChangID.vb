@@ -54,6 +54,7 @@ Public Class Frm_Group_ACC_ChangID
         If MessageBox.Show(("ທ່ານຕ້ອງການປ່ຽນລະຫັດ  '" & AllUser.AccCD & "' ແທ້  ຫຼື ບໍ່ ?"), "Change ID", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
 
             Conn.BeginTrans()
+            Try
 
             With rs
 
@@ -61,21 +62,30 @@ Public Class Frm_Group_ACC_ChangID
                 ' together.
                 Call Conn.Execute("INSERT INTO AP_Group_ACC_Change_ID " & _
                     "(Grp_Ac_ID_Old,Grp_Ac_ID_New,lst_updt,lst_usr,PC_nm) " & _
-                    "VALUES(N'" & Replace(txtCat_id_Old.Text, "'", "''") & "', " & _
-                    "N'" & Replace(txtCat_id_New.Text, "'", "''") & "', " & _
+                    "VALUES(N'" & Replace(Trim(txtCat_id_Old.Text), "'", "''") & "', " & _
+                    "N'" & Replace(Trim(txtCat_id_New.Text), "'", "''") & "', " & _
                     "Getdate(), " & _
                     "N'" & Replace(AllUser.MUserName, "'", "''") & "', " & _
                     "N'" & Replace(AllUser.MDServerName, "'", "''") & "')")
 
-                ' Both codes are trimmed here; if no row has the old code, nothing is updated but
-                ' the history row still commits.
+                ' Both codes are trimmed here; if no row has the old code, the transaction is
+                ' rolled back.
+                Dim updated As Object = Nothing
                 Call Conn.Execute("UPDATE AP_Group_Accc " & _
                    "SET Grp_Ac_ID='" & Replace(Trim(txtCat_id_New.Text), "'", "''") & "' " & _
-                   "WHERE Grp_Ac_ID='" & Replace(Trim(txtCat_id_Old.Text), "'", "''") & "'")
+                   "WHERE Grp_Ac_ID='" & Replace(Trim(txtCat_id_Old.Text), "'", "''") & "'", updated)
+                If CInt(updated) = 0 Then
+                    Conn.RollbackTrans()
+                    Exit Sub
+                End If
 
             End With
 
             Conn.CommitTrans()
+            Catch
+                Conn.RollbackTrans()
+                Throw
+            End Try
 
         End If
 
