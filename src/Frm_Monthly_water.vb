@@ -81,6 +81,7 @@ Public Class Frm_Monthly_water
         End With
     End Sub
     Private Sub fg_ClickEvent(ByVal sender As Object, ByVal e As System.EventArgs) Handles fg.ClickEvent
+        If Not IsDate(fg.TextMatrix(fg.Row, 1)) Then Exit Sub
         DT_Month.Value = fg.TextMatrix(fg.Row, 1)
 
         load_tex()
