@@ -90,6 +90,8 @@ Public Class Frm_NewAcc
                 cmb_rem.Text = rs.Fields("rem").Value.ToString()
                 txtType_id.Text = rs.Fields("type_id").Value.ToString()
                 txtrem_id.Text = rs.Fields("rem_id").Value.ToString()
+                chk.Checked = (Trim(rs.Fields("chk_id").Value.ToString()) = "1")
+                chk_id.Text = rs.Fields("chk_id").Value.ToString()
                 ' The level boxes were first filled from the shared fields above. The stored row
                 ' values replace them when the code is found.
                 txt_H1.Text = rs.Fields("H1").Value.ToString()
@@ -277,7 +279,7 @@ Public Class Frm_NewAcc
 
     Private Sub chk_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chk.CheckedChanged
         If chk.Checked = True Then
-            ' chk_id stays empty until the box is toggled, and an empty value is saved as is.
+            ' For a new entry chk_id stays empty until the box is toggled, and an empty value is saved as is.
             chk_id.Text = 1
         Else
             chk_id.Text = 0
