@@ -187,8 +187,9 @@ Partial Public Class Frm_Opening_List
             ' "0/0".
             Fg1.Rows = 1
             Fg1.Rows = 2
+            Last_page = 0
             lblpage_total.Text = "0/0"
-            LbTotal.Text = " ທັງໝົດ" & Fg1.Rows - 1 & " ລາຍການ"
+            LbTotal.Text = " ທັງໝົດ" & 0 & " ລາຍການ"
         End If
         R = Nothing
         ' Runs after the grid is refilled, whether or not any rows were found.
