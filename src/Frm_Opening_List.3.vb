@@ -249,7 +249,7 @@ Partial Public Class Frm_Opening_List
                     txt_Depart_sub_id.Text = ""
                 End If
 
-                shr_Department = " AND Depart_sub.Depart_sub_id = N'" & Replace(txtdonner_ID.Text, "'", "''") & "' "
+                shr_Department = " AND Depart_sub.Depart_sub_id = N'" & Replace(txt_Depart_sub_id.Text, "'", "''") & "' "
             Else
                 Cmb_Depart_sub.Items.Clear()
                 Cmb_Depart_sub.Text = ""
