@@ -145,6 +145,15 @@ Public Class Frm_Payment
                 txtin_dt.Value = CDate(Format(CDate(.Fields("Bill_Dt").Value), "dd/MM/yyyy"))
                 txtStff_Id.Text = .Fields("Stff_Id").Value.ToString()
                 txtStff_nm.Text = .Fields("Stff_nmL").Value.ToString()
+                ' Selecting the currency button raises its handler, which sets today's rate and the
+                ' amounts; the stored currency, rate and amounts are loaded again afterwards.
+                If .Fields("Curr").Value.ToString() = "USD" Then
+                    RadioButton2.Checked = True
+                ElseIf .Fields("Curr").Value.ToString() = "THB" Then
+                    RadioButton3.Checked = True
+                Else
+                    RadioButton1.Checked = True
+                End If
                 txt_Curr.Text = .Fields("Curr").Value.ToString()
                 txtRate.Text = Format(CDbl(.Fields("Rate").Value), "#,##0.00")
                 txtBill_Amt.Text = Format(CDbl(.Fields("Bill_Amt").Value), "#,##0.00")
@@ -239,7 +248,7 @@ Public Class Frm_Payment
                 SQLQ = "UPDATE AP_Payment SET  Acc_cr=N'" & SqlStr(txt_Cr.Text) & "', Acc_dr=N'" & SqlStr(txt_dr.Text) & "', Account_id=N'" & SqlStr(txtBAnk_id.Text) & "', " & _
                     "Phue=N'" & SqlStr(txt_Phu.Text) & "', K_id=N'" & SqlStr(txt_kid.Text) & "', Unit_id=N'" & SqlStr(txtU_in.Text) & "', Bill_Amt_LAK='" & CDbl(txt_Amt_LAk.Text) & "', ST=N'" & ComboBox1.SelectedIndex & "', Referno=N'" & SqlStr(txt_Referno.Text) & "', " & _
                       "Stff_Id=N'" & SqlStr(txtStff_Id.Text) & "', Curr=N'" & SqlStr(txt_Curr.Text) & "', Rate='" & CDbl(txtRate.Text) & "', Bill_Dt='" & Format(txtin_dt.Value, "yyyy-MM-dd") & "', Bill_Amt='" & CDbl(txtBill_Amt.Text) & "', Amount_Later=N'" & SqlStr(txtAmount_Later.Text) & "', " & _
-                      "Remark=N'" & SqlStr(txt_Remark.Text) & "', lst_updt=Getdate(),pc_nm=N'" & SqlStr(AllUser.MDServerName) & "'" & _
+                      "Remark=N'" & SqlStr(txt_Remark.Text) & "', lst_updt=Getdate(),lst_usr=N'" & SqlStr(AllUser.MUserName) & "',pc_nm=N'" & SqlStr(AllUser.MDServerName) & "'" & _
                       "WHERE Bill_ID= N'" & SqlStr(txtIn_no.Text) & "'"
                 MDConnection.Conn.Execute(SQLQ)
             End If
