@@ -205,6 +205,26 @@ Public Class LedgerTests
     End Sub
 
     <Fact>
+    Public Sub YearlyLedgerOfAYearWithoutLinesOpensFromThatYearsOpeningAlone()
+        Run(Sub()
+                ' Lines only in 2060: the ledger of 2061 has none, so cash opens at the 1000 of
+                ' the 2061 Opening rows, as when the year has lines.
+                Accounts("11102061", "61102061")
+                Journal(#5/10/2060#, "TB-2060-1", "61102061", 300, 0, "11102061", 0, 300)
+                Opening(#1/1/2061#, "11102061", 1000, 0)
+                Dim f = Open(DRAVOTRA.My.MyProject.Forms.FrmRpt_posted_ledgers)
+                f.OptYear.Checked = True
+                f.DT_year1.Value = #1/1/2061#
+                f.Rdo_kip.Checked = True
+                f.Rdo_acc_all.Checked = True
+                f.Button2.PerformClick()
+                Dim rs = Q("SELECT opening, rem FROM RPT_Ledgers WHERE ac_code = '11102061'")
+                Assert.Equal("1000 1000", String.Join(" ", Array.ConvertAll({"opening", "rem"}, Function(c) CDec(rs.Fields(c).Value).ToString("0"))))
+                f.Close()
+            End Sub)
+    End Sub
+
+    <Fact>
     Public Sub LedgerFormTwoInEnglishNamesTheAccountsInEnglish()
         Run(Sub()
                 Ledger(2037)
