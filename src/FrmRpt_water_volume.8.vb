@@ -7,7 +7,10 @@ Partial Public Class FrmRpt_water_volume
     Private Sub Button6_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
 
         ' Every saved item for this SF_id is deleted first. A save therefore replaces the whole
-        ' set with the grid rows and does not merge with what was stored.
+        ' set with the grid rows and does not merge with what was stored. One transaction wraps
+        ' the delete and the inserts, so a failed save keeps the rows saved before.
+        Conn.BeginTrans()
+        Try
         Conn.Execute("DELETE FROM water_volume_Item where  SF_id=N'" & Apostrophe(Me.txtSF_id.Text) & "'   ")
         Dim Rs2 As New ADODB.Recordset
         Dim Strcode As String
@@ -55,6 +58,11 @@ Partial Public Class FrmRpt_water_volume
         Next
         Rs2.Close()
         Rs2 = Nothing
+        Conn.CommitTrans()
+        Catch
+            Conn.RollbackTrans()
+            Throw
+        End Try
         MsgBox("Save complete!")
     End Sub
 
