@@ -214,6 +214,8 @@ Partial Public Class FrmRpt_In_come_Core_Out
     Private Sub Button6_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
         ' Only the account lines of the heading in txtSF_id are replaced. That is the heading last
         ' clicked or selected in FG_AC_Book, so the heading must be picked before saving.
+        Conn.BeginTrans()
+        Try
         Conn.Execute("DELETE FROM In_come_by_Core_out_Item where  SF_id=N'" & Replace(txtSF_id.Text, "'", "''") & "'   ")
         Dim rs As New ADODB.Recordset
         Dim sSql As String, sSql1 As String
@@ -246,6 +248,11 @@ Partial Public Class FrmRpt_In_come_Core_Out
         Next
         rs.Close()
         rs = Nothing
+        Conn.CommitTrans()
+        Catch
+            Conn.RollbackTrans()
+            Throw
+        End Try
         MsgBox("Save complete!")
     End Sub
     Private Sub BtnSearch_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnSearch.Click
