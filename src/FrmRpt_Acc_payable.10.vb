@@ -234,6 +234,8 @@ Partial Public Class FrmRpt_Acc_payable
         Dim Sql As String, SSQL As String
         ' Only the items of the group in txtSF_id are replaced. An empty txtSF_id deletes and
         ' inserts under an empty key.
+        MDConnection.Conn.BeginTrans()
+        Try
         MDConnection.Conn.Execute("DELETE FROM Acc_payable_Item where  SF_id=N'" & Apostrophe(txtSF_id.Text) & "'   ")
         RA = New ADODB.Recordset
         With RA
@@ -267,6 +269,11 @@ Partial Public Class FrmRpt_Acc_payable
             Next
             RA.Close()
         End With
+        MDConnection.Conn.CommitTrans()
+        Catch
+            MDConnection.Conn.RollbackTrans()
+            Throw
+        End Try
         MsgBox("Save complete!")
     End Sub
 
