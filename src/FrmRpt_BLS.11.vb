@@ -228,6 +228,8 @@ Partial Public Class FrmRpt_BLS
         Dim I As Integer
         ' Only items of the current sheet (txtSF_id) are deleted and rewritten; other sheets'
         ' items stay as they are.
+        MDConnection.Conn.BeginTrans()
+        Try
         MDConnection.Conn.Execute("DELETE FROM BLS_Item where  SF_id=N'" & Replace(txtSF_id.Text, "'", "''") & "'   ")
 
         sql32 = "Select * FROM BLS_Item  where  SF_id=N'" & Replace(txtSF_id.Text, "'", "''") & "'   "
@@ -255,6 +257,11 @@ Partial Public Class FrmRpt_BLS
         Next
         Rs32.Close()
         Rs32 = Nothing
+        MDConnection.Conn.CommitTrans()
+        Catch
+            MDConnection.Conn.RollbackTrans()
+            Throw
+        End Try
         MsgBox("Save complete!")
 
     End Sub
