@@ -223,6 +223,8 @@ Partial Public Class FrmRpt_BLS_liability
         Dim StrLonginsert As String
         ' Only the item rows of the selected line (txtSF_id) are replaced; other lines' items stay
         ' as they are.
+        Conn.BeginTrans()
+        Try
         Conn.Execute("DELETE FROM BLS_liability_Item where  SF_id=N'" & Replace(txtSF_id.Text, "'", "''") & "'   ")
         Rs = New ADODB.Recordset
         Rs2 = Rs
@@ -256,6 +258,11 @@ Partial Public Class FrmRpt_BLS_liability
         Next
         Rs2.Close()
         Rs = Nothing
+        Conn.CommitTrans()
+        Catch
+            Conn.RollbackTrans()
+            Throw
+        End Try
         MsgBox("Save complete!")
     End Sub
     Private Sub BtnSearch_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnSearch.Click
