@@ -77,6 +77,8 @@ Partial Public Class FrmRpt_CVM
         ' Saving replaces the whole set. Every stored line for this SF_id, report and report row
         ' is deleted, then each grid row is inserted again, so rows removed in the grid disappear
         ' from the table.
+        Conn.BeginTrans()
+        Try
         Conn.Execute("DELETE FROM CVM_Item where  SF_id=N'" & Apostrophe(txtSF_id.Text) & "' and Rpt_id=N'" & Apostrophe(TextBox2.Text) & "'  and Rpt_id_row=N'" & Apostrophe(txtID_R.Text) & "'   ")
         rsn = New Recordset
         LoadRs("Select * FROM CVM_Item  where  SF_id=N'" & Apostrophe(txtSF_id.Text) & "'  and Rpt_id=N'" & Apostrophe(TextBox2.Text) & "'  and Rpt_id_row=N'" & Apostrophe(txtID_R.Text) & "'    ", rsn)
@@ -121,6 +123,11 @@ Partial Public Class FrmRpt_CVM
         Next
         rsn.Close()
         rsn = Nothing
+        Conn.CommitTrans()
+        Catch
+            Conn.RollbackTrans()
+            Throw
+        End Try
         MsgBox("Save complete!")
 
 
