@@ -209,6 +209,8 @@ Partial Public Class FrmRpt_Declining
     Private Sub Button6_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
         ' Only the lines of the chosen report row are replaced. txtSF_id holds column 1 of the
         ' FG_AC_Book row selected last, so the lines are saved under that row.
+        Conn.BeginTrans()
+        Try
         Conn.Execute("DELETE FROM Declining_Item where  SF_id=N'" & Apostrophe(Me.txtSF_id.Text) & "'   ")
         Dim rs As New Recordset
         Dim Sql, Rs_sql As String
@@ -240,6 +242,11 @@ Partial Public Class FrmRpt_Declining
             Next
             rs.Close()
         End With
+        Conn.CommitTrans()
+        Catch
+            Conn.RollbackTrans()
+            Throw
+        End Try
         MsgBox("Save complete!")
     End Sub
 
