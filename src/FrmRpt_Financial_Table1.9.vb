@@ -260,6 +260,8 @@ Partial Public Class FrmRpt_Financial_Table1
     Private Sub Button6_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
         ' Every stored item of the selected line is removed first, so the grid becomes the
         ' complete list of accounts for that SF_id. Items of other lines are not touched.
+        Conn.BeginTrans()
+        Try
         Conn.Execute("DELETE FROM Fnc_Table1_Item where  SF_id=N'" & Apostrophe(txtSF_id.Text) & "'   ")
         Dim MRs As Recordset
         Dim sql As String
@@ -303,6 +305,11 @@ Partial Public Class FrmRpt_Financial_Table1
         Next
         MRs.Close()
         MRs = Nothing
+        Conn.CommitTrans()
+        Catch
+            Conn.RollbackTrans()
+            Throw
+        End Try
         MsgBox("Save complete!")
 
     End Sub
