@@ -262,6 +262,8 @@ go_city:
     Private Sub Button6_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
         ' Only items of the heading in txtSF_id are replaced. That id comes from the heading row
         ' last clicked or selected, so select the heading before saving its items.
+        Conn.BeginTrans()
+        Try
         Conn.Execute("DELETE FROM Fnc_Table2_Item where  SF_id=N'" & Apostrophe(txtSF_id.Text) & "'   ")
 
         '---------------------Insert New Line -----------------------
@@ -302,6 +304,11 @@ go_city:
             Next
             rs.Close()
         End With
+        Conn.CommitTrans()
+        Catch
+            Conn.RollbackTrans()
+            Throw
+        End Try
         MsgBox("Save complete!")
 
     End Sub
