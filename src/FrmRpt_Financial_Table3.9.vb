@@ -264,6 +264,8 @@ Partial Public Class FrmRpt_Financial_Table3
         Dim ACTION_Desc As String
         ' Replaces only the items of the section in txtSF_id, so that box must hold the section
         ' the FG_AC grid was loaded for.
+        MDConnection.Conn.BeginTrans()
+        Try
         MDConnection.Conn.Execute("DELETE FROM Fnc_Table3_Item where  SF_id=N'" & Functions.Apostrophe(txtSF_id.Text) & "'   ")
         rs = New ADODB.Recordset
         FSTR = "Select * FROM Fnc_Table3_Item  where  SF_id=N'" & Functions.Apostrophe(txtSF_id.Text) & "'   "
@@ -299,6 +301,11 @@ Partial Public Class FrmRpt_Financial_Table3
         Next
         rs.Close()
         rs = Nothing
+        MDConnection.Conn.CommitTrans()
+        Catch
+            MDConnection.Conn.RollbackTrans()
+            Throw
+        End Try
         MsgBox("Save complete!")
     End Sub
 
