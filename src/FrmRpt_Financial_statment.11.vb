@@ -231,6 +231,8 @@ Partial Public Class FrmRpt_Financial_statment
     Private Sub Button6_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
         ' Items are replaced per statement: all rows for txtSF_id are deleted, then every grid row
         ' is reinserted under that SF_id.
+        Conn.BeginTrans()
+        Try
         Conn.Execute("DELETE FROM Financ_Item where  SF_id=N'" & Apostrophe(txtSF_id.Text) & "'   ")
         Dim RsMain As New ADODB.Recordset
         Dim RsCode As String
@@ -262,6 +264,11 @@ Partial Public Class FrmRpt_Financial_statment
         Next
         RsMain.Close()
 
+        Conn.CommitTrans()
+        Catch
+            Conn.RollbackTrans()
+            Throw
+        End Try
         MsgBox("Save complete!")
     End Sub
 
