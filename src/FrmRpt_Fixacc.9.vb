@@ -203,6 +203,8 @@ Partial Public Class FrmRpt_Fixacc
     Private Sub Button6_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
         ' Only the items of the line in txtSF_id are replaced. Other lines' items stay in the
         ' table.
+        MDConnection.Conn.BeginTrans()
+        Try
         MDConnection.Conn.Execute("DELETE FROM Fixacc_Item where  SF_id=N'" & Apostrophe(txtSF_id.Text) & "'   ")
         Dim SumRec As ADODB.Recordset
         Dim iRows As Integer
@@ -233,6 +235,11 @@ Partial Public Class FrmRpt_Fixacc
         Next iRows
         SumRec.Close()
         SumRec = Nothing
+        MDConnection.Conn.CommitTrans()
+        Catch
+            MDConnection.Conn.RollbackTrans()
+            Throw
+        End Try
         MsgBox("Save complete!")
     End Sub
 
