@@ -217,6 +217,8 @@ Partial Public Class FrmRpt_In_come_Core_in
     Private Sub Button6_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
         ' Only the items of the category in txtSF_id are replaced. That box is filled from column
         ' 1 of the clicked row in FG_AC_Book, so select the category before saving its items.
+        Conn.BeginTrans()
+        Try
         Conn.Execute("DELETE FROM In_come_by_Core_in_Item where  SF_id=N'" & Apostrophe(txtSF_id.Text) & "'   ")
         Dim Rs_cate As Recordset = New Recordset
         Dim MySqlCmd As String
@@ -246,6 +248,11 @@ Partial Public Class FrmRpt_In_come_Core_in
             End If
         Next
         Rs_cate.Close()
+        Conn.CommitTrans()
+        Catch
+            Conn.RollbackTrans()
+            Throw
+        End Try
         MsgBox("Save complete!")
     End Sub
 
