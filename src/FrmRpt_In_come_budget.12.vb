@@ -261,6 +261,8 @@ Partial Public Class FrmRpt_In_come_budget
 
         ' This removes only the items of the category in txtSF_id, which comes from column 1 of
         ' the row last clicked in FG_AC_Book.
+        Conn.BeginTrans()
+        Try
         Conn.Execute("DELETE FROM In_come_by_Budget_Item where  SF_id=N'" & Apostrophe(txtSF_id.Text) & "'   ")
         Dim RsBUD As New ADODB.Recordset
         Dim s22 As String = "Select * FROM In_come_by_Budget_Item  where  SF_id=N'" & Apostrophe(txtSF_id.Text) & "'   "
@@ -298,6 +300,11 @@ Partial Public Class FrmRpt_In_come_budget
 
         RsBUD.Close()
         RsBUD = Nothing
+        Conn.CommitTrans()
+        Catch
+            Conn.RollbackTrans()
+            Throw
+        End Try
         MsgBox("Save complete!")
     End Sub
 
