@@ -239,6 +239,8 @@ Partial Public Class FrmRpt_Income_by_Cat
     Private Sub Button6_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
         ' Items are saved the same way, but only for the category in txtSF_id, so txtSF_id must
         ' name the category the FG_AC rows belong to.
+        MDConnection.Conn.BeginTrans()
+        Try
         MDConnection.Conn.Execute("DELETE FROM In_come_by_cat_Item where  SF_id=N'" & Apostrophe(txtSF_id.Text) & "'   ")
 
         Dim I As Integer
@@ -280,6 +282,11 @@ Partial Public Class FrmRpt_Income_by_Cat
         Next
         rs.Close()
         rdRS = Nothing
+        MDConnection.Conn.CommitTrans()
+        Catch
+            MDConnection.Conn.RollbackTrans()
+            Throw
+        End Try
         MsgBox("Save complete!")
     End Sub
 
