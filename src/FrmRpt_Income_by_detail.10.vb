@@ -255,6 +255,8 @@ Partial Public Class FrmRpt_Income_by_detail
 
         ' Only the items of the report line in txtSF_id are replaced. Items of other lines stay as
         ' they are.
+        Conn.BeginTrans()
+        Try
         Conn.Execute("DELETE FROM In_come_by_detail_Item where  SF_id=N'" & Apostrophe(txtSF_id.Text) & "'   ")
         Dim rssf As ADODB.Recordset
         Dim sql As String
@@ -295,6 +297,11 @@ Partial Public Class FrmRpt_Income_by_detail
             Next
             rssf.Close()
         End With
+        Conn.CommitTrans()
+        Catch
+            Conn.RollbackTrans()
+            Throw
+        End Try
         MsgBox("Save complete!")
     End Sub
 
