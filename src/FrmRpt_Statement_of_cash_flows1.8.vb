@@ -62,6 +62,8 @@ Partial Public Class FrmRpt_Statement_of_cash_flows1
         Dim InsertString As String
 
         'ຂັ້ນຕອນທຳອິດໃຫ້ມາລຶບ ຂໍ້ມູນເກົ່າທີ່ເຄີຍບັນທຶກໄວ້ ໃນເມນູ ນີ້ ເສຍກ່ອນຫັງຈາກນັ້ນຈື່ງໄປມຽນໃໝ່
+        Conn.BeginTrans()
+        Try
         Conn.Execute("DELETE FROM Cash_flow_Item where  SF_id=N'" & Apostrophe(txtSF_id.Text) & "'   ")
 
         RsData = New ADODB.Recordset
@@ -100,6 +102,11 @@ Partial Public Class FrmRpt_Statement_of_cash_flows1
         Next
         RsData.Close()
         RsData = Nothing
+        Conn.CommitTrans()
+        Catch
+            Conn.RollbackTrans()
+            Throw
+        End Try
         MsgBox("Save complete!")
     End Sub
  
