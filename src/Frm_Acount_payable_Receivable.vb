@@ -308,6 +308,8 @@ Public Class Frm_Acount_payable_Receivable
 
         ' Only the lines of the group in txtSF_id are replaced. Other groups' lines are left
         ' alone.
+        MDConnection.Conn.BeginTrans()
+        Try
         Call MDConnection.Conn.Execute("DELETE FROM Acc_payable_Item where  SF_id=N'" & Apostrophe(txtSF_id.Text) & "'   ")
 
         Dim i As Integer
@@ -355,6 +357,11 @@ Public Class Frm_Acount_payable_Receivable
             rs.Close()
         End With
 
+        MDConnection.Conn.CommitTrans()
+        Catch
+            MDConnection.Conn.RollbackTrans()
+            Throw
+        End Try
         MsgBox("Save complete!")
     End Sub
     Private Sub View_report()
