@@ -100,7 +100,7 @@ Partial Public Class Frm_Acc_Adjust
                     End If
 
                     If FG.TextMatrix(FG.Row, 3) = "" Then
-                        FG.TextMatrix(FG.Row, 1) = ""
+                        FG.TextMatrix(FG.Row, 2) = ""
                         AllUser.MD_FROM = Me.Name
                         If AllUser.AccId <> "" Then AllUser.MD_KH = AllUser.AccId
                         Frm_Acccode_items.ShowDialog()
