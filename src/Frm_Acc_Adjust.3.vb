@@ -50,14 +50,14 @@ Partial Public Class Frm_Acc_Adjust
                     FG.TextMatrix(FG.Row, 8) = "THB"
                     If CDbl(FG.TextMatrix(FG.Row, 4)) > 0 Then
                         MD_AMTDR = CDbl(FG.TextMatrix(FG.Row, 4))
-                        ' For THB, only the side with an amount is converted to USD, using txtRate
-                        ' rather than column 9. The other USD cell keeps its old value. Example:
-                        ' 1,000 baht at txtRate 250 with MDUSD_LAK 8,500 gives 250,000 / 8,500 =
-                        ' 29.41.
-                        FG.TextMatrix(FG.Row, 12) = Format(((MD_AMTDR * CDbl(Me.txtRate.Text)) / MDUSD_LAK), "#,##0.00")
+                        ' For THB, only the side with an amount is converted to USD, using the row
+                        ' rate in column 9, as the kip columns below do. The other USD cell keeps
+                        ' its old value. Example: 1,000 baht at rate 250 with MDUSD_LAK 8,500 gives
+                        ' 250,000 / 8,500 = 29.41.
+                        FG.TextMatrix(FG.Row, 12) = Format(((MD_AMTDR * CDbl(FG.TextMatrix(FG.Row, 9))) / MDUSD_LAK), "#,##0.00")
                     Else
                         MD_AMTCR = CDbl(FG.TextMatrix(FG.Row, 5))
-                        FG.TextMatrix(FG.Row, 13) = Format(((MD_AMTCR * CDbl(Me.txtRate.Text)) / MDUSD_LAK), "#,##0.00")
+                        FG.TextMatrix(FG.Row, 13) = Format(((MD_AMTCR * CDbl(FG.TextMatrix(FG.Row, 9))) / MDUSD_LAK), "#,##0.00")
                     End If
                     FG.TextMatrix(FG.Row, 10) = Format((CDbl(FG.TextMatrix(FG.Row, 4)) * CDbl(FG.TextMatrix(FG.Row, 9))), "#,##0.00")
                     FG.TextMatrix(FG.Row, 11) = Format((CDbl(FG.TextMatrix(FG.Row, 5)) * CDbl(FG.TextMatrix(FG.Row, 9))), "#,##0.00")
