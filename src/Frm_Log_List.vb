@@ -521,8 +521,9 @@ Public Class Frm_Log_List
             Fg1.Rows = 2
             Fg2.Rows = 1
             Fg2.Rows = 2
+            Last_page = 0
             lblpage_total.Text = "0/0"
-            LbTotal.Text = " ທັງໝົດ" & Fg1.Rows - 1 & " ລາຍການ"
+            LbTotal.Text = " ທັງໝົດ" & 0 & " ລາຍການ"
         End If
         rs = Nothing
 
