@@ -127,6 +127,7 @@ Partial Public Class Frm_Acc_Gen
     End Sub
 
     Private Sub Amount_Later()
+        If Trim(txtAmount.Text) = "" Then Exit Sub
         If CMB_Curr.Text = "LAK" Then
             txtAmount_Lak.Text = Format$(CDbl(txtAmount.Text), "##,##0.00")
         Else
