@@ -91,6 +91,37 @@ Public Class AdjustmentTests
     End Sub
 
     <Fact>
+    Public Sub AnAdjustmentRefusedForWantOfAUnitStaysOnTheScreen()
+        Ui.Run(Sub()
+                   SignIn("admin", "admin")
+                   MakeData()
+                   Dim before = Scalar("SELECT count(*) FROM AP_ACC_Adjust").ToString
+                   Dim f = NewVoucher("400")
+                   Type(f.FG, 1, 1, "6111")
+                   Type(f.FG, 1, 4, Nothing)
+                   Type(f.FG, 2, 2, "1111")
+                   f.txt_Component_id.Text = ""
+                   Type(f.FG, 2, 5, Nothing)
+                   Assert.Equal(before, Scalar("SELECT count(*) FROM AP_ACC_Adjust").ToString)
+                   Assert.Equal("6111", f.FG.TextMatrix(1, 1))
+                   Assert.Equal("1111", f.FG.TextMatrix(2, 2))
+                   f.Close()
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AnAmountBoxLeftEmptyStaysEmpty()
+        Ui.Run(Sub()
+                   SignIn("admin", "admin")
+                   MakeData()
+                   Dim f = NewVoucher("")
+                   GetType(Control).GetMethod("OnLostFocus", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.txtAmount, {EventArgs.Empty})
+                   Assert.Equal("", f.txtAmount.Text)
+                   f.Close()
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub TheListReopensAVoucherWithItsLines()
         Ui.Run(Sub()
                    SignIn("admin", "admin")

@@ -125,6 +125,47 @@ Public Class VoucherTests
     End Sub
 
     <Fact>
+    Public Sub AVoucherRefusedForWantOfAUnitStaysOnTheScreen()
+        Ui.Run(Sub()
+                   Dim f = OpenEntry()
+                   f.txt_Component_id.Text = ""
+                   Dim certify = EnterVoucher(f, "300")
+                   Assert.Equal(0, N("SELECT count(*) FROM AP_ACC_Gen WHERE certify = ?", certify))
+                   Assert.Equal("1111", f.FG.TextMatrix(1, 1))
+                   Assert.Equal("4111", f.FG.TextMatrix(2, 2))
+                   f.Close()
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AnUnknownCreditCodeIsTakenOutOfItsCell()
+        Ui.Run(Sub()
+                   Dim f = OpenEntry()
+                   Type(f.FG, 1, 1, "1111")
+                   Type(f.FG, 1, 4, "500")
+                   Press(f.FG, Keys.Enter)
+                   ' The picker opens on the unknown code and is closed without a pick.
+                   Assert.True(InDialog(Of Frm_Acccode_items)(Sub() Type(f.FG, 2, 2, "4999"), Sub(d As Frm_Acccode_items)
+                                                                                                 End Sub))
+                   Assert.Equal("", f.FG.TextMatrix(2, 2))
+                   Assert.Equal("1111", f.FG.TextMatrix(1, 1))
+                   f.Close()
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ALineSwitchedFromEurosToBahtIsMarkedBaht()
+        Ui.Run(Sub()
+                   Dim f = OpenEntry()
+                   Type(f.FG, 1, 1, "1111")
+                   f.RadioButton4.Checked = True
+                   f.RadioButton2.Checked = True
+                   Assert.Equal("THB", f.FG.TextMatrix(1, 8))
+                   f.Close()
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub TheUnitPickedIsTheUnitTheVoucherIsNumberedAndSavedUnder()
         Ui.Run(Sub()
                    Dim f = OpenEntry()
