@@ -181,6 +181,28 @@ Public Class VoucherTests
     End Sub
 
     <Fact>
+    Public Sub ANewVoucherOfABranchUserStartsOnAUnitOfTheBranch()
+        Ui.Run(Sub()
+                   Q("DELETE FROM AP_Users WHERE usr_id = 'branch'")
+                   Q("INSERT INTO AP_Users (usr_id, usr_nm, usr_pwd, usr_status, off_id, depart_id, usr_write, usr_edit, usr_delete) VALUES ('branch', 'ສາຂາ', 'branch', 'Admin', '0102', '01', 1, 1, 1)")
+                   ' A unit of another branch, whose id sorts first.
+                   Q("INSERT INTO AP_Office (off_id, off_nm) VALUES ('01010101', 'ໜ່ວຍງານ 01010101')")
+                   Try
+                       SignIn("branch", "branch")
+                       Reference()
+                       AllUser.EditActive = False
+                       Dim f = Open(DRAVOTRA.My.MyProject.Forms.Frm_Acc_Gen)
+                       ' The new-voucher button starts the next one on the default unit.
+                       f.Button5.PerformClick()
+                       Assert.Equal("010203", f.txt_Component_id.Text)
+                       f.Close()
+                   Finally
+                       Q("DELETE FROM AP_Office WHERE off_id = '01010101'")
+                   End Try
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub AccountsPickedWithTheButtonTakeTheLinesCurrencyAndRate()
         Ui.Run(Sub()
                    Dim f = OpenEntry()
