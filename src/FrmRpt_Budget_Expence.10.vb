@@ -169,7 +169,7 @@ Partial Public Class FrmRpt_Budget_Expence
 
             BtnSearch.Visible = True
             ' The search button appears only over column 2, where the account code goes.
-            BtnSearch.Left = Me.FG_AC.Left + FG_AC.CellLeft / 12 + FG_AC.CellWidth / 21
+            BtnSearch.Left = Me.FG_AC.Left + FG_AC.CellLeft / 15 + FG_AC.CellWidth / 21
             BtnSearch.Top = FG_AC.CellTop / 15 + Me.FG_AC.Top
 
         End If
