@@ -163,7 +163,7 @@ Partial Public Class FrmRpt_Declining
         BtnSearch.Visible = False
         If FG_AC.Col = 2 Then
             BtnSearch.Visible = True
-            BtnSearch.Left = FG_AC.Left + (FG_AC.CellLeft / 12) + (FG_AC.CellWidth / 21)
+            BtnSearch.Left = FG_AC.Left + (FG_AC.CellLeft / 15) + (FG_AC.CellWidth / 21)
             BtnSearch.Top = FG_AC.CellTop / 15 + FG_AC.Top
         End If
         ' Columns 4 and 7 are filled through overlay combos, and row 0 is the header.
