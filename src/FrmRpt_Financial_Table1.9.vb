@@ -191,7 +191,7 @@ Partial Public Class FrmRpt_Financial_Table1
         BtnSearch.Visible = False
         If FG_AC.Col = 2 Then
             BtnSearch.Visible = True
-            BtnSearch.Left = FG_AC.Left + FG_AC.CellLeft / 12 + FG_AC.CellWidth / 21
+            BtnSearch.Left = FG_AC.Left + FG_AC.CellLeft / 15 + FG_AC.CellWidth / 21
             BtnSearch.Top = (FG_AC.CellTop / 15) + FG_AC.Top
         End If
         ' cmb_chek writes its text back into column 4 of the current row, and cmb_list into column
