@@ -191,7 +191,7 @@ Partial Public Class FrmRpt_Financial_Table3
         If FG_AC.Col = 2 Then
             BtnSearch.Visible = True
             ' Column 2 holds the account code, so the lookup button appears only there.
-            BtnSearch.Left = FG_AC.Left + (FG_AC.CellLeft / 12) + (FG_AC.CellWidth / 21)
+            BtnSearch.Left = FG_AC.Left + (FG_AC.CellLeft / 15) + (FG_AC.CellWidth / 21)
             BtnSearch.Top = (FG_AC.CellTop / 15) + FG_AC.Top
         End If
 
