@@ -121,7 +121,7 @@ Partial Public Class FrmRpt_Gen_jurnal
         If FG_AC.Col = 2 Then
             BtnSearch.Visible = True
             ' The search button shows only on the account-code column.
-            BtnSearch.Left = Me.FG_AC.Left + (FG_AC.CellLeft / 12) + (FG_AC.CellWidth / 21)
+            BtnSearch.Left = Me.FG_AC.Left + (FG_AC.CellLeft / 15) + (FG_AC.CellWidth / 21)
             BtnSearch.Top = CDbl(FG_AC.CellTop) / 15 + Me.FG_AC.Top
 
         End If
