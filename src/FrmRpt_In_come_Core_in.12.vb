@@ -167,7 +167,7 @@ Partial Public Class FrmRpt_In_come_Core_in
         BtnSearch.Visible = False
         If FG_AC.Col = 2 Then
             BtnSearch.Visible = True
-            BtnSearch.Left = FG_AC.Left + FG_AC.CellLeft / 12 + FG_AC.CellWidth / 21
+            BtnSearch.Left = FG_AC.Left + FG_AC.CellLeft / 15 + FG_AC.CellWidth / 21
             BtnSearch.Top = FG_AC.CellTop / 15 + FG_AC.Top
         End If
         ' Column 4 takes its value from cmb_chek and column 7 from cmb_list, so these cells are
