@@ -187,7 +187,7 @@ Partial Public Class FrmRpt_Income_by_detail
         ' Column 2 holds the account code, picked through BtnSearch.
         If FG_AC.Col = 2 Then
             BtnSearch.Visible = True
-            BtnSearch.Left = Me.FG_AC.Left + FG_AC.CellLeft / 12 + FG_AC.CellWidth / 21
+            BtnSearch.Left = Me.FG_AC.Left + FG_AC.CellLeft / 15 + FG_AC.CellWidth / 21
             BtnSearch.Top = (FG_AC.CellTop / 15) + Me.FG_AC.Top
 
         End If
