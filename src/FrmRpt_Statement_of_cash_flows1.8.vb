@@ -12,7 +12,7 @@ Partial Public Class FrmRpt_Statement_of_cash_flows1
 
         If FG_AC.Col = 2 Then
             BtnSearch.Visible = True
-            BtnSearch.Left = FG_AC.Left + FG_AC.CellLeft / 12 + FG_AC.CellWidth / 21
+            BtnSearch.Left = FG_AC.Left + FG_AC.CellLeft / 15 + FG_AC.CellWidth / 21
             BtnSearch.Top = FG_AC.CellTop / 15 + FG_AC.Top
         End If
 
