@@ -207,7 +207,7 @@ Public Class Frm_Acount_payable_Receivable
             BtnSearch.Visible = True
             ' Places the button near the right edge of the code cell: twips divided by 12, plus a
             ' fraction of the cell width.
-            BtnSearch.Left = FG_AC.Left + (FG_AC.CellLeft / 12) + (FG_AC.CellWidth / 21)
+            BtnSearch.Left = FG_AC.Left + (FG_AC.CellLeft / 15) + (FG_AC.CellWidth / 21)
             BtnSearch.Top = (FG_AC.CellTop / 15) + FG_AC.Top
 
         End If
