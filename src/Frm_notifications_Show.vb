@@ -853,7 +853,7 @@ Public Class Frm_notifications_Show
             BtnSearch.Visible = True
             ' The button sits at the right edge of the AC_code cell, so it is shown only while
             ' column 2 is current.
-            BtnSearch.Left = Me.FG_AC.Left + FG_AC.CellLeft / 12 + FG_AC.CellWidth / 21
+            BtnSearch.Left = Me.FG_AC.Left + FG_AC.CellLeft / 15 + FG_AC.CellWidth / 21
             BtnSearch.Top = FG_AC.CellTop / 15 + Me.FG_AC.Top
         End If
         If (FG_AC.Col = 4) And (FG_AC.Row > 0) Then
