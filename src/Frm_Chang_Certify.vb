@@ -35,6 +35,8 @@ Public Class Frm_Chang_Certify
 
                 Dim sql As String
 
+                MDConnection.Conn.BeginTrans()
+                Try
                 ' N'' literals keep Unicode text intact, and doubled quotes keep the input inside
                 ' the literal.
                 sql = " update AP_ACC_Gen set  certify =N'" & Replace(Trim(txtcertify_New.Text), "'", "''") & "'  where certify = N'" & Replace(Trim(txtcertify_old.Text), "'", "''") & "' "
@@ -48,6 +50,11 @@ Public Class Frm_Chang_Certify
 
                 sql = " update gen_jn set  certify =N'" & Replace(Trim(txtcertify_New.Text), "'", "''") & "'  where certify = N'" & Replace(Trim(txtcertify_old.Text), "'", "''") & "' "
                 MDConnection.Conn.Execute(sql)
+                MDConnection.Conn.CommitTrans()
+                Catch
+                    MDConnection.Conn.RollbackTrans()
+                    Throw
+                End Try
 
                 MsgBox("ປ່ຽນລະຫັດສຳເລັດ")
             End If
