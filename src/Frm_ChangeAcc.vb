@@ -92,8 +92,10 @@ Public Class Frm_ChangeAcc
             End If
             If rsCheck.State = 1 Then rsCheck.Close()
         End If
-        ' The old code is moved in the chart, then in the journal and opening balances, as
-        ' separate statements with no shared transaction.
+        ' The old code is moved in the chart, then in the journal and opening balances, in one
+        ' transaction.
+        Conn.BeginTrans()
+        Try
         CreateCommand("UPDATE ACC_CODE SET  AC_CODE=?, Get_date=Getdate(), lst_usr=?, pc_nm=? WHERE AC_CODE= ?", txtAc_codenew.Text, AllUser.MUserName, AllUser.COMPUTER_NM, txtAc_code.Text).Execute()
         CreateCommand("UPDATE gen_jn SET  AC_CODE=?  WHERE AC_CODE= ?", txtAc_codenew.Text, txtAc_code.Text).Execute()
         ' A journal row can hold the old code in its debit column, its credit column or both, so
@@ -101,6 +103,11 @@ Public Class Frm_ChangeAcc
         CreateCommand("UPDATE gen_jn SET  code_dr=?  WHERE code_dr= ?", txtAc_codenew.Text, txtAc_code.Text).Execute()
         CreateCommand("UPDATE gen_jn SET  code_cr=?  WHERE code_cr= ?", txtAc_codenew.Text, txtAc_code.Text).Execute()
         CreateCommand("UPDATE Opening SET  Acc_code=?  WHERE Acc_code= ?", txtAc_codenew.Text, txtAc_code.Text).Execute()
+        Conn.CommitTrans()
+        Catch
+            Conn.RollbackTrans()
+            Throw
+        End Try
         MsgBox("ບັນທຶກສຳເລັດ")
     End Sub
 
