@@ -135,9 +135,9 @@ Public Class Frm_Delete_ALL
 
 
             Str = Trim(Cmb_Component.Text)
-            ' Reads the name back from column 12 on, relying on the layout built at load. The id
-            ' comes from the first row whose name matches.
-            strSQL = "Select * From AP_Office Where off_nm=N'" & Replace(Trim(Mid(Trim(Str), 12)), "'", "''") & "'   "
+            ' The first 11 columns hold the id and its padding, as built at load, so the office
+            ' is found by its id.
+            strSQL = "Select * From AP_Office Where off_id=N'" & Replace(Trim(Strings.Left(Str, 11)), "'", "''") & "'   "
             LoadRs(strSQL, RSC)
             If RSC.RecordCount > 0 Then
                 txt_Component_id.Text = Trim(RSC.Fields("off_id").Value)
