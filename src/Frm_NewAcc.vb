@@ -328,10 +328,10 @@ Public Class Frm_NewAcc
         Dim A As String
         Dim S As String
         A = Trim(Cmb_Depart.Text)
-        ' Office text is "off_id" padded to 11 characters, a space, then the name, so reading from
-        ' column 11 and trimming leaves the name alone. The lookup is by name, and when no office
-        ' matches, txt_Depart_id keeps its previous value.
-        S = "Select * From AP_Office Where off_nm=N'" & Apostrophe(Trim(Mid(Trim(A), 11, Len(A) - 10))) & "'   "
+        ' Office text is "off_id" padded to 11 characters, a space, then the name, so the first 11
+        ' characters trimmed leave the id. The lookup is by id, and when no office matches,
+        ' txt_Depart_id keeps its previous value.
+        S = "Select * From AP_Office Where off_id=N'" & Apostrophe(Trim(Strings.Left(A, 11))) & "'   "
         Call LoadRs(S, rs)
         If rs.RecordCount > 0 Then
             txt_Depart_id.Text = Trim(rs.Fields("off_id").Value)
