@@ -27,7 +27,7 @@ Public Class Frm_Donnor_ChangID
         End If
     End Sub
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        If txtCat_id_New.Text = "" Then
+        If Trim(txtCat_id_New.Text) = "" Then
             MsgBox("Please add new ID!")
             txtCat_id_New.Focus()
             Exit Sub
@@ -55,8 +55,8 @@ Public Class Frm_Donnor_ChangID
                         Dim nAffected As Object = Nothing
                         Conn.Execute("UPDATE AP_Donnor SET don_id='" & Replace(Trim(txtCat_id_New.Text), "'", "''") & "' WHERE don_id='" & Replace(Trim(txtCat_id_Old.Text), "'", "''") & "'", nAffected)
                         If CInt(nAffected) > 0 Then
-                            Conn.Execute("INSERT INTO AP_Donnor_Change_ID (don_id_Old,don_id_New,lst_updt,lst_usr,PC_nm) VALUES(N'" & Replace(txtCat_id_Old.Text, "'", "''") & "', N'" & _
-                                           Replace(txtCat_id_New.Text, "'", "''") & "', " & _
+                            Conn.Execute("INSERT INTO AP_Donnor_Change_ID (don_id_Old,don_id_New,lst_updt,lst_usr,PC_nm) VALUES(N'" & Replace(Trim(txtCat_id_Old.Text), "'", "''") & "', N'" & _
+                                           Replace(Trim(txtCat_id_New.Text), "'", "''") & "', " & _
                                            "Getdate(), N'" & Replace(AllUser.MUserName, "'", "''") & "', N'" & Replace(AllUser.MDServerName, "'", "''") & "')")
                         End If
                     End With
