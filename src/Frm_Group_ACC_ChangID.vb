@@ -30,12 +30,13 @@ Public Class Frm_Group_ACC_ChangID
                     txtCat_id_Old.Text = ""
                     txtCat_id_New.Text = ""
                 End If
+                If .State = 1 Then .Close()
             End With
         End If
     End Sub
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        If txtCat_id_New.Text = "" Then
+        If Trim(txtCat_id_New.Text) = "" Then
             MsgBox("Please add new ID!")
             txtCat_id_New.Focus()
             Exit Sub
