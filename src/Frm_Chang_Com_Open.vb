@@ -67,13 +67,12 @@ Public Class Frm_Chang_Com_Open
     Private Sub Cmb_Component_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Cmb_Component.SelectedIndexChanged
         Dim pp As String = Trim(Cmb_Component.Text)
         Dim ss As String
-        ' Starting at character 11 skips the padded id, and Trim drops the leftover spaces,
-        ' leaving only the office name.
-        ss = "Select * From AP_Office Where off_nm=N'" & Replace(Trim(Mid(Trim(pp), 11, Len(pp) - 10)), "'", "''") & "'   "
+        ' The first 11 characters hold the padded id, and Trim drops the padding, leaving the
+        ' office id.
+        ss = "Select * From AP_Office Where off_id=N'" & Replace(Trim(Strings.Left(pp, 11)), "'", "''") & "'   "
         MDConnection.LoadRs(ss, AllUser.RSC)
         If AllUser.RSC.RecordCount > 0 Then
-            ' If no office has this name, the id box keeps its previous value. If several share
-            ' the name, the first row's id is used.
+            ' If no office has this id, the id box keeps its previous value.
             txt_Component_id.Text = Trim(AllUser.RSC.Fields("off_id").Value)
         End If
     End Sub
@@ -81,7 +80,7 @@ Public Class Frm_Chang_Com_Open
     Private Sub Cmb_Component_New_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Cmb_Component_New.SelectedIndexChanged
         Dim pp As String = Trim(Cmb_Component_New.Text)
         Dim ss As String
-        ss = "Select * From AP_Office Where off_nm=N'" & Replace(Trim(Mid(Trim(pp), 11, Len(pp) - 10)), "'", "''") & "'   "
+        ss = "Select * From AP_Office Where off_id=N'" & Replace(Trim(Strings.Left(pp, 11)), "'", "''") & "'   "
         MDConnection.LoadRs(ss, AllUser.RSC)
         If AllUser.RSC.RecordCount > 0 Then
             txt_Component_id_New.Text = Trim(AllUser.RSC.Fields("off_id").Value)
