@@ -255,8 +255,8 @@ Public Class Frm_Close_Acct
         If Cmb_Component.SelectedIndex > 0 Then
             Dim V_Str, SqlStr As String
             V_Str = Trim(Cmb_Component.Text)
-            ' Finds the branch by name. If names repeat, the first row's id is used.
-            SqlStr = "Select * From AP_Office Where off_nm=N'" & Replace(Trim(Mid(Trim(V_Str), 11, Len(V_Str) - 10)), "'", "''") & "'   "
+            ' Finds the branch by its id, the first 11 characters of the item.
+            SqlStr = "Select * From AP_Office Where off_id=N'" & Replace(Trim(Strings.Left(V_Str, 11)), "'", "''") & "'   "
             Call LoadRs(SqlStr, RsC)
             If RsC.RecordCount > 0 Then
                 txt_Component_id.Text = Trim((RsC.Fields("off_id").Value))
