@@ -309,6 +309,30 @@ Public Class AdjustmentTests
                End Sub)
     End Sub
 
+    ' The unit picked is the one whose rows go, whether its id fills the list's id column or
+    ' another unit has its name.
+    <Theory>
+    <InlineData("01010300001", "ໜ່ວຍງານ ສາມ")>
+    <InlineData("010103", "ໜ່ວຍງານ ສອງ")>
+    Public Sub DeleteAllRemovesOnlyTheUnitPicked(ByVal unit As String, ByVal name As String)
+        Ui.Run(Sub()
+                   SignIn("admin", "admin")
+                   MakeData()
+                   Dim d0 = Format(CDate(AllUser.MWorkSetting), "yyyy-MM-dd")
+                   Q("INSERT INTO AP_Office (off_id, off_nm, ck) VALUES (?, ?, 1)", unit, name)
+                   MDConnection.Conn.Execute("DELETE FROM AP_ACC_Adjust")
+                   MDConnection.Conn.Execute("INSERT INTO AP_ACC_Adjust (certify, date_work, com_id, Rate, amount, net_amt) VALUES ('AJ-1', '" & d0 & "', '" & unit & "', 1, 5, 5), ('AJ-2', '" & d0 & "', '010102', 1, 5, 5)")
+                   InDialog(Sub() Forms.Frm_Delete_ALL.ShowDialog(),
+                            Sub(d As Frm_Delete_ALL)
+                                d.OptAj.Checked = True
+                                d.Cmb_Component.SelectedIndex = d.Cmb_Component.FindString(unit)
+                                d.BtnDel.PerformClick()
+                            End Sub)
+                   Q("DELETE FROM AP_Office WHERE off_id = ?", unit)
+                   Assert.Equal("AJ-2", Q("SELECT string_agg(certify, ',') AS c FROM AP_ACC_Adjust").Fields("c").Value.ToString)
+               End Sub)
+    End Sub
+
     ' A report group and one account line of it, typed into a set-up form (its edit button, grids,
     ' cell lists and save buttons) and saved.
     Private Shared Sub GroupWithOneLine(ByVal f As Form, ByVal edit As Button, ByVal book As AxVSFlexGrid, ByVal lines As AxVSFlexGrid, ByVal status As ComboBox,

@@ -191,6 +191,26 @@ Public Class OtherScreenTests
     End Sub
 
     <Fact>
+    Public Sub AnAccountCodeIsNotChangedToAnEmptyOne()
+        Ui.Run(Sub()
+                   SignIn("admin", "admin")
+                   Q("INSERT INTO ACC_CODE (AC_CODE, Name_L) VALUES (?, ?)", "5811", "ເງິນສົດ 811")
+                   Q("INSERT INTO gen_jn (AC_CODE, code_dr, code_cr) VALUES (?, ?, ?)", "5811", "5811", "5811")
+                   AllUser.EditActive = True
+                   AllUser.Acc_Code = "5811"
+                   Dim f = Open(DRAVOTRA.My.MyProject.Forms.Frm_ChangeAcc)
+                   Ui.Shown.Clear()
+                   f.txtAc_codenew.Text = ""
+                   f.BtnSave.PerformClick()
+                   f.Close()
+                   AllUser.EditActive = False
+                   Assert.Equal("ກະລຸນາໃສ່ ລະຫັດບັນຊີ ກ່ອນ!", Ui.Shown.Single())
+                   Assert.Equal(1, Q("SELECT AC_CODE FROM ACC_CODE WHERE AC_CODE = ?", "5811").RecordCount)
+                   Assert.Equal(1, Q("SELECT AC_CODE FROM gen_jn WHERE AC_CODE = ? AND code_dr = ? AND code_cr = ?", "5811", "5811", "5811").RecordCount)
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub ANewAccountIsSavedWithItsLevelNamesOnceAndEditedInPlace()
         Ui.Run(Sub()
                    SignIn("admin", "admin")
@@ -226,6 +246,24 @@ Public Class OtherScreenTests
                    Assert.Equal("ລາຍຮັບ ຄ່ານ້ຳ ນະຄອນ", Q("SELECT Name_L FROM ACC_CODE WHERE AC_CODE = ?", "4801.01")!Name_L.Value)
                    Assert.Equal("ລາຍຮັບ ຄ່ານ້ຳ ນະຄອນ", Q("SELECT Name_L FROM ACC_CODE2 WHERE AC_CODE = ?", "4801.01")!Name_L.Value)
                    Assert.Equal(2, Q("SELECT certify FROM AP_History WHERE certify = ?", "4801.01").RecordCount)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AnAccountEditedWithoutTouchingItsNegativeBoxKeepsIt()
+        Ui.Run(Sub()
+                   SignIn("admin", "admin")
+                   Q("INSERT INTO ACC_CODE (AC_CODE, Name_L, chk_id, office_id) VALUES (?, ?, ?, ?)", "4811", "ຄ່າເສື່ອມ", "1", "01")
+                   AllUser.EditActive = True
+                   AllUser.Acc_Code = "4811"
+                   Dim f = Open(DRAVOTRA.My.MyProject.Forms.Frm_NewAcc)
+                   f.txtAc_NmL.Text = "ຄ່າເສື່ອມ ສະສົມ"
+                   f.BtnSave.PerformClick()
+                   f.Close()
+                   AllUser.EditActive = False
+                   Dim rs = Q("SELECT Name_L, chk_id FROM ACC_CODE WHERE AC_CODE = ?", "4811")
+                   Assert.Equal("ຄ່າເສື່ອມ ສະສົມ", rs!Name_L.Value)
+                   Assert.Equal("1", rs!chk_id.Value)
                End Sub)
     End Sub
 

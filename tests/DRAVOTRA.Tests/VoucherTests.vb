@@ -376,6 +376,26 @@ Public Class VoucherTests
     End Sub
 
     <Fact>
+    Public Sub ANewNumberOfSpacesAloneIsRefused()
+        Ui.Run(Sub()
+                Dim certify = EnterVoucher(OpenEntry(), "330")
+                DRAVOTRA.My.MyProject.Forms.Frm_Acc_Gen.Close()
+                Dim list = OpenList()
+                Pick(list, certify)
+                Ui.Shown.Clear()
+                InDialog(Of Frm_Chang_Certify)(AddressOf list.Button15.PerformClick, Sub(d)
+                                                                                      d.txtcertify_New.Text = "   "
+                                                                                      d.Button2.PerformClick()
+                                                                                      d.Button1.PerformClick()
+                                                                                  End Sub)
+                Assert.Equal("ກະລຸນາປ້ອນເລກໃບຢັ້ງຢືນໃຫ້ຄົບຖ້ວນ", Ui.Shown.Single())
+                Assert.Equal(1, N("SELECT count(*) FROM AP_ACC_Gen WHERE certify = ?", certify))
+                Assert.Equal(2, N("SELECT count(*) FROM gen_jn WHERE certify = ?", certify))
+                list.Close()
+            End Sub)
+    End Sub
+
+    <Fact>
     Public Sub ChangingTheCompanyRenumbersTheVoucherInTheNewOffice()
         Ui.Run(Sub()
                 Dim certify = EnterVoucher(OpenEntry(), "410")
@@ -396,6 +416,29 @@ Public Class VoucherTests
                 Assert.Equal(2, N("SELECT count(*) FROM gen_jn WHERE certify = ? AND Com_id = '010204'", renamed))
                 Assert.Equal(0, N("SELECT count(*) FROM gen_jn WHERE certify = ?", certify))
                 list.Close()
+            End Sub)
+    End Sub
+
+    ' Two offices share a name: the one picked is the one the voucher moves to.
+    <Fact>
+    Public Sub ChangingTheCompanyMovesTheVoucherToTheOfficePickedAmongNamesakes()
+        Ui.Run(Sub()
+                Dim certify = EnterVoucher(OpenEntry(), "420")
+                DRAVOTRA.My.MyProject.Forms.Frm_Acc_Gen.Close()
+                Q("INSERT INTO AP_Office (off_id, off_nm) VALUES (?, ?)", "010205", "ໜ່ວຍງານ 010204")
+                Dim list = OpenList()
+                Pick(list, certify)
+                Dim renamed As String = ""
+                InDialog(Of Frm_Chang_Com)(AddressOf list.Button16.PerformClick, Sub(d)
+                                                                                  d.Cmb_Component_New.SelectedIndex = d.Cmb_Component_New.FindString("010205")
+                                                                                  renamed = d.txtcertify_New.Text
+                                                                                  d.Button2.PerformClick()
+                                                                                  d.Button1.PerformClick()
+                                                                              End Sub)
+                list.Close()
+                Q("DELETE FROM AP_Office WHERE off_id = ?", "010205")
+                Assert.StartsWith("GL-2026-010205-", renamed)
+                Assert.Equal(2, N("SELECT count(*) FROM gen_jn WHERE certify = ? AND Com_id = '010205'", renamed))
             End Sub)
     End Sub
 
