@@ -298,6 +298,23 @@ Public Class OtherScreenTests
     End Sub
 
     <Fact>
+    Public Sub NoDonorIdChangeIsRecordedWhenNoDonorHasTheOldId()
+        Ui.Run(Sub()
+                   SignIn("admin", "admin")
+                   AllUser.EditActive = True
+                   AllUser.SaleID = "819"
+                   Dim f = DRAVOTRA.My.MyProject.Forms.Frm_Donnor_ChangID
+                   f.Show()
+                   f.txtCat_id_Old.Text = "819"
+                   f.txtCat_id_New.Text = "820"
+                   f.Button1.PerformClick()
+                   f.Close()
+                   AllUser.EditActive = False
+                   Assert.Equal(0, Q("SELECT don_id_Old FROM AP_Donnor_Change_ID WHERE don_id_Old = ?", "819").RecordCount)
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub MonthlyWaterFiguresAreSavedListedPreviewedAndDeleted()
         Ui.Run(Sub()
                    SignIn("admin", "admin")
