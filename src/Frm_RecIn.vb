@@ -147,6 +147,15 @@ Public Class Frm_RecIn
             txtin_dt.Value = CDate(Format(CDate(rs.Fields("Bill_Dt").Value), "dd/MM/yyyy"))
             txtStff_Id.Text = rs.Fields("Stff_Id").Value.ToString
             txtStff_nm.Text = rs.Fields("Stff_nmL").Value.ToString
+            ' Selecting the currency button raises its handler, which sets today's rate and the
+            ' amounts; the stored currency, rate and amounts are loaded again afterwards.
+            If rs.Fields("Curr").Value.ToString = "USD" Then
+                RadioButton2.Checked = True
+            ElseIf rs.Fields("Curr").Value.ToString = "THB" Then
+                RadioButton3.Checked = True
+            Else
+                RadioButton1.Checked = True
+            End If
             txt_Curr.Text = rs.Fields("Curr").Value.ToString
             txtRate.Text = Format(CDbl(rs.Fields("Rate").Value), "#,##0.00")
             txtBill_Amt.Text = Format(CDbl(rs.Fields("Bill_Amt").Value), "#,##0.00")
