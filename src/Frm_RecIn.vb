@@ -245,8 +245,8 @@ Public Class Frm_RecIn
     End Sub
 
     ''' <summary>
-    ''' Inserts when no row has this Bill_Id and updates otherwise. An update leaves lst_usr
-    ''' unchanged, and the timestamp comes from the server's Getdate().
+    ''' Inserts when no row has this Bill_Id and updates otherwise. Both record the user, and the
+    ''' timestamp comes from the server's Getdate().
     ''' </summary>
     Private Sub Save()
         Dim sql As String
@@ -257,7 +257,7 @@ Public Class Frm_RecIn
                                            "VALUES('" & SqlText(txtIn_no.Text) & "', N'" & SqlText(txt_Cr.Text) & "', N'" & SqlText(txt_dr.Text) & "', N'" & SqlText(txtBAnk_id.Text) & "', N'" & SqlText(txt_Phu.Text) & "', N'" & SqlText(txt_kid.Text) & "', N'" & SqlText(txtU_in.Text) & "', N'" & ComboBox1.SelectedIndex & "', N'" & SqlText(txt_Referno.Text) & "', '" & Format(txtin_dt.Value, "yyyy-MM-dd") & "', N'" & SqlText(txtStff_Id.Text) & "', N'" & SqlText(txt_Curr.Text) & "', '" & CDbl(txtRate.Text) & "', '" & CDbl(txtBill_Amt.Text) & "', '" & CDbl(txt_Amt_LAk.Text) & "', N'" & SqlText(txtAmount_Later.Text) & "', N'" & SqlText(txt_Remark.Text) & "', Getdate(), N'" & SqlText(MUserName) & "', N'" & SqlText(MDServerName) & "')")
 
             Else
-                sql = "UPDATE AP_Rein SET  Acc_cr=N'" & SqlText(txt_Cr.Text) & "', Acc_dr=N'" & SqlText(txt_dr.Text) & "', Account_id=N'" & SqlText(txtBAnk_id.Text) & "', Phue=N'" & SqlText(txt_Phu.Text) & "', K_id=N'" & SqlText(txt_kid.Text) & "', Unit_id=N'" & SqlText(txtU_in.Text) & "', Bill_Amt_LAK='" & CDbl(txt_Amt_LAk.Text) & "', ST=N'" & ComboBox1.SelectedIndex & "', Referno=N'" & SqlText(txt_Referno.Text) & "', Stff_Id=N'" & SqlText(txtStff_Id.Text) & "', Curr=N'" & SqlText(txt_Curr.Text) & "', Rate='" & CDbl(txtRate.Text) & "', Bill_Dt='" & Format(txtin_dt.Value, "yyyy-MM-dd") & "', Bill_Amt='" & CDbl(txtBill_Amt.Text) & "', Amount_Later=N'" & SqlText(txtAmount_Later.Text) & "', Remark=N'" & SqlText(txt_Remark.Text) & "', lst_updt=Getdate(),pc_nm=N'" & SqlText(MDServerName) & "'WHERE Bill_ID= N'" & SqlText(txtIn_no.Text) & "'"
+                sql = "UPDATE AP_Rein SET  Acc_cr=N'" & SqlText(txt_Cr.Text) & "', Acc_dr=N'" & SqlText(txt_dr.Text) & "', Account_id=N'" & SqlText(txtBAnk_id.Text) & "', Phue=N'" & SqlText(txt_Phu.Text) & "', K_id=N'" & SqlText(txt_kid.Text) & "', Unit_id=N'" & SqlText(txtU_in.Text) & "', Bill_Amt_LAK='" & CDbl(txt_Amt_LAk.Text) & "', ST=N'" & ComboBox1.SelectedIndex & "', Referno=N'" & SqlText(txt_Referno.Text) & "', Stff_Id=N'" & SqlText(txtStff_Id.Text) & "', Curr=N'" & SqlText(txt_Curr.Text) & "', Rate='" & CDbl(txtRate.Text) & "', Bill_Dt='" & Format(txtin_dt.Value, "yyyy-MM-dd") & "', Bill_Amt='" & CDbl(txtBill_Amt.Text) & "', Amount_Later=N'" & SqlText(txtAmount_Later.Text) & "', Remark=N'" & SqlText(txt_Remark.Text) & "', lst_updt=Getdate(),lst_usr=N'" & SqlText(MUserName) & "',pc_nm=N'" & SqlText(MDServerName) & "'WHERE Bill_ID= N'" & SqlText(txtIn_no.Text) & "'"
                 Conn.Execute(sql)
             End If
         End With
