@@ -295,9 +295,10 @@ Partial Public Class Frm_General_Jurnal_List
             ' Clears the grid down to the header and then adds one blank data row.
             Fg1.Rows = 1
             Fg1.Rows = 2
+            Last_page = 0
             lblpage_total.Text = "0/0"
 
-            LbTotal.Text = " ທັງໝົດ" & Fg1.Rows - 1 & " ລາຍການ"
+            LbTotal.Text = " ທັງໝົດ" & 0 & " ລາຍການ"
         End If
         T1 = Nothing
     End Sub
