@@ -214,6 +214,24 @@ Public Class AdjustmentTests
                End Sub)
     End Sub
 
+    ' An account search that finds nothing counts no lines and no pages.
+    <Fact>
+    Public Sub AnOpeningSearchThatFindsNothingCountsNoLines()
+        Ui.Run(Sub()
+                   SignIn("admin", "admin")
+                   MakeData()
+                   MDConnection.Conn.Execute("DELETE FROM Opening WHERE com_ID IN ('010101', '010102')")
+                   Dim list = OpeningList()
+                   EnterOpening(list, "1111", "900")
+                   list.Cmb_Component.SelectedIndex = list.Cmb_Component.FindString("010101")
+                   list.txtIn_no.Text = "9999"
+                   list.Button11.PerformClick()
+                   Assert.Equal(" ທັງໝົດ0 ລາຍການ", list.LbTotal.Text)
+                   Assert.Equal("1/0", list.lblpage_total.Text)
+                   list.Close()
+               End Sub)
+    End Sub
+
     <Fact>
     Public Sub AnOpeningBalanceMovesToAnotherUnit()
         Ui.Run(Sub()

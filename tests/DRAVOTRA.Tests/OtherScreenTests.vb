@@ -51,6 +51,25 @@ Public Class OtherScreenTests
                End Sub)
     End Sub
 
+    ' A dollar payment opened for editing: Enter in the amount box writes the words in dollars.
+    <Fact>
+    Public Sub ADollarPaymentOpenedForEditingKeepsItsCurrencyInWords()
+        Ui.Run(Sub()
+                   SignIn("admin", "admin")
+                   Project("P803")
+                   Q("INSERT INTO AP_Payment (Bill_ID, Stff_Id, Account_id, K_id, Unit_id, ST, Referno, Bill_Dt, Curr, Rate, Bill_Amt, Bill_Amt_LAK) " &
+                     "VALUES ('00803', 'admin', 'P803-B', 'P803', 'P803-1', 0, 'PV-803', '2026-03-05', 'USD', 21000, 12, 252000)")
+                   AllUser.EditActive = True
+                   AllUser.SaleID = "00803"
+                   Dim f = Open(DRAVOTRA.My.MyProject.Forms.Frm_Payment)
+                   Key(f.txtBill_Amt, Keys.Enter)
+                   Assert.EndsWith(" ໂດລາ", f.txtAmount_Later.Text)
+                   Assert.Equal("USD", f.txt_Curr.Text)
+                   f.Close()
+                   AllUser.EditActive = False
+               End Sub)
+    End Sub
+
     <Fact>
     Public Sub AReceiptTakesTheNextNumberAndNeedsAReferenceAndAProject()
         Ui.Run(Sub()
@@ -351,6 +370,22 @@ Public Class OtherScreenTests
                    Assert.Equal(1, rs.RecordCount)
                    Assert.Equal(New Date(2026, 4, 1), CDate(rs!DT_Month.Value))
                    Assert.Equal(200.0, CDbl(rs!Qty_Waste_plan.Value))
+               End Sub)
+    End Sub
+
+    ' With nothing saved, the list shows one blank row: clicking it keeps the month shown.
+    <Fact>
+    Public Sub ClickingTheBlankRowOfAnEmptyMonthlyWaterListKeepsTheMonth()
+        Ui.Run(Sub()
+                   SignIn("admin", "admin")
+                   Q("DELETE FROM Monthly_water")
+                   Dim f = Open(DRAVOTRA.My.MyProject.Forms.Frm_Monthly_water)
+                   Dim month = f.DT_Month.Value
+                   Assert.Equal(2, f.fg.Rows)
+                   f.fg.Row = 1
+                   Raise(f.fg.Controls(0), "OnClick", EventArgs.Empty)
+                   Assert.Equal(month, f.DT_Month.Value)
+                   f.Close()
                End Sub)
     End Sub
 
