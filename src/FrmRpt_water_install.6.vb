@@ -402,7 +402,7 @@ Partial Public Class FrmRpt_water_install
             Me.BtnSearch.Visible = True
             ' CellLeft, CellTop and CellWidth are in twips. Dividing by 15 converts twips to
             ' pixels at 96 DPI.
-            Me.BtnSearch.Left = CInt(Me.FG_AC.Left + (Me.FG_AC.CellLeft / 12) + (Me.FG_AC.CellWidth / 21))
+            Me.BtnSearch.Left = CInt(Me.FG_AC.Left + (Me.FG_AC.CellLeft / 15) + (Me.FG_AC.CellWidth / 21))
             Me.BtnSearch.Top = CInt((Me.FG_AC.CellTop / 15) + Me.FG_AC.Top)
         End If
         ' Row > 0 keeps the combo off the header row. Column 4 shows cmb_chek and column 7 shows
