@@ -424,7 +424,7 @@ Partial Public Class FrmRpt_water_volume
 
         If FG_AC.Col = 2 Then
             BtnSearch.Visible = True
-            BtnSearch.Left = Me.FG_AC.Left + Me.FG_AC.CellLeft / 12 + Me.FG_AC.CellWidth / 21
+            BtnSearch.Left = Me.FG_AC.Left + Me.FG_AC.CellLeft / 15 + Me.FG_AC.CellWidth / 21
             BtnSearch.Top = Me.FG_AC.CellTop / 15 + Me.FG_AC.Top
         End If
 
