@@ -190,7 +190,7 @@ Public Class Frm_Declining_Porvision
         BtnSearch.Visible = False
         If FG_AC.Col = 2 Then
             BtnSearch.Visible = True
-            BtnSearch.Left = Me.FG_AC.Left + FG_AC.CellLeft / 12 + FG_AC.CellWidth / 21
+            BtnSearch.Left = Me.FG_AC.Left + FG_AC.CellLeft / 15 + FG_AC.CellWidth / 21
             BtnSearch.Top = FG_AC.CellTop / 15 + Me.FG_AC.Top
 
         End If
