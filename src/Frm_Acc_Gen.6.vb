@@ -84,9 +84,9 @@ Partial Public Class Frm_Acc_Gen
 
             Acc = Trim(Acc)
 
-            ' Mid from position 11 relies on positions 11 and 12 being padding, which holds for
-            ' ids of up to 10 characters.
-            str_Sql = "Select * From AP_Office Where off_nm=N'" & Replace(Trim(Mid(Trim(S), 11, Len(S) - 10)), "'", "''") & "'" & _
+            ' Mid from position 12 starts on the padding after the id, which holds for ids of up
+            ' to 11 characters.
+            str_Sql = "Select * From AP_Office Where off_nm=N'" & Replace(Trim(Mid(Trim(S), 12, Len(S) - 11)), "'", "''") & "'" & _
                       "  and   off_id = '" & Replace(Trim(Acc), "'", "''") & "'   "
 
             LoadRs(str_Sql, RSC)
