@@ -118,13 +118,13 @@ Partial Public Class Frm_Acc_Gen_List
         Dim K As String
 
         Ln = Trim(Cmb_Component.Text)
-        ' The office id is taken from the first 12 characters and the name from character 11
+        ' The office id is taken from the first 12 characters and the name from character 12
         ' onward, both trimmed, so list items must keep that fixed-width layout.
         K = Strings.Left(Ln, 12)
         K = Trim(K)
 
         Sql = "Select off_id From AP_Office " _
-        & "Where off_nm=N'" & QuoteSql(Trim(Mid(Trim(Ln), 11, Len(Ln) - 10))) & "'" _
+        & "Where off_nm=N'" & QuoteSql(Trim(Mid(Trim(Ln), 12, Len(Ln) - 11))) & "'" _
         & " and   off_id = '" & QuoteSql(Trim(K)) & "'   "
 
         LoadRs(Sql, rs)
