@@ -342,12 +342,12 @@ Partial Public Class Frm_Acc_Adjust
     Private Sub Cmb_Component_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cmb_Component.SelectedIndexChanged
         Dim MethCMB As String = Trim(Cmb_Component.Text)
         Dim SelOff_id As String
-        ' The combo text is read as the id in its first 12 characters and the name from the 11th
-        ' character on; both must match one AP_Office row. Text shorter than 10 characters gives
+        ' The combo text is read as the id in its first 12 characters and the name from the 12th
+        ' character on; both must match one AP_Office row. Text shorter than 11 characters gives
         ' Mid a negative length, which throws.
         SelOff_id = Strings.Left(MethCMB, 12)
         SelOff_id = Trim(SelOff_id)
-        Dim strsql As String = "Select off_id From AP_Office Where off_nm=N'" & Replace(Trim(Mid(Trim(MethCMB), 11, (Len(MethCMB) - 10))), "'", "''") & "' and   off_id = '" & Replace(Trim(SelOff_id), "'", "''") & "'   "
+        Dim strsql As String = "Select off_id From AP_Office Where off_nm=N'" & Replace(Trim(Mid(Trim(MethCMB), 12, (Len(MethCMB) - 11))), "'", "''") & "' and   off_id = '" & Replace(Trim(SelOff_id), "'", "''") & "'   "
 
         Call LoadRs(strsql, RSC)
         If RSC.RecordCount > 0 Then
