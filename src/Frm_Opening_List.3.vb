@@ -405,7 +405,7 @@ Partial Public Class Frm_Opening_List
         a = Trim(Cmb_Component.Text)
         Str = Microsoft.VisualBasic.Left(a, 12)
         Str = Trim(Str)
-        strQuery = "Select off_id From AP_Office Where off_nm=N'" & Replace(Trim(Mid(Trim(a), 11, Len(a) - 10)), "'", "''") & "' and   off_id = '" & Replace(Trim(Str), "'", "''") & "'   "
+        strQuery = "Select off_id From AP_Office Where off_nm=N'" & Replace(Trim(Mid(Trim(a), 12, Len(a) - 11)), "'", "''") & "' and   off_id = '" & Replace(Trim(Str), "'", "''") & "'   "
         Call LoadRs(strQuery, Rs)
         If Rs.RecordCount > 0 Then
             txt_Component_id.Text = Trim(Rs.Fields("off_id").Value)
