@@ -99,9 +99,9 @@ Namespace ADODB
                     Try
                         n += RunOne(stmt, params, rs)
                     Catch ex As PostgresException When ex.SqlState = "22007" AndAlso YearAlone.IsMatch(ex.MessageText)
-                        Savepoint("ROLLBACK TO")
                         ' SQL Server reads a date given as a year alone as its 1 January (date_work = '2025'). Only the
                         ' server knows that the text meets a date (acc_code = '1191' stays a text), so it is mended once refused.
+                        Savepoint("ROLLBACK TO")
                         Dim y As String = YearAlone.Match(ex.MessageText).Groups(1).Value
                         stmt = stmt.Replace("'" & y & "'", "'" & y & "-01-01'")
                         n += RunOne(stmt, params, rs)
@@ -152,7 +152,6 @@ Namespace ADODB
                 Savepoint("ROLLBACK TO")
                 Return RunOne(stmt.Remove(ex.Position - 1, 2).Insert(ex.Position - 1, "0"), params, rs)
             End Try
-            Return 0
         End Function
     End Class
 
