@@ -6,7 +6,7 @@ Partial Public Class FrmAP_Main
     ''' Runs only after FormClosing let the close go ahead. It logs the exit to AP_History and then
     ''' ends the whole application.
     ''' </summary>
-    Private Sub APCashier_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+    Private Sub FrmAP_Main_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
 
         Dim Sql As String
 
@@ -31,7 +31,7 @@ Partial Public Class FrmAP_Main
     ''' Answering No sets Cancel, so the form stays open and FormClosed, with its exit record, does
     ''' not run.
     ''' </summary>
-    Private Sub FrmAPCashier_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub FrmAP_Main_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         If MessageBox.Show("ທ່ານຕ້ອງການອອກຈາກໂປຼແກຣມນີ້ບໍ່?", "", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = System.Windows.Forms.DialogResult.Yes Then
             Exit Sub
         Else
@@ -41,7 +41,7 @@ Partial Public Class FrmAP_Main
 
     End Sub
 
-    Private Sub APCashier_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub FrmAP_Main_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         LaoToolStripMenuItem.Checked = True
         AllUser.Lang = False
 

@@ -68,6 +68,6 @@ Partial Public Class FrmAP_Main
     ''' its start: status bar, admin items and the menus the user may not use.
     ''' </summary>
     Friend Sub ShowUser()
-        APCashier_Load(Me, EventArgs.Empty)
+        FrmAP_Main_Load(Me, EventArgs.Empty)
     End Sub
 End Class

@@ -42,7 +42,7 @@ Partial Public Class FrmRpt_Acc_payable
     End Sub
 
 
-    Private Sub FrmRpt_Budget_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub FrmRpt_Acc_payable_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' This throws if ComboBox1 has no items at load.
         ComboBox1.SelectedIndex = 0
         Loadlang()

@@ -46,7 +46,7 @@ Partial Public Class FrmRpt_BLS
 
     End Sub
 #End Region
-    Private Sub FrmRpt_Budget_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub FrmRpt_BLS_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' This throws if ComboBox1 has no items, so the designer list must hold at least one
         ' entry.
         ComboBox1.SelectedIndex = 0

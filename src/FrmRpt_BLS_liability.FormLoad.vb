@@ -46,7 +46,7 @@ Partial Public Class FrmRpt_BLS_liability
 
     End Sub
 
-    Private Sub FrmRpt_Budget_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub FrmRpt_BLS_liability_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ComboBox1.SelectedIndex = 0
         MultiLangauge.Loadlang()
         MultiLangauge.SetControlText(Me)

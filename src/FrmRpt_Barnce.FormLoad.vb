@@ -3,7 +3,7 @@ Partial Public Class FrmRpt_Barnce
 
 #Region "Single Cusrrency"
 
-    Private Sub FrmRpt_Budget_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub FrmRpt_Barnce_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Rebuilds ACC_CODE2 as a copy of ACC_CODE, then fills each account's H1_nm with the Lao
         ' name of its H1 code. It runs on every load, before any report option is chosen.
         conn.Execute("  delete ACC_CODE2   insert into ACC_CODE2 (AC_CODE ,Name_L ,Name_E )  select AC_CODE ,Name_L ,Name_E  from ACC_CODE order by AC_CODE   update ACC_CODE set H1_nm =ACC_CODE2.Name_L from ACC_CODE2 where ACC_CODE.H1  =ACC_CODE2.AC_CODE ")

@@ -70,7 +70,7 @@ Partial Public Class FrmRpt_Barnce2
     Private Sub Load_data_To_Report1()
 
     End Sub
-    Private Sub FrmRpt_Budget_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub FrmRpt_Barnce2_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Rdo_kip.Checked = True
 
 

@@ -6,7 +6,7 @@ Imports VB = Microsoft.VisualBasic
 Partial Public Class FrmRpt_Barnce_10Col
     Inherits System.Windows.Forms.Form
 
-	Private Sub FrmRpt_Budget_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+	Private Sub FrmRpt_Barnce_10Col_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         MultiLangauge.Loadlang()
         MultiLangauge.SetControlText(Me)
         MultiLangauge.ChgChildForm()

@@ -52,7 +52,7 @@ Partial Public Class FrmRpt_Budget_Expence
     Private Sub UPDATE_Bill_Plaid_ID()
 
     End Sub
-    Private Sub FrmRpt_Budget_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub FrmRpt_Budget_Expence_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' ComboBox1 must already hold at least one item, or this assignment throws.
         ComboBox1.SelectedIndex = 0
         Loadlang()

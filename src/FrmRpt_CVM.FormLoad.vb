@@ -37,7 +37,7 @@ Partial Public Class FrmRpt_CVM
 
     End Sub
 
-    Private Sub FrmRpt_Budget_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub FrmRpt_CVM_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Call Loadlang()
         SetControlText(Me)
         ChgChildForm()

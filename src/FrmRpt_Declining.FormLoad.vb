@@ -45,7 +45,7 @@ Partial Public Class FrmRpt_Declining
     End Sub
 
 
-    Private Sub FrmRpt_Budget_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub FrmRpt_Declining_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ComboBox1.SelectedIndex = 0
         Call Loadlang()
         Call SetControlText(Me)

@@ -39,7 +39,7 @@ Partial Public Class FrmRpt_Financial_Table1
     Private Sub UPDATE_Bill_Plaid_ID()
     End Sub
 
-    Private Sub FrmRpt_Budget_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub FrmRpt_Financial_Table1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' ComboBox1 must already have at least one item, or setting index 0 throws.
         ComboBox1.SelectedIndex = 0
         MultiLangauge.Loadlang()

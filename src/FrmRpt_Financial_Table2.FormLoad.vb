@@ -44,7 +44,7 @@ Partial Public Class FrmRpt_Financial_Table2
     Private Sub UPDATE_Bill_Plaid_ID()
 
     End Sub
-    Private Sub FrmRpt_Budget_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub FrmRpt_Financial_Table2_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Me.ComboBox1.SelectedIndex = 0
         Call Loadlang()
         Call SetControlText(Me)

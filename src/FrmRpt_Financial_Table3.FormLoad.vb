@@ -38,7 +38,7 @@ Partial Public Class FrmRpt_Financial_Table3
     Private Sub UPDATE_Bill_Plaid_ID()
 
     End Sub
-    Private Sub FrmRpt_Budget_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub FrmRpt_Financial_Table3_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim intY As Integer
         Dim intM As Integer
 

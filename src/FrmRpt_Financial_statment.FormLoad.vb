@@ -46,7 +46,7 @@ Partial Public Class FrmRpt_Financial_statment
     End Sub
 #End Region
 
-    Private Sub FrmRpt_Budget_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub FrmRpt_Financial_statment_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim DateAd, MonthAd As Integer
         ' This needs ComboBox1 to hold at least one item at design time, or setting the index
         ' throws.

@@ -62,7 +62,7 @@ Partial Public Class FrmRpt_Fixacc
 
 
     End Sub
-    Private Sub FrmRpt_Budget_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub FrmRpt_Fixacc_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim Mindex As Integer
         rs = New ADODB.Recordset
 

@@ -35,7 +35,7 @@ Partial Public Class FrmRpt_Gen_jurnal
     Private Sub UPDATE_Bill_Plaid_ID()
     End Sub
 #End Region
-    Private Sub FrmRpt_Budget_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub FrmRpt_Gen_jurnal_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' ComboBox1 must already hold at least one item, or setting the index fails.
         ComboBox1.SelectedIndex = 0
         MultiLangauge.Loadlang()

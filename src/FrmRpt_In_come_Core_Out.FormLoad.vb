@@ -42,7 +42,7 @@ Partial Public Class FrmRpt_In_come_Core_Out
 
     End Sub
 
-    Private Sub FrmRpt_Budget_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub FrmRpt_In_come_Core_Out_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Call Loadlang()
         Call SetControlText(Me)
         Call ChgChildForm()

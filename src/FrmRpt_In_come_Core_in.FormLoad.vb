@@ -57,7 +57,7 @@ Partial Public Class FrmRpt_In_come_Core_in
     End Sub
 
 
-    Private Sub FrmRpt_Budget_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub FrmRpt_In_come_Core_in_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Call Loadlang()
         Call SetControlText(Me)
         Call ChgChildForm()

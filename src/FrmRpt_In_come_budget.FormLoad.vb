@@ -47,7 +47,7 @@ Partial Public Class FrmRpt_In_come_budget
     Private Sub UPDATE_Bill_Plaid_ID()
 
     End Sub
-    Private Sub FrmRpt_Budget_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub FrmRpt_In_come_budget_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Call MultiLangauge.Loadlang() : Call MultiLangauge.SetControlText(Me) : Call MultiLangauge.ChgChildForm()
         ' In FormatString, ^ centres a column and < left-aligns it. | separates columns, and the
         ' header text sets each column's width.

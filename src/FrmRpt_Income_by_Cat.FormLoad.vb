@@ -44,7 +44,7 @@ Partial Public Class FrmRpt_Income_by_Cat
 
     End Sub
 
-    Private Sub FrmRpt_Budget_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub FrmRpt_Income_by_Cat_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' ComboBox1 must hold at least one item, or setting index 0 throws.
         ComboBox1.SelectedIndex = 0
         ' SetControlText runs before the fixed captions below, so those captions replace whatever

@@ -42,7 +42,7 @@ Partial Public Class FrmRpt_Income_by_detail
 
     End Sub
 
-    Private Sub FrmRpt_Budget_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub FrmRpt_Income_by_detail_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Loadlang()
         SetControlText(Me)
         ChgChildForm()

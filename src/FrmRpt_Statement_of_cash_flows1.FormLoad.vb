@@ -47,7 +47,7 @@ Partial Public Class FrmRpt_Statement_of_cash_flows1
 
     End Sub
 
-    Private Sub FrmRpt_Budget_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub FrmRpt_Statement_of_cash_flows1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         FG_AC_Book.FormatString = "^ລ/ດ |<ລະຫັດ   |<ເນື້ໃນ (ລາວ)                    |<ເນື້ໃນ (ອັງກິດ)"
 
 

@@ -50,7 +50,7 @@ Partial Public Class FrmRpt_Table_money
     Private Sub UPDATE_Bill_Plaid_ID()
 
     End Sub
-    Private Sub FrmRpt_Budget_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub FrmRpt_Table_money_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Call Loadlang()
         Call SetControlText(Me)
         Call ChgChildForm()

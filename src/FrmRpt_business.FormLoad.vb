@@ -42,7 +42,7 @@ Partial Public Class FrmRpt_business
 
     End Sub
 
-    Private Sub FrmRpt_Budget_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub FrmRpt_business_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Call Loadlang()
         SetControlText(Me)
         ChgChildForm()

@@ -57,7 +57,7 @@ Partial Public Class FrmRpt_flows_aom
 
     End Sub
 
-    Private Sub FrmRpt_Budget_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub FrmRpt_flows_aom_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Loadlang()
 
         SetControlText(Me)

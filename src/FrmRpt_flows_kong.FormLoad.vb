@@ -47,7 +47,7 @@ Partial Public Class FrmRpt_flows_kong
     Private Sub UPDATE_Bill_Plaid_ID()
     End Sub
     '-----------------------------------------------------------------------------------
-    Private Sub FrmRpt_Budget_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub FrmRpt_flows_kong_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         MultiLangauge.Loadlang()
         MultiLangauge.SetControlText(Me)
         MultiLangauge.ChgChildForm()

@@ -4,7 +4,7 @@ Imports System.Data.OleDb
 Partial Public Class FrmRpt_posted_ledgers
     Inherits System.Windows.Forms.Form
 
-    Private Sub FrmRpt_Budget_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub FrmRpt_posted_ledgers_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         MultiLangauge.Loadlang()
         MultiLangauge.SetControlText(Me)
         MultiLangauge.ChgChildForm()

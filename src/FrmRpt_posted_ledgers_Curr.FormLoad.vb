@@ -1,7 +1,7 @@
 Partial Public Class FrmRpt_posted_ledgers_Curr
     Inherits System.Windows.Forms.Form
 
-    Private Sub FrmRpt_Budget_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub FrmRpt_posted_ledgers_Curr_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         MultiLangauge.Loadlang()
         MultiLangauge.SetControlText(Me)
         MultiLangauge.ChgChildForm()

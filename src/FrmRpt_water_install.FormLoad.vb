@@ -51,7 +51,7 @@ Partial Public Class FrmRpt_water_install
 
     End Sub
 
-    Private Sub FrmRpt_Budget_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub FrmRpt_water_install_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         Call Loadlang()
         Call SetControlText(Me)

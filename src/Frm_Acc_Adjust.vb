@@ -44,7 +44,7 @@ Partial Public Class Frm_Acc_Adjust
         Me.Close()
     End Sub
 
-    Private Sub Frm_Acc_Gen_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub Frm_Acc_Adjust_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Txt_Referno.Focus()
         Call Loadlang()
         Call SetControlText(Me)

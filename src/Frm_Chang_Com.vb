@@ -2,7 +2,7 @@ Public Class Frm_Chang_Com
     Dim rs As New ADODB.Recordset
     ' Book of the voucher being moved; AutoNumber numbers it in that book.
     Dim BBK_ID As String = ""
-    Private Sub Frm_Chang_Certify_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub Frm_Chang_Com_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim SQL As String
         Dim RSC1 As New ADODB.Recordset
 

@@ -1,7 +1,7 @@
 Imports ADODB
 Public Class Frm_Chang_Com_Open
     Dim rs As New Recordset
-    Private Sub Frm_Chang_Certify_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub Frm_Chang_Com_Open_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         txtac_code.Text = [AllUser].AccCD
         txtac_nm.Text = [AllUser].Accnm
 

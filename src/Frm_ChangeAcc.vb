@@ -20,7 +20,7 @@ Public Class Frm_ChangeAcc
         txtAc_code.Focus()
     End Sub
 
-    Private Sub Frm_NewAcc_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub Frm_ChangeAcc_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Loadlang()
         SetControlText(Me)
         ChgChildForm()

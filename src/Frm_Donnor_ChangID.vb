@@ -7,7 +7,7 @@ Public Class Frm_Donnor_ChangID
     End Sub
     Dim rs As New ADODB.Recordset
     Dim Sql As String
-    Private Sub FrmChangID_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub Frm_Donnor_ChangID_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         If AllUser.EditActive Then
             With rs
                 Call LoadRs("select  * from AP_Donnor where Don_ID=" & AllUser.SaleID & "  ", rs)

@@ -32,7 +32,7 @@ Partial Public Class Frm_General_Jurnal_List
         Me.Close()
     End Sub
 
-    Private Sub FrmReceipe_Supplier_list_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub Frm_General_Jurnal_List_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Loadlang()
         SetControlText(Me)
         ChgChildForm()

@@ -47,7 +47,7 @@ Public Class Frm_Log_List
     ''' Sets the default range to the working month, builds the office and company filters and sets
     ''' button rights. The grid is filled by the last step.
     ''' </summary>
-    Private Sub FrmReceipe_Supplier_list_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub Frm_Log_List_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         LOADLANG()
         Call SetControlText(Me)
 

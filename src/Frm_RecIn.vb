@@ -101,7 +101,7 @@ Public Class Frm_RecIn
         txt_Referno.Focus()
     End Sub
 
-    Private Sub Frm_Payment_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub Frm_RecIn_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         RateSetting()
         If Not EditActive Then
             Add_new()
