@@ -5,7 +5,7 @@ Partial Public Class FrmAP_Main
     ''' Switches to Lao: this form first, then each listed form's own Lao routine. The routine names
     ''' differ from form to form and are called as each form defines them.
     ''' </summary>
-    Private Sub ToolStripMenuItem39_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tlslang_lao.Click
+    Private Sub tlslang_lao_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tlslang_lao.Click
         Call LangLao()
 
         Call FrmOffice.LngLao()
@@ -20,7 +20,7 @@ Partial Public Class FrmAP_Main
     ''' English counterpart of the Lao handler. FrmUser is given LoadLang here rather than a method
     ''' named like the others.
     ''' </summary>
-    Private Sub ToolStripMenuItem40_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tlslang_en.Click
+    Private Sub tlslang_en_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tlslang_en.Click
 
         Call LangEng()
 
@@ -31,7 +31,7 @@ Partial Public Class FrmAP_Main
         Call FrmUser.LoadLang()
     End Sub
 
-    Private Sub ToolStripMenuItem46_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem72.Click
+    Private Sub ToolStripMenuItem72_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem72.Click
         ' ShowDialog blocks until the printer dialog closes.
         FrmSet_as_default_printer.ShowDialog()
     End Sub

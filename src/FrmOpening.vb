@@ -137,7 +137,7 @@ Public Class FrmOpening
         End If
         rs_Check = Nothing
     End Sub
-    Private Sub txtCat_id_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtAcc_nm.KeyPress
+    Private Sub txtAcc_nm_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtAcc_nm.KeyPress
         If e.KeyChar = Chr(13) Then
             ' Admins go to the debit box, others straight to credit.
             If AllUser.Mpermiss = "Admin" Then
@@ -148,7 +148,7 @@ Public Class FrmOpening
         End If
     End Sub
 
-    Private Sub txtCat_id_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtAcc_nm.TextChanged
+    Private Sub txtAcc_nm_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtAcc_nm.TextChanged
 
     End Sub
 
@@ -175,7 +175,7 @@ Public Class FrmOpening
     ''' Enter commits the debit. A positive debit zeroes and locks credit, while zero or less
     ''' unlocks both.
     ''' </summary>
-    Private Sub txtcost_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtamt_Dr.KeyDown
+    Private Sub txtamt_Dr_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtamt_Dr.KeyDown
         Select Case e.KeyCode
             Case Keys.Enter
                 If CDbl(Me.txtamt_Dr.Text) > 0 Then
@@ -196,11 +196,11 @@ Public Class FrmOpening
         End Select
     End Sub
 
-    Private Sub txtcost_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtamt_Dr.KeyPress
+    Private Sub txtamt_Dr_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtamt_Dr.KeyPress
 
     End Sub
 
-    Private Sub txtcost_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtamt_Dr.LostFocus
+    Private Sub txtamt_Dr_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtamt_Dr.LostFocus
         txtamt_Dr.Text = Format(CDbl(txtamt_Dr.Text), "#,##0.00")
     End Sub
 
@@ -214,7 +214,7 @@ Public Class FrmOpening
         Else
 
             If CDbl(txtamt_Dr.Text) > 0 Then
-                ' Cr is cleared before ReadOnly is set. Clearing it runs txtQty_TextChanged, which
+                ' Cr is cleared before ReadOnly is set. Clearing it runs txtamt_Cr_TextChanged, which
                 ' unlocks both boxes. Setting ReadOnly afterwards keeps Cr locked while Dr holds a
                 ' positive amount.
                 Me.txtamt_Cr.Text = "0.00"
@@ -226,7 +226,7 @@ Public Class FrmOpening
         End If
     End Sub
 
-    Private Sub txtQty_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtamt_Cr.KeyDown
+    Private Sub txtamt_Cr_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtamt_Cr.KeyDown
         Select Case e.KeyCode
             Case Keys.Enter
                 If CDbl(Me.txtamt_Cr.Text) > 0 Then
@@ -246,14 +246,14 @@ Public Class FrmOpening
         End Select
     End Sub
 
-    Private Sub txtQty_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtamt_Cr.KeyPress
+    Private Sub txtamt_Cr_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtamt_Cr.KeyPress
     End Sub
 
-    Private Sub txtQty_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtamt_Cr.LostFocus
+    Private Sub txtamt_Cr_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtamt_Cr.LostFocus
         txtamt_Cr.Text = Format(CDbl(txtamt_Cr.Text), "#,##0.00")
     End Sub
 
-    Private Sub txtQty_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtamt_Cr.TextChanged
+    Private Sub txtamt_Cr_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtamt_Cr.TextChanged
         If Not IsNumeric(txtamt_Cr.Text) Then
             txtamt_Cr.Text = "0.00"
         Else
@@ -387,7 +387,7 @@ Public Class FrmOpening
     End Sub
     ''' <summary>
     ''' Office items are off_id padded to 11 characters, then a space, then off_nm.
-    ''' Cmb_Depart_SelectedIndexChanged parses this layout, so both must change together. An off_id
+    ''' Cmb_Component_SelectedIndexChanged parses this layout, so both must change together. An off_id
     ''' longer than 11 characters gives Space a negative length, which throws.
     ''' </summary>
     Private Sub load_combo()
@@ -438,7 +438,7 @@ Public Class FrmOpening
             Cmb_cat.Items.Clear()
             Do While rs1.EOF = False
                 ' Category items pad cat_id to 10 characters with no extra space. The name
-                ' therefore starts at position 11, where Cmb_Depart_sub_SelectedIndexChanged reads
+                ' therefore starts at position 11, where Cmb_cat_SelectedIndexChanged reads
                 ' it.
                 Cmb_cat.Items.Add(Trim(rs1.Fields("cat_id").Value.ToString) & Space(10 - Len(Trim(rs1.Fields("cat_id").Value.ToString))) & Trim(rs1.Fields("cat_nm_L").Value.ToString))
                 rs1.MoveNext()
@@ -528,7 +528,7 @@ Public Class FrmOpening
     ''' edit mode txtAcc_code_old keeps the code the row was loaded under, which Save_Update needs
     ''' to find the row.
     ''' </summary>
-    Private Sub txtPro_id_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtAcc_code.KeyPress
+    Private Sub txtAcc_code_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtAcc_code.KeyPress
         If e.KeyChar = Chr(13) Then
             MDConnection.LoadRs("SELECT *  FROM ACC_CODE WHERE AC_CODE='" & Functions.Apostrophe(Me.txtAcc_code.Text) & "' ", rs)
             If rs.RecordCount = 0 Then
@@ -552,7 +552,7 @@ Public Class FrmOpening
             End If
         End If
     End Sub
-    Private Sub txtPro_id_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtAcc_code.TextChanged
+    Private Sub txtAcc_code_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtAcc_code.TextChanged
 
         MDConnection.LoadRs("SELECT *  FROM AP_Category  WHERE Cat_id='" & Functions.Apostrophe(txtAcc_code.Text) & "' ", rs)
         If rs.RecordCount > 0 Then
@@ -733,7 +733,7 @@ Public Class FrmOpening
     ''' spaces before the name. Both parts must match AP_Office. With no match only txt_Component_id
     ''' is cleared, and txt_Component_id2 keeps its last value.
     ''' </summary>
-    Private Sub Cmb_Depart_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cmb_Component.SelectedIndexChanged
+    Private Sub Cmb_Component_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cmb_Component.SelectedIndexChanged
         Dim rs_com As New ADODB.Recordset
         Dim Sql_Branch As String
         Dim C_nm As String
@@ -751,7 +751,7 @@ Public Class FrmOpening
         End If
     End Sub
 
-    Private Sub Cmb_Depart_sub_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cmb_cat.SelectedIndexChanged
+    Private Sub Cmb_cat_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cmb_cat.SelectedIndexChanged
         Dim rs_cat As New ADODB.Recordset
         Dim Sql_Branch As String
         Dim C_nm As String

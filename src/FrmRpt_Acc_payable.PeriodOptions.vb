@@ -249,7 +249,7 @@ Partial Public Class FrmRpt_Acc_payable
     ''' Column 0 of FG1 is a boolean tick. All offices sets every row to 1 and locks Panel2;
     ''' clearing it unticks every row and unlocks the panel.
     ''' </summary>
-    Private Sub cmbhistory_all_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdo_All_Cus.CheckedChanged
+    Private Sub rdo_All_Cus_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdo_All_Cus.CheckedChanged
         If (rdo_All_Cus.Checked = True) Then
             For i = 0 To FG1.Rows - 1
                 FG1.set_TextMatrix(i, 0, 1)

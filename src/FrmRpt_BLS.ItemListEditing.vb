@@ -390,7 +390,7 @@ Partial Public Class FrmRpt_BLS
 
     End Sub
 
-    Private Sub Button7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnAdd.Click
+    Private Sub BtnAdd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnAdd.Click
         ' An item can only be added when a sheet row is selected, because items are keyed by
         ' SF_id.
         If txtSF_id.Text = "" Then Exit Sub

@@ -246,7 +246,7 @@ Partial Public Class FrmRpt_BLS
     Private Sub rdoCus_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
     End Sub
 
-    Private Sub cmbhistory_all_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdo_All_Cus.CheckedChanged
+    Private Sub rdo_All_Cus_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdo_All_Cus.CheckedChanged
         Dim i As Integer
         Dim j As Integer
         If Me.rdo_All_Cus.Checked = True Then

@@ -245,7 +245,7 @@ Partial Public Class FrmRpt_BLS_liability
 
     End Sub
 
-    Private Sub cmbhistory_all_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdo_All_Cus.CheckedChanged
+    Private Sub rdo_All_Cus_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdo_All_Cus.CheckedChanged
         Dim j As Integer
         Dim K As Integer
         ' Column 0 is a boolean column: 1 ticks every row and 0 clears them. Panel2 is locked

@@ -306,7 +306,7 @@ Partial Public Class FrmRpt_Barnce
 
     End Sub
 
-    Private Sub dpMonth_year_ValueChanged(sender As System.Object, e As System.EventArgs) Handles Hyy.ValueChanged
+    Private Sub Hyy_ValueChanged(sender As System.Object, e As System.EventArgs) Handles Hyy.ValueChanged
 
     End Sub
 
@@ -658,7 +658,7 @@ Partial Public Class FrmRpt_Barnce
         txtNo_id.Text = "ປະຈໍາປີ " & Year(dpFromDate.Value)
     End Sub
 
-    Private Sub cmbhistory_all_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles rdo_All_Cus.CheckedChanged
+    Private Sub rdo_All_Cus_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles rdo_All_Cus.CheckedChanged
         ' Only rdo_All_Cus is wired. Its CheckedChanged also fires when choosing rdo_By_Cus
         ' unchecks it, which is how the second branch runs.
         If rdo_All_Cus.Checked = True Then

@@ -521,7 +521,7 @@ Partial Public Class FrmRpt_Barnce_10Col
         txtNo_id.Text = "ປະຈໍາປີ " & Year(dpFromDate.Value)
     End Sub
 
-    Private Sub cmbhistory_all_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles rdo_All_Cus.CheckedChanged
+    Private Sub rdo_All_Cus_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles rdo_All_Cus.CheckedChanged
         ' Only rdo_All_Cus is wired. Its CheckedChanged also fires when choosing rdo_By_Cus
         ' unchecks it, which is how the second branch runs.
         If rdo_All_Cus.Checked = True Then

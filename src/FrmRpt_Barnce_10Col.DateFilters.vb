@@ -307,7 +307,7 @@ Partial Public Class FrmRpt_Barnce_10Col
 
     End Sub
 
-    Private Sub dpMonth_year_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Hyy.ValueChanged
+    Private Sub Hyy_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Hyy.ValueChanged
     End Sub
 
     Private Sub M1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles M1.SelectedIndexChanged

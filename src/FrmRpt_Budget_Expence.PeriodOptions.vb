@@ -247,7 +247,7 @@ Partial Public Class FrmRpt_Budget_Expence
 
     End Sub
 
-    Private Sub cmbhistory_all_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdo_All_Cus.CheckedChanged
+    Private Sub rdo_All_Cus_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdo_All_Cus.CheckedChanged
 
         ' Ticks or clears column 0 in every row. Panel2 is disabled while all offices are ticked.
         If rdo_All_Cus.Checked = True Then

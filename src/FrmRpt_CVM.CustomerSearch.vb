@@ -160,7 +160,7 @@ Partial Public Class FrmRpt_CVM
 
     End Sub
 
-    Private Sub cmbhistory_all_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles rdo_All_Cus.CheckedChanged
+    Private Sub rdo_All_Cus_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles rdo_All_Cus.CheckedChanged
         ' Both radio handlers share this logic because each button raises its own CheckedChanged.
         ' The supplier grids are usable only under "by supplier".
         If rdo_All_Cus.Checked = True Then

@@ -242,7 +242,7 @@ Partial Public Class FrmRpt_Declining
     ''' Ticking "all" marks every row in column 0 and locks Panel2. Clearing it unticks every row
     ''' and unlocks the panel.
     ''' </summary>
-    Private Sub cmbhistory_all_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles rdo_All_Cus.CheckedChanged
+    Private Sub rdo_All_Cus_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles rdo_All_Cus.CheckedChanged
         Dim i As Integer
         If rdo_All_Cus.Checked = True Then
             For i = 0 To FG1.Rows - 1

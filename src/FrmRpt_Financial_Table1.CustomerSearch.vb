@@ -152,7 +152,7 @@ Partial Public Class FrmRpt_Financial_Table1
     ''' usable only when picking customers.
     ''' </summary>
     Private Sub rdo_By_Cus_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdo_By_Cus.CheckedChanged
-        cmbhistory_all_CheckedChanged(sender, e)
+        rdo_All_Cus_CheckedChanged(sender, e)
     End Sub
 
     Private Sub dpAllYear_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dpAllYear.ValueChanged

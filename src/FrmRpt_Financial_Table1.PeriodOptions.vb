@@ -222,7 +222,7 @@ Partial Public Class FrmRpt_Financial_Table1
 
     Private Sub rdoCus_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
     End Sub
-    Private Sub cmbhistory_all_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdo_All_Cus.CheckedChanged
+    Private Sub rdo_All_Cus_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdo_All_Cus.CheckedChanged
         ' Column 0 is a Boolean checkbox column: "1" ticks every office and "0" clears every
         ' office. While all are ticked, Panel2 is disabled so the selection can't be narrowed.
         If rdo_All_Cus.Checked Then

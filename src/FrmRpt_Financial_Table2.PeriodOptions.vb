@@ -268,7 +268,7 @@ Partial Public Class FrmRpt_Financial_Table2
     Private Sub rdoCus_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
     End Sub
 
-    Private Sub cmbhistory_all_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdo_All_Cus.CheckedChanged
+    Private Sub rdo_All_Cus_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdo_All_Cus.CheckedChanged
         ' Ticking "all" marks every office and locks Panel2. Unticking it clears every mark and
         ' unlocks the panel.
         If rdo_All_Cus.Checked = True Then

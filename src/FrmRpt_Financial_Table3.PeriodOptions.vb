@@ -247,7 +247,7 @@ Partial Public Class FrmRpt_Financial_Table3
     ''' Ticking "all" sets column 0 of every office row to 1 and disables Panel2. Unticking clears
     ''' every row and enables Panel2 again.
     ''' </summary>
-    Private Sub cmbhistory_all_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles rdo_All_Cus.CheckedChanged
+    Private Sub rdo_All_Cus_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles rdo_All_Cus.CheckedChanged
         If rdo_All_Cus.Checked = True Then
             For i As Integer = 0 To FG1.Rows - 1
                 FG1.set_TextMatrix(i, 0, 1)

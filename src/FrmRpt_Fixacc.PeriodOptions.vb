@@ -261,7 +261,7 @@ Partial Public Class FrmRpt_Fixacc
 
     End Sub
 
-    Private Sub cmbhistory_all_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdo_All_Cus.CheckedChanged
+    Private Sub rdo_All_Cus_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdo_All_Cus.CheckedChanged
         Dim i As Integer
 
         ' Ticks every office and locks Panel2 so single rows can't be changed. Unchecking clears

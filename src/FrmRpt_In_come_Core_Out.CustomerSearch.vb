@@ -208,7 +208,7 @@ Partial Public Class FrmRpt_In_come_Core_Out
     End Sub
 
 
-    Private Sub cmbhistory_all_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdo_All_Cus.CheckedChanged
+    Private Sub rdo_All_Cus_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdo_All_Cus.CheckedChanged
         ' If neither option is checked, the group boxes keep their state.
         If rdo_All_Cus.Checked = True Then
             GroupBox2.Enabled = False

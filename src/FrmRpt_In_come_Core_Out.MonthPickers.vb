@@ -130,7 +130,7 @@ Partial Public Class FrmRpt_In_come_Core_Out
     End Sub
 
     Private Sub rdo_By_Cus_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdo_By_Cus.CheckedChanged
-        cmbhistory_all_CheckedChanged(sender, e)
+        rdo_All_Cus_CheckedChanged(sender, e)
     End Sub
 
     Private Sub dpAllYear_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dpAllYear.ValueChanged

@@ -185,7 +185,7 @@ Partial Public Class FrmRpt_In_come_Core_in
 
     End Sub
 
-    Private Sub cmbhistory_all_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdo_All_Cus.CheckedChanged
+    Private Sub rdo_All_Cus_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdo_All_Cus.CheckedChanged
         If rdo_All_Cus.Checked = True Then
             GroupBox2.Enabled = False
             GroupBox3.Enabled = False

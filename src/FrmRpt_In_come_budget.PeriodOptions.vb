@@ -287,7 +287,7 @@ Partial Public Class FrmRpt_In_come_budget
 
     End Sub
 
-    Private Sub cmbhistory_all_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdo_All_Cus.CheckedChanged
+    Private Sub rdo_All_Cus_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdo_All_Cus.CheckedChanged
         ' Choosing all customers disables the customer selection groups. Selecting by customer
         ' enables them again.
         If rdo_All_Cus.Checked = True Then

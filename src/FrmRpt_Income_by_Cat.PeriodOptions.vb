@@ -241,7 +241,7 @@ Partial Public Class FrmRpt_Income_by_Cat
     Private Sub rdoCus_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
     End Sub
 
-    Private Sub cmbhistory_all_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdo_All_Cus.CheckedChanged
+    Private Sub rdo_All_Cus_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdo_All_Cus.CheckedChanged
         ' Column 0 is the tick box. Ticking all offices locks Panel2; clearing the choice unticks
         ' every row and unlocks it.
         If rdo_All_Cus.Checked = True Then

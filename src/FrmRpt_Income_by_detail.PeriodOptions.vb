@@ -226,7 +226,7 @@ Partial Public Class FrmRpt_Income_by_detail
 
     End Sub
 
-    Private Sub cmbhistory_all_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdo_All_Cus.CheckedChanged
+    Private Sub rdo_All_Cus_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdo_All_Cus.CheckedChanged
         Dim d As Integer
         ' Choosing all offices ticks every row and locks Panel2. Clearing it unticks every row and
         ' unlocks the panel.

@@ -233,7 +233,7 @@ Partial Public Class FrmRpt_Table_money
     End Sub
 
 
-    Private Sub cmbhistory_all_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdo_All_Cus.CheckedChanged
+    Private Sub rdo_All_Cus_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdo_All_Cus.CheckedChanged
         ' Choosing all suppliers locks both supplier grids.
         If rdo_All_Cus.Checked = True Then
             GroupBox2.Enabled = False

@@ -146,7 +146,7 @@ Partial Public Class FrmRpt_business
         DT6month_ValueChanged(sender, e)
     End Sub
 
-    Private Sub cmbhistory_all_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdo_All_Cus.CheckedChanged
+    Private Sub rdo_All_Cus_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdo_All_Cus.CheckedChanged
         If rdo_All_Cus.Checked = True Then
             GroupBox2.Enabled = False
             GroupBox3.Enabled = False
@@ -403,6 +403,6 @@ Partial Public Class FrmRpt_business
     End Sub
 
     Private Sub rdo_By_Cus_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdo_By_Cus.CheckedChanged
-        cmbhistory_all_CheckedChanged(sender, e)
+        rdo_All_Cus_CheckedChanged(sender, e)
     End Sub
 End Class

@@ -178,7 +178,7 @@ Partial Public Class FrmRpt_flows_kong
     ''' rdo_All_Cus and rdo_By_Cus both raise CheckedChanged when the choice moves, so both handlers
     ''' apply the same rule. All customers disables both grid groups.
     ''' </summary>
-    Private Sub cmbhistory_all_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdo_All_Cus.CheckedChanged
+    Private Sub rdo_All_Cus_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdo_All_Cus.CheckedChanged
         If rdo_All_Cus.Checked = True Then
             GroupBox2.Enabled = False
             GroupBox3.Enabled = False

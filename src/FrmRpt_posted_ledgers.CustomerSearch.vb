@@ -173,7 +173,7 @@ Partial Public Class FrmRpt_posted_ledgers
 
     End Sub
 
-    Private Sub cmbhistory_all_CheckedChanged(sender As Object, e As EventArgs) Handles rdo_All_Cus.CheckedChanged
+    Private Sub rdo_All_Cus_CheckedChanged(sender As Object, e As EventArgs) Handles rdo_All_Cus.CheckedChanged
         ' Choosing all offices ticks every FG1 row and locks Panel2. Clearing it unticks them all.
         If rdo_All_Cus.Checked = True Then
             For i As Integer = 0 To FG1.Rows - 1

@@ -164,7 +164,7 @@ Partial Public Class FrmRpt_posted_ledgers_Curr
     ''' <summary>
     ''' Panel2 is disabled while every office is ticked; FG_SEARCH is not rebuilt here.
     ''' </summary>
-    Private Sub cmbhistory_all_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdo_All_Cus.CheckedChanged
+    Private Sub rdo_All_Cus_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdo_All_Cus.CheckedChanged
         If rdo_All_Cus.Checked = True Then
             For i As Integer = 0 To FG1.Rows - 1
                 FG1.set_TextMatrix(i, 0, 1)

@@ -168,7 +168,7 @@ Partial Public Class FrmRpt_posted_ledgers_Form2
     End Sub
 
 
-    Private Sub cmbhistory_all_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles rdo_All_Cus.CheckedChanged
+    Private Sub rdo_All_Cus_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles rdo_All_Cus.CheckedChanged
         Dim I As Integer
         ' Ticking all offices also disables Panel2 so no single office can be changed. Clearing it
         ' unticks every row and enables the panel again.

@@ -165,7 +165,7 @@ Partial Public Class FrmRpt_posted_ledgers_Form2_Original
 
     End Sub
 
-    Private Sub cmbhistory_all_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdo_All_Cus.CheckedChanged
+    Private Sub rdo_All_Cus_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdo_All_Cus.CheckedChanged
         ' Ticks every office row and locks Panel2 while "all" is selected.
         If rdo_All_Cus.Checked = True Then
             For i = 0 To FG1.Rows - 1

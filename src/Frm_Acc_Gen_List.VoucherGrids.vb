@@ -192,7 +192,7 @@ Partial Public Class Frm_Acc_Gen_List
 
     End Sub
 
-    Private Sub TextBox1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtIn_no.KeyPress
+    Private Sub txtIn_no_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtIn_no.KeyPress
 
     End Sub
     Private Sub sa()

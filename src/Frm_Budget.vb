@@ -289,7 +289,7 @@ Public Class Frm_Budget
 
     Private Sub DT_to_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
     End Sub
-    Private Sub DT_from_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DT_come.ValueChanged
+    Private Sub DT_come_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DT_come.ValueChanged
 
     End Sub
     Private Sub txtamout_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs)
@@ -390,7 +390,7 @@ Public Class Frm_Budget
     End Sub
 
 
-    Private Sub txtT1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtT10.KeyDown
+    Private Sub txtT10_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtT10.KeyDown
         Select Case e.KeyCode
             Case Keys.Enter
                 Call Load_sum()
@@ -398,14 +398,14 @@ Public Class Frm_Budget
         End Select
     End Sub
 
-    Private Sub txtT1_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtT10.TextChanged
+    Private Sub txtT10_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtT10.TextChanged
         If IsNumeric(txtT10.Text) = False Then
             txtT10.Text = "0.00"
 
         End If
     End Sub
 
-    Private Sub txtT2_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtT11.KeyDown
+    Private Sub txtT11_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtT11.KeyDown
         Select Case e.KeyCode
             Case Keys.Enter
                 Call Load_sum()
@@ -437,14 +437,14 @@ Public Class Frm_Budget
 
     End Sub
 
-    Private Sub txtT2_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtT11.TextChanged
+    Private Sub txtT11_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtT11.TextChanged
         If IsNumeric(txtT11.Text) = False Then
             txtT11.Text = "0.00"
 
         End If
     End Sub
 
-    Private Sub txtT4_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtT1.KeyDown
+    Private Sub txtT1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtT1.KeyDown
         Select Case e.KeyCode
             Case Keys.Enter
                 Call Load_sum()
@@ -452,14 +452,14 @@ Public Class Frm_Budget
         End Select
     End Sub
 
-    Private Sub txtT4_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtT1.TextChanged
+    Private Sub txtT1_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtT1.TextChanged
         If IsNumeric(txtT1.Text) = False Then
             txtT1.Text = "0.00"
 
         End If
     End Sub
 
-    Private Sub txtT3_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtT12.KeyDown
+    Private Sub txtT12_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtT12.KeyDown
         Select Case e.KeyCode
             Case Keys.Enter
                 Call Load_sum()
@@ -467,7 +467,7 @@ Public Class Frm_Budget
         End Select
     End Sub
 
-    Private Sub txtT3_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtT12.TextChanged
+    Private Sub txtT12_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtT12.TextChanged
         If IsNumeric(txtT12.Text) = False Then
             txtT12.Text = "0.00"
 

@@ -245,7 +245,7 @@ Public Class Frm_Close_Acct
         End If
     End Sub
 
-    Private Sub txtTdate_ValueChanged(sender As System.Object, e As System.EventArgs) Handles DT_year1.ValueChanged
+    Private Sub DT_year1_ValueChanged(sender As System.Object, e As System.EventArgs) Handles DT_year1.ValueChanged
 
         dpFromDate.Text = CDate("01/01/" & Year(DT_year1.Value))
         dpToDate.Text = DateAdd("d", -1, DateAdd("m", 12, CDate("01/01/" & Year(DT_year1.Value))))

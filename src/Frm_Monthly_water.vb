@@ -169,7 +169,7 @@ Public Class Frm_Monthly_water
 
     End Sub
 
-    Private Sub TxtPV_NM_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cmb_Sections.SelectedIndexChanged
+    Private Sub Cmb_Sections_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cmb_Sections.SelectedIndexChanged
         Dim rs As ADODB.Recordset
         rs = New ADODB.Recordset
         LoadRs("Select * From AP_Sections Where Sec_nmL=N'" & Replace(Trim(Cmb_Sections.Text), "'", "''") & "'   ", rs)

@@ -273,7 +273,7 @@ Public Class Frm_NewAcc
 
     End Sub
 
-    Private Sub txt_section_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txt_H1.TextChanged
+    Private Sub txt_H1_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txt_H1.TextChanged
 
     End Sub
 

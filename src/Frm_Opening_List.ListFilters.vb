@@ -231,7 +231,7 @@ Partial Public Class Frm_Opening_List
     End Sub
 
 
-    Private Sub Cmb_Depart_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cmb_donner.SelectedIndexChanged
+    Private Sub Cmb_donner_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cmb_donner.SelectedIndexChanged
         Dim Rs As New ADODB.Recordset
     End Sub
 
@@ -314,7 +314,7 @@ Partial Public Class Frm_Opening_List
         Sql = " AND Opening.date_work  BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'   "
     End Sub
 
-    Private Sub TextBox4_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtCr.TextChanged
+    Private Sub txtCr_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtCr.TextChanged
 
     End Sub
 

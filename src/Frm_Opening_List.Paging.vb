@@ -15,7 +15,7 @@ Partial Public Class Frm_Opening_List
     Dim P As Integer
     Dim sql2 As String
 
-    Private Sub TextBox1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtIn_no.KeyPress
+    Private Sub txtIn_no_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtIn_no.KeyPress
         ' KeyPress is raised before the typed character reaches Text, so this filter uses the text
         ' as it was before the key. TextChanged then rebuilds sql2 from the updated text.
         sql2 = " AND Opening.acc_code LIKE N'%" + Replace(txtIn_no.Text, "'", "''") + "%'  "

@@ -266,7 +266,7 @@ Public Class Frm_notifications_Show
 
     End Sub
 
-    Private Sub cmbhistory_all_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdo_All_Cus.CheckedChanged
+    Private Sub rdo_All_Cus_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdo_All_Cus.CheckedChanged
         If rdo_All_Cus.Checked = True Then
 
             For k = 0 To FG1.Rows - 1
@@ -574,7 +574,7 @@ Public Class Frm_notifications_Show
     Private Sub rdo_By_Cus_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdo_By_Cus.CheckedChanged
 
         ' This also runs when the radio is unchecked, and clearing and re-enabling here mirrors
-        ' cmbhistory_all_CheckedChanged.
+        ' rdo_All_Cus_CheckedChanged.
         If rdo_All_Cus.Checked = True Then
             For k = 0 To FG1.Rows - 1
                 FG1.set_TextMatrix(k, 0, 1)
