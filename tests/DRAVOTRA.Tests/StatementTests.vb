@@ -210,7 +210,7 @@ Public Class StatementTests
                    Ui.Answer = "Yes"
                    Click(f, "BtnDel")
                    Assert.Equal("4191", Scalar("SELECT string_agg(AC_code, ',') FROM BLS_Item WHERE SF_id = '12'"))
-                   Assert.Equal(2, CType(C(f, "FG_AC"), Object).Rows)
+                   Assert.Equal(2, C(f, "FG_AC").Rows)
                End Sub)
     End Sub
 
