@@ -181,10 +181,10 @@ Public Class AdjustmentTests
                    Dim list = OpeningList()
                    EnterOpening(list, "1111", "5000")
                    EnterOpening(list, "2222", "0")
-                   Dim y = CStr(Year(CDate(AllUser.MWorkSetting)))
+                   Dim y = Year(CDate(AllUser.MWorkSetting))
                    Dim row = Q("SELECT * FROM Opening WHERE com_ID = '010101' AND acc_code = '1111'")
                    Assert.Equal(1, row.RecordCount)
-                   Assert.Equal(New Date(CInt(y), 1, 1), CDate(row.Fields("date_work").Value))
+                   Assert.Equal(New Date(y, 1, 1), CDate(row.Fields("date_work").Value))
                    Assert.Equal(5000.0, CDbl(row.Fields("amt_dr").Value))
                    ' The list shows both, with their totals.
                    list.Cmb_Component.SelectedIndex = list.Cmb_Component.FindString("010101")
