@@ -8,7 +8,7 @@ Public Class VoucherTests
         Return CDbl(Scalar(sql, values))
     End Function
 
-    ''' <summary>The book, offices and accounts a voucher names (their own screens are other parts').</summary>
+    ''' <summary>The book, offices and accounts a voucher names.</summary>
     Private Shared Sub Reference()
         Q("DELETE FROM books WHERE bookid = 'GL'")
         Q("INSERT INTO books (bookid, bookname) VALUES ('GL', ?)", "ປຶ້ມບັນຊີທົ່ວໄປ")
