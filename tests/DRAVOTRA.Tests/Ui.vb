@@ -116,7 +116,7 @@ Public Module Steps
 
     ''' <summary>A new instance of the program's form of that name.</summary>
     Public Function NewForm(ByVal name As String) As Form
-        Return CType(Activator.CreateInstance(GetType(DRAVOTRA.FrmLogin).Assembly.GetType("DRAVOTRA." & name)), Form)
+        Return Activator.CreateInstance(GetType(DRAVOTRA.FrmLogin).Assembly.GetType("DRAVOTRA." & name))
     End Function
 
     ''' <summary>A control of a form reached by name, for the forms the tests take by name.</summary>
