@@ -5,7 +5,7 @@ Imports DRAVOTRA
 ''' export, lock, the general journal list and the usage log.</summary>
 Public Class VoucherTests
     Private Shared Function N(ByVal sql As String, ByVal ParamArray values() As String) As Double
-        Return CDbl(Scalar(sql, values))
+        Return Scalar(sql, values)
     End Function
 
     ''' <summary>The book, offices and accounts a voucher names.</summary>
