@@ -10,7 +10,7 @@ Public Class ListFormTests
     Private Shared Sub Add(ByVal addNew As Button, ByVal save As Button, ByVal ParamArray boxes() As Object)
         addNew.PerformClick()
         For i As Integer = 0 To boxes.Length - 1 Step 2
-            CType(boxes(i), TextBox).Text = CStr(boxes(i + 1))
+            CType(boxes(i), TextBox).Text = boxes(i + 1)
         Next
         save.PerformClick()
     End Sub
