@@ -164,7 +164,7 @@ Public Class OtherScreenTests
                    AllUser.EditActive = True
                    AllUser.Acc_Code = "6802"
                    AllUser.SaleID_PO = "010802"
-                   MDOffice.Acc1 = CStr(Year(CDate(AllUser.MWorkSetting)))
+                   MDOffice.Acc1 = Year(CDate(AllUser.MWorkSetting))
                    f = Open(DRAVOTRA.My.MyProject.Forms.Frm_Budget)
                    Assert.Equal("1,200.00", f.txtAmt.Text)
                    f.txtAmt.Text = "2400"
@@ -342,7 +342,7 @@ Public Class OtherScreenTests
                        f.DT_Month.Value = New Date(2026, m, 1)
                        f.txtQty_lit_plan.Text = "1000"
                        f.txtAmt_lit_plan.Text = "5000"
-                       f.txtQty_Pay_plan.Text = CStr(700 + m * 25)
+                       f.txtQty_Pay_plan.Text = 700 + m * 25
                        f.txtAmt_pay_plan.Text = "4000"
                        f.txtQty_lit.Text = "900"
                        f.txtQty_Pay.Text = "750"
