@@ -98,7 +98,7 @@ Namespace ADODB
                 Try
                     Try
                         n += RunOne(stmt, params, rs)
-                    Catch ex As PostgresException When ex.SqlState = "22007" AndAlso YearAlone.IsMatch(ex.MessageText)
+                    Catch ex As PostgresException When ex.SqlState = PostgresErrorCodes.InvalidDatetimeFormat AndAlso YearAlone.IsMatch(ex.MessageText)
                         ' SQL Server reads a date given as a year alone as its 1 January (date_work = '2025'). Only the
                         ' server knows that the text meets a date (acc_code = '1191' stays a text), so it is mended once refused.
                         Savepoint("ROLLBACK TO")
@@ -146,7 +146,7 @@ Namespace ADODB
                         Return n
                     End Using
                 End Using
-            Catch ex As PostgresException When ex.SqlState = "22P02" AndAlso EmptyInteger.IsMatch(ex.MessageText) AndAlso ex.Position > 0 AndAlso Mid(stmt, ex.Position, 2) = "''"
+            Catch ex As PostgresException When ex.SqlState = PostgresErrorCodes.InvalidTextRepresentation AndAlso EmptyInteger.IsMatch(ex.MessageText) AndAlso ex.Position > 0 AndAlso Mid(stmt, ex.Position, 2) = "''"
                 ' SQL Server reads '' as 0 where an integer is wanted (List_id = ''); PostgreSQL refuses it and
                 ' points at the literal, which becomes 0 before the statement runs again.
                 Savepoint("ROLLBACK TO")
