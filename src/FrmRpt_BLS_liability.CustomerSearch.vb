@@ -1,7 +1,7 @@
 Imports ADODB
 ''' <summary>
-''' The office and supplier ticks (FG1, FG2, FG_SEARCH) and the period handlers this form lacked,
-''' written as its sibling FrmRpt_BLS has them.
+''' The office and supplier ticks (FG1, FG2, FG_SEARCH) and the period handlers, written as its
+''' sibling FrmRpt_BLS has them.
 ''' </summary>
 Partial Public Class FrmRpt_BLS_liability
     Inherits System.Windows.Forms.Form

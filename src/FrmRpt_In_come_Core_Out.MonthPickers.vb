@@ -1,7 +1,7 @@
 Imports ADODB
 ''' <summary>
-''' The office or supplier ticks (FG1, FG2, FG_SEARCH) and period handlers this form lacked, written
-''' as its sibling FrmRpt_In_come_budget (and FrmRpt_flows_kong) has them.
+''' The office or supplier ticks (FG1, FG2, FG_SEARCH) and period handlers, written as its sibling
+''' FrmRpt_In_come_budget (and FrmRpt_flows_kong) has them.
 ''' </summary>
 Partial Public Class FrmRpt_In_come_Core_Out
     Inherits System.Windows.Forms.Form

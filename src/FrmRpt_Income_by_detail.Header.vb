@@ -1,7 +1,6 @@
 Imports ADODB
 ''' <summary>
-''' The exit button and the header and period-row steps this form lacked, as its sibling FrmRpt_BLS
-''' has them.
+''' The exit button and the header and period-row steps, as its sibling FrmRpt_BLS has them.
 ''' </summary>
 Partial Public Class FrmRpt_Income_by_detail
     Inherits System.Windows.Forms.Form
