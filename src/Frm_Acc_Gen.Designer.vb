@@ -1,5 +1,4 @@
-' Designer part of Frm_Acc_Gen: the controls its code uses, written for the build (the first commit
-' lacks this part).
+' Designer part of Frm_Acc_Gen: the controls its code uses.
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Public Class Frm_Acc_Gen
     Inherits System.Windows.Forms.Form

@@ -1,4 +1,4 @@
-' The images of the first commit's resource file are not in it: each one here is a blank
+' The resource images the forms use are not in the sources: each one here is a blank
 ' placeholder of the usual button size.
 Namespace My.Resources
     Friend Module Resources
