@@ -3,10 +3,7 @@ Imports ADODB
 Partial Public Class FrmRpt_Barnce
     Inherits System.Windows.Forms.Form
 
-    ''' <summary>
-    ''' Doubles single quotes so a value can sit inside an N'...' literal. Every value put into
-    ''' these query strings passes through here.
-    ''' </summary>
+    ''' <summary>Doubles single quotes so a value can sit inside an N'...' literal.</summary>
     Private Function EscapeSql(ByVal value As String) As String
         Return Replace(value, "'", "''")
     End Function
