@@ -65,7 +65,7 @@ Public Class Frm_Donnor_item
         Dim rs As ADODB.Recordset = Rows(Trim(txtSearch.Text))
         Fg.Rows = 1
         Do While Not rs.EOF
-            Fg.AddItem(CStr(rs.AbsolutePosition) & vbTab & rs.Fields(0).Value.ToString & vbTab & rs.Fields(1).Value.ToString)
+            Fg.AddItem(rs.AbsolutePosition & vbTab & rs.Fields(0).Value.ToString & vbTab & rs.Fields(1).Value.ToString)
             rs.MoveNext()
         Loop
     End Sub
