@@ -15,7 +15,7 @@ Partial Public Class FrmRpt_BLS_liability
                 ' The cell was just set to "1", so every FG1 row is copied. FG_SEARCH holds the
                 ' FG1 row index in column 0 and the name in column 1.
                 If FG1.TextMatrix(i, 0) <> "0" Then
-                    FG_SEARCH.AddItem(CStr(i) & vbTab & FG1.TextMatrix(i, 1))
+                    FG_SEARCH.AddItem(i & vbTab & FG1.TextMatrix(i, 1))
                 End If
                 i = i + 1
             Loop
@@ -29,7 +29,7 @@ Partial Public Class FrmRpt_BLS_liability
                     ' The cell was just set to "0", so nothing is copied and FG_SEARCH stays
                     ' empty.
                     If FG1.TextMatrix(i, 0) <> "0" Then
-                        FG_SEARCH.AddItem(CStr(i) & vbTab & FG1.TextMatrix(i, 1))
+                        FG_SEARCH.AddItem(i & vbTab & FG1.TextMatrix(i, 1))
                     End If
                     i = i + 1
                 Loop
