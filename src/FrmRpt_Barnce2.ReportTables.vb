@@ -797,7 +797,7 @@ Partial Public Class FrmRpt_Barnce2
     End Sub
 
     Private Sub rdo_All_Cus_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles rdo_All_Cus.CheckedChanged
-        ' Only rdo_All_Cus is wired. Its CheckedChanged also fires when choosing rdo_By_Cus
+        ' This handles rdo_All_Cus only. Its CheckedChanged also fires when choosing rdo_By_Cus
         ' unchecks it, which is how the second branch runs.
         If rdo_All_Cus.Checked = True Then
             GroupBox2.Enabled = False
