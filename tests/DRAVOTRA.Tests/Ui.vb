@@ -8,6 +8,7 @@ Imports System.Collections.Generic
 ''' </summary>
 Public NotInheritable Class Ui
     Private Shared host As Control
+    Private Shared stopping As Boolean
     Public Shared Answer As String = "Yes"
     Public Shared ReadOnly Shown As New List(Of String)
 
@@ -24,7 +25,7 @@ Public NotInheritable Class Ui
                                 ready.Set()
                                 ' A loop of its own, so the program's Application.Exit (leaving the main
                                 ' window) does not end this thread.
-                                Do
+                                Do Until stopping
                                     Application.DoEvents()
                                     Thread.Sleep(5)
                                 Loop
@@ -32,6 +33,12 @@ Public NotInheritable Class Ui
         t.SetApartmentState(ApartmentState.STA)
         t.IsBackground = True
         t.Start()
+        ' The loop ends before the test domain unloads: a thread aborted while it paints leaves the
+        ' unload waiting on the display.
+        AddHandler AppDomain.CurrentDomain.DomainUnload, Sub()
+                                                            stopping = True
+                                                            t.Join(5000)
+                                                        End Sub
         ready.WaitOne()
     End Sub
 
