@@ -989,6 +989,7 @@ Partial Class FrmRpt_Statement_of_cash_flows1
         Me.txtcus_ID.Name = "txtcus_ID"
         Me.txtcus_ID.Size = New System.Drawing.Size(48, 141)
         Me.txtcus_ID.TabIndex = 260
+        Me.txtcus_ID.Visible = False
         '
         'Label8
         '
