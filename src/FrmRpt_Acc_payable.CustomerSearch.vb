@@ -109,7 +109,7 @@ Partial Public Class FrmRpt_Acc_payable
         Do Until i = FG2.Rows
             If FG2.TextMatrix(i, 0) <> "0" Then
                 With rs
-                    Call LoadRs("SELECT     dbo.AP_Airline_Bill.Cus_ID  FROM         dbo.AP_Airline_Bill INNER JOIN  dbo.AP_Customers ON dbo.AP_Airline_Bill.Cus_ID = dbo.AP_Customers.Cust_id  " & txtSearch_cus_name.Text & "  ", rs)
+                    Call LoadRs("SELECT     dbo.AP_Airline_Bill.Cus_ID  FROM         dbo.AP_Airline_Bill INNER JOIN  dbo.AP_Suppliers ON dbo.AP_Airline_Bill.Cus_ID = dbo.AP_Suppliers.Supp_ID  " & txtSearch_cus_name.Text & "  ", rs)
                     If .RecordCount > 0 Then
                         Do Until .EOF
                             If ch = 0 Then

@@ -101,7 +101,7 @@ Partial Public Class FrmRpt_BLS_liability
             If FG2.TextMatrix(i, 0) <> "0" Then
                 ' The query text does not depend on i, so it runs once for each ticked row and
                 ' appends the same IDs each time.
-                LoadRs("SELECT     dbo.AP_Airline_Bill.Cus_ID  FROM         dbo.AP_Airline_Bill INNER JOIN  dbo.AP_Customers ON dbo.AP_Airline_Bill.Cus_ID = dbo.AP_Customers.Cust_id  " & txtSearch_cus_name.Text & "  ", rs)
+                LoadRs("SELECT     dbo.AP_Airline_Bill.Cus_ID  FROM         dbo.AP_Airline_Bill INNER JOIN  dbo.AP_Suppliers ON dbo.AP_Airline_Bill.Cus_ID = dbo.AP_Suppliers.Supp_ID  " & txtSearch_cus_name.Text & "  ", rs)
                 If rs.RecordCount > 0 Then
                     Do Until rs.EOF
                         ' txtcus_ID opens with AND because it is appended after a date condition.

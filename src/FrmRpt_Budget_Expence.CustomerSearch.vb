@@ -96,7 +96,7 @@ Partial Public Class FrmRpt_Budget_Expence
                 With rs
                     ' The supplier filter from SET_SQL_SEARCH_CUS_NAME is appended here as it
                     ' stands. It must be rebuilt before this runs.
-                    Call LoadRs("SELECT     dbo.AP_Airline_Bill.Cus_ID  FROM         dbo.AP_Airline_Bill INNER JOIN  dbo.AP_Customers ON dbo.AP_Airline_Bill.Cus_ID = dbo.AP_Customers.Cust_id  " & txtSearch_cus_name.Text & "  ", rs)
+                    Call LoadRs("SELECT     dbo.AP_Airline_Bill.Cus_ID  FROM         dbo.AP_Airline_Bill INNER JOIN  dbo.AP_Suppliers ON dbo.AP_Airline_Bill.Cus_ID = dbo.AP_Suppliers.Supp_ID  " & txtSearch_cus_name.Text & "  ", rs)
                     If .RecordCount > 0 Then
                         Do While .EOF = False
                             ' Two filters are built from the same IDs. txtcus_ID starts with AND

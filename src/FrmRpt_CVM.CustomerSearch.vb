@@ -363,7 +363,7 @@ Partial Public Class FrmRpt_CVM
         Do Until i = FG2.Rows
             If FG2.get_TextMatrix(i, 0) <> "0" Then
                 With rs
-                    MDConnection.LoadRs("SELECT     dbo.AP_Airline_Bill.Cus_ID " & " FROM         dbo.AP_Airline_Bill INNER JOIN " & " dbo.AP_Customers ON dbo.AP_Airline_Bill.Cus_ID = dbo.AP_Customers.Cust_id  " & cusNameFilter & "  ", rs)
+                    MDConnection.LoadRs("SELECT     dbo.AP_Airline_Bill.Cus_ID " & " FROM         dbo.AP_Airline_Bill INNER JOIN " & " dbo.AP_Suppliers ON dbo.AP_Airline_Bill.Cus_ID = dbo.AP_Suppliers.Supp_ID  " & cusNameFilter & "  ", rs)
 
                     If .RecordCount > 0 Then
                         Do While Not .EOF

@@ -89,7 +89,7 @@ Partial Public Class FrmRpt_Declining
         While A <> FG2.Rows
             If FG2.TextMatrix(A, 0) <> "0" Then
                 With rs
-                    LoadRs("SELECT     dbo.AP_Airline_Bill.Cus_ID  FROM         dbo.AP_Airline_Bill INNER JOIN  dbo.AP_Customers ON dbo.AP_Airline_Bill.Cus_ID = dbo.AP_Customers.Cust_id  " & txtSearch_cus_name.Text & "  ", rs)
+                    LoadRs("SELECT     dbo.AP_Airline_Bill.Cus_ID  FROM         dbo.AP_Airline_Bill INNER JOIN  dbo.AP_Suppliers ON dbo.AP_Airline_Bill.Cus_ID = dbo.AP_Suppliers.Supp_ID  " & txtSearch_cus_name.Text & "  ", rs)
                     If .RecordCount > 0 Then
                         While Not .EOF
                             If Q = 0 Then

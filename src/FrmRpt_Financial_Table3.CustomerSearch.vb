@@ -58,7 +58,7 @@ Partial Public Class FrmRpt_Financial_Table3
                 With rs
                     ' The WHERE clause comes from txtSearch_cus_name, so SET_SQL_SEARCH_CUS_NAME
                     ' must run before this.
-                    MDConnection.LoadRs("SELECT     dbo.AP_Airline_Bill.Cus_ID  FROM         dbo.AP_Airline_Bill INNER JOIN  dbo.AP_Customers ON dbo.AP_Airline_Bill.Cus_ID = dbo.AP_Customers.Cust_id  " & txtSearch_cus_name.Text & "  ", rs)
+                    MDConnection.LoadRs("SELECT     dbo.AP_Airline_Bill.Cus_ID  FROM         dbo.AP_Airline_Bill INNER JOIN  dbo.AP_Suppliers ON dbo.AP_Airline_Bill.Cus_ID = dbo.AP_Suppliers.Supp_ID  " & txtSearch_cus_name.Text & "  ", rs)
                     If .RecordCount > 0 Then
                         While Not .EOF
                             If ch = 0 Then

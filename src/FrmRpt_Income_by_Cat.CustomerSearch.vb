@@ -101,7 +101,7 @@ Partial Public Class FrmRpt_Income_by_Cat
                 With rs
                     ' The filter is the whole name clause built by SET_SQL_SEARCH_CUS_NAME, so
                     ' that method must run first.
-                    LoadRs("SELECT     dbo.AP_Airline_Bill.Cus_ID  FROM         dbo.AP_Airline_Bill INNER JOIN  dbo.AP_Customers ON dbo.AP_Airline_Bill.Cus_ID = dbo.AP_Customers.Cust_id  " & txtSearch_cus_name.Text & "  ", rs)
+                    LoadRs("SELECT     dbo.AP_Airline_Bill.Cus_ID  FROM         dbo.AP_Airline_Bill INNER JOIN  dbo.AP_Suppliers ON dbo.AP_Airline_Bill.Cus_ID = dbo.AP_Suppliers.Supp_ID  " & txtSearch_cus_name.Text & "  ", rs)
                     If .RecordCount > 0 Then
                         While Not .EOF
                             If j = 0 Then

@@ -81,7 +81,7 @@ Partial Public Class FrmRpt_Income_by_detail
                     ' row and appends the same ids each time; repeated OR terms do not change what
                     ' matches.
                     Call LoadRs("SELECT     dbo.AP_Airline_Bill.Cus_ID  FROM         dbo.AP_Airline_Bill INNER JOIN " & _
-                                " dbo.AP_Customers ON dbo.AP_Airline_Bill.Cus_ID = dbo.AP_Customers.Cust_id  " & _
+                                " dbo.AP_Suppliers ON dbo.AP_Airline_Bill.Cus_ID = dbo.AP_Suppliers.Supp_ID  " & _
                                 txtSearch_cus_name.Text & "  ", rs)
                     If .RecordCount > 0 Then
                         Do While Not .EOF

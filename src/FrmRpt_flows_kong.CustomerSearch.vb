@@ -382,7 +382,7 @@ Partial Public Class FrmRpt_flows_kong
                     ' This query reads txtSearch_cus_name.Text, so SET_SQL_SEARCH_CUS_NAME has to
                     ' run first. Every caller runs them in that order.
                     MDConnection.LoadRs("SELECT     dbo.AP_Airline_Bill.Cus_ID  FROM         dbo.AP_Airline_Bill INNER JOIN " & _
-                        " dbo.AP_Customers ON dbo.AP_Airline_Bill.Cus_ID = dbo.AP_Customers.Cust_id  " & txtSearch_cus_name.Text & "  ", rs)
+                        " dbo.AP_Suppliers ON dbo.AP_Airline_Bill.Cus_ID = dbo.AP_Suppliers.Supp_ID  " & txtSearch_cus_name.Text & "  ", rs)
                     If .RecordCount > 0 Then
                         While Not .EOF
                             ' The first Cus_ID starts txtcus_ID with AND and TextBox1 with WHERE,

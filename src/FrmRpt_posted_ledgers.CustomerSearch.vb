@@ -373,7 +373,7 @@ Partial Public Class FrmRpt_posted_ledgers
                     ' This query appends txtSearch_cus_name as its WHERE clause, so
                     ' SET_SQL_SEARCH_CUS_NAME must run before this method. If nothing is ticked,
                     ' the text is empty and the query has no filter.
-                    LoadRs("SELECT     dbo.AP_Airline_Bill.Cus_ID  FROM         dbo.AP_Airline_Bill INNER JOIN  dbo.AP_Customers ON dbo.AP_Airline_Bill.Cus_ID = dbo.AP_Customers.Cust_id  " & txtSearch_cus_name.Text & "  ", rs)
+                    LoadRs("SELECT     dbo.AP_Airline_Bill.Cus_ID  FROM         dbo.AP_Airline_Bill INNER JOIN  dbo.AP_Suppliers ON dbo.AP_Airline_Bill.Cus_ID = dbo.AP_Suppliers.Supp_ID  " & txtSearch_cus_name.Text & "  ", rs)
 
                     If .RecordCount > 0 Then
                         Do While Not .EOF

@@ -362,7 +362,7 @@ Partial Public Class FrmRpt_posted_ledgers_Curr
         Do While Not j = FG2.Rows
             If Not FG2.get_TextMatrix(j, 0) = "0" Then
                 With rs
-                    Call LoadRs("SELECT     dbo.AP_Airline_Bill.Cus_ID  FROM         dbo.AP_Airline_Bill INNER JOIN  dbo.AP_Customers ON dbo.AP_Airline_Bill.Cus_ID = dbo.AP_Customers.Cust_id  " & txtSearch_cus_name.Text & "  ", rs)
+                    Call LoadRs("SELECT     dbo.AP_Airline_Bill.Cus_ID  FROM         dbo.AP_Airline_Bill INNER JOIN  dbo.AP_Suppliers ON dbo.AP_Airline_Bill.Cus_ID = dbo.AP_Suppliers.Supp_ID  " & txtSearch_cus_name.Text & "  ", rs)
                     If .RecordCount > 0 Then
                         Do While Not .EOF
                             ' txtcus_ID opens with AND, to follow a query that already has WHERE;

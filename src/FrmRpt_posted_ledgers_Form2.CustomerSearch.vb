@@ -386,7 +386,7 @@ Partial Public Class FrmRpt_posted_ledgers_Form2
         Do While C <> FG2.Rows
             If FG2.get_TextMatrix(C, 0) <> "0" Then
                 With rs
-                    LoadRs("SELECT     dbo.AP_Airline_Bill.Cus_ID  FROM         dbo.AP_Airline_Bill INNER JOIN  dbo.AP_Customers ON dbo.AP_Airline_Bill.Cus_ID = dbo.AP_Customers.Cust_id  " & Me.txtSearch_cus_name.Text & "  ", rs)
+                    LoadRs("SELECT     dbo.AP_Airline_Bill.Cus_ID  FROM         dbo.AP_Airline_Bill INNER JOIN  dbo.AP_Suppliers ON dbo.AP_Airline_Bill.Cus_ID = dbo.AP_Suppliers.Supp_ID  " & Me.txtSearch_cus_name.Text & "  ", rs)
                     If .RecordCount > 0 Then
                         Do While Not .EOF()
 

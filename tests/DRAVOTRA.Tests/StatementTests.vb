@@ -405,4 +405,25 @@ Public Class StatementTests
                    Assert.Equal(2, v.Grid.Rows.Count)
                End Sub)
     End Sub
+
+    ''' <summary>
+    ''' A supplier found by its ID and ticked in both lists gives the by-customer filter its bills'
+    ''' customer ID, and only that supplier's.
+    ''' </summary>
+    <Fact>
+    Public Sub TickingASupplierFindsItsBillsCustomerId()
+        Ui.Run(Sub()
+                   Q("INSERT INTO AP_Suppliers (Supp_ID, Supp_nmL) VALUES ('SP81', 'ຮ້ານ ກ'), ('SP82', 'ຮ້ານ ຂ')")
+                   Q("INSERT INTO AP_Airline_Bill (Bill_ID, Cus_ID) VALUES ('B81', 'SP81'), ('B82', 'SP82')")
+                   Dim f = Open("FrmRpt_flows_kong")
+                   CType(C(f, "rdo_By_Cus"), RadioButton).Checked = True
+                   Dim box As TextBox = C(f, "TextBox3")
+                   box.Text = "SP8" : Key(box, Keys.Enter)
+                   For Each g In {"FG1", "FG2"}
+                       C(f, g).TextMatrix(0, 0) = "1"
+                       Raise(C(f, g).Controls(0), "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
+                   Next
+                   Assert.Equal("   AND    Cus_ID=N'SP81'  ", CType(C(f, "txtcus_ID"), TextBox).Text)
+               End Sub)
+    End Sub
 End Class
