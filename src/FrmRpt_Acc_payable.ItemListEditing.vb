@@ -249,19 +249,19 @@ Partial Public Class FrmRpt_Acc_payable
                          " VALUES ( N'" & Apostrophe(txtSF_id.Text) & "',  N'" & Apostrophe(FG_AC.TextMatrix(L, 1)) & "', N'" & Apostrophe(FG_AC.TextMatrix(L, 2)) & "', N'" & Apostrophe(FG_AC.TextMatrix(L, 3)) & "', N'" & Apostrophe(FG_AC.TextMatrix(L, 4)) & "', N'" & Apostrophe(FG_AC.TextMatrix(L, 7)) & "', N'" & Apostrophe(FG_AC.TextMatrix(L, 8)) & "',  N'" & Apostrophe(Off_Id) & "', Getdate(), N'" & Apostrophe(MUserName) & "', N'" & Apostrophe(MDServerName) & "') "
                     MDConnection.Conn.Execute(SSQL)
                     ' A checked checkbox cell reads -1 and is stored as '1'. The update matches on
-                    ' SF_id and AC_code, so when two rows share an account code, the later row's
-                    ' flag is applied to both.
+                    ' SF_id, AC_code and a flag still empty, so it reaches only the row just
+                    ' inserted, and rows sharing an account code keep their own flags.
                     If FG_AC.ValueMatrix(L, 5) = -1 Then
-                        MDConnection.Conn.Execute("UPDATE Acc_payable_Item set kong='1'  WHERE   SF_id =N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(L, 2)) & "'   ")
+                        MDConnection.Conn.Execute("UPDATE Acc_payable_Item set kong='1'  WHERE kong is null and   SF_id =N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(L, 2)) & "'   ")
                     Else
-                        MDConnection.Conn.Execute("UPDATE Acc_payable_Item set kong='0'  WHERE   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(L, 2)) & "'   ")
+                        MDConnection.Conn.Execute("UPDATE Acc_payable_Item set kong='0'  WHERE kong is null and   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(L, 2)) & "'   ")
                     End If
 
 
                     If FG_AC.ValueMatrix(L, 6) = -1 Then
-                        MDConnection.Conn.Execute("UPDATE Acc_payable_Item set phk='1'  WHERE   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(L, 2)) & "'   ")
+                        MDConnection.Conn.Execute("UPDATE Acc_payable_Item set phk='1'  WHERE phk is null and   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(L, 2)) & "'   ")
                     Else
-                        MDConnection.Conn.Execute("UPDATE Acc_payable_Item set phk='0'  WHERE   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(L, 2)) & "'   ")
+                        MDConnection.Conn.Execute("UPDATE Acc_payable_Item set phk='0'  WHERE phk is null and   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(L, 2)) & "'   ")
                     End If
                 Else
 

@@ -239,18 +239,18 @@ Partial Public Class FrmRpt_BLS
             If Rs32.RecordCount = 0 Then
                 sql32 = "INSERT INTO BLS_Item (SF_id,SF_Iten_id,AC_code,SF_Iten_nm,chk,List,List_id, office_id,last_update, last_user,pc_nm)  VALUES ( N'" & Apostrophe(txtSF_id.Text) & "',  N'" & Apostrophe(FG_AC.TextMatrix(I, 1)) & "', N'" & Apostrophe(FG_AC.TextMatrix(I, 2)) & "', N'" & Apostrophe(FG_AC.TextMatrix(I, 3)) & "', N'" & Apostrophe(FG_AC.TextMatrix(I, 4)) & "', N'" & Apostrophe(FG_AC.TextMatrix(I, 7)) & "', N'" & Apostrophe(FG_AC.TextMatrix(I, 8)) & "',  N'" & Apostrophe(Off_Id) & "', Getdate(), N'" & Apostrophe(MUserName) & "', N'" & Apostrophe(MDServerName) & "') "
                 MDConnection.Conn.Execute(sql32)
-                ' The kong and phk flags are written by separate updates keyed on SF_id and
-                ' AC_code. If two grid rows share an account code, both database rows end up with
-                ' the flags of the last such grid row.
+                ' The kong and phk flags are written by separate updates keyed on SF_id, AC_code and
+                ' a flag still empty, so each reaches only the row just inserted, and grid rows
+                ' sharing an account code keep their own flags.
                 If FG_AC.ValueMatrix(I, 5) = True Then
-                    MDConnection.Conn.Execute("UPDATE BLS_Item set kong='1'  WHERE   SF_id =N'" & Replace(txtSF_id.Text, "'", "''") & "' and AC_code = '" & Replace(FG_AC.TextMatrix(I, 2), "'", "''") & "'   ")
+                    MDConnection.Conn.Execute("UPDATE BLS_Item set kong='1'  WHERE kong is null and   SF_id =N'" & Replace(txtSF_id.Text, "'", "''") & "' and AC_code = '" & Replace(FG_AC.TextMatrix(I, 2), "'", "''") & "'   ")
                 Else
-                    MDConnection.Conn.Execute("UPDATE BLS_Item set kong='0'  WHERE   SF_id = N'" & Replace(txtSF_id.Text, "'", "''") & "' and AC_code = '" & Replace(FG_AC.TextMatrix(I, 2), "'", "''") & "'   ")
+                    MDConnection.Conn.Execute("UPDATE BLS_Item set kong='0'  WHERE kong is null and   SF_id = N'" & Replace(txtSF_id.Text, "'", "''") & "' and AC_code = '" & Replace(FG_AC.TextMatrix(I, 2), "'", "''") & "'   ")
                 End If
                 If FG_AC.ValueMatrix(I, 6) = True Then
-                    MDConnection.Conn.Execute("UPDATE BLS_Item set phk='1'  WHERE   SF_id = N'" & Replace(txtSF_id.Text, "'", "''") & "' and AC_code = '" & Replace(FG_AC.TextMatrix(I, 2), "'", "''") & "'   ")
+                    MDConnection.Conn.Execute("UPDATE BLS_Item set phk='1'  WHERE phk is null and   SF_id = N'" & Replace(txtSF_id.Text, "'", "''") & "' and AC_code = '" & Replace(FG_AC.TextMatrix(I, 2), "'", "''") & "'   ")
                 Else
-                    MDConnection.Conn.Execute("UPDATE BLS_Item set phk='0'  WHERE   SF_id = N'" & Replace(txtSF_id.Text, "'", "''") & "' and AC_code = '" & Replace(FG_AC.TextMatrix(I, 2), "'", "''") & "'   ")
+                    MDConnection.Conn.Execute("UPDATE BLS_Item set phk='0'  WHERE phk is null and   SF_id = N'" & Replace(txtSF_id.Text, "'", "''") & "' and AC_code = '" & Replace(FG_AC.TextMatrix(I, 2), "'", "''") & "'   ")
                 End If
             Else
             End If

@@ -240,18 +240,19 @@ Partial Public Class FrmRpt_BLS_liability
                 "', Getdate(), N'" & Apostrophe(MUserName) & "', N'" & Apostrophe(MDServerName) & "') "
                 strSQL = StrLonginsert
                 Conn.Execute(strSQL)
-                ' A checked cell reads -1. The update matches on SF_id and AC_code, so if two rows
-                ' share an account code, both end up with the flags of the later row.
+                ' A checked cell reads -1. The update matches on SF_id, AC_code and a flag still
+                ' empty, so it reaches only the row just inserted, and rows sharing an account code
+                ' keep their own flags.
                 If FG_AC.ValueMatrix(i, 5) = -1 Then
-                    Conn.Execute("UPDATE BLS_liability_Item set kong='1'  WHERE   SF_id =N'" & Replace(txtSF_id.Text, "'", "''") & "' and AC_code = '" & Replace(FG_AC.TextMatrix(i, 2), "'", "''") & "'   ")
+                    Conn.Execute("UPDATE BLS_liability_Item set kong='1'  WHERE kong is null and   SF_id =N'" & Replace(txtSF_id.Text, "'", "''") & "' and AC_code = '" & Replace(FG_AC.TextMatrix(i, 2), "'", "''") & "'   ")
                 Else
-                    Conn.Execute("UPDATE BLS_liability_Item set kong='0'  WHERE   SF_id = N'" & Replace(txtSF_id.Text, "'", "''") & "' and AC_code = '" & Replace(FG_AC.TextMatrix(i, 2), "'", "''") & "'   ")
+                    Conn.Execute("UPDATE BLS_liability_Item set kong='0'  WHERE kong is null and   SF_id = N'" & Replace(txtSF_id.Text, "'", "''") & "' and AC_code = '" & Replace(FG_AC.TextMatrix(i, 2), "'", "''") & "'   ")
                 End If
 
                 If FG_AC.ValueMatrix(i, 6) = -1 Then
-                    Conn.Execute("UPDATE BLS_liability_Item set phk='1'  WHERE   SF_id = N'" & Replace(txtSF_id.Text, "'", "''") & "' and AC_code = '" & Replace(FG_AC.TextMatrix(i, 2), "'", "''") & "'   ")
+                    Conn.Execute("UPDATE BLS_liability_Item set phk='1'  WHERE phk is null and   SF_id = N'" & Replace(txtSF_id.Text, "'", "''") & "' and AC_code = '" & Replace(FG_AC.TextMatrix(i, 2), "'", "''") & "'   ")
                 Else
-                    Conn.Execute("UPDATE BLS_liability_Item set phk='0'  WHERE   SF_id = N'" & Replace(txtSF_id.Text, "'", "''") & "' and AC_code = '" & Replace(FG_AC.TextMatrix(i, 2), "'", "''") & "'   ")
+                    Conn.Execute("UPDATE BLS_liability_Item set phk='0'  WHERE phk is null and   SF_id = N'" & Replace(txtSF_id.Text, "'", "''") & "' and AC_code = '" & Replace(FG_AC.TextMatrix(i, 2), "'", "''") & "'   ")
                 End If
             Else
             End If

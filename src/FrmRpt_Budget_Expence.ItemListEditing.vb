@@ -236,19 +236,19 @@ Partial Public Class FrmRpt_Budget_Expence
                    & "', N'" & Apostrophe(FG_AC.TextMatrix(I, 8)) & "',  N'" & Apostrophe(Off_Id) & "', Getdate(), N'" & Apostrophe(MUserName) _
                    & "', N'" & Apostrophe(MDServerName) & "') "
                 Conn.Execute(sSQL)
-                ' Columns 5 and 6 are not in the INSERT. They are set afterwards, matched on SF_id
-                ' and AC_code. If two grid rows share an AC code, the later row's flags end up on
-                ' both.
+                ' Columns 5 and 6 are not in the INSERT. They are set afterwards, matched on SF_id,
+                ' AC_code and a flag still empty, so only the row just inserted is set, and grid
+                ' rows sharing an AC code keep their own flags.
                 If FG_AC.ValueMatrix(I, 5) = True Then
-                    Conn.Execute("UPDATE Acc_payable_Item set kong='1'  WHERE   SF_id =N'" & Replace(Me.txtSF_id.Text, "'", "''") & "' and AC_code = '" & Replace(FG_AC.TextMatrix(I, 2), "'", "''") & "'   ")
+                    Conn.Execute("UPDATE Acc_payable_Item set kong='1'  WHERE kong is null and   SF_id =N'" & Replace(Me.txtSF_id.Text, "'", "''") & "' and AC_code = '" & Replace(FG_AC.TextMatrix(I, 2), "'", "''") & "'   ")
                 Else
-                    Conn.Execute("UPDATE Acc_payable_Item set kong='0'  WHERE   SF_id = N'" & Replace(Me.txtSF_id.Text, "'", "''") & "' and AC_code = '" & Replace(FG_AC.TextMatrix(I, 2), "'", "''") & "'   ")
+                    Conn.Execute("UPDATE Acc_payable_Item set kong='0'  WHERE kong is null and   SF_id = N'" & Replace(Me.txtSF_id.Text, "'", "''") & "' and AC_code = '" & Replace(FG_AC.TextMatrix(I, 2), "'", "''") & "'   ")
 
                 End If
                 If FG_AC.ValueMatrix(I, 6) = True Then
-                    Conn.Execute("UPDATE Acc_payable_Item set phk='1'  WHERE   SF_id = N'" & Replace(Me.txtSF_id.Text, "'", "''") & "' and AC_code = '" & Replace(FG_AC.TextMatrix(I, 2), "'", "''") & "'   ")
+                    Conn.Execute("UPDATE Acc_payable_Item set phk='1'  WHERE phk is null and   SF_id = N'" & Replace(Me.txtSF_id.Text, "'", "''") & "' and AC_code = '" & Replace(FG_AC.TextMatrix(I, 2), "'", "''") & "'   ")
                 Else
-                    Conn.Execute("UPDATE Acc_payable_Item set phk='0'  WHERE   SF_id = N'" & Replace(Me.txtSF_id.Text, "'", "''") & "' and AC_code = '" & Replace(FG_AC.TextMatrix(I, 2), "'", "''") & "'   ")
+                    Conn.Execute("UPDATE Acc_payable_Item set phk='0'  WHERE phk is null and   SF_id = N'" & Replace(Me.txtSF_id.Text, "'", "''") & "' and AC_code = '" & Replace(FG_AC.TextMatrix(I, 2), "'", "''") & "'   ")
 
                 End If
             End If

@@ -102,20 +102,20 @@ Partial Public Class FrmRpt_CVM
 
                 Conn.Execute(Sql)
                 If FG_AC.ValueMatrix(i, 5) = True Then
-                    ' The kong and phk flags are written by separate updates keyed on AC_code, not
-                    ' on the grid row. If two grid rows share an account code, the later row's
-                    ' flags apply to both.
-                    Conn.Execute("UPDATE CVM_Item set kong='1'  WHERE   SF_id =N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(i, 2)) & "'   and Rpt_id=N'" & Apostrophe(TextBox2.Text) & "'  and Rpt_id_row=N'" & Apostrophe(txtID_R.Text) & "'   ")
+                    ' The kong and phk flags are written by separate updates keyed on AC_code and on
+                    ' the flag still being empty, which only the row just inserted has, so grid rows
+                    ' sharing an account code keep their own flags.
+                    Conn.Execute("UPDATE CVM_Item set kong='1'  WHERE kong is null and   SF_id =N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(i, 2)) & "'   and Rpt_id=N'" & Apostrophe(TextBox2.Text) & "'  and Rpt_id_row=N'" & Apostrophe(txtID_R.Text) & "'   ")
 
                 Else
-                    Conn.Execute("UPDATE CVM_Item set kong='0'  WHERE   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(i, 2)) & "'  and Rpt_id=N'" & Apostrophe(TextBox2.Text) & "'  and Rpt_id_row=N'" & Apostrophe(txtID_R.Text) & "'     ")
+                    Conn.Execute("UPDATE CVM_Item set kong='0'  WHERE kong is null and   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(i, 2)) & "'  and Rpt_id=N'" & Apostrophe(TextBox2.Text) & "'  and Rpt_id_row=N'" & Apostrophe(txtID_R.Text) & "'     ")
                 End If
 
                 If FG_AC.ValueMatrix(i, 6) = True Then
-                    Conn.Execute("UPDATE CVM_Item set phk='1'  WHERE   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(i, 2)) & "'  and Rpt_id=N'" & Apostrophe(TextBox2.Text) & "'  and Rpt_id_row=N'" & Apostrophe(txtID_R.Text) & "'    ")
+                    Conn.Execute("UPDATE CVM_Item set phk='1'  WHERE phk is null and   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(i, 2)) & "'  and Rpt_id=N'" & Apostrophe(TextBox2.Text) & "'  and Rpt_id_row=N'" & Apostrophe(txtID_R.Text) & "'    ")
 
                 Else
-                    Conn.Execute("UPDATE CVM_Item set phk='0'  WHERE   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(i, 2)) & "'   and Rpt_id=N'" & Apostrophe(TextBox2.Text) & "'  and Rpt_id_row=N'" & Apostrophe(txtID_R.Text) & "'   ")
+                    Conn.Execute("UPDATE CVM_Item set phk='0'  WHERE phk is null and   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(i, 2)) & "'   and Rpt_id=N'" & Apostrophe(TextBox2.Text) & "'  and Rpt_id_row=N'" & Apostrophe(txtID_R.Text) & "'   ")
                 End If
             Else
 

@@ -223,18 +223,18 @@ Partial Public Class FrmRpt_Declining
                     ' 8 List_id. Columns 5 and 6 are written by the updates below.
                     Rs_sql = "INSERT INTO Declining_Item (SF_id,SF_Iten_id,AC_code,SF_Iten_nm,chk,List,List_id, office_id,last_update, last_user,pc_nm)  VALUES ( N'" & Apostrophe(Me.txtSF_id.Text) & "',  N'" & Apostrophe(FG_AC.TextMatrix(rows, 1)) & "', N'" & Apostrophe(FG_AC.TextMatrix(rows, 2)) & "', N'" & Apostrophe(FG_AC.TextMatrix(rows, 3)) & "', N'" & Apostrophe(FG_AC.TextMatrix(rows, 4)) & "', N'" & Apostrophe(FG_AC.TextMatrix(rows, 7)) & "', N'" & Apostrophe(FG_AC.TextMatrix(rows, 8)) & "',  N'" & Apostrophe(Off_Id) & "', Getdate(), N'" & Apostrophe(MUserName) & "', N'" & Apostrophe(MDServerName) & "') "
                     Conn.Execute(Rs_sql)
-                    ' Columns 5 and 6 are stored as kong and phk by updates keyed on SF_id and
-                    ' AC_code. When two lines share an account code, the later line's flags
-                    ' overwrite the earlier one's.
+                    ' Columns 5 and 6 are stored as kong and phk by updates keyed on SF_id, AC_code
+                    ' and a flag still empty, so each reaches only the line just inserted, and lines
+                    ' sharing an account code keep their own flags.
                     If FG_AC.ValueMatrix(rows, 5) = True Then
-                        Conn.Execute("UPDATE Declining_Item set kong='1'  WHERE   SF_id =N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(rows, 2)) & "'   ")
+                        Conn.Execute("UPDATE Declining_Item set kong='1'  WHERE kong is null and   SF_id =N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(rows, 2)) & "'   ")
                     Else
-                        Conn.Execute("UPDATE Declining_Item set kong='0'  WHERE   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(rows, 2)) & "'   ")
+                        Conn.Execute("UPDATE Declining_Item set kong='0'  WHERE kong is null and   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(rows, 2)) & "'   ")
                     End If
                     If FG_AC.ValueMatrix(rows, 6) = True Then
-                        Conn.Execute("UPDATE Declining_Item set phk='1'  WHERE   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(rows, 2)) & "'   ")
+                        Conn.Execute("UPDATE Declining_Item set phk='1'  WHERE phk is null and   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(rows, 2)) & "'   ")
                     Else
-                        Conn.Execute("UPDATE Declining_Item set phk='0'  WHERE   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(rows, 2)) & "'   ")
+                        Conn.Execute("UPDATE Declining_Item set phk='0'  WHERE phk is null and   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(rows, 2)) & "'   ")
                     End If
                 Else
 

@@ -284,20 +284,20 @@ Partial Public Class FrmRpt_Financial_Table1
                     Apostrophe(MUserName) & "', N'" & _
                     Apostrophe(MDServerName) & "') "
                 Conn.Execute(SQLL)
-                ' Columns 5 and 6 are not part of the INSERT; they go in as kong and phk
-                ' afterwards, as '1' when the cell value is True and '0' otherwise. The UPDATE
-                ' matches on SF_id and AC_code, so if one account code appears twice under the
-                ' same line, both rows take the flags of the later grid row.
+                ' Columns 5 and 6 are not part of the INSERT; they go in as kong and phk afterwards,
+                ' as '1' when the cell value is True and '0' otherwise. The UPDATE matches on SF_id,
+                ' AC_code and a flag still empty, so it reaches only the row just inserted, and an
+                ' account code that appears twice under the same line keeps each row's own flags.
                 If FG_AC.ValueMatrix(i, 5) = True Then
-                    Conn.Execute("UPDATE Fnc_Table1_Item set kong='1'  WHERE   SF_id =N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(i, 2)) & "'   ")
+                    Conn.Execute("UPDATE Fnc_Table1_Item set kong='1'  WHERE kong is null and   SF_id =N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(i, 2)) & "'   ")
                 Else
-                    Conn.Execute("UPDATE Fnc_Table1_Item set kong='0'  WHERE   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(i, 2)) & "'   ")
+                    Conn.Execute("UPDATE Fnc_Table1_Item set kong='0'  WHERE kong is null and   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(i, 2)) & "'   ")
 
                 End If
                 If FG_AC.ValueMatrix(i, 6) = True Then
-                    Conn.Execute("UPDATE Fnc_Table1_Item set phk='1'  WHERE   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(i, 2)) & "'   ")
+                    Conn.Execute("UPDATE Fnc_Table1_Item set phk='1'  WHERE phk is null and   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(i, 2)) & "'   ")
                 Else
-                    Conn.Execute("UPDATE Fnc_Table1_Item set phk='0'  WHERE   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(i, 2)) & "'   ")
+                    Conn.Execute("UPDATE Fnc_Table1_Item set phk='0'  WHERE phk is null and   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(i, 2)) & "'   ")
 
                 End If
             Else

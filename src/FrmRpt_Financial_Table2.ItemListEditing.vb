@@ -285,20 +285,20 @@ go_city:
 
                     If FG_AC.ValueMatrix(i, 5) = True Then
 
-                        ' Columns 5 and 6 are not in the INSERT; they are written by these
-                        ' updates, keyed on heading and account code. If one account code appears
-                        ' twice under a heading, both rows end up with the flags of the later grid
-                        ' row.
-                        Conn.Execute("UPDATE Fnc_Table2_Item set kong='1'  WHERE   SF_id =N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(i, 2)) & "'   ")
+                        ' Columns 5 and 6 are not in the INSERT; they are written by these updates,
+                        ' keyed on heading and account code and on the flag still being empty, so
+                        ' each reaches only the row just inserted, and two rows of one account code
+                        ' keep their own flags.
+                        Conn.Execute("UPDATE Fnc_Table2_Item set kong='1'  WHERE kong is null and   SF_id =N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(i, 2)) & "'   ")
                     Else
-                        Conn.Execute("UPDATE Fnc_Table2_Item set kong='0'  WHERE   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(i, 2)) & "'   ")
+                        Conn.Execute("UPDATE Fnc_Table2_Item set kong='0'  WHERE kong is null and   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(i, 2)) & "'   ")
                     End If
 
                     If FG_AC.ValueMatrix(i, 6) = True Then
 
-                        Conn.Execute("UPDATE Fnc_Table2_Item set phk='1'  WHERE   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(i, 2)) & "'   ")
+                        Conn.Execute("UPDATE Fnc_Table2_Item set phk='1'  WHERE phk is null and   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(i, 2)) & "'   ")
                     Else
-                        Conn.Execute("UPDATE Fnc_Table2_Item set phk='0'  WHERE   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(i, 2)) & "'   ")
+                        Conn.Execute("UPDATE Fnc_Table2_Item set phk='0'  WHERE phk is null and   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(i, 2)) & "'   ")
                     End If
                 End If
             Next

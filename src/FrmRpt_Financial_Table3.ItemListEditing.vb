@@ -280,18 +280,18 @@ Partial Public Class FrmRpt_Financial_Table3
 
                 MDConnection.Conn.Execute(ACTION_Desc) '-- Cmd -INSERT
                 ' A checked cell in columns 5 and 6 reads as -1; any other value stores '0'. The
-                ' update matches on SF_id and AC_code, so when two rows share an account code, the
-                ' later row's flags end up on both records.
+                ' update matches on SF_id, AC_code and a flag still empty, so it reaches only the
+                ' row just inserted, and rows sharing an account code keep their own flags.
                 If FG_AC.ValueMatrix(I, 5) = -1 Then
-                    MDConnection.Conn.Execute("UPDATE Fnc_Table3_Item set kong='1'  WHERE   SF_id =N'" & Functions.Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Functions.Apostrophe(FG_AC.TextMatrix(I, 2)) & "'   ")
+                    MDConnection.Conn.Execute("UPDATE Fnc_Table3_Item set kong='1'  WHERE kong is null and   SF_id =N'" & Functions.Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Functions.Apostrophe(FG_AC.TextMatrix(I, 2)) & "'   ")
                 Else
-                    MDConnection.Conn.Execute("UPDATE Fnc_Table3_Item set kong='0'  WHERE   SF_id = N'" & Functions.Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Functions.Apostrophe(FG_AC.TextMatrix(I, 2)) & "'   ")
+                    MDConnection.Conn.Execute("UPDATE Fnc_Table3_Item set kong='0'  WHERE kong is null and   SF_id = N'" & Functions.Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Functions.Apostrophe(FG_AC.TextMatrix(I, 2)) & "'   ")
                 End If
 
                 If FG_AC.ValueMatrix(I, 6) = -1 Then
-                    MDConnection.Conn.Execute("UPDATE Fnc_Table3_Item set phk='1'  WHERE   SF_id = N'" & Functions.Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Functions.Apostrophe(FG_AC.TextMatrix(I, 2)) & "'   ")
+                    MDConnection.Conn.Execute("UPDATE Fnc_Table3_Item set phk='1'  WHERE phk is null and   SF_id = N'" & Functions.Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Functions.Apostrophe(FG_AC.TextMatrix(I, 2)) & "'   ")
                 Else
-                    MDConnection.Conn.Execute("UPDATE Fnc_Table3_Item set phk='0'  WHERE   SF_id = N'" & Functions.Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Functions.Apostrophe(FG_AC.TextMatrix(I, 2)) & "'   ")
+                    MDConnection.Conn.Execute("UPDATE Fnc_Table3_Item set phk='0'  WHERE phk is null and   SF_id = N'" & Functions.Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Functions.Apostrophe(FG_AC.TextMatrix(I, 2)) & "'   ")
 
                 End If
             Else

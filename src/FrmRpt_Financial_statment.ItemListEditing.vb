@@ -245,17 +245,17 @@ Partial Public Class FrmRpt_Financial_statment
                            " VALUES ( N'" & Apostrophe(txtSF_id.Text) & "',  N'" & Apostrophe(FG_AC.get_TextMatrix(I, 1)) & "', N'" & Apostrophe(FG_AC.get_TextMatrix(I, 2)) & "', N'" & Apostrophe(FG_AC.get_TextMatrix(I, 3)) & "', N'" & Apostrophe(FG_AC.get_TextMatrix(I, 4)) & "', N'" & Apostrophe(FG_AC.get_TextMatrix(I, 7)) & "', N'" & Apostrophe(FG_AC.get_TextMatrix(I, 8)) & "',  N'" & Apostrophe(Off_Id) & "', Getdate(), N'" & Apostrophe(MUserName) & "', N'" & Apostrophe(MDServerName) & "') "
                 Conn.Execute(S)
                 ' Columns 5 and 6 are checkboxes, stored as '1' or '0' in kong and phk. The update
-                ' matches on SF_id and AC_code, so if an account code appears twice in one
-                ' statement, the later row's flags apply to both rows.
+                ' matches on SF_id, AC_code and a flag still empty, which only the row just inserted
+                ' has, so rows sharing an account code keep their own flags.
                 If FG_AC.get_ValueMatrix(I, 5) = True Then
-                    Conn.Execute("UPDATE Financ_Item set kong='1'  WHERE   SF_id =N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.get_TextMatrix(I, 2)) & "'   ")
+                    Conn.Execute("UPDATE Financ_Item set kong='1'  WHERE kong is null and   SF_id =N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.get_TextMatrix(I, 2)) & "'   ")
                 Else
-                    Conn.Execute("UPDATE Financ_Item set kong='0'  WHERE   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.get_TextMatrix(I, 2)) & "'   ")
+                    Conn.Execute("UPDATE Financ_Item set kong='0'  WHERE kong is null and   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.get_TextMatrix(I, 2)) & "'   ")
                 End If
                 If FG_AC.get_ValueMatrix(I, 6) = True Then
-                    Conn.Execute("UPDATE Financ_Item set phk='1'  WHERE   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.get_TextMatrix(I, 2)) & "'   ")
+                    Conn.Execute("UPDATE Financ_Item set phk='1'  WHERE phk is null and   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.get_TextMatrix(I, 2)) & "'   ")
                 Else
-                    Conn.Execute("UPDATE Financ_Item set phk='0'  WHERE   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.get_TextMatrix(I, 2)) & "'   ")
+                    Conn.Execute("UPDATE Financ_Item set phk='0'  WHERE phk is null and   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.get_TextMatrix(I, 2)) & "'   ")
                 End If
             Else
 

@@ -219,17 +219,18 @@ Partial Public Class FrmRpt_Fixacc
                 SqlStr = "INSERT INTO Fixacc_Item (SF_id,SF_Iten_id,AC_code,SF_Iten_nm,chk,List,List_id, office_id,last_update, last_user,pc_nm) " & _
                 " VALUES ( N'" & Apostrophe(txtSF_id.Text) & "',  N'" & Apostrophe(FG_AC.get_TextMatrix(iRows, 1)) & "', N'" & Apostrophe(FG_AC.get_TextMatrix(iRows, 2)) & "', N'" & Apostrophe(FG_AC.get_TextMatrix(iRows, 3)) & "', N'" & Apostrophe(FG_AC.get_TextMatrix(iRows, 4)) & "', N'" & Apostrophe(FG_AC.get_TextMatrix(iRows, 7)) & "', N'" & Apostrophe(FG_AC.get_TextMatrix(iRows, 8)) & "',  N'" & Apostrophe(Off_Id) & "', Getdate(), N'" & Apostrophe(MUserName) & "', N'" & Apostrophe(MDServerName) & "') "
                 MDConnection.Conn.Execute(SqlStr)
-                ' A checked cell reads as -1 (VB True). The UPDATE matches on SF_id and AC_code,
-                ' so if two lines share an AC_code, the later line's flags end up on both rows.
+                ' A checked cell reads as -1 (VB True). The UPDATE matches on SF_id, AC_code and a
+                ' flag still empty, so it reaches only the row just inserted, and lines sharing an
+                ' AC_code keep their own flags.
                 If FG_AC.get_ValueMatrix(iRows, 5) = -1 Then
-                    MDConnection.Conn.Execute("UPDATE Fixacc_Item set kong='1'  WHERE   SF_id =N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.get_TextMatrix(iRows, 2)) & "'   ")
+                    MDConnection.Conn.Execute("UPDATE Fixacc_Item set kong='1'  WHERE kong is null and   SF_id =N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.get_TextMatrix(iRows, 2)) & "'   ")
                 Else
-                    MDConnection.Conn.Execute("UPDATE Fixacc_Item set kong='0'  WHERE   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.get_TextMatrix(iRows, 2)) & "'   ")
+                    MDConnection.Conn.Execute("UPDATE Fixacc_Item set kong='0'  WHERE kong is null and   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.get_TextMatrix(iRows, 2)) & "'   ")
                 End If
                 If FG_AC.get_ValueMatrix(iRows, 6) = -1 Then
-                    MDConnection.Conn.Execute("UPDATE Fixacc_Item set phk='1'  WHERE   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.get_TextMatrix(iRows, 2)) & "'   ")
+                    MDConnection.Conn.Execute("UPDATE Fixacc_Item set phk='1'  WHERE phk is null and   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.get_TextMatrix(iRows, 2)) & "'   ")
                 Else
-                    MDConnection.Conn.Execute("UPDATE Fixacc_Item set phk='0'  WHERE   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.get_TextMatrix(iRows, 2)) & "'   ")
+                    MDConnection.Conn.Execute("UPDATE Fixacc_Item set phk='0'  WHERE phk is null and   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.get_TextMatrix(iRows, 2)) & "'   ")
                 End If
             End If
         Next iRows

@@ -181,18 +181,18 @@ Partial Public Class FrmRpt_Gen_jurnal
                                 & " N'" & Apostrophe(FG_AC.TextMatrix(I, 1)) & "', N'" & Apostrophe(FG_AC.TextMatrix(I, 2)) & "', N'" & Apostrophe(FG_AC.TextMatrix(I, 3)) & "', N'" & Apostrophe(FG_AC.TextMatrix(I, 4)) & "', N'" & Apostrophe(FG_AC.TextMatrix(I, 7)) & "', N'" & Apostrophe(FG_AC.TextMatrix(I, 8)) & "', " _
                                & " N'" & Apostrophe(AllUser.Off_Id) & "', Getdate(), N'" & Apostrophe(AllUser.MUserName) & "', N'" & Apostrophe(AllUser.MDServerName) & "') "
                 MDConnection.Conn.Execute(StrSQL2)
-                ' A checked cell gives -1, which writes '1'; any other value writes '0'. The
-                ' update matches on SF_id and AC_code, so rows sharing an AC_code all take the
-                ' flag of the last such row.
+                ' A checked cell gives -1, which writes '1'; any other value writes '0'. The update
+                ' matches on SF_id, AC_code and a flag still empty, so it reaches only the row just
+                ' inserted, and rows sharing an AC_code keep their own flags.
                 If FG_AC.ValueMatrix(I, 5) = -1 Then
-                    MDConnection.Conn.Execute("UPDATE business_Item set kong='1'  WHERE   SF_id =N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(I, 2)) & "'   ")
+                    MDConnection.Conn.Execute("UPDATE business_Item set kong='1'  WHERE kong is null and   SF_id =N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(I, 2)) & "'   ")
                 Else
-                    MDConnection.Conn.Execute("UPDATE business_Item set kong='0'  WHERE   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(I, 2)) & "'   ")
+                    MDConnection.Conn.Execute("UPDATE business_Item set kong='0'  WHERE kong is null and   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(I, 2)) & "'   ")
                 End If
                 If FG_AC.ValueMatrix(I, 6) = -1 Then
-                    MDConnection.Conn.Execute("UPDATE business_Item set phk='1'  WHERE   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(I, 2)) & "'   ")
+                    MDConnection.Conn.Execute("UPDATE business_Item set phk='1'  WHERE phk is null and   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(I, 2)) & "'   ")
                 Else
-                    MDConnection.Conn.Execute("UPDATE business_Item set phk='0'  WHERE   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(I, 2)) & "'   ")
+                    MDConnection.Conn.Execute("UPDATE business_Item set phk='0'  WHERE phk is null and   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(I, 2)) & "'   ")
                 End If
             Else
 

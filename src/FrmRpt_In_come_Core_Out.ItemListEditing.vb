@@ -229,17 +229,18 @@ Partial Public Class FrmRpt_In_come_Core_Out
                     "',  N'" & Apostrophe(Off_Id) & "', Getdate(), N'" & Apostrophe(MUserName) & "', N'" & Apostrophe(MDServerName) & "') "
                 Conn.Execute(sSql)
 
-                ' The kong and phk flags are set by AC_code within the heading. If two grid rows
-                ' share an AC_code, the later row's checkbox values end up on both.
+                ' The kong and phk flags are set by AC_code within the heading, on the row whose
+                ' flag is still empty, which is the row just inserted, so grid rows sharing an
+                ' AC_code keep their own checkbox values.
                 If FG_AC.ValueMatrix(i, 5) = True Then
-                    Conn.Execute("UPDATE In_come_by_Core_out_Item set kong='1'  WHERE   SF_id =N'" & Replace(txtSF_id.Text, "'", "''") & "' and AC_code = '" & Replace(FG_AC.TextMatrix(i, 2), "'", "''") & "'   ")
+                    Conn.Execute("UPDATE In_come_by_Core_out_Item set kong='1'  WHERE kong is null and   SF_id =N'" & Replace(txtSF_id.Text, "'", "''") & "' and AC_code = '" & Replace(FG_AC.TextMatrix(i, 2), "'", "''") & "'   ")
                 Else
-                    Conn.Execute("UPDATE In_come_by_Core_out_Item set kong='0'  WHERE   SF_id = N'" & Replace(txtSF_id.Text, "'", "''") & "' and AC_code = '" & Replace(FG_AC.TextMatrix(i, 2), "'", "''") & "'   ")
+                    Conn.Execute("UPDATE In_come_by_Core_out_Item set kong='0'  WHERE kong is null and   SF_id = N'" & Replace(txtSF_id.Text, "'", "''") & "' and AC_code = '" & Replace(FG_AC.TextMatrix(i, 2), "'", "''") & "'   ")
                 End If
                 If FG_AC.ValueMatrix(i, 6) = True Then
-                    Conn.Execute("UPDATE In_come_by_Core_out_Item set phk='1'  WHERE   SF_id = N'" & Replace(txtSF_id.Text, "'", "''") & "' and AC_code = '" & Replace(FG_AC.TextMatrix(i, 2), "'", "''") & "'   ")
+                    Conn.Execute("UPDATE In_come_by_Core_out_Item set phk='1'  WHERE phk is null and   SF_id = N'" & Replace(txtSF_id.Text, "'", "''") & "' and AC_code = '" & Replace(FG_AC.TextMatrix(i, 2), "'", "''") & "'   ")
                 Else
-                    Conn.Execute("UPDATE In_come_by_Core_out_Item set phk='0'  WHERE   SF_id = N'" & Replace(txtSF_id.Text, "'", "''") & "' and AC_code = '" & Replace(FG_AC.TextMatrix(i, 2), "'", "''") & "'   ")
+                    Conn.Execute("UPDATE In_come_by_Core_out_Item set phk='0'  WHERE phk is null and   SF_id = N'" & Replace(txtSF_id.Text, "'", "''") & "' and AC_code = '" & Replace(FG_AC.TextMatrix(i, 2), "'", "''") & "'   ")
                 End If
             Else
 

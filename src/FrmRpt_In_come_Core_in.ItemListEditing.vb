@@ -233,16 +233,17 @@ Partial Public Class FrmRpt_In_come_Core_in
                 Conn.Execute(MySqlCmd)
                 ' A ticked boolean cell reads back as -1. Any other value stores '0'.
                 If FG_AC.ValueMatrix(I, 5) = -1 Then
-                    ' The flag is set by SF_id and AC_code rather than by row. If two rows share
-                    ' an account code, both get the flags of the later row.
-                    Conn.Execute("UPDATE In_come_by_Core_in_Item set kong='1'  WHERE   SF_id =N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(I, 2)) & "'   ")
+                    ' The flag goes to the row of SF_id and AC_code whose flag is still empty,
+                    ' which is only the row just inserted, so rows sharing an account code keep
+                    ' their own flags.
+                    Conn.Execute("UPDATE In_come_by_Core_in_Item set kong='1'  WHERE kong is null and   SF_id =N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(I, 2)) & "'   ")
                 Else
-                    Conn.Execute("UPDATE In_come_by_Core_in_Item set kong='0'  WHERE   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(I, 2)) & "'   ")
+                    Conn.Execute("UPDATE In_come_by_Core_in_Item set kong='0'  WHERE kong is null and   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(I, 2)) & "'   ")
                 End If
                 If FG_AC.ValueMatrix(I, 6) = -1 Then
-                    Conn.Execute("UPDATE In_come_by_Core_in_Item set phk='1'  WHERE   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(I, 2)) & "'   ")
+                    Conn.Execute("UPDATE In_come_by_Core_in_Item set phk='1'  WHERE phk is null and   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(I, 2)) & "'   ")
                 Else
-                    Conn.Execute("UPDATE In_come_by_Core_in_Item set phk='0'  WHERE   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(I, 2)) & "'   ")
+                    Conn.Execute("UPDATE In_come_by_Core_in_Item set phk='0'  WHERE phk is null and   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(I, 2)) & "'   ")
                 End If
             Else
             End If

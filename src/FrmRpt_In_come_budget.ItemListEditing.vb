@@ -282,17 +282,18 @@ Partial Public Class FrmRpt_In_come_budget
                 Conn.Execute(strINSERT)
 
                 If FG_AC.ValueMatrix(I, 5) = True Then
-                    ' kong and phk are set by SF_id and AC_code, not by item id. If two rows share
-                    ' an account code, the later row's checkbox values overwrite both.
-                    Conn.Execute("UPDATE In_come_by_Budget_Item set kong='1'  WHERE   SF_id =N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(I, 2)) & "'   ")
+                    ' kong and phk are set by SF_id, AC_code and a flag still empty, which only the
+                    ' row just inserted has, so rows sharing an account code keep their own checkbox
+                    ' values.
+                    Conn.Execute("UPDATE In_come_by_Budget_Item set kong='1'  WHERE kong is null and   SF_id =N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(I, 2)) & "'   ")
                 Else
-                    Conn.Execute("UPDATE In_come_by_Budget_Item set kong='0'  WHERE   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(I, 2)) & "'   ")
+                    Conn.Execute("UPDATE In_come_by_Budget_Item set kong='0'  WHERE kong is null and   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(I, 2)) & "'   ")
                 End If
 
                 If FG_AC.ValueMatrix(I, 6) = True Then
-                    Conn.Execute("UPDATE In_come_by_Budget_Item set phk='1'  WHERE   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(I, 2)) & "'   ")
+                    Conn.Execute("UPDATE In_come_by_Budget_Item set phk='1'  WHERE phk is null and   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(I, 2)) & "'   ")
                 Else
-                    Conn.Execute("UPDATE In_come_by_Budget_Item set phk='0'  WHERE   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(I, 2)) & "'   ")
+                    Conn.Execute("UPDATE In_come_by_Budget_Item set phk='0'  WHERE phk is null and   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(I, 2)) & "'   ")
                 End If
             End If
 

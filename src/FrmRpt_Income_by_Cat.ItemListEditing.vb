@@ -262,19 +262,20 @@ Partial Public Class FrmRpt_Income_by_Cat
                 ' A checked grid cell reads as -1 and is stored as '1'; any other value is stored
                 ' as '0'.
                 If FG_AC.ValueMatrix(I, 5) = -1 Then
-                    ' The update matches on category and account code, so if two rows share an
-                    ' account code, the flag of the later row is the one kept.
-                    MDConnection.Conn.Execute("UPDATE In_come_by_cat_Item set kong='1'  WHERE   SF_id =N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(I, 2)) & "'   ")
+                    ' The update matches on category, account code and a flag still empty, so it
+                    ' reaches only the row just inserted, and rows sharing an account code keep
+                    ' their own flags.
+                    MDConnection.Conn.Execute("UPDATE In_come_by_cat_Item set kong='1'  WHERE kong is null and   SF_id =N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(I, 2)) & "'   ")
 
                 Else
-                    MDConnection.Conn.Execute("UPDATE In_come_by_cat_Item set kong='0'  WHERE   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(I, 2)) & "'   ")
+                    MDConnection.Conn.Execute("UPDATE In_come_by_cat_Item set kong='0'  WHERE kong is null and   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(I, 2)) & "'   ")
 
                 End If
                 If FG_AC.ValueMatrix(I, 6) = -1 Then
-                    MDConnection.Conn.Execute("UPDATE In_come_by_cat_Item set phk='1'  WHERE   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(I, 2)) & "'   ")
+                    MDConnection.Conn.Execute("UPDATE In_come_by_cat_Item set phk='1'  WHERE phk is null and   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(I, 2)) & "'   ")
 
                 Else
-                    MDConnection.Conn.Execute("UPDATE In_come_by_cat_Item set phk='0'  WHERE   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(I, 2)) & "'   ")
+                    MDConnection.Conn.Execute("UPDATE In_come_by_cat_Item set phk='0'  WHERE phk is null and   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(I, 2)) & "'   ")
 
                 End If
             Else

@@ -278,17 +278,18 @@ Partial Public Class FrmRpt_Income_by_detail
                     ' Columns 5 and 6 are not part of the insert. They are written next as kong
                     ' and phk, '1' when the cell value is 1 and '0' otherwise.
                     If FG_AC.ValueMatrix(A, 5) = 1 Then
-                        ' The update matches on SF_id and AC_code, so rows with the same account
-                        ' code under one line all end up with the flags of the last of them.
-                        Conn.Execute("UPDATE In_come_by_detail_Item set kong='1'  WHERE   SF_id =N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(A, 2)) & "'   ")
+                        ' The update matches on SF_id, AC_code and a flag still empty, so it reaches
+                        ' only the row just inserted, and rows with the same account code under one
+                        ' line keep their own flags.
+                        Conn.Execute("UPDATE In_come_by_detail_Item set kong='1'  WHERE kong is null and   SF_id =N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(A, 2)) & "'   ")
                     Else
-                        Conn.Execute("UPDATE In_come_by_detail_Item set kong='0'  WHERE   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(A, 2)) & "'   ")
+                        Conn.Execute("UPDATE In_come_by_detail_Item set kong='0'  WHERE kong is null and   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(A, 2)) & "'   ")
                     End If
 
                     If FG_AC.ValueMatrix(A, 6) = 1 Then
-                        Conn.Execute("UPDATE In_come_by_detail_Item set phk='1'  WHERE   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(A, 2)) & "'   ")
+                        Conn.Execute("UPDATE In_come_by_detail_Item set phk='1'  WHERE phk is null and   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(A, 2)) & "'   ")
                     Else
-                        Conn.Execute("UPDATE In_come_by_detail_Item set phk='0'  WHERE   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(A, 2)) & "'   ")
+                        Conn.Execute("UPDATE In_come_by_detail_Item set phk='0'  WHERE phk is null and   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(A, 2)) & "'   ")
                     End If
 
                 Else

@@ -84,17 +84,18 @@ Partial Public Class FrmRpt_Statement_of_cash_flows1
                 Conn.Execute(InsertString)
                 '------------------------បូក----------------------------
                 If FG_AC.ValueMatrix(I, 5) = True Then
-                    ' The flag updates match on SF_id and AC_code, not the item id. If two grid
-                    ' rows share an account code, the later row's flag is written to both rows.
-                    Conn.Execute("UPDATE Cash_flow_Item set kong='1'  WHERE   SF_id =N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(I, 2)) & "'   ")
+                    ' The flag updates match on SF_id, AC_code and a flag still empty, which only
+                    ' the row just inserted has, so grid rows sharing an account code keep their own
+                    ' flags.
+                    Conn.Execute("UPDATE Cash_flow_Item set kong='1'  WHERE kong is null and   SF_id =N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(I, 2)) & "'   ")
                 Else
-                    Conn.Execute("UPDATE Cash_flow_Item set kong='0'  WHERE   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(I, 2)) & "'   ")
+                    Conn.Execute("UPDATE Cash_flow_Item set kong='0'  WHERE kong is null and   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(I, 2)) & "'   ")
                 End If
 
                 If FG_AC.ValueMatrix(I, 6) = True Then
-                    Conn.Execute("UPDATE Cash_flow_Item set phk='1'  WHERE   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(I, 2)) & "'   ")
+                    Conn.Execute("UPDATE Cash_flow_Item set phk='1'  WHERE phk is null and   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(I, 2)) & "'   ")
                 Else
-                    Conn.Execute("UPDATE Cash_flow_Item set phk='0'  WHERE   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(I, 2)) & "'   ")
+                    Conn.Execute("UPDATE Cash_flow_Item set phk='0'  WHERE phk is null and   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(I, 2)) & "'   ")
                 End If
 
             End If

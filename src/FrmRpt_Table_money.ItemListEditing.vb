@@ -211,16 +211,17 @@ Partial Public Class FrmRpt_Table_money
                 Conn.Execute(Str2)
                 ' A checked cell in column 5 or 6 reads -1; any other value stores '0'.
                 If FG_AC.ValueMatrix(RowCnts, 5) = -1 Then
-                    ' These updates match on K_id and AC_code, so two grid rows with the same
-                    ' account code both end up with the flags of the later row.
-                    Conn.Execute("UPDATE KPI_Table_Item set kong='1'  WHERE   K_id =N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(RowCnts, 2)) & "'   ")
+                    ' These updates match on K_id, AC_code and a flag still empty, so they reach
+                    ' only the row just inserted, and two grid rows with the same account code keep
+                    ' their own flags.
+                    Conn.Execute("UPDATE KPI_Table_Item set kong='1'  WHERE kong is null and   K_id =N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(RowCnts, 2)) & "'   ")
                 Else
-                    Conn.Execute("UPDATE KPI_Table_Item set kong='0'  WHERE   K_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(RowCnts, 2)) & "'   ")
+                    Conn.Execute("UPDATE KPI_Table_Item set kong='0'  WHERE kong is null and   K_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(RowCnts, 2)) & "'   ")
                 End If
                 If FG_AC.ValueMatrix(RowCnts, 6) = -1 Then
-                    Conn.Execute("UPDATE KPI_Table_Item set phk='1'  WHERE   K_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(RowCnts, 2)) & "'   ")
+                    Conn.Execute("UPDATE KPI_Table_Item set phk='1'  WHERE phk is null and   K_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(RowCnts, 2)) & "'   ")
                 Else
-                    Conn.Execute("UPDATE KPI_Table_Item set phk='0'  WHERE   K_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(RowCnts, 2)) & "'   ")
+                    Conn.Execute("UPDATE KPI_Table_Item set phk='0'  WHERE phk is null and   K_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(RowCnts, 2)) & "'   ")
                 End If
             Else
 

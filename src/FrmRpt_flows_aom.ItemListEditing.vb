@@ -126,22 +126,22 @@ Partial Public Class FrmRpt_flows_aom
 
                 Conn.Execute(sql3)
 
-                ' Flag columns 5 and 6 are stored as '1' or '0' in kong and phk. The update
-                ' matches on SF_id and AC_code, so rows sharing an AC_code in one section end with
-                ' the flags of the last such row.
+                ' Flag columns 5 and 6 are stored as '1' or '0' in kong and phk. The update matches
+                ' on SF_id, AC_code and a flag still empty, so it reaches only the row just
+                ' inserted, and rows sharing an AC_code keep their own flags.
                 If FG_AC.ValueMatrix(i, 5) = True Then
-                    Conn.Execute("UPDATE Cash_flow_aom_Item set kong='1'  WHERE   SF_id =N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(i, 2)) & "'   ")
+                    Conn.Execute("UPDATE Cash_flow_aom_Item set kong='1'  WHERE kong is null and   SF_id =N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(i, 2)) & "'   ")
 
                 Else
-                    Conn.Execute("UPDATE Cash_flow_aom_Item set kong='0'  WHERE   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(i, 2)) & "'   ")
+                    Conn.Execute("UPDATE Cash_flow_aom_Item set kong='0'  WHERE kong is null and   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(i, 2)) & "'   ")
                 End If
 
 
                 If FG_AC.ValueMatrix(i, 6) = True Then
-                    Conn.Execute("UPDATE Cash_flow_aom_Item set phk='1'  WHERE   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(i, 2)) & "'   ")
+                    Conn.Execute("UPDATE Cash_flow_aom_Item set phk='1'  WHERE phk is null and   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(i, 2)) & "'   ")
 
                 Else
-                    Conn.Execute("UPDATE Cash_flow_aom_Item set phk='0'  WHERE   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(i, 2)) & "'   ")
+                    Conn.Execute("UPDATE Cash_flow_aom_Item set phk='0'  WHERE phk is null and   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(i, 2)) & "'   ")
                 End If
 
             Else

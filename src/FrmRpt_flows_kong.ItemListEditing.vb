@@ -120,21 +120,22 @@ Partial Public Class FrmRpt_flows_kong
                 Conn.Execute(Strsql_sub)
                 ' A checked grid checkbox reads as -1. Anything else is stored as '0'.
                 If FG_AC.ValueMatrix(i, 5) = -1 Then
-                    ' The update matches on SF_id and AC_code. If two rows share an account code,
-                    ' both stored rows end up with the flags of the later row.
+                    ' The update matches on SF_id, AC_code and a flag still empty, so it reaches
+                    ' only the row just inserted, and rows sharing an account code keep their own
+                    ' flags.
                     Conn.Execute("UPDATE Cash_flow_Item set kong='1' " &
-                                 " WHERE   SF_id =N'" & Replace(txtSF_id.Text, "'", "''") & "' and AC_code = '" & Replace(FG_AC.TextMatrix(i, 2), "'", "''") & "'   ")
+                                 " WHERE kong is null and   SF_id =N'" & Replace(txtSF_id.Text, "'", "''") & "' and AC_code = '" & Replace(FG_AC.TextMatrix(i, 2), "'", "''") & "'   ")
                 Else
                     Conn.Execute("UPDATE Cash_flow_Item set kong='0' " &
-                                " WHERE   SF_id = N'" & Replace(txtSF_id.Text, "'", "''") & "' and AC_code = '" & Replace(FG_AC.TextMatrix(i, 2), "'", "''") & "'   ")
+                                " WHERE kong is null and   SF_id = N'" & Replace(txtSF_id.Text, "'", "''") & "' and AC_code = '" & Replace(FG_AC.TextMatrix(i, 2), "'", "''") & "'   ")
                 End If
                 '
                 If FG_AC.ValueMatrix(i, 6) = -1 Then
                     Conn.Execute("UPDATE Cash_flow_Item set phk='1' " &
-                                " WHERE   SF_id = N'" & Replace(txtSF_id.Text, "'", "''") & "' and AC_code = '" & Replace(FG_AC.TextMatrix(i, 2), "'", "''") & "'   ")
+                                " WHERE phk is null and   SF_id = N'" & Replace(txtSF_id.Text, "'", "''") & "' and AC_code = '" & Replace(FG_AC.TextMatrix(i, 2), "'", "''") & "'   ")
                 Else
                     Conn.Execute("UPDATE Cash_flow_Item set phk='0' " &
-                                " WHERE   SF_id = N'" & Replace(txtSF_id.Text, "'", "''") & "' and AC_code = '" & Replace(FG_AC.TextMatrix(i, 2), "'", "''") & "'   ")
+                                " WHERE phk is null and   SF_id = N'" & Replace(txtSF_id.Text, "'", "''") & "' and AC_code = '" & Replace(FG_AC.TextMatrix(i, 2), "'", "''") & "'   ")
 
                 End If
             End If

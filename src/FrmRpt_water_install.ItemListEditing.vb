@@ -36,22 +36,22 @@ Partial Public Class FrmRpt_water_install
                 Conn.Execute(Acc_ID)
 
 
-                ' These updates match on SF_id and AC_code. If two grid rows share a code, the
-                ' later row's flags apply to both.
+                ' These updates match on SF_id, AC_code and a flag still empty, so they reach only
+                ' the row just inserted, and grid rows sharing a code keep their own flags.
                 If FG_AC.get_ValueMatrix(i, 5) = True Then
 
-                    Conn.Execute("UPDATE water_Install_Item set kong='1'  WHERE   SF_id =N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.get_TextMatrix(i, 2)) & "'   ")
+                    Conn.Execute("UPDATE water_Install_Item set kong='1'  WHERE kong is null and   SF_id =N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.get_TextMatrix(i, 2)) & "'   ")
 
                 Else
-                    Conn.Execute("UPDATE water_Install_Item set kong='0'  WHERE   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.get_TextMatrix(i, 2)) & "'   ")
+                    Conn.Execute("UPDATE water_Install_Item set kong='0'  WHERE kong is null and   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.get_TextMatrix(i, 2)) & "'   ")
 
                 End If
 
 
                 If FG_AC.get_ValueMatrix(i, 6) = True Then
-                    Conn.Execute("UPDATE water_Install_Item set phk='1'  WHERE   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.get_TextMatrix(i, 2)) & "'   ")
+                    Conn.Execute("UPDATE water_Install_Item set phk='1'  WHERE phk is null and   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.get_TextMatrix(i, 2)) & "'   ")
                 Else
-                    Conn.Execute("UPDATE water_Install_Item set phk='0'  WHERE   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.get_TextMatrix(i, 2)) & "'   ")
+                    Conn.Execute("UPDATE water_Install_Item set phk='0'  WHERE phk is null and   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.get_TextMatrix(i, 2)) & "'   ")
 
                 End If
 

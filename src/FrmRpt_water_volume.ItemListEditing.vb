@@ -38,19 +38,19 @@ Partial Public Class FrmRpt_water_volume
                                " N'" & Apostrophe(AllUser.MDServerName) & "') "
                 Conn.Execute(Strcode)
 
-                ' A checked cell reads as -1, and any other value stores '0'. The update matches
-                ' on AC_code, so grid rows that share an AC_code all end up with the flags of the
-                ' last of them.
+                ' A checked cell reads as -1, and any other value stores '0'. The update matches on
+                ' AC_code and a flag still empty, so it reaches only the row just inserted, and grid
+                ' rows that share an AC_code keep their own flags.
                 If Me.FG_AC.ValueMatrix(a, 5) = -1 Then
-                    Conn.Execute("UPDATE water_volume_Item set kong='1'  WHERE   SF_id =N'" & Apostrophe(Me.txtSF_id.Text) & "' and AC_code = '" & Apostrophe(Me.FG_AC.TextMatrix(a, 2)) & "'   ")
+                    Conn.Execute("UPDATE water_volume_Item set kong='1'  WHERE kong is null and   SF_id =N'" & Apostrophe(Me.txtSF_id.Text) & "' and AC_code = '" & Apostrophe(Me.FG_AC.TextMatrix(a, 2)) & "'   ")
                 Else
-                    Conn.Execute("UPDATE water_volume_Item set kong='0'  WHERE   SF_id = N'" & Apostrophe(Me.txtSF_id.Text) & "' and AC_code = '" & Apostrophe(Me.FG_AC.TextMatrix(a, 2)) & "'   ")
+                    Conn.Execute("UPDATE water_volume_Item set kong='0'  WHERE kong is null and   SF_id = N'" & Apostrophe(Me.txtSF_id.Text) & "' and AC_code = '" & Apostrophe(Me.FG_AC.TextMatrix(a, 2)) & "'   ")
 
                 End If
                 If Me.FG_AC.ValueMatrix(a, 6) = -1 Then
-                    Conn.Execute("UPDATE water_volume_Item set phk='1'  WHERE   SF_id = N'" & Apostrophe(Me.txtSF_id.Text) & "' and AC_code = '" & Apostrophe(Me.FG_AC.TextMatrix(a, 2)) & "'   ")
+                    Conn.Execute("UPDATE water_volume_Item set phk='1'  WHERE phk is null and   SF_id = N'" & Apostrophe(Me.txtSF_id.Text) & "' and AC_code = '" & Apostrophe(Me.FG_AC.TextMatrix(a, 2)) & "'   ")
                 Else
-                    Conn.Execute("UPDATE water_volume_Item set phk='0'  WHERE   SF_id = N'" & Apostrophe(Me.txtSF_id.Text) & "' and AC_code = '" & Apostrophe(Me.FG_AC.TextMatrix(a, 2)) & "'   ")
+                    Conn.Execute("UPDATE water_volume_Item set phk='0'  WHERE phk is null and   SF_id = N'" & Apostrophe(Me.txtSF_id.Text) & "' and AC_code = '" & Apostrophe(Me.FG_AC.TextMatrix(a, 2)) & "'   ")
 
                 End If
             Else

@@ -334,17 +334,18 @@ Public Class Frm_Acount_payable_Receivable
                     Call MDConnection.Conn.Execute(StrSQL)
 
 
-                    ' kong and phk are set by separate updates keyed on SF_id and AC_code. If two
-                    ' rows share an account code, the later row's flags apply to both.
+                    ' kong and phk are set by separate updates keyed on SF_id, AC_code and a flag
+                    ' still empty, which only the row just inserted has, so rows sharing an account
+                    ' code keep their own flags.
                     If FG_AC.ValueMatrix(i, 5) = True Then
-                        Call MDConnection.Conn.Execute("UPDATE Acc_payable_Item set kong='1'  WHERE   SF_id =N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(i, 2)) & "'   ")
+                        Call MDConnection.Conn.Execute("UPDATE Acc_payable_Item set kong='1'  WHERE kong is null and   SF_id =N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(i, 2)) & "'   ")
                     Else
-                        Call MDConnection.Conn.Execute("UPDATE Acc_payable_Item set kong='0'  WHERE   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(i, 2)) & "'   ")
+                        Call MDConnection.Conn.Execute("UPDATE Acc_payable_Item set kong='0'  WHERE kong is null and   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(i, 2)) & "'   ")
                     End If
                     If FG_AC.ValueMatrix(i, 6) = True Then
-                        Call MDConnection.Conn.Execute("UPDATE Acc_payable_Item set phk='1'  WHERE   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(i, 2)) & "'   ")
+                        Call MDConnection.Conn.Execute("UPDATE Acc_payable_Item set phk='1'  WHERE phk is null and   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(i, 2)) & "'   ")
                     Else
-                        Call MDConnection.Conn.Execute("UPDATE Acc_payable_Item set phk='0'  WHERE   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(i, 2)) & "'   ")
+                        Call MDConnection.Conn.Execute("UPDATE Acc_payable_Item set phk='0'  WHERE phk is null and   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(i, 2)) & "'   ")
                     End If
 
                 Else

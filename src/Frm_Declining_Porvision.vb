@@ -287,18 +287,18 @@ Public Class Frm_Declining_Porvision
                     ' A checked Boolean cell has the value -1 in ValueMatrix; anything else is
                     ' stored as '0'.
                     If FG_AC.ValueMatrix(row, 5) = -1 Then
-                        ' The update matches on SF_id and AC_code, not on the line id. If one
-                        ' account code appears on two lines of a group, each row's update hits
-                        ' both, and the last such row decides the flag for all of them.
-                        MDConnection.Conn.Execute("UPDATE Declining_provision_Item set kong='1'  WHERE   SF_id =N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(row, 2)) & "'   ")
+                        ' The update matches on SF_id, AC_code and a flag still empty, which only
+                        ' the line just inserted has, so lines of a group sharing an account code
+                        ' keep their own flags.
+                        MDConnection.Conn.Execute("UPDATE Declining_provision_Item set kong='1'  WHERE kong is null and   SF_id =N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(row, 2)) & "'   ")
                     Else
-                        MDConnection.Conn.Execute("UPDATE Declining_provision_Item set kong='0'  WHERE   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(row, 2)) & "'   ")
+                        MDConnection.Conn.Execute("UPDATE Declining_provision_Item set kong='0'  WHERE kong is null and   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(row, 2)) & "'   ")
                     End If
 
                     If FG_AC.ValueMatrix(row, 6) = -1 Then
-                        MDConnection.Conn.Execute("UPDATE Declining_provision_Item set phk='1'  WHERE   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(row, 2)) & "'   ")
+                        MDConnection.Conn.Execute("UPDATE Declining_provision_Item set phk='1'  WHERE phk is null and   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(row, 2)) & "'   ")
                     Else
-                        MDConnection.Conn.Execute("UPDATE Declining_provision_Item set phk='0'  WHERE   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(row, 2)) & "'   ")
+                        MDConnection.Conn.Execute("UPDATE Declining_provision_Item set phk='0'  WHERE phk is null and   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.TextMatrix(row, 2)) & "'   ")
                     End If
                 Else
 

@@ -916,18 +916,19 @@ Public Class Frm_notifications_Show
                     Conn.Execute(s)
 
                     ' -1 is the checked value of a boolean grid cell. kong and phk are written by
-                    ' separate updates keyed on SF_id and AC_code, so rows sharing an AC_code end
-                    ' up with the flags of the last such row.
+                    ' separate updates keyed on SF_id, AC_code and a flag still empty, so each
+                    ' reaches only the row just inserted, and rows sharing an AC_code keep their own
+                    ' flags.
                     If FG_AC.get_ValueMatrix(row, 5) = -1 Then
-                        Conn.Execute("UPDATE BLS_Item set kong='1'  WHERE   SF_id =N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.get_TextMatrix(row, 2)) & "'   ")
+                        Conn.Execute("UPDATE BLS_Item set kong='1'  WHERE kong is null and   SF_id =N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.get_TextMatrix(row, 2)) & "'   ")
                     Else
-                        Conn.Execute("UPDATE BLS_Item set kong='0'  WHERE   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.get_TextMatrix(row, 2)) & "'   ")
+                        Conn.Execute("UPDATE BLS_Item set kong='0'  WHERE kong is null and   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.get_TextMatrix(row, 2)) & "'   ")
                     End If
 
                     If FG_AC.get_ValueMatrix(row, 6) = -1 Then
-                        Conn.Execute("UPDATE BLS_Item set phk='1'  WHERE   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.get_TextMatrix(row, 2)) & "'   ")
+                        Conn.Execute("UPDATE BLS_Item set phk='1'  WHERE phk is null and   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.get_TextMatrix(row, 2)) & "'   ")
                     Else
-                        Conn.Execute("UPDATE BLS_Item set phk='0'  WHERE   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.get_TextMatrix(row, 2)) & "'   ")
+                        Conn.Execute("UPDATE BLS_Item set phk='0'  WHERE phk is null and   SF_id = N'" & Apostrophe(txtSF_id.Text) & "' and AC_code = '" & Apostrophe(FG_AC.get_TextMatrix(row, 2)) & "'   ")
                     End If
                 Else
 

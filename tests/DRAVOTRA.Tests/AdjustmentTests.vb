@@ -397,6 +397,27 @@ Public Class AdjustmentTests
                End Sub)
     End Sub
 
+    ' Two lines of one account with their own flags (as the payables report's set-up saves them)
+    ' keep them when the group's lines are saved again.
+    <Fact>
+    Public Sub TheDecliningProvisionAndThePayablesKeepTheFlagsOfTwoLinesOfOneAccount()
+        Ui.Run(Sub()
+                   SignIn("admin", "admin")
+                   For Each t As String In {"Declining_provision", "Acc_payable"}
+                       Q("DELETE FROM " & t) : Q("DELETE FROM " & t & "_Item")
+                       Q("INSERT INTO " & t & " (SF_id, SF_nm) VALUES ('T9', 'ທົດລອງ')")
+                       Q("INSERT INTO " & t & "_Item (SF_id, AC_code, chk, kong, phk) VALUES ('T9', '2222', 'DR', 1, 0), ('T9', '2222', 'CR', 0, 1)")
+                   Next
+                   Dim d = Open(Forms.Frm_Declining_Porvision)
+                   d.Button31.PerformClick() : Click(d.FG_AC_Book, 1, 1) : d.Button28.PerformClick() : d.Close()
+                   Dim p = Open(Forms.Frm_Acount_payable_Receivable)
+                   p.BtnEdit.PerformClick() : Click(p.FG_AC_Book, 1, 1) : p.Button28.PerformClick() : p.Close()
+                   For Each t As String In {"Declining_provision", "Acc_payable"}
+                       Assert.Equal("CR01,DR10", Q("SELECT string_agg(chk || kong || phk, ',' ORDER BY chk) AS s FROM " & t & "_Item").Fields("s").Value.ToString)
+                   Next
+               End Sub)
+    End Sub
+
     <Fact>
     Public Sub AnUnbalancedOrUnitlessVoucherIsRefusedAndNothingIsWritten()
         Ui.Run(Sub()

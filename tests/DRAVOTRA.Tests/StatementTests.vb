@@ -338,11 +338,14 @@ Public Class StatementTests
         Ui.Run(Sub()
                    Dim f = Open("FrmRpt_Statement_of_cash_flows1")
                    Journal(f)
-                   Lines(f, "Cash_flow_Item", "12|ເງິນສົດ|Cash;1191 DR+")
+                   Lines(f, "Cash_flow_Item", "12|ເງິນສົດ|Cash;1191 DR+,1191 CR")
                    ClickCell(C(f, "FG_AC_Book"), 1, 1)
                    Assert.Equal("1191", C(f, "FG_AC").TextMatrix(1, 2))
                    Click(f, "Button6")
-                   Assert.Equal(1, CInt(Scalar("SELECT kong FROM Cash_flow_Item WHERE SF_id = '12'")))
+                   ' Two rows of one account each keep their own tick, and the line counts the ticked one.
+                   Assert.Equal("CR0,DR1", Scalar("SELECT string_agg(chk || kong, ',' ORDER BY chk) FROM Cash_flow_Item WHERE SF_id = '12'"))
+                   Run(f, "ໃບລາຍງານ")
+                   Assert.Equal(11699D, CDec(Scalar("SELECT amt FROM RPT_Cash_flow WHERE SF_id = '12'")))
                End Sub)
     End Sub
 
