@@ -44,7 +44,7 @@ Public Class Frm_Declining_Porvision
     Private Sub UPDATE_Edit_Header()
         ' Every text is passed through Apostrophe and written as an N'' literal so Lao text keeps
         ' its Unicode characters.
-        MDConnection.Conn.Execute("UPDATE Header SET  Header_name=N'" & Apostrophe(txtheader1.Text) & "',  Bill_no=N'" & Apostrophe(txtNo_id.Text) & "',  Signatur_1=N'" & Apostrophe(txtSig1.Text) & "',  Signatur_2=N'" & Apostrophe(txtSig2.Text) & "',  Signatur_3=N'" & Apostrophe(txtSig3.Text) & "',  Signatur_4=N'" & Apostrophe(txtSig4.Text) & "',  Locate_Bill=N'" & Apostrophe(txtplace.Text) & "'  WHERE ID='18'  ")
+        MDConnection.Conn.Execute("UPDATE Header SET  Header_name=N'" & Apostrophe(txtheader1.Text) & "',  Bill_no=N'" & Apostrophe(txtNo_id.Text) & "',  Signatur_1=N'" & Apostrophe(txtSig1.Text) & "',  Signatur_2=N'" & Apostrophe(txtSig2.Text) & "',  Signatur_3=N'" & Apostrophe(txtSig3.Text) & "',  Signatur_4=N'" & Apostrophe(txtSig4.Text) & "',  Locate_Bill=N'" & Apostrophe(txtplace.Text) & "'  WHERE ID='38'  ")
     End Sub
 #End Region
 
@@ -70,7 +70,7 @@ Public Class Frm_Declining_Porvision
 #End Region
     Private Sub Load_Header()
         With rs
-            MDConnection.LoadRs("SELECT Header_name,Bill_no,Signatur_1,Signatur_2,Signatur_3,Signatur_4,Locate_Bill FROM Header WHERE ID='17' ", rs)
+            MDConnection.LoadRs("SELECT Header_name,Bill_no,Signatur_1,Signatur_2,Signatur_3,Signatur_4,Locate_Bill FROM Header WHERE ID='38' ", rs)
             If .RecordCount > 0 Then
                 txtheader1.Text = .Fields("Header_name").Value.ToString
                 txtSig1.Text = .Fields("Signatur_1").Value.ToString

@@ -418,6 +418,20 @@ Public Class AdjustmentTests
                End Sub)
     End Sub
 
+    ' Each set-up form shows the header its report keeps, not another report's.
+    <Fact>
+    Public Sub TheDecliningProvisionAndThePayablesShowTheirReportsHeader()
+        Ui.Run(Sub()
+                   SignIn("admin", "admin")
+                   Q("DELETE FROM Header WHERE ID IN ('17', '38', '39')")
+                   Q("INSERT INTO Header (ID, off_id, Header_name) VALUES ('17', '01', 'ກະແສເງິນສົດ'), ('38', '01', 'ຄ່າເສື່ອມ'), ('39', '01', 'ໜີ້ຕ້ອງສົ່ງ')")
+                   Dim d = Open(Forms.Frm_Declining_Porvision), p = Open(Forms.Frm_Acount_payable_Receivable)
+                   Assert.Equal("ຄ່າເສື່ອມ", d.txtheader1.Text)
+                   Assert.Equal("ໜີ້ຕ້ອງສົ່ງ", p.txtheader1.Text)
+                   d.Close() : p.Close()
+               End Sub)
+    End Sub
+
     <Fact>
     Public Sub AnUnbalancedOrUnitlessVoucherIsRefusedAndNothingIsWritten()
         Ui.Run(Sub()
