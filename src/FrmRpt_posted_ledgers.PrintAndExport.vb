@@ -206,7 +206,7 @@ Partial Public Class FrmRpt_posted_ledgers
             DT_date2.Value = k
         ElseIf mount = "10" Then
             DT_date1.Value = CDate("1/10/" & selYear)
-            DT_date2.Value = CDate("30/10/" & selYear)
+            DT_date2.Value = CDate("30/09/" & selYear)
         Else
             DT_date1.Value = CDate("1/10/" & selYear)
             Dim k As Date

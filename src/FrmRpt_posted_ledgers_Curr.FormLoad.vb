@@ -270,7 +270,7 @@ Partial Public Class FrmRpt_posted_ledgers_Curr
             DT_date2.Value = DateAdd("d", -1, MdStartDate)
         ElseIf mmonth = "10" Then
             DT_date1.Value = "1/10/" & mYear
-            DT_date2.Value = "30/10/" & mYear
+            DT_date2.Value = "30/09/" & mYear
         Else
             DT_date1.Value = "1/10/" & mYear
 

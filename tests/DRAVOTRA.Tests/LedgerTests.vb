@@ -353,4 +353,38 @@ Public Class LedgerTests
                 End Try
             End Sub)
     End Sub
+
+    ''' <summary>
+    ''' A dollar ledger of October opens the month without October's own lines, as the part of
+    ''' the fiscal year before October holds no day; October picked through the month option and
+    ''' through the month picker.
+    ''' </summary>
+    <Theory>
+    <InlineData("FrmRpt_posted_ledgers")>
+    <InlineData("FrmRpt_posted_ledgers_Curr")>
+    <InlineData("FrmRpt_posted_ledgers_Form2")>
+    Public Sub ALedgerOfOctoberDoesNotCountOctobersLinesInItsOpening(ByVal form As String)
+        Run(Sub()
+                Accounts("11102044", "71102044")
+                Journal(#10/5/2044#, "OC-2044-1", "11102044", 400, 0, "71102044", 0, 400)
+                Q("UPDATE gen_jn SET amt_USD_dr = amt_dr, amt_USD_cr = amt_cr WHERE certify = 'OC-2044-1'")
+                Dim work = AllUser.MWorkSetting
+                Try
+                    AllUser.MWorkSetting = "15/10/2044"
+                    Dim f = Open(NewForm(form))
+                    C(f, "OptMonth").Checked = True
+                    C(f, "Rdo_USD").Checked = True
+                    C(f, "Rdo_acc_all").Checked = True
+                    For Each picked In {False, True}
+                        If picked Then C(f, "dpMonth").Value = #11/1/2044# : C(f, "dpMonth").Value = #10/1/2044#
+                        C(f, "Button2").PerformClick()
+                        Dim rs = Q("SELECT opening, amt_dr, rem FROM RPT_Ledgers WHERE ac_code = '11102044'")
+                        Assert.Equal("0 400 400", String.Join(" ", Array.ConvertAll({"opening", "amt_dr", "rem"}, Function(c) CDec(rs.Fields(c).Value).ToString("0"))))
+                    Next
+                    f.Close()
+                Finally
+                    AllUser.MWorkSetting = work
+                End Try
+            End Sub)
+    End Sub
 End Class
