@@ -428,10 +428,11 @@ Partial Public Class FrmRpt_Acc_payable
     Private Sub DT_year2_ValueChanged(ByVal sender As Object, ByVal e As EventArgs) Handles DT_year2.ValueChanged
         Dim cdate6m As Integer
         cdate6m = DT_year2.Value.Year
+        ' Set first: its handler writes the calendar year, which the fiscal year below replaces.
+        DT_year1.Value = Format(CDate("1" & "/" & "10" & "/" & (cdate6m - 1)), "dd/MM/yyyy")
         ' The fiscal year is named by its closing year: picking 2024 gives 1/10/2023 to
         ' 30/09/2024.
         dpFromDate.Value = Format(CDate("1" & "/" & "10" & "/" & (cdate6m - 1)), "dd/MM/yyyy")
         dpToDate.Value = CDate("30" & "/" & "09" & "/" & cdate6m)
-        DT_year1.Value = Format(CDate("1" & "/" & "10" & "/" & (cdate6m - 1)), "dd/MM/yyyy")
     End Sub
 End Class

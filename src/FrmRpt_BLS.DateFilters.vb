@@ -417,11 +417,12 @@ Partial Class FrmRpt_BLS
 
         Dim Year1 As Integer = DT_year2.Value.Year
 
+        ' Set first: its handler writes the calendar year, which the fiscal year below replaces.
+        DT_year1.Value = Format(CDate("1" & "/" & "10" & "/" & Year1 - 1), "dd/MM/yyyy")
         ' The fiscal year is named by the year it ends in. Example: picking 2024 gives 1 Oct 2023
         ' to 30 Sep 2024.
         dpFromDate.Value = Format(CDate("1" & "/" & "10" & "/" & Year1 - 1), "dd/MM/yyyy")
         dpToDate.Value = CDate("30" & "/" & "09" & "/" & Year1)
-        DT_year1.Value = Format(CDate("1" & "/" & "10" & "/" & Year1 - 1), "dd/MM/yyyy")
 
     End Sub
 

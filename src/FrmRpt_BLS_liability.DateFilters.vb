@@ -360,11 +360,12 @@ Partial Public Class FrmRpt_BLS_liability
     Private Sub DT_year2_ValueChanged(ByVal sender As Object, ByVal e As EventArgs) Handles DT_year2.ValueChanged
         Dim YEAR1 As Integer
         YEAR1 = Me.DT_year2.Value.Year
+        ' Set first: its handler writes the calendar year, which the fiscal year below replaces.
+        DT_year1.Value = Format(CDate("1/10/" & YEAR1 - 1), "dd/MM/yyyy")
         ' The fiscal year is named by the year it ends in. DT_year2 2025 gives 01/10/2024 to
         ' 30/09/2025.
         dpFromDate.Value = Format(CDate("1/10/" & YEAR1 - 1), "dd/MM/yyyy")
         dpToDate.Value = "30/09/" & YEAR1
-        DT_year1.Value = Format(CDate("1/10/" & YEAR1 - 1), "dd/MM/yyyy")
     End Sub
 
 End Class

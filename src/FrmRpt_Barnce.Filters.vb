@@ -220,11 +220,12 @@ Partial Public Class FrmRpt_Barnce
     Private Sub DT_year2_ValueChanged(sender As System.Object, e As System.EventArgs) Handles DT_year2.ValueChanged
         Dim mYear As Integer
         mYear = DT_year2.Value.Year
+        ' Set first: its handler writes the calendar year, which the fiscal year below replaces.
+        DT_year1.Value = Format(CDate("1/10/" & mYear - 1), "dd/MM/yyyy")
         ' The fiscal year is named by the year it ends in. DT_year2 = 2025 gives 01/10/2024 to
         ' 30/09/2025.
         dpFromDate.Value = Format(CDate("1/10/" & mYear - 1), "dd/MM/yyyy")
         dpToDate.Value = CDate("30/09/" & mYear)
-        DT_year1.Value = Format(CDate("1/10/" & mYear - 1), "dd/MM/yyyy")
 
     End Sub
 

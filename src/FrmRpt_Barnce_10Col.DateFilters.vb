@@ -228,13 +228,10 @@ Partial Public Class FrmRpt_Barnce_10Col
         ' The fiscal year runs from 1 October of the year before to 30 September of the picked
         ' year.
         Dim X As Integer = DT_year2.Value.Year
+        ' Set first: its handler writes the calendar year, which the fiscal year below replaces.
+        DT_year1.Value = Format(CDate("1/10/" & X - 1), "dd/MM/yyyy")
         dpFromDate.Value = Format(CDate("1/10/" & X - 1), "dd/MM/yyyy")
         dpToDate.Value = CDate("30/09/" & X)
-
-        ' Setting DT_year1 raises DT_year1_ValueChanged whenever the value actually changes. That
-        ' handler rewrites dpFromDate and dpToDate to the calendar year of X - 1, replacing the
-        ' range set just above.
-        DT_year1.Value = Format(CDate("1/10/" & X - 1), "dd/MM/yyyy")
     End Sub
 
     Private Sub DateTimePicker1_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DateTimePicker1.ValueChanged

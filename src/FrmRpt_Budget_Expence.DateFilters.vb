@@ -439,12 +439,13 @@ Partial Public Class FrmRpt_Budget_Expence
 
         Dim Year_2 As Integer
         Year_2 = DT_year2.Value.Year
+        ' Set first: its handler writes the calendar year, which the fiscal year below replaces.
+        DT_year1.Value = CDate(Format(CDate("1/10/" & Year_2 - 1), "dd/MM/yyyy"))
         ' The fiscal year ends in the picked year. For 2024, it runs from 01/10/2023 to
         ' 30/09/2024.
         dpFromDate.Value = CDate(Format(CDate("1/10/" & Year_2 - 1), "dd/MM/yyyy"))
         dpToDate.Value = CDate("30/09/" & Year_2)
 
-        DT_year1.Value = CDate(Format(CDate("1/10/" & Year_2 - 1), "dd/MM/yyyy"))
     End Sub
 
 End Class

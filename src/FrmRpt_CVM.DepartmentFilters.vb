@@ -222,14 +222,12 @@ Partial Public Class FrmRpt_CVM
     Private Sub DT_year2_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DT_year2.ValueChanged
         Dim y As Integer
         y = DT_year2.Value.Year
+        ' Set first: its handler writes the calendar year, which the fiscal year below replaces.
+        DT_year1.Value = Format(CDate("1/10/" & (y - 1)), "dd/MM/yyyy")
         ' Fiscal year y runs from 1 October of y - 1 to 30 September of y. For 2024 that is 1 Oct
         ' 2023 to 30 Sep 2024.
         dpFromDate.Value = Format(CDate("1/10/" & (y - 1)), "dd/MM/yyyy")
         dpToDate.Value = CDate("30/09/" & (y))
-        ' Assigning DT_year1 raises DT_year1_ValueChanged when the value changes. That handler
-        ' rewrites dpFromDate, dpToDate and the label to calendar year y - 1, after the fiscal
-        ' range was set just above.
-        DT_year1.Value = Format(CDate("1/10/" & (y - 1)), "dd/MM/yyyy")
     End Sub
 
     Private Sub DateTimePicker1_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DateTimePicker1.ValueChanged

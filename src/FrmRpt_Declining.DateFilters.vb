@@ -373,11 +373,12 @@ Partial Public Class FrmRpt_Declining
     Private Sub DT_year2_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles DT_year2.ValueChanged
         Dim MyYr As Integer
         MyYr = DT_year2.Value.Year
+        ' Set first: its handler writes the calendar year, which the fiscal year below replaces.
+        DT_year1.Value = CDate(Format(CDate("1/10" & "/" & MyYr - 1), "dd/MM/yyyy"))
         ' The fiscal year ends 30 September of the picked year. For 2019 the range is 1/10/2018 to
         ' 30/09/2019.
         dpFromDate.Value = CDate(Format(CDate("1/10" & "/" & MyYr - 1), "dd/MM/yyyy"))
         dpToDate.Value = CDate("30/09" & "/" & MyYr)
-        DT_year1.Value = CDate(Format(CDate("1/10" & "/" & MyYr - 1), "dd/MM/yyyy"))
     End Sub
 
 

@@ -352,10 +352,11 @@ Partial Public Class FrmRpt_Financial_Table2
     Private Sub DT_year2_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DT_year2.ValueChanged
         Dim y As Integer
         y = DT_year2.Value.Year
+        ' Set first: its handler writes the calendar year, which the fiscal year below replaces.
+        DT_year1.Value = Format(CDate("1/10/" & y - 1), "dd/MM/yyyy")
         ' The fiscal year ends in the picker's year: 2024 gives 01/10/2023 to 30/09/2024.
         dpFromDate.Value = Format(CDate("1/10/" & y - 1), "dd/MM/yyyy")
         dpToDate.Value = CDate("30/09/" & y)
-        DT_year1.Value = Format(CDate("1/10/" & y - 1), "dd/MM/yyyy")
 
     End Sub
 End Class

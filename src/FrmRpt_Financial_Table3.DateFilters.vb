@@ -350,12 +350,13 @@ Partial Class FrmRpt_Financial_Table3
     Private Sub DT_year2_ValueChanged(sender As Object, e As EventArgs) Handles DT_year2.ValueChanged
 
         Dim YIFY As Integer = DT_year2.Value.Year
+        ' Set first: its handler writes the calendar year, which the fiscal year below replaces.
+        DT_year1.Value = Format(CDate("1/10/" & YIFY - 1), "dd/MM/yyyy")
         ' Fiscal year YIFY runs from 1 October of YIFY − 1 to 30 September of YIFY. For 2024 that
         ' is 01/10/2023 to 30/09/2024.
         dpFromDate.Value = Format(CDate("1/10/" & YIFY - 1), "dd/MM/yyyy")
         dpToDate.Value = CDate("30/09/" & YIFY)
 
-        DT_year1.Value = Format(CDate("1/10/" & YIFY - 1), "dd/MM/yyyy")
     End Sub
 
 End Class

@@ -389,11 +389,12 @@ Partial Public Class FrmRpt_Financial_statment
     Private Sub DT_year2_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DT_year2.ValueChanged
         Dim yeardb As Integer = DT_year2.Value.Year
 
+        ' Set first: its handler writes the calendar year, which the fiscal year below replaces.
+        DT_year1.Value = Format(CDate("1/10/" & yeardb - 1), "dd/MM/yyyy")
         ' The October-based year is named by the year it ends in. DT_year2 set to 2024 gives
         ' 1/10/2023 to 30/09/2024.
         dpFromDate.Value = Format(CDate("1/10/" & yeardb - 1), "dd/MM/yyyy")
         dpToDate.Value = CDate("30/09/" & yeardb)
-        DT_year1.Value = Format(CDate("1/10/" & yeardb - 1), "dd/MM/yyyy")
     End Sub
 
 End Class

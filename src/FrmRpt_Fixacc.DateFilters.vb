@@ -375,11 +375,12 @@ Partial Public Class FrmRpt_Fixacc
     Private Sub DT_year2_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles DT_year2.ValueChanged
         Dim DtYr As Integer
         DtYr = DT_year2.Value.Year
+        ' Set first: its handler writes the calendar year, which the fiscal year below replaces.
+        DT_year1.Value = Format(CDate("1" & "/10/" & DtYr - 1), "dd/MM/yyyy")
         ' The fiscal year is labelled by its ending year. For example, 2025 gives 1/10/2024 to
         ' 30/9/2025.
         dpFromDate.Value = Format(CDate("1" & "/10/" & DtYr - 1), "dd/MM/yyyy")
         dpToDate.Value = CDate("30" & "/09/" & DtYr)
-        DT_year1.Value = Format(CDate("1" & "/10/" & DtYr - 1), "dd/MM/yyyy")
     End Sub
 
 End Class

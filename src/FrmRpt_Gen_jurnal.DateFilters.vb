@@ -367,12 +367,10 @@ Partial Public Class FrmRpt_Gen_jurnal
     Private Sub DT_year2_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DT_year2.ValueChanged
 
         Dim dyear As Integer = DT_year2.Value.Year
+        ' Set first: its handler writes the calendar year, which the fiscal year below replaces.
+        DT_year1.Value = Format(CDate("1" & "/" & "10" & "/" & dyear - 1), "dd/MM/yyyy")
         dpFromDate.Value = Format(CDate("1" & "/" & "10" & "/" & dyear - 1), "dd/MM/yyyy")
         dpToDate.Value = CDate("30" & "/" & "09" & "/" & dyear)
-
-        ' Setting DT_year1 raises its handler, which resets the pickers to the calendar year of
-        ' its value (2023 in the example) and writes the yearly caption.
-        DT_year1.Value = Format(CDate("1" & "/" & "10" & "/" & dyear - 1), "dd/MM/yyyy")
 
 
     End Sub

@@ -368,11 +368,10 @@ Partial Public Class FrmRpt_In_come_Core_Out
     End Sub
     Private Sub DT_year2_ValueChanged(sender As System.Object, e As System.EventArgs) Handles DT_year2.ValueChanged
         Dim yy As Integer = DT_year2.Value.Year
+        ' Set first: its handler writes the calendar year, which the fiscal year below replaces.
+        DT_year1.Value = Format(CDate("1/10/" & yy - 1), "dd/MM/yyyy")
         ' Fiscal year: 2024 gives 01/10/2023 to 30/09/2024.
         dpFromDate.Value = Format(CDate("1/10/" & yy - 1), "dd/MM/yyyy")
         dpToDate.Value = CDate("30/09/" & yy)
-        ' Setting DT_year1 raises DT_year1_ValueChanged when the value differs. That handler
-        ' rewrites dpFromDate and dpToDate and calls load_date.
-        DT_year1.Value = Format(CDate("1/10/" & yy - 1), "dd/MM/yyyy")
     End Sub
 End Class

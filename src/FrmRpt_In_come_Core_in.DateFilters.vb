@@ -474,11 +474,10 @@ Partial Public Class FrmRpt_In_come_Core_in
         Dim d1 As Integer
 
         d1 = DT_year2.Value.Year
+        ' Set first: its handler writes the calendar year, which the fiscal year below replaces.
+        DT_year1.Value = CDate(Format(CDate("1/10/" & d1 - 1), "dd/MM/yyyy"))
         dpFromDate.Value = CDate(Format(CDate("1/10/" & d1 - 1), "dd/MM/yyyy"))
         dpToDate.Value = CDate("30/09/" & d1)
-        ' When this changes DT_year1, it raises DT_year1_ValueChanged. That handler resets the
-        ' range to the calendar year containing 1 October and rebuilds the headings.
-        DT_year1.Value = CDate(Format(CDate("1/10/" & d1 - 1), "dd/MM/yyyy"))
     End Sub
 
 

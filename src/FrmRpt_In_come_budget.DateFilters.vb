@@ -379,11 +379,10 @@ Partial Public Class FrmRpt_In_come_budget
 
     Private Sub DT_year2_ValueChanged(ByVal sender As Object, ByVal e As EventArgs) Handles DT_year2.ValueChanged
         Dim LngYear As Integer = Me.DT_year2.Value.Year
+        ' Set first: its handler writes the calendar year, which the fiscal year below replaces.
+        DT_year1.Value = Format(CDate("1/10/" & LngYear - 1), "dd/MM/yyyy")
         ' The fiscal year is named by the year it ends in: 2024 gives 1/10/2023 to 30/09/2024.
         dpFromDate.Value = Format(CDate("1/10/" & LngYear - 1), "dd/MM/yyyy")
         dpToDate.Value = CDate("30/09/" & LngYear)
-        ' Assigning DT_year1 raises DT_year1_ValueChanged whenever the value actually changes,
-        ' which rewrites dpFromDate and dpToDate from DT_year1's year and calls load_date.
-        DT_year1.Value = Format(CDate("1/10/" & LngYear - 1), "dd/MM/yyyy")
     End Sub
 End Class

@@ -354,11 +354,12 @@ Partial Public Class FrmRpt_Income_by_Cat
 
     Private Sub DT_year2_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DT_year2.ValueChanged
         Dim YY As Integer = DT_year2.Value.Year
+        ' Set first: its handler writes the calendar year, which the fiscal year below replaces.
+        DT_year1.Value = Format(CDate("1/10/" & YY - 1), "dd/MM/yyyy")
         ' The fiscal year runs October to September. For example, YY 2024 gives 01/10/2023 to
         ' 30/09/2024.
         dpFromDate.Value = Format(CDate("1/10/" & YY - 1), "dd/MM/yyyy")
         dpToDate.Value = "30/09/" & YY
-        DT_year1.Value = Format(CDate("1/10/" & YY - 1), "dd/MM/yyyy")
     End Sub
 
 End Class

@@ -355,11 +355,12 @@ Partial Public Class FrmRpt_Income_by_detail
 
     Private Sub DT_year2_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles DT_year2.ValueChanged
         Dim Ny As Integer = DT_year2.Value.Year
+        ' Set first: its handler writes the calendar year, which the fiscal year below replaces.
+        DT_year1.Value = Format(CDate("1/10/" & Ny - 1), "dd/MM/yyyy")
         ' The fiscal year named Ny runs from 1 October of Ny-1 to 30 September of Ny. For example,
         ' 2024 gives 01/10/2023 to 30/09/2024.
         dpFromDate.Value = Format(CDate("1/10/" & Ny - 1), "dd/MM/yyyy")
         dpToDate.Value = CDate("30/09/" & Ny)
-        DT_year1.Value = Format(CDate("1/10/" & Ny - 1), "dd/MM/yyyy")
 
     End Sub
 End Class

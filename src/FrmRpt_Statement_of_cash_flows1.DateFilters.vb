@@ -255,10 +255,11 @@ Partial Public Class FrmRpt_Statement_of_cash_flows1
 
     Private Sub DT_year2_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles DT_year2.ValueChanged
         Dim B_YY As Integer = DT_year2.Value.Year
+        ' Set first: its handler writes the calendar year, which the fiscal year below replaces.
+        DT_year1.Value = Format(CDate("1/10/" & B_YY - 1), "dd/MM/yyyy")
         ' Fiscal year ending 30 September: 2025 gives 01/10/2024 to 30/09/2025.
         dpFromDate.Value = Format(CDate("1/10/" & B_YY - 1), "dd/MM/yyyy")
         dpToDate.Value = CDate("30/09/" & B_YY)
-        DT_year1.Value = Format(CDate("1/10/" & B_YY - 1), "dd/MM/yyyy")
     End Sub
 
     Private Sub DateTimePicker1_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles DateTimePicker1.ValueChanged

@@ -314,11 +314,12 @@ Partial Public Class FrmRpt_Table_money
     Private Sub DT_year2_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DT_year2.ValueChanged
         Dim intyear As Integer
         intyear = DT_year2.Value.Year
+        ' Set first: its handler writes the calendar year, which the fiscal year below replaces.
+        DT_year1.Value = Format(CDate("1/10/" & intyear - 1), "dd/MM/yyyy")
         ' This sets the fiscal year ending in the picked year, so 2024 gives 01/10/2023 to
         ' 30/09/2024.
         dpFromDate.Value = Format(CDate("1/10/" & intyear - 1), "dd/MM/yyyy")
         dpToDate.Value = CDate("30/09/" & intyear)
-        DT_year1.Value = Format(CDate("1/10/" & intyear - 1), "dd/MM/yyyy")
     End Sub
 
     Private Sub DateTimePicker1_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DateTimePicker1.ValueChanged

@@ -289,9 +289,10 @@ Partial Public Class FrmRpt_business
         Day_Star1 = Format(CDate("1/10/" & No_mont - 1), "dd/MM/yyyy")
         day1 = "30/09/" & No_mont
 
+        ' Set first: its handler writes the calendar year, which the fiscal year below replaces.
+        DT_year1.Value = Format(CDate("1/10/" & No_mont - 1), "dd/MM/yyyy")
         Me.dpFromDate.Value = Day_Star1
         Me.dpToDate.Value = day1
-        DT_year1.Value = Format(CDate("1/10/" & No_mont - 1), "dd/MM/yyyy")
     End Sub
 
     Private Sub DateTimePicker1_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DateTimePicker1.ValueChanged

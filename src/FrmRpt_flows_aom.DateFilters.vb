@@ -323,10 +323,11 @@ Partial Public Class FrmRpt_flows_aom
         ' The picked year names the year the fiscal period ends in, e.g. 2024 gives 01/10/2023 to
         ' 30/09/2024.
         iyear = DT_year2.Value.Year
+        ' Set first: its handler writes the calendar year, which the fiscal year below replaces.
+        DT_year1.Value = Format(CDate("1" & "/10/" & iyear - 1), "dd/MM/yyyy")
         dpFromDate.Value = Format(CDate("1" & "/10/" & iyear - 1), "dd/MM/yyyy")
         dpToDate.Value = CDate("30/09/" & iyear)
 
-        DT_year1.Value = Format(CDate("1" & "/10/" & iyear - 1), "dd/MM/yyyy")
     End Sub
 
 

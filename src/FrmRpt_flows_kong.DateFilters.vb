@@ -301,9 +301,10 @@ Partial Public Class FrmRpt_flows_kong
         Dim MiMonth As Integer
         MiMonth = DT_year2.Value.Year
 
+        ' Set first: its handler writes the calendar year, which the fiscal year below replaces.
+        DT_year1.Value = Format(CDate("1" & "/10/" & MiMonth - 1), "dd/MM/yyyy")
         dpFromDate.Value = Format(CDate("1" & "/10/" & MiMonth - 1), "dd/MM/yyyy")
         dpToDate.Value = CDate("30" & "/09/" & MiMonth)
-        DT_year1.Value = Format(CDate("1" & "/10/" & MiMonth - 1), "dd/MM/yyyy")
 
     End Sub
 

@@ -353,12 +353,11 @@ Partial Public Class FrmRpt_posted_ledgers
 
         year_only = DT_year2.Value.Year
 
+        ' Set first: its handler writes the calendar year, which the fiscal year below replaces.
+        DT_year1.Value = Format(CDate("1/10/" & year_only - 1), "dd/MM/yyyy")
         ' The fiscal year for year Y runs from 1 October of Y-1 to 30 September of Y.
         dpFromDate.Value = Format(CDate("1/10/" & year_only - 1), "dd/MM/yyyy")
         dpToDate.Value = "30/09/" & year_only
-        ' DT_year1 gets the start year Y-1, so its handler then rewrites dpFromDate and dpToDate
-        ' to calendar year Y-1.
-        DT_year1.Value = Format(CDate("1/10/" & year_only - 1), "dd/MM/yyyy")
     End Sub
 
     Private Sub DateTimePicker1_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DateTimePicker1.ValueChanged

@@ -265,11 +265,12 @@ Partial Public Class FrmRpt_posted_ledgers_Curr
     Private Sub DT_year2_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DT_year2.ValueChanged
         Dim iYear As Integer
         iYear = Me.DT_year2.Value.Year
+        ' Set first: its handler writes the calendar year, which the fiscal year below replaces.
+        DT_year1.Value = Format(CDate("1/10/" & iYear - 1), "dd/MM/yyyy")
         ' The fiscal year runs 1 October of the previous year to 30 September of the picked year.
         ' Example: 2024 gives 1 Oct 2023 to 30 Sep 2024.
         dpFromDate.Value = Format(CDate("1/10/" & iYear - 1), "dd/MM/yyyy")
         dpToDate.Value = CDate("30/09/" & iYear)
-        DT_year1.Value = Format(CDate("1/10/" & iYear - 1), "dd/MM/yyyy")
     End Sub
 
     Private Sub DateTimePicker1_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DateTimePicker1.ValueChanged

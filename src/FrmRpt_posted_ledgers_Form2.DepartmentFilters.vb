@@ -244,9 +244,10 @@ Partial Public Class FrmRpt_posted_ledgers_Form2
     Private Sub DT_year2_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles DT_year2.ValueChanged
         Dim Year_start As Integer
         Year_start = DT_year2.Value.Year
+        ' Set first: its handler writes the calendar year, which the fiscal year below replaces.
+        DT_year1.Value = Format(CDate("1/10/" & Year_start - 1), "dd/MM/yyyy")
         dpFromDate.Value = Format(CDate("1/10/" & Year_start - 1), "dd/MM/yyyy")
         dpToDate.Value = CDate("30/09/" & Year_start)
-        DT_year1.Value = Format(CDate("1/10/" & Year_start - 1), "dd/MM/yyyy")
     End Sub
 
     Private Sub DateTimePicker1_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles DateTimePicker1.ValueChanged

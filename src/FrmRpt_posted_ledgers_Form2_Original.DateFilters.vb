@@ -258,11 +258,10 @@ Partial Public Class FrmRpt_posted_ledgers_Form2_Original
     Private Sub DT_year2_ValueChanged(sender As Object, e As EventArgs) Handles DT_year2.ValueChanged
         Dim nIN As Integer
         nIN = DT_year2.Value.Year
+        ' Set first: its handler writes the calendar year, which the fiscal year below replaces.
+        DT_year1.Value = Format(CDate("1/10/" & nIN - 1), "dd/MM/yyyy")
         dpFromDate.Value = Format(CDate("1/10/" & nIN - 1), "dd/MM/yyyy")
         dpToDate.Value = CDate("30/09/" & nIN)
-        ' Setting DT_year1 raises DT_year1_ValueChanged when the value actually changes. That
-        ' handler rewrites dpFromDate, dpToDate and txtNo_id from DT_year1's year.
-        DT_year1.Value = Format(CDate("1/10/" & nIN - 1), "dd/MM/yyyy")
 
     End Sub
 

@@ -212,13 +212,14 @@ Partial Public Class FrmRpt_water_install
         Dim vYear As Integer
         vYear = DT_year2.Value.Year
 
+        ' Set first: its handler sets the calendar year and its totals, which the fiscal year
+        ' below replaces and loads again.
+        DT_year1.Value = Format(CDate("1/10/" & vYear - 1), "dd/MM/yyyy")
         ' This gives a fiscal year ending 30 September. For example, DT_year2 set to 2024 gives
         ' 1/10/2023 to 30/09/2024.
         dpFromDate.Value = Format(CDate("1/10/" & vYear - 1), "dd/MM/yyyy")
         dpToDate.Value = CDate("30/09/" & vYear)
-        ' When this changes DT_year1, its ValueChanged handler runs. That handler rewrites
-        ' dpFromDate and dpToDate to the calendar year of DT_year1 and reloads the data.
-        DT_year1.Value = Format(CDate("1/10/" & vYear - 1), "dd/MM/yyyy")
+        LoadData_WT()
 
     End Sub
     Private Sub DateTimePicker1_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DateTimePicker1.ValueChanged

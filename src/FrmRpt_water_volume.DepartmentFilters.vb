@@ -240,14 +240,14 @@ Partial Public Class FrmRpt_water_volume
         Dim MiRunning_Year As Integer
         MiRunning_Year = DT_year2.Value.Year
 
+        ' Set first: its handler sets the calendar year and its totals, which the fiscal year
+        ' below replaces and loads again.
+        DT_year1.Value = Format((CDate("1" & "/" & "10" & "/" & MiRunning_Year - 1)), "dd/MM/yyyy")
         ' The fiscal year runs October to September. Picking 2024 gives 1/10/2023 to 30/09/2024.
         ' These date strings are day-first, so CDate must parse them under a day-first culture.
         dpFromDate.Value = Format((CDate("1" & "/" & "10" & "/" & MiRunning_Year - 1)), "dd/MM/yyyy")
         dpToDate.Value = CDate("30" & "/" & "09" & "/" & MiRunning_Year)
-        ' Setting DT_year1 raises DT_year1_ValueChanged when the value changes. That handler
-        ' resets the range to the calendar year of the fiscal start and reloads. Because it runs
-        ' last, its dates are the ones that remain, e.g. 1/1/2023–31/12/2023.
-        DT_year1.Value = Format((CDate("1" & "/" & "10" & "/" & MiRunning_Year - 1)), "dd/MM/yyyy")
+        Call LoadData_WT()
 
     End Sub
 

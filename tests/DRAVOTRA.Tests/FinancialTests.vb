@@ -288,4 +288,41 @@ Public Class FinancialTests
                    Done(f)
                End Sub)
     End Sub
+
+    ''' <summary>The fiscal year picked in the second year picker runs from 1 October to 30 September.</summary>
+    <Theory>
+    <InlineData("FrmRpt_Financial_statment")>
+    <InlineData("FrmRpt_Financial_Table1")>
+    <InlineData("FrmRpt_Financial_Table2")>
+    <InlineData("FrmRpt_Financial_Table3")>
+    <InlineData("FrmRpt_Fixacc")>
+    <InlineData("FrmRpt_Declining")>
+    <InlineData("FrmRpt_Acc_payable")>
+    <InlineData("FrmRpt_Budget_Expence")>
+    <InlineData("FrmRpt_CVM")>
+    <InlineData("FrmRpt_Table_money")>
+    Public Sub TheFiscalYearPickerSetsOctoberToSeptember(ByVal form As String)
+        Ui.Run(Sub()
+                   Dim f = Open(form)
+                   PickFiscalYear(f)
+                   Assert.Equal("01/10/2044 - 30/09/2045", Period(f))
+                   Done(f)
+               End Sub)
+    End Sub
+
+    ''' <summary>A water report's fiscal year takes the quantities of its own months.</summary>
+    <Theory>
+    <InlineData("FrmRpt_water_install", "Monthly_installation (DT_Month, txtQty, txtAmt, txtpeang_out)", "70, 0, 0", "txtQty")>
+    <InlineData("FrmRpt_water_volume", "Monthly_water (DT_Month, Qty_lit, Qty_Pay, Qty_Waste, Amt_pay)", "70, 0, 0, 0", "txtQty_lit")>
+    Public Sub AWaterReportsFiscalYearTakesItsMonthsQuantities(ByVal form As String, ByVal table As String, ByVal values As String, ByVal qtyBox As String)
+        Ui.Run(Sub()
+                   Q("DELETE FROM " & table.Split(" "c)(0))
+                   Q("INSERT INTO " & table & " VALUES ('2045-03-01', " & values & ")")
+                   Dim f = Open(form)
+                   PickFiscalYear(f)
+                   Assert.Equal("01/10/2044 - 30/09/2045", Period(f))
+                   Assert.Equal("70.00", C(f, qtyBox).Text)
+                   Done(f)
+               End Sub)
+    End Sub
 End Class

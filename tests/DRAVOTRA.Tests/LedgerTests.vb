@@ -387,4 +387,22 @@ Public Class LedgerTests
                 End Try
             End Sub)
     End Sub
+
+    ''' <summary>The fiscal year picked in the second year picker runs from 1 October to 30 September.</summary>
+    <Theory>
+    <InlineData("FrmRpt_Gen_jurnal")>
+    <InlineData("FrmRpt_Barnce")>
+    <InlineData("FrmRpt_Barnce_10Col")>
+    <InlineData("FrmRpt_posted_ledgers")>
+    <InlineData("FrmRpt_posted_ledgers_Curr")>
+    <InlineData("FrmRpt_posted_ledgers_Form2")>
+    <InlineData("FrmRpt_posted_ledgers_Form2_Original")>
+    Public Sub TheFiscalYearPickerSetsOctoberToSeptember(ByVal form As String)
+        Run(Sub()
+                Dim f = Open(NewForm(form))
+                PickFiscalYear(f)
+                Assert.Equal("01/10/2044 - 30/09/2045", Period(f))
+                f.Close()
+            End Sub)
+    End Sub
 End Class

@@ -429,4 +429,25 @@ Public Class StatementTests
                    Assert.Equal("   AND    Cus_ID=N'SP81'  ", CType(C(f, "txtcus_ID"), TextBox).Text)
                End Sub)
     End Sub
+
+    ''' <summary>The fiscal year picked in the second year picker runs from 1 October to 30 September.</summary>
+    <Theory>
+    <InlineData("FrmRpt_BLS")>
+    <InlineData("FrmRpt_BLS_liability")>
+    <InlineData("FrmRpt_Income_by_detail")>
+    <InlineData("FrmRpt_Income_by_Cat")>
+    <InlineData("FrmRpt_In_come_budget")>
+    <InlineData("FrmRpt_In_come_Core_in")>
+    <InlineData("FrmRpt_In_come_Core_Out")>
+    <InlineData("FrmRpt_business")>
+    <InlineData("FrmRpt_Statement_of_cash_flows1")>
+    <InlineData("FrmRpt_flows_kong")>
+    <InlineData("FrmRpt_flows_aom")>
+    Public Sub TheFiscalYearPickerSetsOctoberToSeptember(ByVal form As String)
+        Ui.Run(Sub()
+                   Dim f = Open(form)
+                   PickFiscalYear(f)
+                   Assert.Equal("01/10/2044 - 30/09/2045", Period(f))
+               End Sub)
+    End Sub
 End Class

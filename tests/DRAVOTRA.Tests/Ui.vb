@@ -224,4 +224,15 @@ Public Module Steps
         Dim v = Preview()
         Return If(v Is Nothing, Nothing, CType(v.ReportSource, CrystalDecisions.CrystalReports.Engine.ReportDocument))
     End Function
+
+    ''' <summary>The report period a form's from and to pickers hold, as "dd/MM/yyyy - dd/MM/yyyy".</summary>
+    Public Function Period(ByVal f As Form) As String
+        Return Format(C(f, "dpFromDate").Value, "dd/MM/yyyy") & " - " & Format(C(f, "dpToDate").Value, "dd/MM/yyyy")
+    End Function
+
+    ''' <summary>Takes the year option and picks the fiscal year 2045 in the second year picker.</summary>
+    Public Sub PickFiscalYear(ByVal f As Form)
+        C(f, "OptYear").Checked = True
+        C(f, "DT_year2").Value = #9/30/2045#
+    End Sub
 End Module
