@@ -56,7 +56,7 @@ Partial Public Class FrmRpt_Acc_payable
             DT_date2.Value = Mdate
         ElseIf (month_M = "10") Then
             DT_date1.Value = "1/10/" & Year_M
-            DT_date2.Value = "30/10/" & Year_M
+            DT_date2.Value = "30/09/" & Year_M
         Else
             DT_date1.Value = "1/10/" & Year_M
             M = MdStartDate

@@ -59,7 +59,7 @@ Partial Public Class FrmRpt_Fixacc
 
         ElseIf MMonth = "10" Then
             DT_date1.Value = CDate("1" & "/" & "10" & "/" & CStr(MYear))
-            DT_date2.Value = CDate("30" & "/" & "10" & "/" & CStr(MYear))
+            DT_date2.Value = CDate("30" & "/" & "09" & "/" & CStr(MYear))
 
         Else
             DT_date1.Value = CDate("1" & "/" & "10" & "/" & CStr(MYear))

@@ -93,7 +93,7 @@ Partial Public Class FrmRpt_In_come_budget
             DT_date2.Value = DateAdd("d", -1, MdStartDate)
         ElseIf Current_Month = "10" Then
             DT_date1.Value = "1/10/" & current_year
-            DT_date2.Value = "30/10/" & current_year
+            DT_date2.Value = "30/09/" & current_year
         Else
             DT_date1.Value = "1/10/" & current_year
             DT_date2.Value = DateAdd("d", -1, MdStartDate)
