@@ -264,12 +264,11 @@ Public Class Frm_Budget
 
                 ' Replacing deletes every row with this year, account, unit and donor, then
                 ' inserts one new row, so the key holds one row afterwards. The delete must run
-                ' first or the insert adds a second row.
-                Mysql = " delete AP_Budget where  Year1=N'" & Format(DT_year1.Value, "yyyy") & "' and Ac_code = '" & SqlText(txtAcc_code.Text) & "'    and com_ID = '" & SqlText(txt_Component_id.Text) & "' and don_id = '" & SqlText(txtdonnor_id.Text) & "' "
-                Conn.Execute(Mysql)
-
+                ' first or the insert adds a second row. The insert's text is built before the
+                ' delete, so a box that CDbl cannot read stops the save with the plan still stored.
                 Mysql = "INSERT INTO   AP_Budget (Auto_no,DT_Save, DT_Year1, Year1, Ac_code, off_id, com_ID,  Don_ID, Amt, Curr_i, Rate_i,percen, T10, T11, T12, T1, T2, T3, T4, T5, T6, T7, T8, T9,Total,Dift,sum6_ton,sum6_thay,  lst_updt, lst_usr, Pc_nm) " & _
                         " VALUES(N'" & SqlText(txt_no.Text) & "', N'" & Format(DT_come.Value, "yyyy-MM-dd") & "', N'" & Format(dpFromDate.Value, "yyyy-MM-dd") & "', N'" & Format(DT_year1.Value, "yyyy") & "', N'" & SqlText(txtAcc_code.Text) & "', N'" & SqlText(AllUser.Off_Id) & "', N'" & SqlText(txt_Component_id.Text) & "', N'" & SqlText(txtdonnor_id.Text) & "', " & CDbl(txtAmt.Text) & ", N'" & SqlText(CMB_Curr.Text) & "', " & CDbl(txtRate.Text) & ", " & CDbl(txtpercen.Text) & ", " & CDbl(txtT10.Text) & ", " & CDbl(txtT11.Text) & ", " & CDbl(txtT12.Text) & ", " & CDbl(txtT1.Text) & ", " & CDbl(txtT2.Text) & ", " & CDbl(txtT3.Text) & ", " & CDbl(txtT4.Text) & ", " & CDbl(txtT5.Text) & ", " & CDbl(txtT6.Text) & ", " & CDbl(txtT7.Text) & ", " & CDbl(txtT8.Text) & ", " & CDbl(txtT9.Text) & ", " & CDbl(txtTotal.Text) & ", " & CDbl(txtDift.Text) & ", " & CDbl(txtsum1.Text) & ", " & CDbl(txtsum2.Text) & ", Getdate(), N'" & SqlText(AllUser.MUserName) & "', N'" & SqlText(AllUser.COMPUTER_NM) & "')"
+                Conn.Execute(" delete AP_Budget where  Year1=N'" & Format(DT_year1.Value, "yyyy") & "' and Ac_code = '" & SqlText(txtAcc_code.Text) & "'    and com_ID = '" & SqlText(txt_Component_id.Text) & "' and don_id = '" & SqlText(txtdonnor_id.Text) & "' ")
                 Conn.Execute(Mysql)
 
                 MsgBox("Save complete!")

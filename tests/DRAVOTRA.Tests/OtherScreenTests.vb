@@ -179,6 +179,42 @@ Public Class OtherScreenTests
                End Sub)
     End Sub
 
+    ' Opened for editing on a plan that is not found, the boxes stay empty; the amount typed
+    ' without Enter leaves the months empty, so the save stops, and the stored plan stays.
+    <Fact>
+    Public Sub ABudgetReplacedWithEmptyMonthsKeepsTheStoredPlan()
+        Ui.Run(Sub()
+                   SignIn("admin", "admin")
+                   Q("INSERT INTO ACC_CODE (AC_CODE, Name_L) VALUES (?, ?)", "6803", "ຄ່ານ້ຳມັນ")
+                   Q("INSERT INTO AP_Office (off_id, off_nm) VALUES (?, ?)", "010803", "ໜ່ວຍງານ ນ້ຳ 803")
+                   AllUser.EditActive = False
+                   Dim f = Open(DRAVOTRA.My.MyProject.Forms.Frm_Budget)
+                   f.Cmb_Component.Text = "ໜ່ວຍງານ ນ້ຳ 803"
+                   f.txtAcc_code.Text = "6803"
+                   Key(f.txtAcc_code, Keys.Enter)
+                   f.txtAmt.Text = "1200"
+                   Key(f.txtAmt, Keys.Enter)
+                   f.Button2.PerformClick()
+                   f.Close()
+
+                   AllUser.EditActive = True
+                   AllUser.Acc_Code = "6803"
+                   AllUser.SaleID_PO = "010899"
+                   MDOffice.Acc1 = Year(CDate(AllUser.MWorkSetting))
+                   f = Open(DRAVOTRA.My.MyProject.Forms.Frm_Budget)
+                   f.Cmb_Component.Text = "ໜ່ວຍງານ ນ້ຳ 803"
+                   f.txtAcc_code.Text = "6803"
+                   Key(f.txtAcc_code, Keys.Enter)
+                   f.txtAmt.Text = "2400"
+                   Assert.Throws(Of InvalidCastException)(AddressOf f.Button2.PerformClick)
+                   f.Close()
+                   AllUser.EditActive = False
+                   Dim rs = Q("SELECT Amt FROM AP_Budget WHERE Ac_code = ? AND com_ID = ?", "6803", "010803")
+                   Assert.Equal(1, rs.RecordCount)
+                   Assert.Equal(1200.0, CDbl(rs!Amt.Value))
+               End Sub)
+    End Sub
+
     <Fact>
     Public Sub ChangingAnAccountCodeMovesItsJournalAndOpeningLines()
         Ui.Run(Sub()
