@@ -200,7 +200,7 @@ Partial Public Class Frm_General_Jurnal_List
     Private Sub LoadData()
         Dim RsCs As ADODB.Recordset
         Dim SqlStr As String
-        RsCs = rs
+        RsCs = RSC
         Fg1.Rows = 1
         ' "where 1=1" lets every filter fragment begin with AND. Rows come ordered by work date,
         ' then certificate number.
