@@ -362,7 +362,7 @@ Partial Public Class Frm_Acc_Gen_List
                 End With
 
             Catch ex As Exception
-
+                MsgBox("Export failed: " & ex.Message, MsgBoxStyle.Exclamation)
             End Try
 
         End If

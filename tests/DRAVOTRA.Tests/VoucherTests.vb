@@ -473,27 +473,36 @@ Public Class VoucherTests
                 Dim list = OpenList()
                 Dim folder = IO.Path.Combine(IO.Path.GetTempPath(), "gl-export-" & Guid.NewGuid().ToString("N"))
                 IO.Directory.CreateDirectory(folder)
-                list.FolderBrowserDialog1.SelectedPath = folder
                 ' The folder dialog is answered OK, on the folder chosen before.
-                Dim t As New Timer With {.Interval = 200}
-                AddHandler t.Tick, Sub()
-                                       For Each f As Form In Application.OpenForms
-                                           If f.Modal AndAlso f.GetType().Name <> "MessageBoxForm" Then
-                                               f.AcceptButton.PerformClick()
-                                               t.Stop()
-                                               Return
-                                           End If
-                                       Next
-                                   End Sub
-                t.Start()
-                list.Button14.PerformClick()
-                t.Dispose()
+                Dim export = Sub()
+                                 list.FolderBrowserDialog1.SelectedPath = folder
+                                 Dim t As New Timer With {.Interval = 200}
+                                 AddHandler t.Tick, Sub()
+                                                        For Each f As Form In Application.OpenForms
+                                                            If f.Modal AndAlso f.GetType().Name <> "MessageBoxForm" Then
+                                                                f.AcceptButton.PerformClick()
+                                                                t.Stop()
+                                                                Return
+                                                            End If
+                                                        Next
+                                                    End Sub
+                                 t.Start()
+                                 Ui.Shown.Clear()
+                                 list.Button14.PerformClick()
+                                 t.Dispose()
+                             End Sub
+                export()
                 Dim file = IO.Path.Combine(folder, "GL01-03-2026 to 31-03-2026.xlsx")
                 Assert.True(IO.File.Exists(file), String.Join(",", IO.Directory.GetFiles(folder)))
                 Dim lines = IO.File.ReadAllLines(file)
                 Assert.StartsWith("ວັນທີ", lines(0))
                 Assert.Contains(lines, Function(l) l.Contains(certify) AndAlso l.Contains("1111"))
                 Assert.Contains(lines, Function(l) l.Contains(certify) AndAlso l.Contains("4111"))
+                Assert.Equal({"Export Complete"}, Ui.Shown.ToArray())
+                ' A chosen folder that is no longer there: the user is told the export failed.
+                IO.Directory.Delete(folder, True)
+                export()
+                Assert.StartsWith("Export failed", Ui.Shown.Single())
                 list.Close()
             End Sub)
     End Sub
