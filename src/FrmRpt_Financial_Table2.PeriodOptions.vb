@@ -58,7 +58,7 @@ Partial Public Class FrmRpt_Financial_Table2
         ElseIf M_month = "10" Then
 
             DT_date1.Value = "1/10/" & DT_year
-            DT_date2.Value = "30/10/" & DT_year
+            DT_date2.Value = "30/09/" & DT_year
         Else
 
             DT_date1.Value = "1/10/" & DT_year

@@ -222,7 +222,7 @@ Partial Public Class FrmRpt_In_come_Core_Out
                 DT_date2.Value = dpToDate.Value
             ElseIf thisMonth = "10" Then
                 DT_date1.Value = CDate("1/10/" & thisYear)
-                DT_date2.Value = CDate("30/10/" & thisYear)
+                DT_date2.Value = CDate("30/09/" & thisYear)
             Else
                 ' Months 11 and 12 run from 1 October to the day before the selected month starts;
                 ' November 2024 gives 1/10/2024 to 31/10/2024.

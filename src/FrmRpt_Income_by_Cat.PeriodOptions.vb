@@ -60,7 +60,7 @@ Partial Public Class FrmRpt_Income_by_Cat
 
         ElseIf mMonth = "10" Then
             DT_date1.Value = CDate("1" & "/" & "10" & "/" & MyYear)
-            DT_date2.Value = CDate("30" & "/" & "10" & "/" & MyYear)
+            DT_date2.Value = CDate("30" & "/" & "09" & "/" & MyYear)
 
         Else
             DT_date1.Value = CDate("1" & "/" & "10" & "/" & MyYear)
