@@ -243,7 +243,7 @@ Partial Public Class FrmRpt_Acc_payable
                 DT_date1.Value = Format(CDate("1/10/" & mYear - 1), "dd/MM/yyyy")
                 MDateTo = MdStartDate
                 MDateTo = DateAdd("d", -1, MdStartDate)
-                DT_date2.Value = dpToDate.Value
+                DT_date2.Value = MDateTo
             ElseIf mCMonth = "10" Then
                 DT_date1.Value = "1/10/" & mYear
                 DT_date2.Value = "30/10/" & mYear

@@ -219,7 +219,7 @@ Partial Public Class FrmRpt_In_come_Core_Out
                 Dim MdStartDateTo As Date
                 MdStartDateTo = MdStartDate
                 MdStartDateTo = DateAdd("d", -1, MdStartDate)
-                DT_date2.Value = dpToDate.Value
+                DT_date2.Value = MdStartDateTo
             ElseIf thisMonth = "10" Then
                 DT_date1.Value = CDate("1/10/" & thisYear)
                 DT_date2.Value = CDate("30/09/" & thisYear)
