@@ -129,15 +129,6 @@ Partial Public Class FrmRpt_Acc_payable
         S_code = ""
 
         Open_code = ""
-        ' In this branch the month before the chosen one is used for the "previous" caption, so
-        ' month 5 gives "To 04/yyyy". January stays at 1, so its caption names month 01 of the
-        ' same year rather than the prior December.
-        Mydate = Month(dpMonth.Value)
-
-        If Mydate > 1 Then
-            Mydate = Mydate - 1
-        End If
-
 
         ' The six-month and month-to-month options set no captions, so txtT1 to txtT4 keep
         ' whatever text they held from the previous run.
@@ -146,9 +137,7 @@ Partial Public Class FrmRpt_Acc_payable
                 txtT1.Text = "This Year:"
                 txtT2.Text = Format(dpToDate.Value, "dd/MM/yyyy")
                 txtT3.Text = "Previous"
-                ' The string month/year is parsed back into a Date only so it can be reformatted
-                ' as MM/yyyy.
-                txtT4.Text = "To " & Format(CType(Mydate & "/" & Year(dpMonth.Value), Date), "MM/yyyy")
+                txtT4.Text = "To " & Format(DateAdd("m", -1, dpMonth.Value), "MM/yyyy")
             ElseIf OptGrp.Checked = True Then
                 txtT1.Text = "This Year:"
                 txtT2.Text = ""
@@ -175,7 +164,7 @@ Partial Public Class FrmRpt_Acc_payable
                 txtT1.Text = "ເດືອນນີ້ ປິດບັນຊີ ວັນທີ:"
                 txtT2.Text = Format(dpToDate.Value, "dd/MM/yyyy")
                 txtT3.Text = "ເດືອນຜ່ານມາ"
-                txtT4.Text = "ຮອດ " & Format(CType(Mydate & "/" & Year(dpMonth.Value), Date), "MM/yyyy")
+                txtT4.Text = "ຮອດ " & Format(DateAdd("m", -1, dpMonth.Value), "MM/yyyy")
             ElseIf OptGrp.Checked = True Then
                 txtT1.Text = "ເຄື່ອນໄຫວໃນງວດນີ້"
                 txtT2.Text = ""

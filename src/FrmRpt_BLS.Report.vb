@@ -37,19 +37,14 @@ Partial Public Class FrmRpt_BLS
         SUM_OPENSUPP()
 
         '********************
-        Dim myMonth As Integer = Month(dpMonth.Value)
-        If myMonth > 1 Then
-            myMonth = myMonth - 1
-        End If
+        Dim myMonth As Integer
 
         If Lang = True Then
             If OptMonth.Checked = True Then
                 txtT1.Text = "This Year:"
                 txtT2.Text = Format(dpToDate.Value, "dd/MM/yyyy")
                 txtT3.Text = "Previous"
-                ' CDate reads this month/year text using the machine's regional settings, so the
-                ' order it accepts follows the current culture.
-                txtT4.Text = "To " & Format(CDate(myMonth & "/" & Year(dpMonth.Value)), "MM/yyyy")
+                txtT4.Text = "To " & Format(DateAdd("m", -1, dpMonth.Value), "MM/yyyy")
             ElseIf OptGrp.Checked = True Then
                 txtT1.Text = "This Year:"
                 txtT2.Text = ""
@@ -75,7 +70,7 @@ Partial Public Class FrmRpt_BLS
                 txtT1.Text = "ເດືອນນີ້ ປິດບັນຊີ ວັນທີ:"
                 txtT2.Text = Format(dpToDate.Value, "dd/MM/yyyy")
                 txtT3.Text = "ເດືອນຜ່ານມາ"
-                txtT4.Text = "ຮອດ " & Format(CDate(myMonth & "/" & Year(dpMonth.Value)), "MM/yyyy")
+                txtT4.Text = "ຮອດ " & Format(DateAdd("m", -1, dpMonth.Value), "MM/yyyy")
             ElseIf OptGrp.Checked = True Then
                 txtT1.Text = "ເຄື່ອນໄຫວໃນງວດນີ້"
                 txtT2.Text = ""

@@ -39,22 +39,12 @@ Partial Public Class FrmRpt_BLS_liability
         AllUser.S_code = ""
         AllUser.Open_code = ""
 
-        ' M is the month before dpMonth; March gives 2, so txtT4 reads "To 02/yyyy". January stays
-        ' 1, and the year is not changed.
-        M = Month(dpMonth.Value)
-
-
-        If M > 1 Then
-            M = M - 1
-        End If
-
-
         If AllUser.Lang = True Then
             If OptMonth.Checked = True Then
                 txtT1.Text = "This Year:"
                 txtT2.Text = Format(Me.dpToDate.Value, "dd/MM/yyyy")
                 txtT3.Text = "Previous"
-                txtT4.Text = "To " & Format(CDate(M & "/" & Year(dpMonth.Value)), "MM/yyyy")
+                txtT4.Text = "To " & Format(DateAdd("m", -1, dpMonth.Value), "MM/yyyy")
             ElseIf OptGrp.Checked = True Then
                 txtT1.Text = "This Year:"
                 txtT2.Text = ""
@@ -79,7 +69,7 @@ Partial Public Class FrmRpt_BLS_liability
                 txtT1.Text = "ເດືອນນີ້ ປິດບັນຊີ ວັນທີ:"
                 txtT2.Text = Format(Me.dpToDate.Value, "dd/MM/yyyy")
                 txtT3.Text = "ເດືອນຜ່ານມາ"
-                txtT4.Text = "ຮອດ " & Format(CDate(M & "/" & Year(dpMonth.Value)), "MM/yyyy")
+                txtT4.Text = "ຮອດ " & Format(DateAdd("m", -1, dpMonth.Value), "MM/yyyy")
             ElseIf OptGrp.Checked = True Then
                 txtT1.Text = "ເຄື່ອນໄຫວໃນງວດນີ້"
                 txtT2.Text = ""

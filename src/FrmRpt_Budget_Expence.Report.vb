@@ -130,20 +130,13 @@ Partial Public Class FrmRpt_Budget_Expence
             AllUser.Head_RPT = ""
         End If
 
-        ' This is the previous month for the "To MM/yyyy" heading. For example, March gives 2.
-        ' January stays 1 and the year is unchanged.
-        N_Month = Month(Me.dpMonth.Value)
-        If N_Month > 1 Then
-            N_Month = N_Month - 1
-        End If
-
         If AllUser.Lang = True Then
             If Me.OptMonth.Checked = True Then
 
                 Me.txtT1.Text = "This Year:"
                 Me.txtT2.Text = Format(Me.dpToDate.Value, "dd/MM/yyyy")
                 Me.txtT3.Text = "Previous"
-                Me.txtT4.Text = "To " & Format(CDate(N_Month & "/" & Year(Me.dpMonth.Value)), "MM/yyyy")
+                Me.txtT4.Text = "To " & Format(DateAdd("m", -1, Me.dpMonth.Value), "MM/yyyy")
             ElseIf Me.OptGrp.Checked = True Then
                 Me.txtT1.Text = "This Year:"
                 Me.txtT2.Text = ""
@@ -170,7 +163,7 @@ Partial Public Class FrmRpt_Budget_Expence
                 Me.txtT1.Text = "ເດືອນນີ້ ປິດບັນຊີ ວັນທີ:"
                 Me.txtT2.Text = Format(Me.dpToDate.Value, "dd/MM/yyyy")
                 Me.txtT3.Text = "ເດືອນຜ່ານມາ"
-                Me.txtT4.Text = "ຮອດ " & Format(CDate(N_Month & "/" & Year(Me.dpMonth.Value)), "MM/yyyy")
+                Me.txtT4.Text = "ຮອດ " & Format(DateAdd("m", -1, Me.dpMonth.Value), "MM/yyyy")
             ElseIf Me.OptGrp.Checked = True Then
                 Me.txtT1.Text = "ເຄື່ອນໄຫວໃນງວດນີ້"
                 Me.txtT2.Text = ""

@@ -115,15 +115,6 @@ Partial Public Class FrmRpt_Declining
         Sql = "and AP_Office.ck='1'   "
         AllUser.S_code = ""
         AllUser.Open_code = ""
-        ' Despite its name, show_year holds a month number here: the month before the chosen one,
-        ' with January staying 1. For example, May gives 4, so the caption reads "To 04/" followed
-        ' by the year.
-        show_year = DateAndTime.Month(dpMonth.Value)
-
-        If show_year > 1 Then
-            show_year = show_year - 1
-        End If
-
 
         ' Lang = True selects English captions, otherwise Lao. Opt6month and OptMonth_to_month set
         ' nothing, so txtT1 to txtT4 keep whatever they held before.
@@ -132,9 +123,7 @@ Partial Public Class FrmRpt_Declining
                 txtT1.Text = "This Year:"
                 txtT2.Text = Format(dpToDate.Value, "dd/MM/yyyy")
                 txtT3.Text = "Previous"
-                ' The string passed to CDate is month/year, for example "4/" plus the year, and
-                ' Format then prints it as MM/yyyy.
-                txtT4.Text = "To " & Format(CDate(show_year & "/" & DateAndTime.Year(dpMonth.Value)), "MM/yyyy")
+                txtT4.Text = "To " & Format(DateAdd("m", -1, dpMonth.Value), "MM/yyyy")
             ElseIf OptGrp.Checked = True Then
                 txtT1.Text = "This Year:"
                 txtT2.Text = ""
@@ -158,7 +147,7 @@ Partial Public Class FrmRpt_Declining
                 txtT1.Text = "ຄ່າຫຼຸ້ຍຫ້ຽນ:"
                 txtT2.Text = "ໃນເດືອນ " & Format(dpToDate.Value, "dd/MM/yyyy")
                 txtT3.Text = "ຄ່າຫຼຸ້ຍຫ້ຽນສະສົມ"
-                txtT4.Text = "ຜ່ານມາຮອດ " & Format(CDate(show_year & "/" & DateAndTime.Year(dpMonth.Value)), "MM/yyyy")
+                txtT4.Text = "ຜ່ານມາຮອດ " & Format(DateAdd("m", -1, dpMonth.Value), "MM/yyyy")
             ElseIf OptGrp.Checked = True Then
                 txtT1.Text = "ຄ່າຫຼຸ້ຍຫ້ຽນໃນງວດນີ້"
                 txtT2.Text = ""

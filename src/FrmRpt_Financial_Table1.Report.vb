@@ -102,12 +102,6 @@ Partial Public Class FrmRpt_Financial_Table1
 
         Dim mo As Integer
 
-        ' mo is the month before the chosen one, but January stays 1 rather than going back to
-        ' December. For example, March gives 2, and the heading reads "To 02/2024".
-        mo = Month(dpMonth.Value)
-        If mo > 1 Then
-            mo = mo - 1
-        End If
         ' The Opt6month and OptMonth_to_month branches set nothing, so txtT1 to txtT4 keep
         ' whatever text they had before.
         If Lang = True Then
@@ -115,9 +109,7 @@ Partial Public Class FrmRpt_Financial_Table1
                 txtT1.Text = "This Year:"
                 txtT2.Text = Format(dpToDate.Value, "dd/MM/yyyy")
                 txtT3.Text = "Previous"
-                ' The month/year string such as "2/2024" goes through CDate, which parses it by
-                ' the current culture before it is formatted as MM/yyyy.
-                txtT4.Text = "To " & Format(CDate(mo & "/" & Year(dpMonth.Value)), "MM/yyyy")
+                txtT4.Text = "To " & Format(DateAdd("m", -1, dpMonth.Value), "MM/yyyy")
 
             ElseIf OptGrp.Checked = True Then
                 txtT1.Text = "This Year:"
@@ -142,7 +134,7 @@ Partial Public Class FrmRpt_Financial_Table1
                 txtT1.Text = "ເດືອນນີ້ ປິດບັນຊີ ວັນທີ:"
                 txtT2.Text = Format(dpToDate.Value, "dd/MM/yyyy")
                 txtT3.Text = "ເດືອນຜ່ານມາ"
-                txtT4.Text = "ຮອດ " & Format(CDate(mo & "/" & Year(dpMonth.Value)), "MM/yyyy")
+                txtT4.Text = "ຮອດ " & Format(DateAdd("m", -1, dpMonth.Value), "MM/yyyy")
 
             ElseIf OptGrp.Checked = True Then
                 txtT1.Text = "ເຄື່ອນໄຫວໃນງວດນີ້"

@@ -108,20 +108,13 @@ Partial Public Class FrmRpt_Financial_Table2
         Sql = "and AP_Office.ck='1'   "
         AllUser.S_code = ""
         AllUser.Open_code = ""
-        ' This is the previous month for the caption, for example March gives 2. January stays at
-        ' 1 instead of going back to the previous year.
-        i_month = Month(dpMonth.Value)
-        If i_month > 1 Then
-            i_month = i_month - 1
-        End If
-
         If AllUser.Lang = True Then
 
             If OptMonth.Checked = True Then
                 txtT1.Text = "This Year:"
                 txtT2.Text = Format(dpToDate.Value, "dd/MM/yyyy")
                 txtT3.Text = "Previous"
-                txtT4.Text = "To " & Format(CDate(CStr(i_month) & "/" & CStr(Year(dpMonth.Value))), "MM/yyyy")
+                txtT4.Text = "To " & Format(DateAdd("m", -1, dpMonth.Value), "MM/yyyy")
             ElseIf OptGrp.Checked = True Then
                 txtT1.Text = "This Year:"
                 txtT2.Text = ""
@@ -145,7 +138,7 @@ Partial Public Class FrmRpt_Financial_Table2
                 txtT1.Text = "ເດືອນນີ້ ປິດບັນຊີ ວັນທີ:"
                 txtT2.Text = Format(dpToDate.Value, "dd/MM/yyyy")
                 txtT3.Text = "ເດືອນຜ່ານມາ"
-                txtT4.Text = "ຮອດ " & Format(CDate(CStr(i_month) & "/" & CStr(Year(dpMonth.Value))), "MM/yyyy")
+                txtT4.Text = "ຮອດ " & Format(DateAdd("m", -1, dpMonth.Value), "MM/yyyy")
             ElseIf OptGrp.Checked = True Then
                 txtT1.Text = "ເຄື່ອນໄຫວໃນງວດນີ້"
                 txtT2.Text = ""

@@ -117,13 +117,6 @@ Partial Public Class FrmRpt_Financial_Table3
         AllUser.S_code = ""
         AllUser.Open_code = ""
 
-        ' MyYear holds the previous month's number here, not a year: March gives 2. January stays
-        ' 1, so the previous-period label then names January of the same year.
-        MyYear = Month(dpMonth.Value)
-        If MyYear > 1 Then
-            MyYear = MyYear - 1
-        End If
-
         ' The six-month and month-to-month options set no labels in either language, so txtT1 to
         ' txtT4 keep whatever they held before.
         If AllUser.Lang = True Then
@@ -133,9 +126,7 @@ Partial Public Class FrmRpt_Financial_Table3
                 txtT2.Text = Format(dpToDate.Value, "dd/MM/yyyy")
 
                 txtT3.Text = "Previous"
-                ' CDate parses "month/year", e.g. 2 and the chosen year, and the label shows it as
-                ' MM/yyyy.
-                txtT4.Text = "To " & Format(CDate(MyYear & "/" & Year(dpMonth.Value)), "MM/yyyy")
+                txtT4.Text = "To " & Format(DateAdd("m", -1, dpMonth.Value), "MM/yyyy")
 
 
             ElseIf OptGrp.Checked = True Then
@@ -163,7 +154,7 @@ Partial Public Class FrmRpt_Financial_Table3
                 txtT2.Text = Format(dpToDate.Value, "dd/MM/yyyy")
 
                 txtT3.Text = "ເດືອນຜ່ານມາ"
-                txtT4.Text = "ຮອດ " & Format(CDate(MyYear & "/" & Year(dpMonth.Value)), "MM/yyyy")
+                txtT4.Text = "ຮອດ " & Format(DateAdd("m", -1, dpMonth.Value), "MM/yyyy")
 
 
             ElseIf OptGrp.Checked = True Then

@@ -28,15 +28,13 @@ Partial Public Class FrmRpt_Financial_statment
         Sql = "and AP_Office.ck='1'   "
         AllUser.S_code = ""
         AllUser.Open_code = ""
-        ' This is the previous month for the caption, with no wrap at January. A March date gives
-        ' 2, but a January date stays 1 in the same year.
-        Dim Month As Integer = VB.DateAndTime.Month(dpMonth.Value) : If Month > 1 Then Month -= 1
+        Dim Month As Integer
 
         If AllUser.Lang = True Then
 
             If OptMonth.Checked Then
                 txtT1.Text = "This Year:" : txtT2.Text = Format(dpToDate.Value, "dd/MM/yyyy")
-                txtT3.Text = "Previous" : txtT4.Text = "To " & Format(CDate(Month & "/" & Year(dpMonth.Value)), "MM/yyyy")
+                txtT3.Text = "Previous" : txtT4.Text = "To " & Format(DateAdd("m", -1, dpMonth.Value), "MM/yyyy")
 
             ElseIf OptGrp.Checked Then
                 txtT1.Text = "This Year:" : txtT2.Text = ""
@@ -60,7 +58,7 @@ Partial Public Class FrmRpt_Financial_statment
 
         If OptMonth.Checked Then
             txtT1.Text = "ເດືອນນີ້ ປິດບັນຊີ ວັນທີ:" : txtT2.Text = Format(dpToDate.Value, "dd/MM/yyyy")
-            txtT3.Text = "ເດືອນຜ່ານມາ" : txtT4.Text = "ຮອດ " & Format(CDate(Month & "/" & Year(dpMonth.Value)), "MM/yyyy")
+            txtT3.Text = "ເດືອນຜ່ານມາ" : txtT4.Text = "ຮອດ " & Format(DateAdd("m", -1, dpMonth.Value), "MM/yyyy")
 
         ElseIf OptGrp.Checked Then
             txtT1.Text = "ເຄື່ອນໄຫວໃນງວດນີ້" : txtT2.Text = ""

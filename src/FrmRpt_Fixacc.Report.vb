@@ -117,12 +117,6 @@ Partial Public Class FrmRpt_Fixacc
         Sql = "and AP_Office.ck='1'   "
         AllUser.S_code = ""
         AllUser.Open_code = ""
-        ' mm is the month before the chosen one and feeds the "To MM/yyyy" caption. March gives
-        ' 02, and January stays 01.
-        mm = Month(dpMonth.Value)
-        If mm > 1 Then
-            mm = mm - 1
-        End If
         ' Lang True gives English captions and False gives Lao. Opt6month and OptMonth_to_month
         ' leave the caption boxes unchanged.
         If AllUser.Lang = True Then
@@ -130,7 +124,7 @@ Partial Public Class FrmRpt_Fixacc
                 txtT1.Text = "This Year:"
                 txtT2.Text = Format(dpToDate.Value, "dd/MM/yyyy")
                 txtT3.Text = "Previous"
-                txtT4.Text = "To " & Format(CDate(CStr(mm) & "/" & CStr(Year(dpMonth.Value))), "MM/yyyy")
+                txtT4.Text = "To " & Format(DateAdd("m", -1, dpMonth.Value), "MM/yyyy")
             Else
                 If OptGrp.Checked = True Then
                     txtT1.Text = "This Year:"
@@ -162,7 +156,7 @@ Partial Public Class FrmRpt_Fixacc
                 txtT1.Text = "ຄ່າຫຼຸ້ຍຫ້ຽນ:"
                 txtT2.Text = "ໃນເດືອນ " & Format(dpToDate.Value, "dd/MM/yyyy")
                 txtT3.Text = "ຄ່າຫຼຸ້ຍຫ້ຽນສະສົມ"
-                txtT4.Text = "ຜ່ານມາຮອດ " & Format(CDate(CStr(mm) & "/" & CStr(Year(dpMonth.Value))), "MM/yyyy")
+                txtT4.Text = "ຜ່ານມາຮອດ " & Format(DateAdd("m", -1, dpMonth.Value), "MM/yyyy")
             Else
                 If OptGrp.Checked = True Then
                     txtT1.Text = "ຄ່າຫຼຸ້ຍຫ້ຽນໃນງວດນີ້"

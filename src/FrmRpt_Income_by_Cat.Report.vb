@@ -33,22 +33,13 @@ Partial Public Class FrmRpt_Income_by_Cat
         Sql = "and AP_Office.ck='1'   "
         S_code = ""
         Open_code = ""
-        Dim Mm As Integer
-        ' Mm is the month before dpMonth. March gives 2, so the caption reads "To 02/yyyy".
-        ' January stays 1 and keeps the same year.
-        Mm = Month(dpMonth.Value)
-        If Mm > 1 Then
-            Mm = Mm - 1
-        End If
 
         If Lang = True Then
             If OptMonth.Checked = True Then
                 txtT1.Text = "This Year:"
                 txtT2.Text = Format(dpToDate.Value, "dd/MM/yyyy")
                 txtT3.Text = "Previous"
-                ' The month is rebuilt as "m/yyyy" text and parsed by CDate, which uses the
-                ' current culture's date order.
-                txtT4.Text = "To " + Format(CDate(Mm & "/" & Year(dpMonth.Value)), "MM/yyyy")
+                txtT4.Text = "To " + Format(DateAdd("m", -1, dpMonth.Value), "MM/yyyy")
             ElseIf OptGrp.Checked = True Then
                 txtT1.Text = "This Year:"
                 txtT2.Text = ""
@@ -74,7 +65,7 @@ Partial Public Class FrmRpt_Income_by_Cat
                 txtT1.Text = "ເດືອນນີ້ ປິດບັນຊີ ວັນທີ:"
                 txtT2.Text = Format(dpToDate.Value, "dd/MM/yyyy")
                 txtT3.Text = "ເດືອນຜ່ານມາ"
-                txtT4.Text = "ຮອດ " + Format(CDate(Mm & "/" & Year(dpMonth.Value)), "MM/yyyy")
+                txtT4.Text = "ຮອດ " + Format(DateAdd("m", -1, dpMonth.Value), "MM/yyyy")
             ElseIf OptGrp.Checked = True Then
                 txtT1.Text = "ເຄື່ອນໄຫວໃນງວດນີ້"
                 txtT2.Text = ""

@@ -29,20 +29,13 @@ Partial Public Class FrmRpt_Income_by_detail
 
         Call SUM_OPENSUPP()
 
-
-        m = Month(dpMonth.Value)
-        If m > 1 Then
-            m = m - 1
-
-        End If
-
         If Lang = True Then
 
             If OptMonth.Checked = True Then
                 txtT1.Text = "This Year:"
                 txtT2.Text = Format(dpToDate.Value, "dd/MM/yyyy")
                 txtT3.Text = "Previous"
-                txtT4.Text = "To " & Format(CDate(m & "/" & Year(dpMonth.Value)), "MM/yyyy")
+                txtT4.Text = "To " & Format(DateAdd("m", -1, dpMonth.Value), "MM/yyyy")
             ElseIf OptGrp.Checked = True Then
                 txtT1.Text = "This Year:"
                 txtT2.Text = ""
@@ -63,7 +56,7 @@ Partial Public Class FrmRpt_Income_by_detail
                 txtT1.Text = "ເດືອນນີ້ ປິດບັນຊີ ວັນທີ:"
                 txtT2.Text = Format(dpToDate.Value, "dd/MM/yyyy")
                 txtT3.Text = "ສະສົມເດືອນຜ່ານມາ"
-                txtT4.Text = "ຮອດ " & Format(CDate(m & "/" & Year(dpMonth.Value)), "MM/yyyy")
+                txtT4.Text = "ຮອດ " & Format(DateAdd("m", -1, dpMonth.Value), "MM/yyyy")
             ElseIf OptGrp.Checked = True Then
                 txtT1.Text = "ເຄື່ອນໄຫວໃນງວດນີ້"
                 txtT2.Text = ""

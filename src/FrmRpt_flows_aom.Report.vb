@@ -102,20 +102,12 @@ Partial Public Class FrmRpt_flows_aom
 
         SUM_OPENSUPP()
 
-
-        ' Mn is the month before the chosen one, for example March gives 2. In January Mn stays 1.
-        Mn = Month(Me.dpMonth.Value)
-
-        If Mn > 1 Then
-            Mn = Mn - 1
-        End If
-
         If Lang = True Then
             If Me.OptMonth.Checked = True Then
                 Me.txtT1.Text = "This Year:"
                 Me.txtT2.Text = Format(Me.dpToDate.Value, "dd/MM/yyyy")
                 Me.txtT3.Text = "Previous"
-                Me.txtT4.Text = "To " & Format(CDate(Mn & "/" & Year(Me.dpMonth.Value)), "MM/yyyy")
+                Me.txtT4.Text = "To " & Format(DateAdd("m", -1, Me.dpMonth.Value), "MM/yyyy")
             ElseIf Me.OptGrp.Checked = True Then
                 Me.txtT1.Text = "This Year:"
                 Me.txtT2.Text = ""
@@ -140,7 +132,7 @@ Partial Public Class FrmRpt_flows_aom
                 Me.txtT1.Text = "ເດືອນນີ້ ປິດບັນຊີ ວັນທີ:"
                 Me.txtT2.Text = Format(Me.dpToDate.Value, "dd/MM/yyyy")
                 Me.txtT3.Text = "ເດືອນຜ່ານມາ"
-                Me.txtT4.Text = "ຮອດ " & Format(CDate(Mn & "/" & Year(Me.dpMonth.Value)), "MM/yyyy")
+                Me.txtT4.Text = "ຮອດ " & Format(DateAdd("m", -1, Me.dpMonth.Value), "MM/yyyy")
             ElseIf Me.OptGrp.Checked = True Then
                 Me.txtT1.Text = "ເຄື່ອນໄຫວໃນງວດນີ້"
                 Me.txtT2.Text = ""

@@ -58,7 +58,6 @@ Partial Public Class FrmRpt_flows_kong
     End Sub
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
         Dim sql, sql2, sqlitme As String
-        Dim month_report As Integer
         Call ADD_Header()
         ' Rates are set before the summaries and the report are built.
         Call MDRateSetting.RateSetting()
@@ -81,14 +80,6 @@ Partial Public Class FrmRpt_flows_kong
 
         Call SUM_OPENSUPP()
 
-        ' Caption month is the month before dpMonth, but January stays 1 and is not turned into
-        ' December of the year before. For example, March gives 2 and "To 02/yyyy", and the year
-        ' always comes from dpMonth.
-        month_report = Microsoft.VisualBasic.DateAndTime.Month(dpMonth.Value)
-        If month_report > 1 Then
-            month_report = month_report - 1
-        End If
-
         ' Lang True means English captions; otherwise Lao captions are used.
         If AllUser.Lang = True Then  'Eng 
 
@@ -96,7 +87,7 @@ Partial Public Class FrmRpt_flows_kong
                 txtT1.Text = "This Year:"
                 txtT2.Text = Format(dpToDate.Value, "dd/MM/yyyy")
                 txtT3.Text = "Previous"
-                txtT4.Text = "To " & Format(CDate(CStr(month_report) & "/" & CStr(Microsoft.VisualBasic.DateAndTime.Year(dpMonth.Value))), "MM/yyyy")
+                txtT4.Text = "To " & Format(DateAdd("m", -1, dpMonth.Value), "MM/yyyy")
 
             ElseIf OptGrp.Checked = True Then
                 txtT1.Text = "This Year:"
@@ -124,7 +115,7 @@ Partial Public Class FrmRpt_flows_kong
                 txtT1.Text = "ເດືອນນີ້ ປິດບັນຊີ ວັນທີ:"
                 txtT2.Text = Format(dpToDate.Value, "dd/MM/yyyy")
                 txtT3.Text = "ເດືອນຜ່ານມາ"
-                txtT4.Text = "ຮອດ " & Format(CDate(CStr(month_report) & "/" & CStr(Microsoft.VisualBasic.DateAndTime.Year(dpMonth.Value))), "MM/yyyy")
+                txtT4.Text = "ຮອດ " & Format(DateAdd("m", -1, dpMonth.Value), "MM/yyyy")
             ElseIf OptGrp.Checked = True Then
                 txtT1.Text = "ເຄື່ອນໄຫວໃນງວດນີ້"
                 txtT2.Text = ""

@@ -310,6 +310,27 @@ Public Class FinancialTests
                End Sub)
     End Sub
 
+    ''' <summary>A month's previous period runs to the month before it: January's to December of the year before.</summary>
+    <Theory>
+    <InlineData("FrmRpt_Financial_statment")>
+    <InlineData("FrmRpt_Financial_Table1")>
+    <InlineData("FrmRpt_Financial_Table2")>
+    <InlineData("FrmRpt_Financial_Table3")>
+    <InlineData("FrmRpt_Fixacc")>
+    <InlineData("FrmRpt_Declining")>
+    <InlineData("FrmRpt_Acc_payable")>
+    <InlineData("FrmRpt_Budget_Expence")>
+    Public Sub JanuarysPreviousPeriodRunsToDecemberOfTheYearBefore(ByVal form As String)
+        Ui.Run(Sub()
+                   Dim f = Open(form)
+                   C(f, "OptMonth").Checked = True
+                   C(f, "dpMonth").Value = #1/1/2027#
+                   Run(f)
+                   Assert.EndsWith(" 12/2026", C(f, "txtT4").Text)
+                   Done(f)
+               End Sub)
+    End Sub
+
     ''' <summary>A water report's fiscal year takes the quantities of its own months.</summary>
     <Theory>
     <InlineData("FrmRpt_water_install", "Monthly_installation (DT_Month, txtQty, txtAmt, txtpeang_out)", "70, 0, 0", "txtQty")>

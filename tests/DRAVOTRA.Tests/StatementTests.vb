@@ -430,6 +430,24 @@ Public Class StatementTests
                End Sub)
     End Sub
 
+    ''' <summary>A month's previous period runs to the month before it: January's to December of the year before.</summary>
+    <Theory>
+    <InlineData("FrmRpt_BLS")>
+    <InlineData("FrmRpt_BLS_liability")>
+    <InlineData("FrmRpt_Income_by_detail")>
+    <InlineData("FrmRpt_Income_by_Cat")>
+    <InlineData("FrmRpt_flows_kong")>
+    <InlineData("FrmRpt_flows_aom")>
+    Public Sub JanuarysPreviousPeriodRunsToDecemberOfTheYearBefore(ByVal form As String)
+        Ui.Run(Sub()
+                   Dim f = Open(form)
+                   CType(C(f, "OptMonth"), RadioButton).Checked = True
+                   CType(C(f, "dpMonth"), DateTimePicker).Value = #1/1/2027#
+                   Run(f, "Report")
+                   Assert.EndsWith(" 12/2026", CType(C(f, "txtT4"), TextBox).Text)
+               End Sub)
+    End Sub
+
     ''' <summary>The fiscal year picked in the second year picker runs from 1 October to 30 September.</summary>
     <Theory>
     <InlineData("FrmRpt_BLS")>
