@@ -246,7 +246,7 @@ Partial Public Class FrmRpt_Acc_payable
                 DT_date2.Value = MDateTo
             ElseIf mCMonth = "10" Then
                 DT_date1.Value = "1/10/" & mYear
-                DT_date2.Value = "30/10/" & mYear
+                DT_date2.Value = "30/09/" & mYear
             Else
                 DT_date1.Value = "1/10/" & mYear
                 Dim date2 As Date
