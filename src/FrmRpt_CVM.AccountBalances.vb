@@ -110,13 +110,12 @@ Partial Public Class FrmRpt_CVM
                             " from  gen_jn " & _
                             " where  date_work BETWEEN '" & VB.Format(Me.dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & VB.Format(Me.dpToDate.Value, "yyyy-MM-dd") & "'  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com2 & "    group by  ac_code   "
                 MDConnection.Conn.Execute(strins)
-                ' Movements before the start date count toward the opening balance. In the yearly
-                ' option this takes every earlier journal row, while the other branch keeps only
-                ' rows from the start date's year.
+                ' Movements of the start date's year before the start date count toward the
+                ' opening balance; earlier years are in that year's Opening rows.
                 strins = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr) " & _
                            " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr) " & _
                            " from  gen_jn " & _
-                           " where  date_work < '" & VB.Format(Me.dpFromDate.Value, "yyyy-MM-dd") & "'  " & AllUser.Shr_Donnor & "   " & AllUser.Office_com2 & "    group by  ac_code   "
+                           " where  date_work < '" & VB.Format(Me.dpFromDate.Value, "yyyy-MM-dd") & "' and   year(date_work)='" & VB.Format(Me.dpFromDate.Value, "yyyy") & "'  " & AllUser.Shr_Donnor & "   " & AllUser.Office_com2 & "    group by  ac_code   "
                 MDConnection.Conn.Execute(strins)
 
             Else

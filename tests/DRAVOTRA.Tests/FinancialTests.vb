@@ -192,6 +192,23 @@ Public Class FinancialTests
     End Sub
 
     <Fact>
+    Public Sub CvmForAYearOpensFromTheYearsOpeningWithoutTheYearsBefore()
+        Ui.Run(Sub()
+                   Dim f = Open(New FrmRpt_CVM)
+                   f.OptYear.Checked = True
+                   Journal(f.dpFromDate.Value.AddDays(5))
+                   ' The year's opening of 200 already holds the year before, whose 300 is not added again.
+                   Q("INSERT INTO Opening (com_ID, acc_code, date_work, amt_dr, amt_cr) VALUES ('010101', '1101', ?, 200, 0)", Format(f.dpFromDate.Value, "yyyy-MM-dd"))
+                   Q("INSERT INTO gen_jn (ac_code, date_work, com_id, amt_dr, amt_cr) VALUES ('1101', ?, '010101', 300, 0)", Format(f.dpFromDate.Value.AddDays(-20), "yyyy-MM-dd"))
+                   SetUp(f, "01,02", False, 6)
+                   f.txtQty_lit.Text = "100" : f.txtQty.Text = "50"
+                   Run(f)
+                   Assert.Equal(11699D, CDec(Scalar("SELECT Income FROM CVM WHERE SF_id = '01'")))
+                   Done(f)
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub MoneyTableTakesEachKpiAccountsYear()
         Ui.Run(Sub()
                    Dim f = Open(New FrmRpt_Table_money)
