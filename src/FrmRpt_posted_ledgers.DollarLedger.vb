@@ -252,11 +252,10 @@ Partial Public Class FrmRpt_posted_ledgers
                            " SELECT  Ac_code,sum(amt_USD_dr-amt_USD_cr)  from  gen_jn" & _
                            " where  date_work   < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'  " & AllUser.Shr_Cat & "    " & AllUser.Office_com & "   group by Ac_code "
                         Conn.Execute(Sql)
-                        ' The openings-only path reads Opening for years before the start year,
-                        ' while the path with lines reads only the start year.
+                        ' Like the path with lines, Opening rows of the start year only.
                         Sql = " insert into   RPT_Ledgers_insert (ac_code,opening)  " & _
                             " SELECT  acc_code,sum(amt_USD_dr-amt_USD_cr) from Opening  " & _
-                           " where   year(date_work)<'" & Format(dpFromDate.Value, "yyyy") & "'  group by Acc_code"
+                           " where   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "'  group by Acc_code"
                         Conn.Execute(Sql)
                         Sql = "  insert into   RPT_Ledgers_Group (ac_code,opening)  " & _
                             " select Ac_code,sum(opening) from   RPT_Ledgers_insert group by Ac_code "
@@ -399,11 +398,11 @@ Partial Public Class FrmRpt_posted_ledgers
                                  " SELECT  Ac_code,sum(amt_USD_dr-amt_USD_cr) from  gen_jn" & _
                                  " where  date_work   < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'  " & AllUser.Shr_Cat & "    " & AllUser.Office_com & "   group by Ac_code "
                                 Conn.Execute(Sql)
-                                ' Openings-only path, reading Opening for years before the start
-                                ' year.
+                                ' Openings-only path, reading Opening for the start year, as the path
+                                ' with lines does.
                                 Sql = " insert into   RPT_Ledgers_insert (ac_code,opening)  " & _
                                     " SELECT  acc_code,sum(amt_USD_dr-amt_USD_cr) from Opening  " & _
-                                    " where   year(date_work)<'" & Format(dpFromDate.Value, "yyyy") & "'  group by Acc_code"
+                                    " where   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "'  group by Acc_code"
                                 Conn.Execute(Sql)
                                 Sql = "  insert into   RPT_Ledgers_Group (ac_code,opening)  " & _
                                " select Ac_code,sum(opening) from   RPT_Ledgers_insert group by Ac_code "

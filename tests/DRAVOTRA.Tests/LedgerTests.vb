@@ -224,6 +224,31 @@ Public Class LedgerTests
             End Sub)
     End Sub
 
+    ''' <summary>
+    ''' A ledger of a quarter or a year without lines opens from the start year's Opening rows, as
+    ''' when it has lines, not from the years before.
+    ''' </summary>
+    <Theory>
+    <InlineData("FrmRpt_posted_ledgers", "Rdo_USD", "OptGrp", "DateTimePicker1")>
+    <InlineData("FrmRpt_posted_ledgers", "Rdo_USD", "OptYear", "DT_year1")>
+    Public Sub ALedgerWithoutLinesOpensFromTheStartYearsOpening(ByVal form As String, ByVal currency As String, ByVal period As String, ByVal picker As String)
+        Run(Sub()
+                Accounts("11102062")
+                Opening(#1/1/2060#, "11102062", 400, 0)
+                Opening(#1/1/2062#, "11102062", 1000, 0)
+                Q("UPDATE Opening SET amt_USD_dr = amt_dr, amt_USD_cr = amt_cr WHERE acc_code = '11102062'")
+                Dim f = Open(NewForm(form))
+                C(f, period).Checked = True
+                C(f, picker).Value = #1/1/2062#
+                C(f, currency).Checked = True
+                C(f, "Rdo_acc_all").Checked = True
+                C(f, "Button2").PerformClick()
+                Dim rs = Q("SELECT opening, rem FROM RPT_Ledgers WHERE ac_code = '11102062'")
+                Assert.Equal("1000 1000", String.Join(" ", Array.ConvertAll({"opening", "rem"}, Function(c) CDec(rs.Fields(c).Value).ToString("0"))))
+                f.Close()
+            End Sub)
+    End Sub
+
     <Fact>
     Public Sub LedgerFormTwoInEnglishNamesTheAccountsInEnglish()
         Run(Sub()
