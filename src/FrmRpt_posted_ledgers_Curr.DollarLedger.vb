@@ -207,9 +207,9 @@ Partial Public Class FrmRpt_posted_ledgers_Curr
                 '------------- insert Opening part--------------------
                 msstr = "  insert into   RPT_Ledgers_insert (Ac_code,opening)   SELECT  Ac_code,sum(amt_USD_dr-amt_USD_cr)  from  gen_jn where  date_work   < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'  " & Shr_Cat & "    " & Office_com & "   group by Ac_code "
                 Conn.Execute(msstr)
-                ' With no entries in the range, Opening rows come from years before the
-                ' from-date's year.
-                msstr = " insert into   RPT_Ledgers_insert (ac_code,opening)   SELECT  acc_code,sum(amt_USD_dr-amt_USD_cr) from Opening   where   year(date_work)<'" & Format(dpFromDate.Value, "yyyy") & "'  group by Acc_code"
+                ' With no entries in the range, Opening rows still come from the from-date's
+                ' year.
+                msstr = " insert into   RPT_Ledgers_insert (ac_code,opening)   SELECT  acc_code,sum(amt_USD_dr-amt_USD_cr) from Opening   where   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "'  group by Acc_code"
                 Conn.Execute(msstr)
 
 
@@ -317,9 +317,9 @@ Partial Public Class FrmRpt_posted_ledgers_Curr
             Else
                 msstr = "  insert into   RPT_Ledgers_insert (Ac_code,opening)   SELECT  Ac_code,sum(amt_USD_dr-amt_USD_cr) from  gen_jn where  date_work   < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'  " & Shr_Cat & "    " & Office_com & "   group by Ac_code "
                 Conn.Execute(msstr)
-                ' With no entries in the range, Opening rows come from years before the
-                ' from-date's year.
-                msstr = " insert into   RPT_Ledgers_insert (ac_code,opening)   SELECT  acc_code,sum(amt_USD_dr-amt_USD_cr) from Opening   where   year(date_work)<'" & Format(dpFromDate.Value, "yyyy") & "'  group by Acc_code"
+                ' With no entries in the range, Opening rows still come from the from-date's
+                ' year.
+                msstr = " insert into   RPT_Ledgers_insert (ac_code,opening)   SELECT  acc_code,sum(amt_USD_dr-amt_USD_cr) from Opening   where   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "'  group by Acc_code"
                 Conn.Execute(msstr)
 
                 msstr = "  insert into   RPT_Ledgers_Group (ac_code,opening)  select Ac_code,sum(opening) from   RPT_Ledgers_insert group by Ac_code "

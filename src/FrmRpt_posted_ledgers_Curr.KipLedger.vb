@@ -327,10 +327,9 @@ Partial Public Class FrmRpt_posted_ledgers_Curr
                         AllUser.Shr_Cat & "     " & AllUser.Office_com & "   group by Ac_code "
                 Conn.Execute(SSQL)
 
-                ' This Opening query takes years before the start year and also applies
-                ' AllUser.Shr_Cat.
+                ' This Opening query takes the start year and also applies AllUser.Shr_Cat.
                 SSQL = " insert into   RPT_Ledgers_insert (ac_code,opening)   SELECT  acc_code,sum(amt_dr-amt_cr)  " & _
-                       "from Opening   where   year(date_work)<'" & Format(dpFromDate.Value, "yyyy") & "'   " & _
+                       "from Opening   where   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "'   " & _
                         AllUser.Shr_Cat & "  group by Acc_code"
                 Conn.Execute(SSQL)
 
@@ -516,8 +515,8 @@ Partial Public Class FrmRpt_posted_ledgers_Curr
                         AllUser.Shr_Cat & "    " & AllUser.Office_com & "   group by Ac_code "
                 Conn.Execute(SSQL)
 
-                ' Opening rows here come from years before dpFromDate's year.
-                SSQL = " insert into   RPT_Ledgers_insert (ac_code,opening)   SELECT  acc_code,sum(amt_dr-amt_cr)  from Opening   where   year(date_work) <'" & Format(dpFromDate.Value, "yyyy") & "'   group by Acc_code"
+                ' Opening rows here come from dpFromDate's year, as on the path with lines.
+                SSQL = " insert into   RPT_Ledgers_insert (ac_code,opening)   SELECT  acc_code,sum(amt_dr-amt_cr)  from Opening   where   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "'   group by Acc_code"
                 Conn.Execute(SSQL)
 
                 SSQL = "  insert into   RPT_Ledgers_Group (ac_code,opening)  " & _

@@ -297,10 +297,9 @@ Partial Public Class FrmRpt_posted_ledgers_Form2
 
                 MDConnection.Conn.Execute(MDE)
 
-                ' Openings from every year before the from date's year are summed on this path,
-                ' while the path with lines takes only that year's Opening rows.
+                ' As on the path with lines, only the from date's year's Opening rows are taken.
                 MDE = " insert into   RPT_Ledgers_insert (ac_code,opening)   " + _
-                               "SELECT  acc_code,sum(amt_USD_dr-amt_USD_cr) from Opening   where   year(date_work)<'" + Format(Me.dpFromDate.Value, "yyyy") + "'  group by Acc_code"
+                               "SELECT  acc_code,sum(amt_USD_dr-amt_USD_cr) from Opening   where   year(date_work)='" + Format(Me.dpFromDate.Value, "yyyy") + "'  group by Acc_code"
 
                 MDConnection.Conn.Execute(MDE)
 
@@ -456,10 +455,9 @@ Partial Public Class FrmRpt_posted_ledgers_Form2
 
                 MDConnection.Conn.Execute(MDE)
 
-                ' On this path the Opening rows of all years before the from date's year are
-                ' summed.
+                ' On this path, too, the Opening rows of the from date's year are summed.
                 MDE = " insert into   RPT_Ledgers_insert (ac_code,opening)   " + _
-                                       "SELECT  acc_code,sum(amt_USD_dr-amt_USD_cr) from Opening   where   year(date_work)<'" + Format(Me.dpFromDate.Value, "yyyy") + "'  group by Acc_code"
+                                       "SELECT  acc_code,sum(amt_USD_dr-amt_USD_cr) from Opening   where   year(date_work)='" + Format(Me.dpFromDate.Value, "yyyy") + "'  group by Acc_code"
 
                 MDConnection.Conn.Execute(MDE)
 

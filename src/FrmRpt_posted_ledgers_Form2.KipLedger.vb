@@ -300,8 +300,8 @@ Partial Public Class FrmRpt_posted_ledgers_Form2
                 MDConnection.Conn.Execute(MDStr2)
 
                 ''---------- get opening balance from opening files
-                MDStr2 = " insert into   RPT_Ledgers_insert (ac_code,opening)   SELECT  acc_code,sum(amt_dr-amt_cr)  from Opening   where   year(date_work)<'" & Format(dpFromDate.Value, "yyyy") & "'   " & AllUser.Shr_Cat & "  group by Acc_code"
-                ' This Opening query appends Shr_Cat and counts years before the start year.
+                MDStr2 = " insert into   RPT_Ledgers_insert (ac_code,opening)   SELECT  acc_code,sum(amt_dr-amt_cr)  from Opening   where   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "'   " & AllUser.Shr_Cat & "  group by Acc_code"
+                ' This Opening query appends Shr_Cat and counts the start year.
                 MDConnection.Conn.Execute(MDStr2)
 
                 ''---------- gather tow type of opening balance
@@ -461,7 +461,7 @@ Partial Public Class FrmRpt_posted_ledgers_Form2
                 MDConnection.Conn.Execute(MDStr2)
 
                 ''---------- get opening balance from opening files
-                MDStr2 = " insert into   RPT_Ledgers_insert (ac_code,opening)   SELECT  acc_code,sum(amt_dr-amt_cr)  from Opening   where   year(date_work) <'" & Format(dpFromDate.Value, "yyyy") & "'   group by Acc_code"
+                MDStr2 = " insert into   RPT_Ledgers_insert (ac_code,opening)   SELECT  acc_code,sum(amt_dr-amt_cr)  from Opening   where   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "'   group by Acc_code"
                 MDConnection.Conn.Execute(MDStr2)
 
                 ''---------- gather tow type of opening balance

@@ -231,6 +231,14 @@ Public Class LedgerTests
     <Theory>
     <InlineData("FrmRpt_posted_ledgers", "Rdo_USD", "OptGrp", "DateTimePicker1")>
     <InlineData("FrmRpt_posted_ledgers", "Rdo_USD", "OptYear", "DT_year1")>
+    <InlineData("FrmRpt_posted_ledgers_Curr", "Rdo_kip", "OptGrp", "DateTimePicker1")>
+    <InlineData("FrmRpt_posted_ledgers_Curr", "Rdo_kip", "OptYear", "DT_year1")>
+    <InlineData("FrmRpt_posted_ledgers_Curr", "Rdo_USD", "OptGrp", "DateTimePicker1")>
+    <InlineData("FrmRpt_posted_ledgers_Curr", "Rdo_USD", "OptYear", "DT_year1")>
+    <InlineData("FrmRpt_posted_ledgers_Form2", "Rdo_kip", "OptGrp", "DateTimePicker1")>
+    <InlineData("FrmRpt_posted_ledgers_Form2", "Rdo_kip", "OptYear", "DT_year1")>
+    <InlineData("FrmRpt_posted_ledgers_Form2", "Rdo_USD", "OptGrp", "DateTimePicker1")>
+    <InlineData("FrmRpt_posted_ledgers_Form2", "Rdo_USD", "OptYear", "DT_year1")>
     Public Sub ALedgerWithoutLinesOpensFromTheStartYearsOpening(ByVal form As String, ByVal currency As String, ByVal period As String, ByVal picker As String)
         Run(Sub()
                 Accounts("11102062")
