@@ -32,13 +32,13 @@ Partial Public Class FrmRpt_Budget_Expence
             End If
 
             LoadRs("SELECT ac_code  FROM gen_jn  where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & _
-                shr_Department & "   " & Shr_Donnor & "     " & S_code & "   ", RSC)
+                shr_cuntry & "   " & Shr_Donnor & "     " & S_code & "   ", RSC)
 
             If RSC.RecordCount > 0 Then
                 StrQuery = "     insert into  RPT_Barande_1 (ac_code,amt_dr,amt_cr) " & _
                        " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  from  gen_jn  INNER JOIN AP_Office on gen_jn .com_ID = AP_Office .off_id  " & _
                        "   where AP_Office.ck ='1' and   date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'  " & _
-                       Shr_Donnor & "    " & S_code & "   " & _
+                       shr_cuntry & "  " & Shr_Donnor & "    " & S_code & "   " & _
                        " group by  ac_code   "
 
                 Conn.Execute(StrQuery)
@@ -47,7 +47,7 @@ Partial Public Class FrmRpt_Budget_Expence
                 StrQuery = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr) " & _
                        " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr) from  gen_jn  INNER JOIN AP_Office on gen_jn .com_ID = AP_Office .off_id  " & _
                        "   where AP_Office.ck ='1' and   date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "'  " & _
-                       Shr_Donnor & "   " & S_code & "   " & _
+                       shr_cuntry & "  " & Shr_Donnor & "   " & S_code & "   " & _
                        " group by  ac_code   "
 
                 Conn.Execute(StrQuery)
@@ -56,7 +56,7 @@ Partial Public Class FrmRpt_Budget_Expence
 
                 StrQuery = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr) " & _
                       " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr) from  gen_jn  INNER JOIN AP_Office on gen_jn .com_ID = AP_Office .off_id  " & _
-                      "   where AP_Office.ck ='1' and  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'  " & Shr_Donnor & "  and   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "'   " & S_code & "      group by  ac_code   "
+                      "   where AP_Office.ck ='1' and  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'  " & shr_cuntry & "  " & Shr_Donnor & "  and   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "'   " & S_code & "      group by  ac_code   "
 
                 Conn.Execute(StrQuery)
 
@@ -138,20 +138,20 @@ Partial Public Class FrmRpt_Budget_Expence
             End If
 
             LoadRs("SELECT ac_code  FROM gen_jn  where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & _
-                shr_Department & "   " & Shr_Donnor & "     " & S_code & "   ", RSC)
+                shr_cuntry & "   " & Shr_Donnor & "     " & S_code & "   ", RSC)
 
             If RSC.RecordCount > 0 Then
                 StrQuery = "     insert into  RPT_Barande_1 (ac_code,amt_dr,amt_cr) " & _
                        " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr) from  gen_jn  INNER JOIN AP_Office on gen_jn .com_ID = AP_Office .off_id  " & _
                        "   where AP_Office.ck ='1' and   date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'  " & _
-                       Shr_Donnor & "    " & S_code & "   " & _
+                       shr_cuntry & "  " & Shr_Donnor & "    " & S_code & "   " & _
                        " group by  ac_code   "
                 Conn.Execute(StrQuery)
 
                 StrQuery = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr) " & _
                        " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr) from  gen_jn  INNER JOIN AP_Office on gen_jn .com_ID = AP_Office .off_id  " & _
                        "   where AP_Office.ck ='1' and  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "'  " & _
-                       Shr_Donnor & "     " & S_code & "   " & _
+                       shr_cuntry & "  " & Shr_Donnor & "     " & S_code & "   " & _
                        " group by  ac_code   "
 
                 Conn.Execute(StrQuery)
@@ -159,7 +159,7 @@ Partial Public Class FrmRpt_Budget_Expence
 
                 StrQuery = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr) " & _
                       " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr) from  gen_jn  INNER JOIN AP_Office on gen_jn .com_ID = AP_Office .off_id  " & _
-                      "   where AP_Office.ck ='1' and  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'  " & Shr_Donnor & "  and   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "'   " & S_code & "      group by  ac_code   "
+                      "   where AP_Office.ck ='1' and  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'  " & shr_cuntry & "  " & Shr_Donnor & "  and   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "'   " & S_code & "      group by  ac_code   "
 
                 Conn.Execute(StrQuery)
 

@@ -297,7 +297,7 @@ Partial Public Class FrmRpt_Budget_Expence
             '---------Start Current amt-------------
             sql = "SELECT ac_code  FROM gen_jn  where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' " & _
             "and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & _
-            "" & AllUser.shr_Department & "   " & _
+            "" & AllUser.shr_cuntry & "   " & _
             "" & AllUser.Shr_Donnor & "   " & _
             "" & AllUser.Office_com & "  "
             '----check openning-----
@@ -307,7 +307,7 @@ Partial Public Class FrmRpt_Budget_Expence
                 sql = "     insert into  RPT_Barande_1 (ac_code,amt_dr,amt_cr) " & _
                  " SELECT  ac_code,SUM (amt_USD_dr),SUM (amt_USD_cr)  from  gen_jn  where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' " & _
                  "and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'  " & _
-                 "" & AllUser.Shr_Donnor & "    " & _
+                 "" & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "    " & _
                  "" & AllUser.Office_com & "     group by  ac_code   "
                 Conn.Execute(sql)
                 ' Journal entries dated before the from-date in the same calendar year count as
@@ -316,7 +316,7 @@ Partial Public Class FrmRpt_Budget_Expence
                 sql = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr) " & _
                   " SELECT  ac_code,SUM (amt_USD_dr),SUM (amt_USD_cr)  from  gen_jn  where  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' " & _
                   " and   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "' " & _
-                  "" & AllUser.Shr_Donnor & "    " & _
+                  "" & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "    " & _
                   "" & AllUser.Office_com & "     group by  ac_code   "
 
                 Conn.Execute(sql)
@@ -328,7 +328,7 @@ Partial Public Class FrmRpt_Budget_Expence
                 sql = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr) " & _
                   " SELECT  ac_code,SUM (amt_USD_dr),SUM (amt_USD_cr)  from  gen_jn  where  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' " & _
                   " and   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "' " & _
-                  "" & AllUser.Shr_Donnor & "    " & _
+                  "" & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "    " & _
                   "" & AllUser.Office_com & "    group by  ac_code   "
 
                 Conn.Execute(sql)

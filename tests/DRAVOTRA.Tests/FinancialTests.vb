@@ -32,6 +32,18 @@ Public Class FinancialTests
     End Sub
 
     ''' <summary>
+    ''' Puts the journal lines of office 010102 in sub-department S2 and the others in S1, both
+    ''' under department 1, and ticks the department and sub-department filters, which pick S1.
+    ''' </summary>
+    Private Shared Sub TickSubDepartment(ByVal f As Form)
+        Q("UPDATE gen_jn SET Depart_sub_id = CASE com_id WHEN '010102' THEN 'S2' ELSE 'S1' END")
+        Q("DELETE FROM Depart_sub WHERE Depart_sub_ID IN ('S1', 'S2')")
+        Q("INSERT INTO Depart_sub (Depart_id, Depart_sub_nm, Depart_sub_ID) VALUES ('1', 'ໜ່ວຍ S1', 'S1'), ('1', 'ໜ່ວຍ S2', 'S2')")
+        C(f, "CheckBox3").Checked = True
+        C(f, "chk_department").Checked = True
+    End Sub
+
+    ''' <summary>
     ''' Through the form's edit panel: saves two lines (ids "I" and "II" unless given; numbered
     ''' forms have a "no" column), then takes off each line's earlier accounts and sets under the
     ''' first line account 1101 on the debit side and under the second 4101 on the credit side
@@ -160,6 +172,11 @@ Public Class FinancialTests
                    f.Button3.PerformClick()
                    Assert.Equal(200D, CDec(Scalar("SELECT open_ton FROM RPT_Budget_Expence WHERE ac_code = '1101'")))
                    Assert.Equal(1500D, CDec(Scalar("SELECT Curr_ton FROM RPT_Budget_Expence WHERE ac_code = '1101'")))
+                   ' Sub-department S1 ticked: only its line of 1000 is spent.
+                   TickSubDepartment(f)
+                   f.Button3.PerformClick()
+                   Assert.Equal(1000D, CDec(Scalar("SELECT Curr_ton FROM RPT_Budget_Expence WHERE ac_code = '1101'")))
+                   f.chk_department.Checked = False
                    Done(f)
                End Sub)
     End Sub
