@@ -281,7 +281,7 @@ Partial Public Class FrmRpt_Fixacc
             strSQL = "SELECT ac_code  FROM gen_jn  where  date_work BETWEEN '" & _
                     Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & _
                     Format(dpToDate.Value, "yyyy-MM-dd") & "'" & _
-                    AllUser.shr_Department & "   " & _
+                    AllUser.shr_cuntry & "   " & _
                     AllUser.Shr_Donnor & "   " & _
                     AllUser.Office_com & "  "
             MDConnection.LoadRs(strSQL, RSC)
@@ -294,7 +294,7 @@ Partial Public Class FrmRpt_Fixacc
                          " where  date_work BETWEEN '" & _
                          Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & _
                          Format(dpToDate.Value, "yyyy-MM-dd") & "'  " & _
-                         AllUser.Shr_Donnor & "    " & _
+                         AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "    " & _
                          AllUser.Office_com & "     " & _
                          "group by  ac_code   "
                 MDConnection.Conn.Execute(strSQL)
@@ -307,7 +307,7 @@ Partial Public Class FrmRpt_Fixacc
                          " where  date_work < '" & _
                          Format(dpFromDate.Value, "yyyy-MM-dd") & "'  and   year(date_work)='" & _
                          Format(dpFromDate.Value, "yyyy") & "' " & _
-                         AllUser.Shr_Donnor & "    " & _
+                         AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "    " & _
                          AllUser.Office_com & "     " & _
                          "group by  ac_code   "
                 MDConnection.Conn.Execute(strSQL)
@@ -318,7 +318,7 @@ Partial Public Class FrmRpt_Fixacc
                            " where  date_work < '" & _
                            Format(dpFromDate.Value, "yyyy-MM-dd") & "'  and   year(date_work)='" & _
                            Format(dpFromDate.Value, "yyyy") & "' " & _
-                           AllUser.Shr_Donnor & "    " & _
+                           AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "    " & _
                            AllUser.Office_com & "    " & _
                            "group by  ac_code   "
                 MDConnection.Conn.Execute(strSQL)

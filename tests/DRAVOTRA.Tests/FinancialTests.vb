@@ -132,6 +132,23 @@ Public Class FinancialTests
                    Done(f)
                End Sub)
     End Sub
+    ''' <summary>A ticked sub-department takes only its own journal lines: 1000 of office 010101.</summary>
+    <Theory>
+    <InlineData("FrmRpt_Fixacc")>
+    Public Sub AnalysisTableForASubDepartmentTakesOnlyItsLines(ByVal form As String)
+        Ui.Run(Sub()
+                   Dim f = Open(form)
+                   Journal(C(f, "dpFromDate").Value.AddDays(5))
+                   SetUp(f)
+                   TickSubDepartment(f)
+                   Run(f)
+                   Assert.Equal(1000D, CDec(Scalar("SELECT amt FROM RPT_In_come_by_cat WHERE SF_id = 'I'")))
+                   Assert.Equal(1000D, CDec(Scalar("SELECT amt FROM RPT_In_come_by_cat WHERE SF_id = 'II'")))
+                   C(f, "chk_department").Checked = False
+                   Done(f)
+               End Sub)
+    End Sub
+
     <Theory>
     <InlineData("FrmRpt_water_install", "txtQty", "01.2", "CrystalReport_water_instll")>
     <InlineData("FrmRpt_water_volume", "txtQty_lit", "01.01", "CrystalReport_water_volume")>
