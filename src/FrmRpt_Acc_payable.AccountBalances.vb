@@ -22,23 +22,23 @@ Partial Public Class FrmRpt_Acc_payable
                 Conn.Execute(SQL)
             End If
             ''''''''''''''''''''''''''''''''''''''''First''''''''''''''''''''''''''''''''''''''
-            LoadRs("SELECT ac_code  FROM gen_jn  where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & shr_Department & "   " & Shr_Donnor & "     " & S_code & "   ", RSC)
+            LoadRs("SELECT ac_code  FROM gen_jn  where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & shr_cuntry & "   " & Shr_Donnor & "     " & S_code & "   ", RSC)
             If RSC.RecordCount > 0 Then
                 SQL = "     insert into  RPT_Barande_1 (ac_code,amt_dr,amt_cr) " & _
                  " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr) from  gen_jn  INNER JOIN AP_Office " & _
                  "on gen_jn .com_ID = AP_Office .off_id     where AP_Office.ck ='1' and  " & _
-                 "date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'  " & Shr_Donnor & "    " & S_code & "    group by  ac_code   "
+                 "date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'  " & shr_cuntry & "  " & Shr_Donnor & "    " & S_code & "    group by  ac_code   "
                 Conn.Execute(SQL)
                 SQL = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr) " & _
                  " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr) from  gen_jn  INNER JOIN AP_Office " & _
                  "on gen_jn .com_ID = AP_Office .off_id     where AP_Office.ck ='1' and  " & _
-                 "date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "'  " & Shr_Donnor & "   " & S_code & "    group by  ac_code   "
+                 "date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "'  " & shr_cuntry & "  " & Shr_Donnor & "   " & S_code & "    group by  ac_code   "
                 Conn.Execute(SQL)
             Else
                 SQL = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr) " & _
                  " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr) from  gen_jn  INNER JOIN AP_Office " & _
                  "on gen_jn .com_ID = AP_Office .off_id     where AP_Office.ck ='1' and  " & _
-                 "date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'  " & Shr_Donnor & "  and   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "'   " & S_code & "      group by  ac_code   "
+                 "date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'  " & shr_cuntry & "  " & Shr_Donnor & "  and   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "'   " & S_code & "      group by  ac_code   "
                 Conn.Execute(SQL)
             End If
             '''''''''''''''
@@ -102,23 +102,23 @@ Partial Public Class FrmRpt_Acc_payable
                 Conn.Execute(SQL)
             End If
             ''''''''''''''''''''''''''''''''''''''''First''''''''''''''''''''''''''''''''''''''
-            LoadRs("SELECT ac_code  FROM gen_jn  where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & shr_Department & "   " & Shr_Donnor & "     " & S_code & "   ", RSC)
+            LoadRs("SELECT ac_code  FROM gen_jn  where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & shr_cuntry & "   " & Shr_Donnor & "     " & S_code & "   ", RSC)
             If RSC.RecordCount > 0 Then
                 SQL = "     insert into  RPT_Barande_1 (ac_code,amt_dr,amt_cr) " & _
                  " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  from  gen_jn  INNER JOIN AP_Office " & _
                  "on gen_jn .com_ID = AP_Office .off_id     where AP_Office.ck ='1' and  " & _
-                 "date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'  " & Shr_Donnor & "    " & S_code & "    group by  ac_code   "
+                 "date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'  " & shr_cuntry & "  " & Shr_Donnor & "    " & S_code & "    group by  ac_code   "
                 Conn.Execute(SQL)
                 SQL = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr) " & _
                  " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr) from  gen_jn  INNER JOIN AP_Office " & _
                  "on gen_jn .com_ID = AP_Office .off_id     where AP_Office.ck ='1' and  " & _
-                 " date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "'  " & Shr_Donnor & "     " & S_code & "    group by  ac_code   "
+                 " date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "'  " & shr_cuntry & "  " & Shr_Donnor & "     " & S_code & "    group by  ac_code   "
                 Conn.Execute(SQL)
             Else
                 SQL = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr) " & _
                  " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  from  gen_jn  INNER JOIN AP_Office " & _
                  "on gen_jn .com_ID = AP_Office .off_id     where AP_Office.ck ='1' and  " & _
-                 " date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'  " & Shr_Donnor & "  and   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "'   " & S_code & "      group by  ac_code   "
+                 " date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'  " & shr_cuntry & "  " & Shr_Donnor & "  and   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "'   " & S_code & "      group by  ac_code   "
                 Conn.Execute(SQL)
             End If
             ''''''''''''''''

@@ -283,24 +283,24 @@ Partial Public Class FrmRpt_Financial_Table1
 
             Else
             End If
-            st = "SELECT ac_code  FROM gen_jn  where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & "" & AllUser.shr_Department & "   " & AllUser.Shr_Donnor & "   " & AllUser.Office_com & "  "
+            st = "SELECT ac_code  FROM gen_jn  where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & "" & AllUser.shr_cuntry & "   " & AllUser.Shr_Donnor & "   " & AllUser.Office_com & "  "
 
             MDConnection.LoadRs(st, RSC)
             ' The period insert runs only when the journal has rows in range. The pre-period
             ' opening insert runs on both paths.
             If RSC.RecordCount > 0 Then
                 st = "     insert into  RPT_Barande_1 (ac_code,amt_dr,amt_cr) " & _
-                       " SELECT  ac_code,SUM (amt_USD_dr),SUM (amt_USD_cr)  from  gen_jn  where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com & "     group by  ac_code   "
+                       " SELECT  ac_code,SUM (amt_USD_dr),SUM (amt_USD_cr)  from  gen_jn  where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'  " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com & "     group by  ac_code   "
                 MDConnection.Conn.Execute(st)
                 ' Journal entries count as opening only when dated before the from date and in the
                 ' same calendar year. Balances from earlier years must come from the Opening
                 ' table. For a range starting 1 March, this sums 1 January to the end of February.
                 st = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr) " & _
-                       " SELECT  ac_code,SUM (amt_USD_dr),SUM (amt_USD_cr)  from  gen_jn  where  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'  and   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "' " & AllUser.Shr_Donnor & "    " & AllUser.Office_com & "     group by  ac_code   "
+                       " SELECT  ac_code,SUM (amt_USD_dr),SUM (amt_USD_cr)  from  gen_jn  where  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'  and   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "' " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com & "     group by  ac_code   "
                 MDConnection.Conn.Execute(st)
             Else
                 st = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr) " & _
-                       " SELECT  ac_code,SUM (amt_USD_dr),SUM (amt_USD_cr)  from  gen_jn  where  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'  and   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "' " & AllUser.Shr_Donnor & "    " & AllUser.Office_com & "    group by  ac_code   "
+                       " SELECT  ac_code,SUM (amt_USD_dr),SUM (amt_USD_cr)  from  gen_jn  where  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'  and   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "' " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com & "    group by  ac_code   "
                 MDConnection.Conn.Execute(st)
             End If
 

@@ -47,7 +47,7 @@ Partial Public Class FrmRpt_Financial_Table2
             LoadRs("SELECT ac_code " & _
             " FROM gen_jn " & _
              " where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & _
-             "" & AllUser.shr_Department & "   " & AllUser.Shr_Donnor & "     " & AllUser.S_code & "   ", RSC)
+             "" & AllUser.shr_cuntry & "   " & AllUser.Shr_Donnor & "     " & AllUser.S_code & "   ", RSC)
             If RSC.RecordCount > 0 Then
                 ' BETWEEN includes both ends, so entries dated on the to-date are counted. A
                 ' from-date later than the to-date matches nothing and leaves only opening
@@ -56,7 +56,7 @@ Partial Public Class FrmRpt_Financial_Table2
                             "SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  " & _
                             "from  gen_jn  INNER JOIN AP_Office on gen_jn .com_ID = AP_Office .off_id    " & _
                             " where AP_Office.ck ='1' and   date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'  " & _
-                            "" & AllUser.Shr_Donnor & "    " & AllUser.S_code & "    group by  ac_code   "
+                            "" & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "    " & AllUser.S_code & "    group by  ac_code   "
                 Conn.Execute(sSQL)
 
                 ' Entries from the from-date's year that fall before the from-date are added to
@@ -66,7 +66,7 @@ Partial Public Class FrmRpt_Financial_Table2
                             "SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  " & _
                             "from  gen_jn  INNER JOIN AP_Office on gen_jn .com_ID = AP_Office .off_id    " & _
                             " where AP_Office.ck ='1' and   date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "'  " & _
-                            "" & AllUser.Shr_Donnor & "   " & AllUser.S_code & "    group by  ac_code   "
+                            "" & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "   " & AllUser.S_code & "    group by  ac_code   "
                 Conn.Execute(sSQL)
             Else
                 ' With no entries in the period, only the prior-in-year totals are staged. amt_dr
@@ -75,7 +75,7 @@ Partial Public Class FrmRpt_Financial_Table2
                             "SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  " & _
                             "from  gen_jn  INNER JOIN AP_Office on gen_jn .com_ID = AP_Office .off_id    " & _
                             " where AP_Office.ck ='1' and   date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'  " & _
-                            "" & AllUser.Shr_Donnor & "  and   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "'   " & AllUser.S_code & "      group by  ac_code   "
+                            "" & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "  and   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "'   " & AllUser.S_code & "      group by  ac_code   "
                 Conn.Execute(sSQL)
             End If
 
@@ -198,20 +198,20 @@ Partial Public Class FrmRpt_Financial_Table2
             LoadRs("SELECT ac_code " & _
             " FROM gen_jn " & _
              " where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & _
-             "" & AllUser.shr_Department & "   " & AllUser.Shr_Donnor & "     " & AllUser.S_code & "   ", RSC)
+             "" & AllUser.shr_cuntry & "   " & AllUser.Shr_Donnor & "     " & AllUser.S_code & "   ", RSC)
             If RSC.RecordCount > 0 Then
                 sSQL = "     insert into  RPT_Barande_1 (ac_code,amt_dr,amt_cr)  " & _
                             "SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  " & _
                             "from  gen_jn  INNER JOIN AP_Office on gen_jn .com_ID = AP_Office .off_id    " & _
                             " where AP_Office.ck ='1' and   date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'  " & _
-                            "" & AllUser.Shr_Donnor & "    " & AllUser.S_code & "    group by  ac_code   "
+                            "" & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "    " & AllUser.S_code & "    group by  ac_code   "
                 Conn.Execute(sSQL)
 
                 sSQL = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr)  " & _
                             "SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  " & _
                             "from  gen_jn  INNER JOIN AP_Office on gen_jn .com_ID = AP_Office .off_id    " & _
                             " where AP_Office.ck ='1' and  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "'  " & _
-                            "" & AllUser.Shr_Donnor & "     " & AllUser.S_code & "    group by  ac_code   "
+                            "" & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "     " & AllUser.S_code & "    group by  ac_code   "
                 Conn.Execute(sSQL)
             Else
 
@@ -219,7 +219,7 @@ Partial Public Class FrmRpt_Financial_Table2
                             "SELECT  ac_code,SUM (amt_dr),SUM (amt_cr) " & _
                             "from  gen_jn  INNER JOIN AP_Office on gen_jn .com_ID = AP_Office .off_id    " & _
                             " where AP_Office.ck ='1' and  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'  " & _
-                            "" & AllUser.Shr_Donnor & "  and   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "'   " & AllUser.S_code & "      group by  ac_code   "
+                            "" & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "  and   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "'   " & AllUser.S_code & "      group by  ac_code   "
                 Conn.Execute(sSQL)
             End If
 

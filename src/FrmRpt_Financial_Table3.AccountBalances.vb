@@ -37,14 +37,14 @@ Partial Public Class FrmRpt_Financial_Table3
                 Conn.Execute(SQLC)
             End If
             LoadRs("SELECT ac_code  FROM gen_jn " & _
-                   " where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & shr_Department & "   " & Shr_Donnor & "     " & S_code & "   ", RSC)
+                   " where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & shr_cuntry & "   " & Shr_Donnor & "     " & S_code & "   ", RSC)
             If RSC.RecordCount > 0 Then
                 ' Period movements are summed into amt_dr and amt_cr. BETWEEN includes both the
                 ' From and To dates.
                 SQLC = "     insert into  RPT_Barande_1 (ac_code,amt_dr,amt_cr)" & _
                 "  SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  from  gen_jn" & _
                 "  INNER JOIN AP_Office on gen_jn .com_ID = AP_Office .off_id   " & _
-                 "  where AP_Office.ck ='1' and   date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'  " & Shr_Donnor & "    " & S_code & "    group by  ac_code   "
+                 "  where AP_Office.ck ='1' and   date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'  " & shr_cuntry & "  " & Shr_Donnor & "    " & S_code & "    group by  ac_code   "
                 Conn.Execute(SQLC)
                 ' Journal rows dated from the start of the year up to the day before From are
                 ' added to the opening columns. For example, with From 2023-04-01, entries from
@@ -52,7 +52,7 @@ Partial Public Class FrmRpt_Financial_Table3
                 SQLC = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr)" & _
                    "  SELECT  ac_code,SUM (amt_dr),SUM (amt_cr) from  gen_jn" & _
                    "  INNER JOIN AP_Office on gen_jn .com_ID = AP_Office .off_id   " & _
-                   "  where AP_Office.ck ='1' and  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "'  " & Shr_Donnor & "   " & S_code & "    group by  ac_code   "
+                   "  where AP_Office.ck ='1' and  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "'  " & shr_cuntry & "  " & Shr_Donnor & "   " & S_code & "    group by  ac_code   "
                 Conn.Execute(SQLC)
             Else
                 ' Even when the period itself has no journal rows, the earlier movements of the
@@ -60,7 +60,7 @@ Partial Public Class FrmRpt_Financial_Table3
                 SQLC = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr)" & _
                "  SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  from  gen_jn" & _
                "  INNER JOIN AP_Office on gen_jn .com_ID = AP_Office .off_id   " & _
-               "  where AP_Office.ck ='1' and   date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'  " & Shr_Donnor & "  and   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "'   " & S_code & "      group by  ac_code   "
+               "  where AP_Office.ck ='1' and   date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'  " & shr_cuntry & "  " & Shr_Donnor & "  and   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "'   " & S_code & "      group by  ac_code   "
                 Conn.Execute(SQLC)
             End If
             ' Adjustment entries are included only when the third combo item is selected. For any
@@ -161,26 +161,26 @@ Partial Public Class FrmRpt_Financial_Table3
             Else
 
             End If
-            ' The existence check also applies shr_Department, but the journal inserts that follow
-            ' filter only by Shr_Donnor and S_code.
+            ' The existence check and the journal inserts that follow filter by shr_cuntry,
+            ' Shr_Donnor and S_code.
             LoadRs("SELECT ac_code  FROM gen_jn " & _
-                   " where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & shr_Department & "   " & Shr_Donnor & "     " & S_code & "   ", RSC)
+                   " where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & shr_cuntry & "   " & Shr_Donnor & "     " & S_code & "   ", RSC)
             If RSC.RecordCount > 0 Then
                 SQLC = "     insert into  RPT_Barande_1 (ac_code,amt_dr,amt_cr)" & _
                 "  SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  from  gen_jn" & _
                 "  INNER JOIN AP_Office on gen_jn .com_ID = AP_Office .off_id   " & _
-                 "  where AP_Office.ck ='1' and  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'  " & Shr_Donnor & "    " & S_code & "    group by  ac_code   "
+                 "  where AP_Office.ck ='1' and  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'  " & shr_cuntry & "  " & Shr_Donnor & "    " & S_code & "    group by  ac_code   "
                 Conn.Execute(SQLC)
                 SQLC = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr)" & _
                    "  SELECT  ac_code,SUM (amt_dr),SUM (amt_cr) from  gen_jn" & _
                    "  INNER JOIN AP_Office on gen_jn .com_ID = AP_Office .off_id   " & _
-                   "  where AP_Office.ck ='1' and  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "'  " & Shr_Donnor & "     " & S_code & "    group by  ac_code   "
+                   "  where AP_Office.ck ='1' and  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "'  " & shr_cuntry & "  " & Shr_Donnor & "     " & S_code & "    group by  ac_code   "
                 Conn.Execute(SQLC)
             Else
                 SQLC = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr)" & _
                "  SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  from  gen_jn" & _
                "  INNER JOIN AP_Office on gen_jn .com_ID = AP_Office .off_id   " & _
-               "  where AP_Office.ck ='1' and  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'  " & Shr_Donnor & "  and   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "'   " & S_code & "      group by  ac_code   "
+               "  where AP_Office.ck ='1' and  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'  " & shr_cuntry & "  " & Shr_Donnor & "  and   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "'   " & S_code & "      group by  ac_code   "
                 Conn.Execute(SQLC)
             End If
             If ComboBox1.SelectedIndex = 2 Then

@@ -308,14 +308,14 @@ Partial Public Class FrmRpt_Financial_Table3
             Else
             End If
             '''''''
-            LoadRs("SELECT ac_code  FROM gen_jn  where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & AllUser.shr_Department & "   " & AllUser.Shr_Donnor & "   " & AllUser.Office_com & "  ", RSC)
+            LoadRs("SELECT ac_code  FROM gen_jn  where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & AllUser.shr_cuntry & "   " & AllUser.Shr_Donnor & "   " & AllUser.Office_com & "  ", RSC)
             ' Period movements are the journal debit and credit sums per account inside the range.
             If RSC.RecordCount > 0 Then
                 SQL = " " &
                  "     insert into  RPT_Barande_1 (ac_code,amt_dr,amt_cr)  " &
                  "SELECT  ac_code,SUM (amt_USD_dr),SUM (amt_USD_cr)  " &
                  " from  gen_jn  where  " &
-                 " date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com & "     group by  ac_code   "
+                 " date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'  " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com & "     group by  ac_code   "
                 MDConnection.Conn.Execute(SQL)
                 ' Journal entries dated before the from-date in the same calendar year count as
                 ' opening. A from-date in April, for example, brings in January to March of that
@@ -324,7 +324,7 @@ Partial Public Class FrmRpt_Financial_Table3
                 "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr)  " &
                 "SELECT  ac_code,SUM (amt_USD_dr),SUM (amt_USD_cr)  " &
                 " from  gen_jn  where  " &
-                " date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'  and   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "' " & AllUser.Shr_Donnor & "    " & AllUser.Office_com & "     group by  ac_code   "
+                " date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'  and   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "' " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com & "     group by  ac_code   "
                 MDConnection.Conn.Execute(SQL)
             Else
                 ' Opening amounts from the journal are loaded whether or not the range has any
@@ -333,7 +333,7 @@ Partial Public Class FrmRpt_Financial_Table3
                 "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr)  " &
                 "SELECT  ac_code,SUM (amt_USD_dr),SUM (amt_USD_cr)  " &
                 " from  gen_jn  where  " &
-                " date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'  and   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "' " & AllUser.Shr_Donnor & "    " & AllUser.Office_com & "    group by  ac_code   "
+                " date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'  and   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "' " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com & "    group by  ac_code   "
                 MDConnection.Conn.Execute(SQL)
 
             End If

@@ -134,7 +134,12 @@ Public Class FinancialTests
     End Sub
     ''' <summary>A ticked sub-department takes only its own journal lines: 1000 of office 010101.</summary>
     <Theory>
+    <InlineData("FrmRpt_Financial_Table1")>
+    <InlineData("FrmRpt_Financial_Table2")>
+    <InlineData("FrmRpt_Financial_Table3")>
     <InlineData("FrmRpt_Fixacc")>
+    <InlineData("FrmRpt_Declining")>
+    <InlineData("FrmRpt_Acc_payable")>
     Public Sub AnalysisTableForASubDepartmentTakesOnlyItsLines(ByVal form As String)
         Ui.Run(Sub()
                    Dim f = Open(form)
