@@ -43,7 +43,7 @@ Partial Public Class FrmRpt_BLS
             End If
             LoadRs("SELECT ac_code  FROM gen_jn " & _
                    " where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & _
-                   AllUser.shr_Department & "   " & _
+                   AllUser.shr_cuntry & "   " & _
                    AllUser.Shr_Donnor & "     " & _
                    AllUser.S_code & "   ", RSC)
             ' Both outcomes store same-year entries dated before the from date as opening amounts.
@@ -56,7 +56,7 @@ Partial Public Class FrmRpt_BLS
                         " SELECT  gen_jn.ac_code,SUM (gen_jn.amt_dr),SUM (gen_jn.amt_cr)  from  gen_jn " & _
                         " INNER JOIN AP_Office on gen_jn .com_ID = AP_Office .off_id " & _
                         "    where AP_Office.ck ='1' and   date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'  " & _
-                        AllUser.Shr_Donnor & "    " & _
+                        AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "    " & _
                         AllUser.S_code & "    group by  ac_code   "
                 Conn.Execute(mySql)
                 ' Entries from the start of the from date's year up to the day before it count as
@@ -66,7 +66,7 @@ Partial Public Class FrmRpt_BLS
                         " SELECT  gen_jn.ac_code,SUM (gen_jn.amt_dr),SUM (gen_jn.amt_cr)  from  gen_jn " & _
                         " INNER JOIN AP_Office on gen_jn .com_ID = AP_Office .off_id " & _
                         "    where AP_Office.ck ='1' and   date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and year(date_work)= '" & Format(dpFromDate.Value, "yyyy") & "' " & _
-                        AllUser.Shr_Donnor & "   " & _
+                        AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "   " & _
                         AllUser.S_code & "    group by  ac_code   "
                 Conn.Execute(mySql)
 
@@ -75,7 +75,7 @@ Partial Public Class FrmRpt_BLS
                         " SELECT  gen_jn.ac_code,SUM (gen_jn.amt_dr),SUM (gen_jn.amt_cr)  from  gen_jn " & _
                         " INNER JOIN AP_Office on gen_jn .com_ID = AP_Office .off_id " & _
                         "    where AP_Office.ck ='1' and    date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'  " & _
-                        AllUser.Shr_Donnor & "  and   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "'   " & _
+                        AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "  and   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "'   " & _
                         AllUser.S_code & "      group by  ac_code   "
                 Conn.Execute(mySql)
 
@@ -184,7 +184,7 @@ Partial Public Class FrmRpt_BLS
             End If
             LoadRs("SELECT ac_code  FROM gen_jn " & _
                    " where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & _
-                   AllUser.shr_Department & "   " & _
+                   AllUser.shr_cuntry & "   " & _
                    AllUser.Shr_Donnor & "     " & _
                    AllUser.S_code & "   ", RSC)
             If RSC.RecordCount > 0 Then
@@ -192,14 +192,14 @@ Partial Public Class FrmRpt_BLS
                         " SELECT  gen_jn.ac_code,SUM (gen_jn.amt_dr),SUM (gen_jn.amt_cr)  from  gen_jn " & _
                         " INNER JOIN AP_Office on gen_jn .com_ID = AP_Office .off_id " & _
                         "    where AP_Office.ck ='1' and   date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'  " & _
-                        AllUser.Shr_Donnor & "    " & _
+                        AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "    " & _
                         AllUser.S_code & "    group by  ac_code   "
                 Conn.Execute(mySql)
                 mySql = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr) " & _
                         " SELECT  gen_jn.ac_code,SUM (gen_jn.amt_dr),SUM (gen_jn.amt_cr)  from  gen_jn " & _
                         " INNER JOIN AP_Office on gen_jn .com_ID = AP_Office .off_id " & _
                         "    where AP_Office.ck ='1' and    date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "'  " & _
-                        AllUser.Shr_Donnor & "     " & _
+                        AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "     " & _
                         AllUser.S_code & "    group by  ac_code   "
                 Conn.Execute(mySql)
 
@@ -208,7 +208,7 @@ Partial Public Class FrmRpt_BLS
                         " SELECT  gen_jn.ac_code,SUM (gen_jn.amt_dr),SUM (gen_jn.amt_cr)  from  gen_jn " & _
                         " INNER JOIN AP_Office on gen_jn .com_ID = AP_Office .off_id " & _
                         "    where AP_Office.ck ='1' and   date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'  " & _
-                        AllUser.Shr_Donnor & "  and   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "'   " & _
+                        AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "  and   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "'   " & _
                         AllUser.S_code & "      group by  ac_code   "
                 Conn.Execute(mySql)
 

@@ -433,7 +433,7 @@ Partial Public Class FrmRpt_BLS
 
 
             X = "SELECT ac_code  FROM gen_jn  where  date_work BETWEEN '" &
-"" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & AllUser.shr_Department & "   " &
+"" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & AllUser.shr_cuntry & "   " &
 AllUser.Shr_Donnor & "   " & AllUser.Office_com & "  "
 
             Call LoadRs(X, RSC)
@@ -443,7 +443,7 @@ AllUser.Shr_Donnor & "   " & AllUser.Office_com & "  "
 
                 X = "     insert into  RPT_Barande_1 (ac_code,amt_dr,amt_cr) " &
                     " SELECT  ac_code,SUM (amt_USD_dr),SUM (amt_USD_cr)  from  gen_jn  where  date_work BETWEEN '" &
-                           Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com & "     " &
+                           Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'  " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com & "     " &
                               "group by  ac_code   "
 
                 MDConnection.Conn.Execute(X)
@@ -451,14 +451,14 @@ AllUser.Shr_Donnor & "   " & AllUser.Office_com & "  "
                 ' The per-account SUM below adds them together.
                 X = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr) " &
                    " SELECT  ac_code,SUM (amt_USD_dr),SUM (amt_USD_cr)  from  gen_jn  where  date_work < '" &
-                          Format(dpFromDate.Value, "yyyy-MM-dd") & "'   " & AllUser.Shr_Donnor & "    " & AllUser.Office_com & "     " &
+                          Format(dpFromDate.Value, "yyyy-MM-dd") & "'   " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com & "     " &
                              "group by  ac_code   "
 
                 MDConnection.Conn.Execute(X)
             Else
                 X = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr) " &
                   " SELECT  ac_code,SUM (amt_USD_dr),SUM (amt_USD_cr)  from  gen_jn  where  date_work < '" &
-                         Format(dpFromDate.Value, "yyyy-MM-dd") & "'   " & AllUser.Shr_Donnor & "    " & AllUser.Office_com & "    " &
+                         Format(dpFromDate.Value, "yyyy-MM-dd") & "'   " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com & "    " &
                             "group by  ac_code   "
 
                 MDConnection.Conn.Execute(X)

@@ -512,14 +512,14 @@ Partial Public Class FrmRpt_BLS_liability
             ' When journal lines exist inside the period, both the period movement and the journal
             ' balance before the period are added. Otherwise only the earlier balance is added,
             ' and amt_dr and amt_cr stay null until they are zeroed below.
-            StrSql = "SELECT ac_code  FROM gen_jn  where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & AllUser.shr_Department & "   " & _
+            StrSql = "SELECT ac_code  FROM gen_jn  where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & AllUser.shr_cuntry & "   " & _
                      AllUser.Shr_Donnor & "   " & AllUser.Office_com & "  "
             MDConnection.LoadRs(StrSql, RSC)
             If (RSC.RecordCount > 0) Then
 
                 StrSql = "     insert into  RPT_Barande_1 (ac_code,amt_dr,amt_cr)  " & _
                          "SELECT  ac_code,SUM (amt_USD_dr),SUM (amt_USD_cr)  from  gen_jn  where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'  " & _
-                         AllUser.Shr_Donnor & "    " & AllUser.Office_com & "     group by  ac_code   "
+                         AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com & "     group by  ac_code   "
                 MDConnection.Conn.Execute(StrSql)
 
 
@@ -528,7 +528,7 @@ Partial Public Class FrmRpt_BLS_liability
                 ' alongside the Opening rows already loaded.
                 StrSql = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr)  " & _
                          "SELECT  ac_code,SUM (amt_USD_dr),SUM (amt_USD_cr)  from  gen_jn  where  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'   " & _
-                         AllUser.Shr_Donnor & "    " & AllUser.Office_com & "     group by  ac_code   "
+                         AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com & "     group by  ac_code   "
 
 
                 MDConnection.Conn.Execute(StrSql)
@@ -536,7 +536,7 @@ Partial Public Class FrmRpt_BLS_liability
 
                 StrSql = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr)  " & _
                                       "SELECT  ac_code,SUM (amt_USD_dr),SUM (amt_USD_cr)  from  gen_jn  where  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'   " & _
-                                      AllUser.Shr_Donnor & "    " & AllUser.Office_com & "    group by  ac_code   "
+                                      AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com & "    group by  ac_code   "
 
 
                 MDConnection.Conn.Execute(StrSql)

@@ -103,26 +103,26 @@ Partial Public Class FrmRpt_CVM
 
             End If
 
-            MDConnection.LoadRs("SELECT ac_code " & " FROM gen_jn " & " where  date_work BETWEEN '" & VB.Format(Me.dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & VB.Format(Me.dpToDate.Value, "yyyy-MM-dd") & "'" & AllUser.shr_Department & "   " & AllUser.Shr_Donnor & "     " & AllUser.Office_com2 & "   ", RSC)
+            MDConnection.LoadRs("SELECT ac_code " & " FROM gen_jn " & " where  date_work BETWEEN '" & VB.Format(Me.dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & VB.Format(Me.dpToDate.Value, "yyyy-MM-dd") & "'" & AllUser.shr_cuntry & "   " & AllUser.Shr_Donnor & "     " & AllUser.Office_com2 & "   ", RSC)
             If RSC.RecordCount > 0 Then
                 strins = "     insert into  RPT_Barande_1 (ac_code,amt_dr,amt_cr) " & _
                             " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr) " & _
                             " from  gen_jn " & _
-                            " where  date_work BETWEEN '" & VB.Format(Me.dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & VB.Format(Me.dpToDate.Value, "yyyy-MM-dd") & "'  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com2 & "    group by  ac_code   "
+                            " where  date_work BETWEEN '" & VB.Format(Me.dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & VB.Format(Me.dpToDate.Value, "yyyy-MM-dd") & "'  " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com2 & "    group by  ac_code   "
                 MDConnection.Conn.Execute(strins)
                 ' Movements of the start date's year before the start date count toward the
                 ' opening balance; earlier years are in that year's Opening rows.
                 strins = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr) " & _
                            " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr) " & _
                            " from  gen_jn " & _
-                           " where  date_work < '" & VB.Format(Me.dpFromDate.Value, "yyyy-MM-dd") & "' and   year(date_work)='" & VB.Format(Me.dpFromDate.Value, "yyyy") & "'  " & AllUser.Shr_Donnor & "   " & AllUser.Office_com2 & "    group by  ac_code   "
+                           " where  date_work < '" & VB.Format(Me.dpFromDate.Value, "yyyy-MM-dd") & "' and   year(date_work)='" & VB.Format(Me.dpFromDate.Value, "yyyy") & "'  " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "   " & AllUser.Office_com2 & "    group by  ac_code   "
                 MDConnection.Conn.Execute(strins)
 
             Else
                 strins = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr) " & _
                            " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr) " & _
                            " from  gen_jn " & _
-                           " where  date_work < '" & VB.Format(Me.dpFromDate.Value, "yyyy-MM-dd") & "'  " & AllUser.Shr_Donnor & "  and   year(date_work)='" & VB.Format(Me.dpFromDate.Value, "yyyy") & "'   " & AllUser.Office_com2 & "      group by  ac_code   "
+                           " where  date_work < '" & VB.Format(Me.dpFromDate.Value, "yyyy-MM-dd") & "'  " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "  and   year(date_work)='" & VB.Format(Me.dpFromDate.Value, "yyyy") & "'   " & AllUser.Office_com2 & "      group by  ac_code   "
                 MDConnection.Conn.Execute(strins)
 
             End If
@@ -179,25 +179,25 @@ Partial Public Class FrmRpt_CVM
 
             End If
 
-            MDConnection.LoadRs("SELECT ac_code " & " FROM gen_jn " & " where  date_work BETWEEN '" & VB.Format(Me.dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & VB.Format(Me.dpToDate.Value, "yyyy-MM-dd") & "'" & AllUser.shr_Department & "   " & AllUser.Shr_Donnor & "     " & AllUser.Office_com2 & "   ", RSC)
+            MDConnection.LoadRs("SELECT ac_code " & " FROM gen_jn " & " where  date_work BETWEEN '" & VB.Format(Me.dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & VB.Format(Me.dpToDate.Value, "yyyy-MM-dd") & "'" & AllUser.shr_cuntry & "   " & AllUser.Shr_Donnor & "     " & AllUser.Office_com2 & "   ", RSC)
             If RSC.RecordCount > 0 Then
                 strins = "     insert into  RPT_Barande_1 (ac_code,amt_dr,amt_cr) " & _
                             " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr) " & _
                             " from  gen_jn " & _
-                            " where  date_work BETWEEN '" & VB.Format(Me.dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & VB.Format(Me.dpToDate.Value, "yyyy-MM-dd") & "'  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com2 & "    group by  ac_code   "
+                            " where  date_work BETWEEN '" & VB.Format(Me.dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & VB.Format(Me.dpToDate.Value, "yyyy-MM-dd") & "'  " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com2 & "    group by  ac_code   "
                 MDConnection.Conn.Execute(strins)
                 ' Here earlier movements are limited to the start date's year.
                 strins = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr) " & _
                             " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr) " & _
                             " from  gen_jn " & _
-                            " where  date_work < '" & VB.Format(Me.dpFromDate.Value, "yyyy-MM-dd") & "' and   year(date_work)='" & VB.Format(Me.dpFromDate.Value, "yyyy") & "'  " & AllUser.Shr_Donnor & "     " & AllUser.Office_com2 & "    group by  ac_code   "
+                            " where  date_work < '" & VB.Format(Me.dpFromDate.Value, "yyyy-MM-dd") & "' and   year(date_work)='" & VB.Format(Me.dpFromDate.Value, "yyyy") & "'  " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "     " & AllUser.Office_com2 & "    group by  ac_code   "
                 MDConnection.Conn.Execute(strins)
 
             Else
                 strins = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr) " & _
                            " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr) " & _
                            " from  gen_jn " & _
-                           " where  date_work < '" & VB.Format(Me.dpFromDate.Value, "yyyy-MM-dd") & "'  " & AllUser.Shr_Donnor & "  and   year(date_work)='" & VB.Format(Me.dpFromDate.Value, "yyyy") & "'   " & AllUser.Office_com2 & "      group by  ac_code   "
+                           " where  date_work < '" & VB.Format(Me.dpFromDate.Value, "yyyy-MM-dd") & "'  " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "  and   year(date_work)='" & VB.Format(Me.dpFromDate.Value, "yyyy") & "'   " & AllUser.Office_com2 & "      group by  ac_code   "
                 MDConnection.Conn.Execute(strins)
 
             End If

@@ -33,7 +33,7 @@ Partial Public Class FrmRpt_Financial_statment
             End If
             ' The period runs from the from date to the to date, with both ends included by
             ' BETWEEN.
-            LoadRs("SELECT ac_code  FROM gen_jn  where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & shr_Department & "   " & Shr_Donnor & "     " & S_code & "   ", RSC)
+            LoadRs("SELECT ac_code  FROM gen_jn  where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & shr_cuntry & "   " & Shr_Donnor & "     " & S_code & "   ", RSC)
             If RSC.RecordCount > 0 Then
 
                 ' Each staging row fills either the period columns or the opening columns, never
@@ -41,7 +41,7 @@ Partial Public Class FrmRpt_Financial_statment
                 strSql = "     insert into  RPT_Barande_1 (ac_code,amt_dr,amt_cr) " & _
                          " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  from  gen_jn  " & _
                          "INNER JOIN AP_Office on gen_jn .com_ID = AP_Office .off_id    " & _
-                         " where AP_Office.ck ='1' and  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'  " & Shr_Donnor & "    " & S_code & "    group by  ac_code   "
+                         " where AP_Office.ck ='1' and  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'  " & shr_cuntry & "  " & Shr_Donnor & "    " & S_code & "    group by  ac_code   "
 
                 Conn.Execute(strSql)
                 ' Movements from the start of the from date's year up to the day before the from
@@ -50,7 +50,7 @@ Partial Public Class FrmRpt_Financial_statment
                 strSql = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr) " & _
                          " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  from  gen_jn  " & _
                          "INNER JOIN AP_Office on gen_jn .com_ID = AP_Office .off_id    " & _
-                         " where AP_Office.ck ='1' and  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and year(date_work) = '" & Format(dpFromDate.Value, "yyyy") & "'  " & Shr_Donnor & "   " & S_code & "    group by  ac_code   "
+                         " where AP_Office.ck ='1' and  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and year(date_work) = '" & Format(dpFromDate.Value, "yyyy") & "'  " & shr_cuntry & "  " & Shr_Donnor & "   " & S_code & "    group by  ac_code   "
 
                 Conn.Execute(strSql)
 
@@ -60,7 +60,7 @@ Partial Public Class FrmRpt_Financial_statment
                 strSql = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr) " & _
                          " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  from  gen_jn  " & _
                          "INNER JOIN AP_Office on gen_jn .com_ID = AP_Office .off_id    " & _
-                         " where AP_Office.ck ='1' and date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'  " & Shr_Donnor & "  and   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "'   " & S_code & "      group by  ac_code   "
+                         " where AP_Office.ck ='1' and date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'  " & shr_cuntry & "  " & Shr_Donnor & "  and   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "'   " & S_code & "      group by  ac_code   "
 
                 Conn.Execute(strSql)
             End If
@@ -157,21 +157,21 @@ Partial Public Class FrmRpt_Financial_statment
             Else
 
             End If
-            LoadRs("SELECT ac_code  FROM gen_jn  where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & shr_Department & "   " & Shr_Donnor & "     " & S_code & "   ", RSC)
+            LoadRs("SELECT ac_code  FROM gen_jn  where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & shr_cuntry & "   " & Shr_Donnor & "     " & S_code & "   ", RSC)
             If RSC.RecordCount > 0 Then
 
 
                 strSql = "     insert into  RPT_Barande_1 (ac_code,amt_dr,amt_cr) " & _
                        " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr) from  gen_jn  " & _
                          "INNER JOIN AP_Office on gen_jn .com_ID = AP_Office .off_id    " & _
-                       " where AP_Office.ck ='1' and date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'  " & Shr_Donnor & "    " & S_code & "    group by  ac_code   "
+                       " where AP_Office.ck ='1' and date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'  " & shr_cuntry & "  " & Shr_Donnor & "    " & S_code & "    group by  ac_code   "
 
                 Conn.Execute(strSql)
 
                 strSql = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr) " & _
                       " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr) from  gen_jn  " & _
                          "INNER JOIN AP_Office on gen_jn .com_ID = AP_Office .off_id    " & _
-                      " where AP_Office.ck ='1' and date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "'  " & Shr_Donnor & "     " & S_code & "    group by  ac_code   "
+                      " where AP_Office.ck ='1' and date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "'  " & shr_cuntry & "  " & Shr_Donnor & "     " & S_code & "    group by  ac_code   "
 
                 Conn.Execute(strSql)
             Else
@@ -179,7 +179,7 @@ Partial Public Class FrmRpt_Financial_statment
                 strSql = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr) " & _
                       " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  from  gen_jn  " & _
                          "INNER JOIN AP_Office on gen_jn .com_ID = AP_Office .off_id    " & _
-                      " where AP_Office.ck ='1' and  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'  " & Shr_Donnor & "  and   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "'   " & S_code & "      group by  ac_code   "
+                      " where AP_Office.ck ='1' and  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'  " & shr_cuntry & "  " & Shr_Donnor & "  and   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "'   " & S_code & "      group by  ac_code   "
 
                 Conn.Execute(strSql)
             End If

@@ -362,7 +362,7 @@ Partial Public Class FrmRpt_Financial_statment
             End If
 
             str_month1 = "SELECT ac_code  FROM gen_jn  where  date_work BETWEEN '" & Format(DpFromdate.Value, "yyyy-MM-dd") & _
-                                "' and  '" & Format(DpTodate.Value, "yyyy-MM-dd") & "'" & AllUser.shr_Department & "   " & _
+                                "' and  '" & Format(DpTodate.Value, "yyyy-MM-dd") & "'" & AllUser.shr_cuntry & "   " & _
                                 AllUser.Shr_Donnor & "   " & _
                                 AllUser.Office_com & "  "
             MDConnection.LoadRs(str_month1, RSC)
@@ -375,7 +375,7 @@ Partial Public Class FrmRpt_Financial_statment
                 str_month1 = "     insert into  RPT_Barande_1 (ac_code,amt_dr,amt_cr) " & _
                              " SELECT  ac_code,SUM (amt_USD_dr),SUM (amt_USD_cr)  from  gen_jn " & _
                              " where  date_work BETWEEN '" & Format(DpFromdate.Value, "yyyy-MM-dd") & "' and  '" & Format(DpTodate.Value, "yyyy-MM-dd") & "'  " & _
-                             AllUser.Shr_Donnor & "    " & _
+                             AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "    " & _
                              AllUser.Office_com & "     " & _
                              "group by  ac_code   "
                 Conn.Execute(str_month1)
@@ -386,7 +386,7 @@ Partial Public Class FrmRpt_Financial_statment
                 str_month1 = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr) " & _
                " SELECT  ac_code,SUM (amt_USD_dr),SUM (amt_USD_cr)  from  gen_jn " & _
                " where  date_work < '" & Format(DpFromdate.Value, "yyyy-MM-dd") & "'   " & _
-               AllUser.Shr_Donnor & "    " & _
+               AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "    " & _
                AllUser.Office_com & "     " & _
                "group by  ac_code   "
                 Conn.Execute(str_month1)
@@ -394,7 +394,7 @@ Partial Public Class FrmRpt_Financial_statment
                 str_month1 = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr) " & _
                         " SELECT  ac_code,SUM (amt_USD_dr),SUM (amt_USD_cr)  from  gen_jn " & _
                         " where  date_work < '" & Format(DpFromdate.Value, "yyyy-MM-dd") & "'   " & _
-                        AllUser.Shr_Donnor & "    " & _
+                        AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "    " & _
                         AllUser.Office_com & "    group by  ac_code   "
                 Conn.Execute(str_month1)
             End If

@@ -532,7 +532,7 @@ Partial Public Class FrmRpt_Income_by_Cat
             sql = "SELECT ac_code  FROM gen_jn  where " & _
                       " date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" _
                       & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & _
-                      shr_Department & "   " & _
+                      shr_cuntry & "   " & _
                       Shr_Donnor & "   " & _
                       Office_com & "  "
 
@@ -543,7 +543,7 @@ Partial Public Class FrmRpt_Income_by_Cat
                       "from  gen_jn  where " & _
                            " date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" _
                          & Format(dpToDate.Value, "yyyy-MM-dd") & "'  " & _
-                         Shr_Donnor & "    " & _
+                         shr_cuntry & "  " & Shr_Donnor & "    " & _
                          Office_com & "     group by  ac_code   "
                 Conn.Execute(sql)
 
@@ -554,7 +554,7 @@ Partial Public Class FrmRpt_Income_by_Cat
                      "from  gen_jn  where " & _
                           " date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'  and   " & _
                  "year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "' " & _
-                        Shr_Donnor & "    " & _
+                        shr_cuntry & "  " & Shr_Donnor & "    " & _
                         Office_com & "     group by  ac_code   "
                 Conn.Execute(sql)
 
@@ -566,7 +566,7 @@ Partial Public Class FrmRpt_Income_by_Cat
                   "from  gen_jn  where " & _
                        " date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'  and   " & _
                        "year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "' " & _
-                       Shr_Donnor & "    " & _
+                       shr_cuntry & "  " & Shr_Donnor & "    " & _
                        Office_com & "    group by  ac_code   "
                 Conn.Execute(sql)
             End If

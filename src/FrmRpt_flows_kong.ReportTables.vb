@@ -256,7 +256,7 @@ Partial Public Class FrmRpt_flows_kong
             End If
 
             Str_1 = "SELECT ac_code  FROM gen_jn  where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & _
-              "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & AllUser.shr_Department _
+              "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & AllUser.shr_cuntry _
               & "   " & AllUser.Shr_Donnor & "   " & AllUser.Office_com & "  "
             LoadRs(Str_1, RSC)
             ' Journal totals dated before the start are added as further opening amounts on top of
@@ -265,13 +265,13 @@ Partial Public Class FrmRpt_flows_kong
                 Str_1 = "     insert into  RPT_Barande_1 (ac_code,amt_dr,amt_cr) " & _
                   " SELECT  ac_code,SUM (amt_USD_dr),SUM (amt_USD_cr)  from  gen_jn " & _
                 " where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & _
-              "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com & _
+              "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'  " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com & _
               "     group by  ac_code   "
                 Conn.Execute(Str_1)
 
                 Str_1 = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr) " & _
                " SELECT  ac_code,SUM (amt_USD_dr),SUM (amt_USD_cr)  from  gen_jn " & _
-             " where  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'   " & AllUser.Shr_Donnor & "    " & AllUser.Office_com & _
+             " where  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'   " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com & _
              "     group by  ac_code   "
                 Conn.Execute(Str_1)
 
@@ -279,7 +279,7 @@ Partial Public Class FrmRpt_flows_kong
 
                 Str_1 = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr) " & _
               " SELECT  ac_code,SUM (amt_USD_dr),SUM (amt_USD_cr)  from  gen_jn " & _
-            " where  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'   " & AllUser.Shr_Donnor & "    " & AllUser.Office_com & _
+            " where  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'   " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com & _
             "    group by  ac_code   "
                 Conn.Execute(Str_1)
 

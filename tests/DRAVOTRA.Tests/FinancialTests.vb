@@ -107,6 +107,10 @@ Public Class FinancialTests
                    Assert.Contains("CrystalReport_Financ", v.Text)
                    Assert.Contains("Text24: ຫົວ FrmRpt_Financial_statment", v.Text)
                    Assert.Equal(2, v.Grid.Rows.Count)
+                   ' Sub-department S1 ticked: only its line of 1000.
+                   TickSubDepartment(f) : Run(f)
+                   Assert.Equal(1000D, CDec(Scalar("SELECT amt FROM RPT_BLS_liability WHERE SF_id = 'II'")))
+                   f.chk_department.Checked = False
                    Done(f)
                End Sub)
     End Sub
@@ -226,6 +230,11 @@ Public Class FinancialTests
                    Assert.Equal({"Quantity must be a number"}, Ui.Shown.ToArray())
                    Assert.Equal(11499D, CDec(Scalar("SELECT Income FROM CVM WHERE SF_id = '01'")))
                    Assert.Equal(100D, CDec(Scalar("SELECT Quantity FROM CVM WHERE SF_id = '01'")))
+                   ' Sub-department S1 ticked: line 02 takes only its capital of 1000.
+                   f.txtQty_lit.Text = "100"
+                   TickSubDepartment(f) : Run(f)
+                   Assert.Equal(1000D, CDec(Scalar("SELECT Income FROM CVM WHERE SF_id = '02'")))
+                   f.chk_department.Checked = False
                    Done(f)
                End Sub)
     End Sub
