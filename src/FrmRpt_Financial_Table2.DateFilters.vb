@@ -93,7 +93,7 @@ Partial Public Class FrmRpt_Financial_Table2
         dpAllYear.Value = DTToT1
 
         dpFromDate.Value = CDate("1/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy"))
-        ' Reassigning DTmonth_from reruns its handler so dpToDate follows the new year.
+        ' dpAllYear's handler, raised above, has already moved dpToDate to the new year.
         DTmonth_from.Value = dpMonth.Value
     End Sub
     Private Sub dpFromDate_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dpFromDate.ValueChanged
