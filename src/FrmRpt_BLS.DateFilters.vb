@@ -335,6 +335,7 @@ Partial Class FrmRpt_BLS
                 Else
                     Cmb_Depart_sub.Text = ""
                     txt_Depart_sub_id.Text = ""
+                    AllUser.shr_cuntry = ""
                     AllUser.shr_Department = ""
                 End If
             Else

@@ -295,7 +295,7 @@ Partial Public Class FrmRpt_BLS_liability
                     shr_cuntry = " AND gen_jn.Depart_sub_id = N'" & Replace(txt_Depart_sub_id.Text, "'", "''") & "' "
                     shr_Department = " AND Opening.Depart_sub_id = N'" & Replace(txt_Depart_sub_id.Text, "'", "''") & "' "
                 Else
-                    Cmb_Depart_sub.Text = "" : txt_Depart_sub_id.Text = "" : shr_Department = ""
+                    Cmb_Depart_sub.Text = "" : txt_Depart_sub_id.Text = "" : shr_cuntry = "" : shr_Department = ""
                 End If
             Else
                 ' Unchecking clears both sub-department filters together so they stay in step.

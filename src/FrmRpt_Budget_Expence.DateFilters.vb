@@ -355,6 +355,7 @@ Partial Public Class FrmRpt_Budget_Expence
                 Else
                     Cmb_Depart_sub.Text = ""
                     txt_Depart_sub_id.Text = ""
+                    shr_cuntry = ""
                     shr_Department = ""
 
                 End If

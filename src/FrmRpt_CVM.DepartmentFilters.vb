@@ -157,7 +157,7 @@ Partial Public Class FrmRpt_CVM
                 ' In this single-line If, every statement after Then or after Else belongs to that
                 ' branch. Setting SelectedIndex first runs Cmb_Depart_sub_SelectedIndexChanged,
                 ' which fills txt_Depart_sub_id before the filters here are built from it.
-                If Cmb_Depart_sub.Items.Count > 0 Then Cmb_Depart_sub.SelectedIndex = 0 : shr_cuntry = " AND gen_jn.Depart_sub_id = N'" & Replace(txt_Depart_sub_id.Text, "'", "''") & "' " : shr_Department = " AND Opening.Depart_sub_id = N'" & Replace(txt_Depart_sub_id.Text, "'", "''") & "' " Else Cmb_Depart_sub.Text = "" : txt_Depart_sub_id.Text = "" : shr_Department = ""
+                If Cmb_Depart_sub.Items.Count > 0 Then Cmb_Depart_sub.SelectedIndex = 0 : shr_cuntry = " AND gen_jn.Depart_sub_id = N'" & Replace(txt_Depart_sub_id.Text, "'", "''") & "' " : shr_Department = " AND Opening.Depart_sub_id = N'" & Replace(txt_Depart_sub_id.Text, "'", "''") & "' " Else Cmb_Depart_sub.Text = "" : txt_Depart_sub_id.Text = "" : shr_cuntry = "" : shr_Department = ""
             Else
                 Cmb_Depart_sub.Items.Clear()
                 shr_cuntry = "" : shr_Department = ""

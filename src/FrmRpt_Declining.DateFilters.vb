@@ -304,6 +304,7 @@ Partial Public Class FrmRpt_Declining
                 Else
                     Cmb_Depart_sub.Text = ""
                     txt_Depart_sub_id.Text = ""
+                    shr_cuntry = ""
                     shr_Department = ""
                 End If
             Else

@@ -279,6 +279,7 @@ Partial Class FrmRpt_Financial_Table3
                     Cmb_Depart_sub.Text = ""
                     txt_Depart_sub_id.Text = ""
 
+                    shr_cuntry = ""
                     shr_Department = ""
                 End If
             Else

@@ -302,6 +302,7 @@ Partial Public Class FrmRpt_Fixacc
                 Else
                     Me.Cmb_Depart_sub.Text = ""
                     txt_Depart_sub_id.Text = ""
+                    shr_cuntry = ""
                     shr_Department = ""
                 End If
             Else

@@ -281,6 +281,7 @@ Partial Public Class FrmRpt_Income_by_Cat
                 Else
                     Cmb_Depart_sub.Text = ""
                     txt_Depart_sub_id.Text = ""
+                    shr_cuntry = ""
                     shr_Department = ""
                 End If
             Else

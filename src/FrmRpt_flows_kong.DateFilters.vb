@@ -224,6 +224,7 @@ Partial Public Class FrmRpt_flows_kong
                     AllUser.shr_Department = " AND Opening.Depart_sub_id = N'" & Replace(txt_Depart_sub_id.Text, "'", "''") & "' "
                 Else
                     Cmb_Depart_sub.Text = "" : txt_Depart_sub_id.Text = ""
+                    AllUser.shr_cuntry = ""
                     AllUser.shr_Department = ""
                 End If
             Else
