@@ -155,13 +155,7 @@ Public Class FinancialTests
                    Assert.Equal(1000D, CDec(Scalar("SELECT amt FROM RPT_In_come_by_cat WHERE SF_id = 'II'")))
                    ' The filter left on while the department box is off, then ticked for a department
                    ' without sub-departments: no sub-department's filter stays on the journal lines.
-                   Q("DELETE FROM Depart WHERE Depart_id = 2")
-                   Q("INSERT INTO Depart (Depart_id, Depart_nm) VALUES (2, 'ພະແນກ 2')")
-                   C(f, "CheckBox3").Checked = False
-                   C(f, "chk_department").Checked = False
-                   C(f, "CheckBox3").Checked = True
-                   C(f, "Cmb_Depart").SelectedItem = "ພະແນກ 2"
-                   C(f, "chk_department").Checked = True
+                   TickDepartmentWithoutSubDepartments(f)
                    Run(f)
                    Assert.Equal(1500D, CDec(Scalar("SELECT amt FROM RPT_In_come_by_cat WHERE SF_id = 'I'")))
                    C(f, "chk_department").Checked = False

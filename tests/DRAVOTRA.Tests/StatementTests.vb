@@ -434,14 +434,7 @@ Public Class StatementTests
                    Assert.Equal(1000D, CDec(Scalar("SELECT amt FROM RPT_" & table & " WHERE SF_id = '13'")))
                    ' The filter left on while the department box is off, then ticked for a department
                    ' without sub-departments: no sub-department's filter stays on the journal lines.
-                   Q("DELETE FROM Depart WHERE Depart_id = 2")
-                   Q("INSERT INTO Depart (Depart_id, Depart_nm) VALUES (2, 'ພະແນກ 2')")
-                   CType(C(f, "chk_department"), CheckBox).Checked = True
-                   CType(C(f, "CheckBox3"), CheckBox).Checked = False
-                   CType(C(f, "chk_department"), CheckBox).Checked = False
-                   CType(C(f, "CheckBox3"), CheckBox).Checked = True
-                   CType(C(f, "Cmb_Depart"), ComboBox).SelectedItem = "ພະແນກ 2"
-                   CType(C(f, "chk_department"), CheckBox).Checked = True
+                   TickDepartmentWithoutSubDepartments(f)
                    Run(f, "ໃບລາຍງານ")
                    CType(C(f, "chk_department"), CheckBox).Checked = False
                    Assert.Equal(1700D, CDec(Scalar("SELECT amt FROM RPT_" & table & " WHERE SF_id = '13'")))

@@ -235,4 +235,19 @@ Public Module Steps
         C(f, "OptYear").Checked = True
         C(f, "DT_year2").Value = #9/30/2045#
     End Sub
+
+    ''' <summary>
+    ''' Leaves the sub-department filter on while the department box is off, then ticks it for
+    ''' department 2, which has no sub-departments.
+    ''' </summary>
+    Public Sub TickDepartmentWithoutSubDepartments(ByVal f As Form)
+        Q("DELETE FROM Depart WHERE Depart_id = 2")
+        Q("INSERT INTO Depart (Depart_id, Depart_nm) VALUES (2, 'ພະແນກ 2')")
+        C(f, "chk_department").Checked = True
+        C(f, "CheckBox3").Checked = False
+        C(f, "chk_department").Checked = False
+        C(f, "CheckBox3").Checked = True
+        C(f, "Cmb_Depart").SelectedItem = "ພະແນກ 2"
+        C(f, "chk_department").Checked = True
+    End Sub
 End Module
