@@ -243,9 +243,9 @@ Partial Public Class FrmRpt_Acc_payable
 
 
 
-    Private Sub TextBox3_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox3.KeyDown
-        ' KeyDown fires before the pressed key reaches Text, so the filter uses the text as it was
-        ' before this key. Quotes are doubled to keep the input inside the N'...' literal.
+    Private Sub TextBox3_TextChanged_2(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox3.TextChanged
+        ' This runs once the text has changed, so the filter uses the text with the key just
+        ' typed. Quotes are doubled to keep the input inside the N'...' literal.
         Sql2 = " AND dbo.AP_Suppliers.Supp_ID Like N'%" & Replace(Trim(TextBox3.Text), "'", "''") & "%'"
         Load_Main_CUS()
     End Sub

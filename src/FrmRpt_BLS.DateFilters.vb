@@ -225,10 +225,10 @@ Partial Class FrmRpt_BLS
         End If
     End Sub
 
-    Private Sub TextBox3_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox3.KeyDown
+    Private Sub TextBox3_TextChanged_2(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox3.TextChanged
         ' Quotes are doubled so the typed text stays inside the N'...' literal. The % on both
-        ' sides matches the text anywhere in Supp_ID. This runs on every key press and reloads the
-        ' list each time.
+        ' sides matches the text anywhere in Supp_ID. This runs on every change of the text and
+        ' reloads the list each time.
         Sql2 = " AND dbo.AP_Suppliers.Supp_ID Like N'%" & Replace(Trim(TextBox3.Text), "'", "''") & "%'"
         Load_Main_CUS()
     End Sub

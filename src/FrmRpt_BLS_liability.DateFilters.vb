@@ -203,9 +203,9 @@ Partial Public Class FrmRpt_BLS_liability
         End If
     End Sub
 
-    Private Sub TextBox3_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox3.KeyDown
-        ' Matches any supplier id containing the text, with single quotes doubled. At KeyDown the
-        ' text does not yet hold the key being pressed.
+    Private Sub TextBox3_TextChanged_2(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox3.TextChanged
+        ' Matches any supplier id containing the text, with single quotes doubled. The text
+        ' already holds the key just typed.
         Sql2 = " AND dbo.AP_Suppliers.Supp_ID Like N'%" & Replace(Trim(TextBox3.Text), "'", "''") & "%'"
 
         Call Load_Main_CUS()

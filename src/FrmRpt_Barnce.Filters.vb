@@ -55,9 +55,9 @@ Partial Public Class FrmRpt_Barnce
 
     End Sub
 
-    Private Sub TextBox3_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles TextBox3.KeyDown
-        ' KeyDown fires before the pressed key reaches Text, so the supplier filter uses the text
-        ' as it stood before this key.
+    Private Sub TextBox3_TextChanged_2(sender As Object, e As System.EventArgs) Handles TextBox3.TextChanged
+        ' This runs once the text has changed, so the supplier filter uses the text with the key
+        ' just typed.
         Sql2 = " AND dbo.AP_Suppliers.Supp_ID Like N'%" & EscapeSql(Trim(TextBox3.Text)) & "%'"
         Load_Main_CUS()
 

@@ -75,11 +75,11 @@ Partial Public Class FrmRpt_Barnce2
         End If
     End Sub
 
-    Private Sub TextBox3_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox3.KeyDown
+    Private Sub TextBox3_TextChanged_2(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox3.TextChanged
 
         ' Quotes are doubled so the typed text stays inside the N'' literal; the filter matches
-        ' any supplier ID that contains the text. KeyDown fires before the pressed key's character
-        ' reaches the box, so the key just pressed is not yet in the filter.
+        ' any supplier ID that contains the text. This runs once the text has changed, so the key
+        ' just pressed is in the filter.
         Sql2 = " AND " + "dbo.AP_Suppliers.Supp_ID Like N'%" & Replace(Trim(TextBox3.Text), "'", "''") & "%'"
         Load_Main_CUS()
     End Sub

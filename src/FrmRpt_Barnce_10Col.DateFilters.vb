@@ -70,9 +70,9 @@ Partial Public Class FrmRpt_Barnce_10Col
         End With
     End Sub
 
-    Private Sub TextBox3_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox3.KeyDown
+    Private Sub TextBox3_TextChanged_2(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox3.TextChanged
         ' The supplier id is matched anywhere in the text, and quotes are doubled before the value
-        ' goes into the SQL. This runs on every key press.
+        ' goes into the SQL. This runs on every change of the text.
         Sql2 = " AND dbo.AP_Suppliers.Supp_ID Like N'%" & Replace(Trim(TextBox3.Text), "'", "''") & "%'"
         Load_Main_CUS()
     End Sub

@@ -242,9 +242,9 @@ Partial Public Class FrmRpt_Budget_Expence
     End Sub
 
 
-    Private Sub TextBox3_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox3.KeyDown
-        ' KeyDown fires before the pressed character reaches Text, so the filter uses the text
-        ' typed so far. Quotes are doubled to keep the literal intact.
+    Private Sub TextBox3_TextChanged_2(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox3.TextChanged
+        ' This runs once the text has changed, so the filter uses the text typed so far, the
+        ' last character included. Quotes are doubled to keep the literal intact.
         Sql2 = " AND dbo.AP_Suppliers.Supp_ID Like N'%" & Replace(Trim(TextBox3.Text), "'", "''") & "%'"
         Load_Main_CUS()
 

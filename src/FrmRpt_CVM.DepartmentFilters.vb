@@ -75,9 +75,9 @@ Partial Public Class FrmRpt_CVM
         LoadData_WT()
     End Sub
 
-    Private Sub TextBox3_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox3.KeyDown
-        ' KeyDown fires before the pressed character reaches Text, so the filter uses the text as
-        ' it was before this key.
+    Private Sub TextBox3_TextChanged_2(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox3.TextChanged
+        ' This runs once the text has changed, so the filter uses the text with the character
+        ' just typed.
         Sql2 = " AND dbo.AP_Suppliers.Supp_ID Like N'%" & Replace(Trim(TextBox3.Text), "'", "''") & "%'"
         Load_Main_CUS()
     End Sub

@@ -200,9 +200,9 @@ Partial Public Class FrmRpt_Financial_Table1
     End Sub
 
 #Region "Supplier selection"
-    Private Sub TextBox3_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox3.KeyDown
-        ' KeyDown fires before the pressed key changes the text, so the filter uses the text as it
-        ' stood before this key. Quotes are doubled before the text goes into the SQL literal.
+    Private Sub TextBox3_TextChanged_2(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox3.TextChanged
+        ' This runs once the pressed key has changed the text, so the filter uses the text with
+        ' that key. Quotes are doubled before the text goes into the SQL literal.
         Sql2 = " AND dbo.AP_Suppliers.Supp_ID Like N'%" & Replace(Trim(TextBox3.Text), "'", "''") & "%'"
         Load_Main_CUS()
     End Sub

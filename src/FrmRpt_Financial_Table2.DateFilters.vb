@@ -194,9 +194,9 @@ Partial Public Class FrmRpt_Financial_Table2
             End If
         End If
     End Sub
-    Private Sub TextBox3_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox3.KeyDown
-        ' KeyDown fires before the pressed character reaches the box, so the filter uses the text
-        ' as it was before that key. Single quotes are doubled so the value stays inside the
+    Private Sub TextBox3_TextChanged_2(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox3.TextChanged
+        ' This runs once the text has changed, so the filter uses the text with the character
+        ' just typed. Single quotes are doubled so the value stays inside the
         ' N'...' literal.
         Sql2 = " AND dbo.AP_Suppliers.Supp_ID Like N'%" & Replace(Trim(TextBox3.Text), "'", "''") & "%'"
 

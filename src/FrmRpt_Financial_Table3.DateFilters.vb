@@ -186,7 +186,7 @@ Partial Class FrmRpt_Financial_Table3
         End If
     End Sub
 
-    Private Sub TextBox3_KeyDown(sender As Object, e As KeyEventArgs) Handles TextBox3.KeyDown
+    Private Sub TextBox3_TextChanged_2(sender As Object, e As EventArgs) Handles TextBox3.TextChanged
         ' Quotes are doubled for the N'' literal. The text is matched anywhere in Supp_ID, and %
         ' or _ typed by the user still act as LIKE wildcards.
         Sql2 = " AND dbo.AP_Suppliers.Supp_ID Like N'%" & Replace(Trim(TextBox3.Text), "'", "''") & "%'"

@@ -212,9 +212,9 @@ Partial Public Class FrmRpt_Financial_statment
         End If
     End Sub
 
-    Private Sub TextBox3_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox3.KeyDown
-        ' KeyDown fires before the pressed character is added, so the filter uses the text as it
-        ' was before this key. Quotes are doubled for the SQL literal. A % or _ typed by the user
+    Private Sub TextBox3_TextChanged_2(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox3.TextChanged
+        ' This runs once the pressed character is added, so the filter uses the text with that
+        ' key. Quotes are doubled for the SQL literal. A % or _ typed by the user
         ' still acts as a wildcard in LIKE.
         Sql2 = " AND dbo.AP_Suppliers.Supp_ID Like N'%" & Replace(Trim(TextBox3.Text), "'", "''") & "%'"
         Load_Main_CUS()

@@ -206,9 +206,9 @@ Partial Public Class FrmRpt_Fixacc
 
     End Sub
 
-    Private Sub TextBox3_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox3.KeyDown
-        ' This rebuilds the filter on every key press. Quotes are doubled, and the % on both sides
-        ' makes it a contains-match on Supp_ID.
+    Private Sub TextBox3_TextChanged_2(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox3.TextChanged
+        ' This rebuilds the filter on every change of the text. Quotes are doubled, and the % on
+        ' both sides makes it a contains-match on Supp_ID.
         Sql2 = " AND dbo.AP_Suppliers.Supp_ID Like N'%" & Replace(Trim(Me.TextBox3.Text), "'", "''") & "%'"
         Call Load_Main_CUS()
     End Sub

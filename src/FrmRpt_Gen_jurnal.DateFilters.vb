@@ -188,10 +188,10 @@ Partial Public Class FrmRpt_Gen_jurnal
 
         End If
     End Sub
-    Private Sub TextBox3_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox3.KeyDown
+    Private Sub TextBox3_TextChanged_2(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox3.TextChanged
         ' Quotes are doubled for the N'' literal; % and _ typed by the user still act as LIKE
-        ' wildcards. KeyDown runs before the key changes Text, so the filter uses the text as it
-        ' was before this key.
+        ' wildcards. This runs once the key has changed Text, so the filter uses the text with
+        ' this key.
         Sql2 = " AND dbo.AP_Suppliers.Supp_ID Like N'%" & Replace(Trim(TextBox3.Text), "'", "''") & "%'"
         Call Load_Main_CUS()
 

@@ -104,9 +104,9 @@ Partial Public Class FrmRpt_In_come_Core_Out
         End If
     End Sub
 
-    Private Sub TextBox3_KeyDown(sender As System.Object, e As System.Windows.Forms.KeyEventArgs) Handles TextBox3.KeyDown
-        ' This runs on every key press and rebuilds the supplier clause as a partial match on
-        ' Supp_ID.
+    Private Sub TextBox3_TextChanged_2(sender As System.Object, e As System.EventArgs) Handles TextBox3.TextChanged
+        ' This runs on every change of the text and rebuilds the supplier clause as a partial
+        ' match on Supp_ID.
         Sql2 = " AND dbo.AP_Suppliers.Supp_ID Like N'%" & Replace(Trim(TextBox3.Text), "'", "''") & "%'"
         Load_Main_CUS()
     End Sub

@@ -164,10 +164,10 @@ Partial Public Class FrmRpt_In_come_Core_in
 
 
     ''' <summary>
-    ''' At KeyDown the key being pressed is not yet in TextBox3.Text, so the filter uses the text as
-    ''' it stood before the press. Quotes are doubled to keep the literal closed.
+    ''' This runs once TextBox3.Text has changed, so the filter uses the text with the key just
+    ''' pressed. Quotes are doubled to keep the literal closed.
     ''' </summary>
-    Private Sub TextBox3_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox3.KeyDown
+    Private Sub TextBox3_TextChanged_2(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox3.TextChanged
         Sql2 = " AND dbo.AP_Suppliers.Supp_ID Like N'%" & Replace(Trim(TextBox3.Text), "'", "''") & "%'"
         Load_Main_CUS()
 

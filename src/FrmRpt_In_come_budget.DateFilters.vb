@@ -195,9 +195,9 @@ Partial Public Class FrmRpt_In_come_budget
         End If
     End Sub
 
-    Private Sub TextBox3_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox3.KeyDown
-        ' KeyDown fires before the pressed key reaches Text, so the filter holds the text as it
-        ' was before this key. Single quotes are doubled so the text stays inside the N'...'
+    Private Sub TextBox3_TextChanged_2(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox3.TextChanged
+        ' This runs once the text has changed, so the filter holds the text with the key just
+        ' typed. Single quotes are doubled so the text stays inside the N'...'
         ' literal.
         Sql2 = " AND dbo.AP_Suppliers.Supp_ID Like N'%" & Replace(Trim(TextBox3.Text), "'", "''") & "%'"
         Load_Main_CUS()

@@ -188,9 +188,9 @@ Partial Public Class FrmRpt_Income_by_Cat
         End If
     End Sub
 
-    Private Sub TextBox3_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox3.KeyDown
-        ' KeyDown fires before the key reaches the text, so the filter uses the text as it stood
-        ' before this key. The % and _ characters the user types act as LIKE wildcards.
+    Private Sub TextBox3_TextChanged_2(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox3.TextChanged
+        ' This runs once the key has reached the text, so the filter uses the text with this key.
+        ' The % and _ characters the user types act as LIKE wildcards.
         Sql2 = " AND dbo.AP_Suppliers.Supp_ID Like N'%" & Replace(Trim(TextBox3.Text), "'", "''") & "%'"
         Load_Main_CUS()
     End Sub

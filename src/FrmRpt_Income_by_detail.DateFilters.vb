@@ -192,9 +192,9 @@ Partial Public Class FrmRpt_Income_by_detail
         End If
     End Sub
 
-    Private Sub TextBox3_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox3.KeyDown
+    Private Sub TextBox3_TextChanged_2(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox3.TextChanged
         ' Doubling quotes keeps the text inside the N'' literal. The % on both sides makes this a
-        ' contains match. It rebuilds on every key press.
+        ' contains match. It rebuilds on every change of the text.
         Sql2 = " AND dbo.AP_Suppliers.Supp_ID Like N'%" & Replace(Trim(TextBox3.Text), "'", "''") & "%'"
         Load_Main_CUS()
     End Sub

@@ -100,9 +100,9 @@ Partial Public Class FrmRpt_Statement_of_cash_flows1
         End If
     End Sub
 
-    Private Sub TextBox3_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox3.KeyDown
-        ' KeyDown fires before the pressed key reaches the box, so the filter uses the text
-        ' without the key just typed. Single quotes are doubled for the SQL literal.
+    Private Sub TextBox3_TextChanged_2(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox3.TextChanged
+        ' This runs once the text has changed, so the filter uses the text with the key just
+        ' typed. Single quotes are doubled for the SQL literal.
         Sql2 = " AND dbo.AP_Suppliers.Supp_ID Like N'%" & Replace(Trim(TextBox3.Text), "'", "''") & "%'"
         Call Load_Main_CUS()
     End Sub

@@ -151,9 +151,9 @@ Partial Public Class FrmRpt_Table_money
         txty3.Text = Y2 + 3
     End Sub
 
-    Private Sub TextBox3_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox3.KeyDown
-        ' KeyDown fires before the key's character reaches the text box, so the search uses the
-        ' text as it was before this keystroke. Quotes are doubled for the N'...' literal, and the
+    Private Sub TextBox3_TextChanged_2(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox3.TextChanged
+        ' This runs once the key's character has reached the text box, so the search uses the
+        ' text with this keystroke. Quotes are doubled for the N'...' literal, and the
         ' % signs give a substring match.
         Sql2 = " AND dbo.AP_Suppliers.Supp_ID Like N'%" & Replace(Trim(TextBox3.Text), "'", "''") & "%'"
         Call Load_Main_CUS()

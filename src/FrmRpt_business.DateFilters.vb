@@ -109,7 +109,7 @@ Partial Public Class FrmRpt_business
         End If
     End Sub
 
-    Private Sub TextBox3_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox3.KeyDown
+    Private Sub TextBox3_TextChanged_2(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox3.TextChanged
         ' Quotes are doubled so the text stays inside the N'...' literal. % and _ typed by the
         ' user still act as LIKE wildcards.
         Sql2 = " AND dbo.AP_Suppliers.Supp_ID Like N'%" & Replace(Trim(Me.TextBox3.Text), "'", "''") & "%'"

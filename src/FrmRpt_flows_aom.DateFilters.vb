@@ -141,9 +141,9 @@ Partial Public Class FrmRpt_flows_aom
         End If
     End Sub
 
-    Private Sub TextBox3_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox3.KeyDown
-        ' KeyDown fires before the pressed key's character reaches Text, so this filter uses the
-        ' text as it was before the key. Single quotes are doubled to keep the N'...' literal
+    Private Sub TextBox3_TextChanged_2(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox3.TextChanged
+        ' This runs once the pressed key's character has reached Text, so this filter uses the
+        ' text with the key. Single quotes are doubled to keep the N'...' literal
         ' intact.
         Sql2 = " AND dbo.AP_Suppliers.Supp_ID Like N'%" & Replace(Trim(TextBox3.Text), "'", "''") & "%'"
         Load_Main_CUS()

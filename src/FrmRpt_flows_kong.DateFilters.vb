@@ -132,7 +132,7 @@ Partial Public Class FrmRpt_flows_kong
     End Sub
 
 
-    Private Sub TextBox3_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox3.KeyDown
+    Private Sub TextBox3_TextChanged_2(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox3.TextChanged
 
         ' Single quotes are doubled so the text stays inside the N'...' literal. The % on both
         ' sides matches the text anywhere in Supp_ID.

@@ -169,9 +169,9 @@ Partial Public Class FrmRpt_posted_ledgers
 
     End Sub
 
-    Private Sub TextBox3_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox3.KeyDown
-        ' KeyDown fires before the key's character reaches the box, so the filter uses the text as
-        ' it was before this key. The Like pattern has wildcards on both sides, so it matches any
+    Private Sub TextBox3_TextChanged_2(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox3.TextChanged
+        ' This runs once the key's character has reached the box, so the filter uses the text
+        ' with this key. The Like pattern has wildcards on both sides, so it matches any
         ' Supp_ID that contains the text.
         Sql2 = " AND dbo.AP_Suppliers.Supp_ID Like N'%" & SqlQuote(Trim(TextBox3.Text)) & "%'"
         Load_Main_CUS()

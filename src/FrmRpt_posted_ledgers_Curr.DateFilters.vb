@@ -86,9 +86,9 @@ Partial Public Class FrmRpt_posted_ledgers_Curr
         End If
     End Sub
 
-    Private Sub TextBox3_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox3.KeyDown
-        ' KeyDown fires before the pressed key reaches Text, so the filter uses the text as it was
-        ' before this key. Quotes are doubled, but % and _ typed by the user still act as LIKE
+    Private Sub TextBox3_TextChanged_2(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox3.TextChanged
+        ' This runs once the text has changed, so the filter uses the text with the key just
+        ' typed. Quotes are doubled, but % and _ typed by the user still act as LIKE
         ' wildcards.
         Sql2 = " AND dbo.AP_Suppliers.Supp_ID Like N'%" & Replace(Trim(TextBox3.Text), "'", "''") & "%'"
         Call Load_Main_CUS()

@@ -75,9 +75,9 @@ Partial Public Class FrmRpt_posted_ledgers_Form2
 
     End Sub
 
-    Private Sub TextBox3_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox3.KeyDown
-        ' KeyDown fires before the key's character reaches the text, so the filter uses the text
-        ' as it was. Doubled quotes keep the N'' literal closed, but % and _ typed by the user
+    Private Sub TextBox3_TextChanged_2(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox3.TextChanged
+        ' This runs once the key's character has reached the text, so the filter uses the text
+        ' as it now is. Doubled quotes keep the N'' literal closed, but % and _ typed by the user
         ' still act as LIKE wildcards.
         Sql2 = " AND dbo.AP_Suppliers.Supp_ID Like N'%" & Replace(Trim(TextBox3.Text), "'", "''") & "%'"
         Load_Main_CUS()

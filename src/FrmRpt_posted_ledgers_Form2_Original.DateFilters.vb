@@ -80,9 +80,9 @@ Partial Public Class FrmRpt_posted_ledgers_Form2_Original
     End Sub
 
 
-    Private Sub TextBox3_KeyDown(sender As Object, e As KeyEventArgs) Handles TextBox3.KeyDown
-        ' Runs on every key press. Quotes are doubled so the typed text stays inside the N'...'
-        ' literal.
+    Private Sub TextBox3_TextChanged_2(sender As Object, e As EventArgs) Handles TextBox3.TextChanged
+        ' Runs on every change of the text. Quotes are doubled so the typed text stays inside the
+        ' N'...' literal.
         Sql2 = " AND dbo.AP_Suppliers.Supp_ID Like N'%" & Replace(Trim(TextBox3.Text), "'", "''") & "%'"
         Load_Main_CUS()
     End Sub

@@ -46,9 +46,9 @@ Partial Public Class FrmRpt_water_install
             End If
         End If
     End Sub
-    Private Sub TextBox3_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox3.KeyDown
-        ' KeyDown fires before the key's character reaches Text, so the supplier filter uses the
-        ' text as it was before this key.
+    Private Sub TextBox3_TextChanged_2(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox3.TextChanged
+        ' This runs once the key's character has reached Text, so the supplier filter uses the
+        ' text with this key.
         Sql2 = " AND dbo.AP_Suppliers.Supp_ID Like N'%" & Replace(Trim(Me.TextBox3.Text), "'", "''") & "%'"
         Load_Main_CUS()
     End Sub

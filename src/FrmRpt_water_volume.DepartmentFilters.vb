@@ -51,9 +51,9 @@ Partial Public Class FrmRpt_water_volume
         End If
     End Sub
 
-    Private Sub TextBox3_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox3.KeyDown
-        ' KeyDown fires before the key's character reaches the box, so the filter uses the text as
-        ' it was before this key. Quotes are doubled for the SQL literal.
+    Private Sub TextBox3_TextChanged_2(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox3.TextChanged
+        ' This runs once the key's character has reached the box, so the filter uses the text
+        ' with this key. Quotes are doubled for the SQL literal.
         Sql2 = " AND dbo.AP_Suppliers.Supp_ID Like N'%" & Replace(Trim(TextBox3.Text), "'", "''") & "%'"
         Load_Main_CUS()
     End Sub

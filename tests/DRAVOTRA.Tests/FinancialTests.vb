@@ -136,6 +136,19 @@ Public Class FinancialTests
                    Done(f)
                End Sub)
     End Sub
+
+    ''' <summary>An arrow key in the supplier search box leaves the ticked office ticked.</summary>
+    <Fact>
+    Public Sub AnArrowInTheSupplierSearchKeepsTheTickedOffice()
+        Ui.Run(Sub()
+                   Dim f = Open("FrmRpt_Fixacc")
+                   C(f, "FG1").TextMatrix(0, 0) = "1"
+                   Key(C(f, "TextBox3"), Keys.Left)
+                   Assert.NotEqual("0", C(f, "FG1").TextMatrix(0, 0))
+                   Done(f)
+               End Sub)
+    End Sub
+
     ''' <summary>A ticked sub-department takes only its own journal lines: 1000 of office 010101.</summary>
     <Theory>
     <InlineData("FrmRpt_Financial_Table1")>

@@ -442,8 +442,8 @@ Public Class StatementTests
     End Sub
 
     ''' <summary>
-    ''' A supplier found by its ID and ticked in both lists gives the by-customer filter its bills'
-    ''' customer ID, and only that supplier's.
+    ''' A supplier found by typing its ID, key by key, is the only one listed, and ticked in both
+    ''' lists gives the by-customer filter its bills' customer ID, and only that supplier's.
     ''' </summary>
     <Fact>
     Public Sub TickingASupplierFindsItsBillsCustomerId()
@@ -453,7 +453,10 @@ Public Class StatementTests
                    Dim f = Open("FrmRpt_flows_kong")
                    CType(C(f, "rdo_By_Cus"), RadioButton).Checked = True
                    Dim box As TextBox = C(f, "TextBox3")
-                   box.Text = "SP8" : Key(box, Keys.Enter)
+                   For Each k In {Keys.S, Keys.P, Keys.D8, Keys.D1}
+                       Key(box, k) : box.Text &= ChrW(k)
+                   Next
+                   Assert.Equal(1, C(f, "FG1").Rows)
                    For Each g In {"FG1", "FG2"}
                        C(f, g).TextMatrix(0, 0) = "1"
                        Raise(C(f, g).Controls(0), "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
