@@ -58,7 +58,7 @@ Partial Public Class FrmRpt_Acc_payable
                         FG2.AddItem("0" & vbTab & .Fields("Supp_nmL").Value.ToString)
                         .MoveNext()
                     Loop
-                Else : FG2.Rows = 1
+                ElseIf FG2.Rows = 0 Then : FG2.Rows = 1
                 End If
             End With
             i += 1

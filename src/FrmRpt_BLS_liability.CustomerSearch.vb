@@ -57,7 +57,7 @@ Partial Public Class FrmRpt_BLS_liability
 
                     rs.MoveNext()
                 Loop
-            Else
+            ElseIf FG2.Rows = 0 Then
                 FG2.Rows = 1
             End If
         Next

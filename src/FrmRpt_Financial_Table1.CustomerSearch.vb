@@ -23,7 +23,7 @@ Partial Public Class FrmRpt_Financial_Table1
 
                         .MoveNext()
                     End While
-                Else
+                ElseIf FG2.Rows = 0 Then
                     FG2.Rows = 1
 
                 End If

@@ -53,7 +53,7 @@ Partial Public Class FrmRpt_Financial_Table2
                         FG2.AddItem("0" & vbTab & .Fields("Supp_nmL").Value.ToString)
                         .MoveNext()
                     Loop
-                Else
+                ElseIf FG2.Rows = 0 Then
                     FG2.Rows = 1
                 End If
             End With

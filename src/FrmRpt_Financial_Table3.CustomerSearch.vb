@@ -17,7 +17,7 @@ Partial Public Class FrmRpt_Financial_Table3
 
                         .MoveNext()
                     End While
-                Else
+                ElseIf FG2.Rows = 0 Then
                     FG2.Rows = 1
 
                 End If

@@ -18,7 +18,7 @@ Partial Public Class FrmRpt_Financial_statment
 
                         .MoveNext()
                     End While
-                Else
+                ElseIf FG2.Rows = 0 Then
                     FG2.Rows = 1
 
                 End If

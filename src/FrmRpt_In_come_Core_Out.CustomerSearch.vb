@@ -343,7 +343,7 @@ Partial Public Class FrmRpt_In_come_Core_Out
                         FG2.AddItem("0" & Chr(9) & .Fields("Supp_nmL").Value.ToString)
                         .MoveNext()
                     Loop
-                Else
+                ElseIf FG2.Rows = 0 Then
                     FG2.Rows = 1
                 End If
             End With

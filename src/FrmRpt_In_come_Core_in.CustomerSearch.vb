@@ -315,7 +315,7 @@ Partial Public Class FrmRpt_In_come_Core_in
                         FG2.AddItem("0" & Chr(9) & .Fields("Supp_nmL").Value.ToString)
                         .MoveNext()
                     End While
-                Else
+                ElseIf FG2.Rows = 0 Then
                     FG2.Rows = 1
 
                 End If

@@ -57,8 +57,8 @@ Partial Public Class FrmRpt_Income_by_Cat
                         FG2.AddItem("0" & vbTab & .Fields("Supp_nmL").Value.ToString)
                         .MoveNext()
                     End While
-                Else
-                    ' When a name has no match, FG2 is cut back to a single row.
+                ElseIf FG2.Rows = 0 Then
+                    ' Until a name has matched, a name without a match leaves FG2 one empty row.
                     FG2.Rows = 1
                 End If
             End With

@@ -22,7 +22,7 @@ Partial Public Class FrmRpt_Income_by_detail
                         .MoveNext()
                     Loop
 
-                Else
+                ElseIf FG2.Rows = 0 Then
                     FG2.Rows = 1
 
                 End If

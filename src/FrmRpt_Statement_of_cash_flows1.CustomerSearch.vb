@@ -275,7 +275,7 @@ Partial Public Class FrmRpt_Statement_of_cash_flows1
                         FG2.AddItem("0" & vbTab & .Fields("Supp_nmL").Value.ToString())
                         .MoveNext()
                     End While
-                Else
+                ElseIf FG2.Rows = 0 Then
                     FG2.Rows = 1
                 End If
             End With

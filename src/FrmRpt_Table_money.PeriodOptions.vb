@@ -408,7 +408,7 @@ Partial Public Class FrmRpt_Table_money
                                   )
                         .MoveNext()
                     Loop
-                Else
+                ElseIf FG2.Rows = 0 Then
                     FG2.Rows = 1
                 End If
             End With

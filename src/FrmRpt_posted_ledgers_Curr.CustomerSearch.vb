@@ -311,7 +311,7 @@ Partial Public Class FrmRpt_posted_ledgers_Curr
                         FG2.AddItem("0" & vbTab & .Fields("Supp_nmL").Value.ToString)
                         .MoveNext()
                     Loop
-                Else
+                ElseIf FG2.Rows = 0 Then
                     FG2.Rows = 1
                 End If
             End With

@@ -315,7 +315,7 @@ Partial Public Class FrmRpt_posted_ledgers_Form2_Original
                         FG2.AddItem("0" & vbTab & .Fields("Supp_nmL").Value.ToString)
                         .MoveNext()
                     Loop
-                Else
+                ElseIf FG2.Rows = 0 Then
                     FG2.Rows = 1
                 End If
             End With

@@ -232,7 +232,7 @@ Partial Public Class FrmRpt_water_volume
 
                         .MoveNext()
                     End While
-                Else
+                ElseIf FG2.Rows = 0 Then
                     FG2.Rows = 1
 
                 End If
