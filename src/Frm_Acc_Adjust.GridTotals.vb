@@ -159,10 +159,17 @@ Partial Public Class Frm_Acc_Adjust
                     If RsTemp.State = 1 Then RsTemp.Close()
                 End If
                 ' Save the header, then delete, then save the items. This order is kept on every
-                ' save.
+                ' save, in one transaction, so an item that cannot be read keeps the old items.
+                Conn.BeginTrans()
+                Try
                 save()
                 Load_Delete()
                 SaveItems_E()
+                Conn.CommitTrans()
+                Catch
+                    Conn.RollbackTrans()
+                    Throw
+                End Try
                 SaveDone = True
             End If
         End If

@@ -268,11 +268,19 @@ Partial Class Frm_Acc_Adjust
             End If
         End If
         ' Header first, then every item row for this number is deleted, then the items are
-        ' rewritten. The grid replaces the stored lines rather than merging with them.
+        ' rewritten. The grid replaces the stored lines rather than merging with them. All of it
+        ' is one transaction, so an item that cannot be read keeps the old items.
+        Conn.BeginTrans()
+        Try
         save()
 
         Load_Delete()
         SaveItems_E()
+        Conn.CommitTrans()
+        Catch
+            Conn.RollbackTrans()
+            Throw
+        End Try
         MsgBox("ບັນທຶກສຳເລັດ")
 
     End Sub

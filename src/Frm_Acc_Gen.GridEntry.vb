@@ -272,10 +272,19 @@ Partial Public Class Frm_Acc_Gen
             End If
         End If
 
+        ' The header and its lines are written in one transaction, so a line that cannot be
+        ' read leaves the voucher and its old lines as they were stored.
+        MDConnection.Conn.BeginTrans()
+        Try
         Call save()
         Call Load_Delete()
         Call SaveItems_E()
         Call SaveItems()
+        MDConnection.Conn.CommitTrans()
+        Catch
+            MDConnection.Conn.RollbackTrans()
+            Throw
+        End Try
         SAVE_DONE = True
 
 

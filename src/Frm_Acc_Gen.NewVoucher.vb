@@ -420,11 +420,18 @@ Partial Public Class Frm_Acc_Gen
         End If
         ' The header is written first. Then the existing lines for this certify are deleted before
         ' the new ones go in, so saving an edited voucher replaces its lines instead of doubling
-        ' them.
+        ' them. All of it is one transaction, so a line that cannot be read keeps the old lines.
+        MDConnection.Conn.BeginTrans()
+        Try
         save()
         Call Load_Delete()
         Call SaveItems_E()
         Call SaveItems()
+        MDConnection.Conn.CommitTrans()
+        Catch
+            MDConnection.Conn.RollbackTrans()
+            Throw
+        End Try
         MsgBox("ບັນທຶກສຳເລັດ")
 
     End Sub

@@ -149,6 +149,12 @@ Public Class AdjustmentTests
                    f.Button9.PerformClick()
                    Assert.Equal(2, CInt(Q("SELECT count(*) AS n FROM AP_ACC_Adjust_Item WHERE certify = ?", bill).Fields("n").Value))
                    Assert.Equal(1, CInt(Q("SELECT count(*) AS n FROM AP_ACC_Adjust WHERE certify = ?", bill).Fields("n").Value))
+                   ' Saved over with a line amount cleared, the save stops and the voucher keeps its lines.
+                   Dim dgv = CType(f.FG.Controls(0), DataGridView)
+                   Click(f.FG, 1, 4)
+                   dgv.BeginEdit(True) : dgv.EditingControl.Text = "" : dgv.EndEdit()
+                   Assert.Throws(Of InvalidCastException)(AddressOf f.BtnSave.PerformClick)
+                   Assert.Equal(2, CInt(Q("SELECT count(*) AS n FROM AP_ACC_Adjust_Item WHERE certify = ?", bill).Fields("n").Value))
                    f.Close()
                    list.Close()
                End Sub)

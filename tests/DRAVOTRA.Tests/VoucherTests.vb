@@ -276,6 +276,10 @@ Public Class VoucherTests
                 Dim f = DRAVOTRA.My.MyProject.Forms.Frm_Acc_Gen
                 Assert.Equal(certify, f.txtBill_no.Text)
                 Assert.Equal("1111", f.FG.TextMatrix(1, 1))
+                ' Saved with a line amount cleared, the save stops and the voucher keeps its lines.
+                Type(f.FG, 1, 4, "")
+                Assert.Throws(Of InvalidCastException)(AddressOf f.Button9.PerformClick)
+                Assert.Equal(2, N("SELECT count(*) FROM gen_jn WHERE certify = ?", certify))
                 f.txt_descrip.Text = "ແກ້ໄຂ"
                 Type(f.FG, 1, 4, "950")
                 Press(f.FG, Keys.Enter)
