@@ -230,6 +230,8 @@ Public Class Frm_Payment
                 Exit Sub
             End If
             Save()
+            ' Once saved, the payment is marked as loaded, so saving it again updates it.
+            txtIn_no.Enabled = False
             MsgBox("ບັນທຶກສຳເລັດ")
         End If
     End Sub

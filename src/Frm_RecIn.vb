@@ -240,6 +240,8 @@ Public Class Frm_RecIn
                 Exit Sub
             End If
             Save()
+            ' Once saved, the receipt is marked as loaded, so saving it again updates it.
+            txtIn_no.Enabled = False
             MsgBox("ບັນທຶກສຳເລັດ")
         End If
     End Sub

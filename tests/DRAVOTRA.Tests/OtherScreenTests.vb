@@ -28,11 +28,15 @@ Public Class OtherScreenTests
                    f.txtBill_Amt.Text = "1250.50"
                    Key(f.txtBill_Amt, Keys.Enter)
                    f.BtnSave.PerformClick()
+                   ' Corrected and saved again, the payment takes the correction.
+                   f.txt_Remark.Text = "ແກ້ໄຂ"
+                   f.BtnSave.PerformClick()
                    Dim rate = CDbl(f.txtRate.Text)
                    f.Close()
 
                    Dim rs = Q("SELECT * FROM AP_Payment WHERE Referno = ?", "PV-801")
                    Assert.Equal(1, rs.RecordCount)
+                   Assert.Equal("ແກ້ໄຂ", rs!Remark.Value)
                    Assert.Equal("P801-1", rs!Unit_id.Value)
                    Assert.Equal("P801-B", rs!Account_id.Value)
                    Assert.Equal("USD", rs!Curr.Value)
@@ -94,6 +98,9 @@ Public Class OtherScreenTests
                        Key(f.txtBill_Amt, Keys.Enter)
                        f.BtnSave.PerformClick()
                    Next
+                   ' Corrected and saved again, the last receipt takes the correction.
+                   f.txt_Remark.Text = "ແກ້ໄຂ"
+                   f.BtnSave.PerformClick()
                    f.Close()
                    Dim rs = Q("SELECT * FROM AP_Rein WHERE Referno LIKE ? ORDER BY Referno", "RC-802%")
                    Assert.Equal(2, rs.RecordCount)
@@ -103,6 +110,7 @@ Public Class OtherScreenTests
                    Assert.Equal("P802-2", rs!Unit_id.Value)
                    rs.MoveNext()
                    Assert.Equal(Format(first + 1, "00000"), rs!Bill_id.Value)
+                   Assert.Equal("ແກ້ໄຂ", rs!Remark.Value)
                End Sub)
     End Sub
 
