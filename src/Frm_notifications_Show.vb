@@ -953,6 +953,16 @@ Public Class Frm_notifications_Show
         FG_AC.set_TextMatrix(FG_AC.Row, 3, Acc_NmL)
     End Sub
     Private Sub BtnEdit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnEdit.Click
+        ' BtnSave replaces the whole BLS table with the grid rows, so the stored statements are
+        ' loaded into the grid before it is shown.
+        FG_AC_Book.Rows = 1
+        With rs
+            Call LoadRs("SELECT  SF_id ,No, SF_nm,SF_nm_E,grp from   BLS  order by  SF_id ", rs)
+            Do While Not .EOF
+                FG_AC_Book.AddItem(.AbsolutePosition & vbTab & .Fields("SF_id").Value.ToString & vbTab & .Fields("No").Value.ToString & vbTab & .Fields("SF_nm").Value.ToString & vbTab & .Fields("SF_nm_E").Value.ToString & vbTab & .Fields("grp").Value.ToString)
+                .MoveNext()
+            Loop
+        End With
         Panel4.Visible = True
     End Sub
 

@@ -242,6 +242,24 @@ Public Class ListFormTests
                End Sub)
     End Sub
 
+    ' The notice screen's statement editor saves the whole BLS table from its grid, so the
+    ' stored statements must be in the grid when it opens. Its button's panel is hidden in the
+    ' design, so the test shows it.
+    <Fact>
+    Public Sub SavingTheNoticeScreensStatementsKeepsTheStoredOnes()
+        Ui.Run(Sub()
+                   SignIn("admin", "admin")
+                   Q("INSERT INTO BLS (SF_id, No, SF_nm, grp) VALUES (?, ?, ?, ?)", "B1", "1", "ຊັບສົມບັດ", "Grp")
+                   AllUser.EditActive = False
+                   Dim s = Open(DRAVOTRA.My.MyProject.Forms.Frm_notifications_Show)
+                   s.Panel1.Visible = True
+                   s.BtnEdit.PerformClick()
+                   s.BtnSave.PerformClick()
+                   s.Close()
+                   Assert.Equal(1, Q("SELECT SF_id FROM BLS WHERE SF_id = ? AND SF_nm = ?", "B1", "ຊັບສົມບັດ").RecordCount)
+               End Sub)
+    End Sub
+
     <Fact>
     Public Sub AccountsAreAddedFromTheChartEditedThroughItAndDeleted()
         Ui.Run(Sub()
