@@ -1072,9 +1072,9 @@ Public Class Frm_notifications_Show
         Dim rs As ADODB.Recordset = New ADODB.Recordset
         Dim s As String
         With rs
-            ' An existing row is looked up by number and by the year of the from-date. The insert
-            ' branch is taken only when neither matches.
-            Call LoadRs("SELECT certify FROM Notifications WHERE certify = '" & Apostrophe(Trim(txtBill_no.Text)) & "'  and year(Notifications.from_date)='" & Format(CDate(txtFdate.Text), "yyyy") & "'   ", rs)
+            ' An existing row is looked up by number alone, as the update below finds it, so a
+            ' notice whose from-date moves to another year is updated, not inserted again.
+            Call LoadRs("SELECT certify FROM Notifications WHERE certify = '" & Apostrophe(Trim(txtBill_no.Text)) & "'   ", rs)
 
             If .RecordCount = 0 Then
                 ' Dates are written as yyyy-MM-dd, so the server reads them the same way whatever
