@@ -158,6 +158,9 @@ Public Class Frm_Budget
         txtT9.Text = "0.00"
         txtTotal.Text = "0.00"
         txtDift.Text = "0.00"
+        txtpercen.Text = "0"
+        txtsum1.Text = "0"
+        txtsum2.Text = "0"
 
         ' Index 0 is LAK with rate 1. If the index is already 0, no change event fires and the
         ' rate stays as it is.

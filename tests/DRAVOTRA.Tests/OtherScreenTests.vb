@@ -119,6 +119,7 @@ Public Class OtherScreenTests
         Ui.Run(Sub()
                    SignIn("admin", "admin")
                    Q("INSERT INTO ACC_CODE (AC_CODE, Name_L) VALUES (?, ?)", "6801", "ຄ່າສານເຄມີ")
+                   Q("INSERT INTO ACC_CODE (AC_CODE, Name_L) VALUES (?, ?)", "6804", "ຄ່າອຸປະກອນ")
                    Q("INSERT INTO AP_Donnor (Don_ID, Don_Nm_L) VALUES (?, ?)", "801", "ລັດຖະບານ")
                    Q("INSERT INTO AP_Office (off_id, off_nm) VALUES (?, ?)", "010801", "ໜ່ວຍງານ ນ້ຳ 801")
                    AllUser.EditActive = False
@@ -134,7 +135,14 @@ Public Class OtherScreenTests
                    f.Button2.PerformClick()
                    Assert.Contains("ມີແລ້ວ", Ui.Shown(0))
                    Dim no = f.txt_no.Text
+                   ' A second plan added after it and saved without Enter keeps no half-year sums of the first.
+                   f.Badd.PerformClick()
+                   f.txtAcc_code.Text = "6804"
+                   Key(f.txtAcc_code, Keys.Enter)
+                   f.txtAmt.Text = "600"
+                   f.Button2.PerformClick()
                    f.Close()
+                   Assert.Equal(0.0, CDbl(Scalar("SELECT sum6_ton FROM AP_Budget WHERE Ac_code = ?", "6804")))
 
                    Dim rs = Q("SELECT * FROM AP_Budget WHERE Ac_code = ? AND com_ID = ?", "6801", "010801")
                    Assert.Equal(1, rs.RecordCount)
