@@ -123,9 +123,10 @@ Partial Public Class Frm_General_Jurnal_List
 
         End If
 
-        ' Index 0 clears the office filter. The new fragment applies to the next query built from
-        ' shr_section.
-        If Cmb_Component.SelectedIndex = 0 Then
+        ' Index 0 clears the office filter only for office "00", whose list starts with the "all"
+        ' entry; for any other office it is a real office. The new fragment applies to the next
+        ' query built from shr_section.
+        If Cmb_Component.SelectedIndex = 0 And Off_Id = "00" Then
             shr_section = ""
         Else
             shr_section = " AND gen_jn.com_ID = N'" & Replace(txt_Component_id.Text, "'", "''") & "' "

@@ -1145,8 +1145,9 @@ Public Class Frm_Log_List
         End If
 
 
-        ' Index 0 clears the office filter.
-        If Cmb_Component.SelectedIndex = 0 Then
+        ' Index 0 clears the office filter only for office "00", whose list starts with the "all"
+        ' entry; for any other office it is a real office.
+        If Cmb_Component.SelectedIndex = 0 And Off_Id = "00" Then
             shr_section = ""
         Else
             shr_section = " AND gen_jn.com_ID = N'" & Replace(txt_Component_id.Text, "'", "''") & "' "

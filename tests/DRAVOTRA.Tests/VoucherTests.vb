@@ -518,6 +518,7 @@ Public Class VoucherTests
                 DRAVOTRA.My.MyProject.Forms.Frm_Acc_Gen.Close()
                 Q("DELETE FROM AP_Donnor WHERE Don_ID = '01'")
                 Q("INSERT INTO AP_Donnor (Don_ID, Don_Sym, don_nm_L, Don_nm_E) VALUES ('01', 'GOV', ?, 'Government')", "ລັດ")
+                Q("INSERT INTO gen_jn (certify, date_work, don_id, Com_id, ac_code, code_cr) VALUES ('JL-01', '2026-03-10', '01', '01', '4111', '4111')")
                 Dim f = Open(DRAVOTRA.My.MyProject.Forms.Frm_General_Jurnal_List)
                 f.txtFdate.Value = New Date(2026, 3, 1)
                 f.txtTdate.Value = New Date(2026, 3, 31)
@@ -536,6 +537,11 @@ Public Class VoucherTests
                 Assert.Equal("CrystalReport_General_Jurnal_List", report.GetType().Name)
                 Assert.True(report.Rows.Select("certify = '" & certify & "'").Length = 1)
                 Assert.Equal("ລາຍງານແຕ່ວັນທີ: 01/03/2026 ເຖິງ 31/03/2026", report.ReportDefinition.ReportObjects("Text14").Text)
+                ' The admin's office is 01, whose list has no "all" entry: its first office, 01, lists its own lines only.
+                f.Cmb_Component.SelectedIndex = 1
+                f.Cmb_Component.SelectedIndex = 0
+                f.Button9.PerformClick()
+                Assert.Equal({"JL-01"}, Enumerable.Range(1, f.Fg1.Rows - 1).Select(Function(r) f.Fg1.TextMatrix(r, 2)).ToArray())
                 f.Close()
             End Sub)
     End Sub
