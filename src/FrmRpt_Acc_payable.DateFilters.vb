@@ -324,6 +324,8 @@ Partial Public Class FrmRpt_Acc_payable
 
                     Cmb_Depart_sub.Text = ""
                     txt_Depart_sub_id.Text = ""
+                    AllUser.shr_cuntry = ""
+                    AllUser.shr_Department = ""
 
                 End If
 

@@ -312,6 +312,8 @@ Partial Class FrmRpt_BLS
                 Else
                     Cmb_Depart_sub.Text = ""
                     txt_Depart_sub_id.Text = ""
+                    AllUser.shr_cuntry = ""
+                    AllUser.shr_Department = ""
                 End If
             End If
         End If

@@ -276,7 +276,7 @@ Partial Public Class FrmRpt_BLS_liability
                     ' both sub-department filters.
                     Cmb_Depart_sub.SelectedIndex = 0
                 Else
-                    Cmb_Depart_sub.Text = "" : txt_Depart_sub_id.Text = ""
+                    Cmb_Depart_sub.Text = "" : txt_Depart_sub_id.Text = "" : shr_cuntry = "" : shr_Department = ""
                 End If
             End If
         End If

@@ -128,6 +128,7 @@ Partial Public Class FrmRpt_Barnce
                     ' none, so the old ID is not left behind.
                     Cmb_Depart_sub.Text = ""
                     txt_Depart_sub_id.Text = ""
+                    shr_Department = ""
                 End If
             End If
         End If

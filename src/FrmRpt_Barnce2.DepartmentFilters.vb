@@ -153,6 +153,7 @@ Partial Public Class FrmRpt_Barnce2
                 Else
                     Cmb_Depart_sub.Text = ""
                     txt_Depart_sub_id.Text = ""
+                    shr_Department = ""
                 End If
             End If
 

@@ -329,6 +329,8 @@ Partial Public Class FrmRpt_Budget_Expence
 
                     Cmb_Depart_sub.Text = ""
                     txt_Depart_sub_id.Text = ""
+                    shr_cuntry = ""
+                    shr_Department = ""
 
                 End If
 

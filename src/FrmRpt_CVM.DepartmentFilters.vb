@@ -140,9 +140,9 @@ Partial Public Class FrmRpt_CVM
             If chk_department.Checked = True Then
                 Cmb_Depart_sub.Items.Clear()
                 Call load_Cmb("select  *  from Depart_sub   where Depart_id=N'" & Replace(Trim(txtdepart_ID.Text), "'", "''") & "' ", "Depart_sub_nm", Cmb_Depart_sub)
-                ' In this single-line If, both statements after Else run only when the
+                ' In this single-line If, every statement after Else runs only when the
                 ' sub-department list is empty.
-                If Cmb_Depart_sub.Items.Count > 0 Then Cmb_Depart_sub.SelectedIndex = 0 Else Cmb_Depart_sub.Text = "" : txt_Depart_sub_id.Text = ""
+                If Cmb_Depart_sub.Items.Count > 0 Then Cmb_Depart_sub.SelectedIndex = 0 Else Cmb_Depart_sub.Text = "" : txt_Depart_sub_id.Text = "" : shr_cuntry = "" : shr_Department = ""
 
             End If
         End If

@@ -283,6 +283,8 @@ Partial Public Class FrmRpt_Declining
                 Else
                     Cmb_Depart_sub.Text = ""
                     txt_Depart_sub_id.Text = ""
+                    shr_cuntry = ""
+                    shr_Department = ""
                 End If
             End If
         End If

@@ -277,6 +277,8 @@ Partial Public Class FrmRpt_Financial_Table1
                 Else
                     Cmb_Depart_sub.Text = ""
                     txt_Depart_sub_id.Text = ""
+                    shr_cuntry = ""
+                    shr_Department = ""
                 End If
 
             End If

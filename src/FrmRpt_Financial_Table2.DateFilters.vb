@@ -264,6 +264,8 @@ Partial Public Class FrmRpt_Financial_Table2
                 Else
                     Cmb_Depart_sub.Text = ""
                     txt_Depart_sub_id.Text = ""
+                    AllUser.shr_cuntry = ""
+                    AllUser.shr_Department = ""
                 End If
             End If
         End If

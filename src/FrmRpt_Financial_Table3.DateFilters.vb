@@ -258,6 +258,8 @@ Partial Class FrmRpt_Financial_Table3
                 Else
                     Cmb_Depart_sub.Text = ""
                     txt_Depart_sub_id.Text = ""
+                    shr_cuntry = ""
+                    shr_Department = ""
                 End If
             End If
         End If

@@ -288,6 +288,8 @@ Partial Public Class FrmRpt_Financial_statment
                 Else
                     Cmb_Depart_sub.Text = ""
                     txt_Depart_sub_id.Text = ""
+                    AllUser.shr_cuntry = ""
+                    AllUser.shr_Department = ""
                 End If
             End If
         End If

@@ -267,6 +267,7 @@ Partial Public Class FrmRpt_Gen_jurnal
                 Else
                     Cmb_Depart_sub.Text = ""
                     txt_Depart_sub_id.Text = ""
+                    shr_Department = ""
 
                 End If
             End If

@@ -276,6 +276,7 @@ Partial Public Class FrmRpt_In_come_budget
                 Else
                     Cmb_Depart_sub.Text = ""
                     txt_Depart_sub_id.Text = ""
+                    shr_Department = ""
                 End If
             End If
         End If

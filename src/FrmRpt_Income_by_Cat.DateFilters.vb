@@ -259,6 +259,8 @@ Partial Public Class FrmRpt_Income_by_Cat
                 Else
                     Cmb_Depart_sub.Text = ""
                     txt_Depart_sub_id.Text = ""
+                    shr_cuntry = ""
+                    shr_Department = ""
                 End If
             End If
         End If

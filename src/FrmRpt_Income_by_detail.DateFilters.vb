@@ -262,6 +262,8 @@ Partial Public Class FrmRpt_Income_by_detail
                 Else
                     Cmb_Depart_sub.Text = ""
                     txt_Depart_sub_id.Text = ""
+                    shr_cuntry = ""
+                    shr_Department = ""
                 End If
             End If
         End If

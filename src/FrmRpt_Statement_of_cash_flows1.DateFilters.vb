@@ -168,6 +168,7 @@ Partial Public Class FrmRpt_Statement_of_cash_flows1
                 Else
                     Cmb_Depart_sub.Text = ""
                     txt_Depart_sub_id.Text = ""
+                    shr_Department = ""
                 End If
             End If
         End If

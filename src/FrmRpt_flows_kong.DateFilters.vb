@@ -202,7 +202,7 @@ Partial Public Class FrmRpt_flows_kong
             If chk_department.Checked = True Then
                 Cmb_Depart_sub.Items.Clear()
                 Functions.load_Cmb("select  *  from Depart_sub   where Depart_id=N'" & Replace(Trim(txtdepart_ID.Text), "'", "''") & "' ", "Depart_sub_nm", Cmb_Depart_sub)
-                If Cmb_Depart_sub.Items.Count > 0 Then Cmb_Depart_sub.SelectedIndex = 0 Else Cmb_Depart_sub.Text = "" : txt_Depart_sub_id.Text = ""
+                If Cmb_Depart_sub.Items.Count > 0 Then Cmb_Depart_sub.SelectedIndex = 0 Else Cmb_Depart_sub.Text = "" : txt_Depart_sub_id.Text = "" : AllUser.shr_cuntry = "" : AllUser.shr_Department = ""
             End If
         End If
 

@@ -250,6 +250,7 @@ Partial Public Class FrmRpt_posted_ledgers
                 Else
                     Cmb_Depart_sub.Text = ""
                     txt_Depart_sub_id.Text = ""
+                    shr_Department = ""
                 End If
 
             End If

@@ -911,6 +911,7 @@ Public Class Frm_Log_List
                 Else
                     Cmb_Depart_sub.Text = ""
                     txt_Depart_sub_id.Text = ""
+                    shr_Department = ""
                 End If
             End If
         End If

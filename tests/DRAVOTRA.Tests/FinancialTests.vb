@@ -171,6 +171,10 @@ Public Class FinancialTests
                    TickDepartmentWithoutSubDepartments(f)
                    Run(f)
                    Assert.Equal(1500D, CDec(Scalar("SELECT amt FROM RPT_In_come_by_cat WHERE SF_id = 'I'")))
+                   ' Switched to that department from one whose sub-department was taken: neither stays.
+                   SwitchToDepartmentWithoutSubDepartments(f)
+                   Run(f)
+                   Assert.Equal(1500D, CDec(Scalar("SELECT amt FROM RPT_In_come_by_cat WHERE SF_id = 'I'")))
                    C(f, "chk_department").Checked = False
                    Done(f)
                End Sub)

@@ -438,6 +438,11 @@ Public Class StatementTests
                    Run(f, "ໃບລາຍງານ")
                    CType(C(f, "chk_department"), CheckBox).Checked = False
                    Assert.Equal(1700D, CDec(Scalar("SELECT amt FROM RPT_" & table & " WHERE SF_id = '13'")))
+                   ' Switched to that department from one whose sub-department was taken: neither stays.
+                   SwitchToDepartmentWithoutSubDepartments(f)
+                   Run(f, "ໃບລາຍງານ")
+                   CType(C(f, "chk_department"), CheckBox).Checked = False
+                   Assert.Equal(1700D, CDec(Scalar("SELECT amt FROM RPT_" & table & " WHERE SF_id = '13'")))
                End Sub)
     End Sub
 

@@ -250,4 +250,14 @@ Public Module Steps
         C(f, "Cmb_Depart").SelectedItem = "ພະແນກ 2"
         C(f, "chk_department").Checked = True
     End Sub
+
+    ''' <summary>
+    ''' With the sub-department filter on, picks department 1, whose first sub-department the
+    ''' form then takes, and then department 2, which has none.
+    ''' </summary>
+    Public Sub SwitchToDepartmentWithoutSubDepartments(ByVal f As Form)
+        C(f, "chk_department").Checked = True
+        C(f, "Cmb_Depart").SelectedItem = "ພະແນກບັນຊີ"
+        C(f, "Cmb_Depart").SelectedItem = "ພະແນກ 2"
+    End Sub
 End Module
