@@ -62,7 +62,7 @@ Partial Class FrmRpt_BLS
 
         ElseIf nMonth = "10" Then
             DT_date1.Value = CDate("1" & "/" & "10" & "/" & nYear)
-            DT_date2.Value = CDate("30" & "/" & "10" & "/" & nYear)
+            DT_date2.Value = CDate("30" & "/" & "09" & "/" & nYear)
         Else
 
             ' November and December fall in the fiscal year starting 1 October of the same year.

@@ -56,7 +56,7 @@ Partial Public Class FrmRpt_BLS
 
         ElseIf moth_1 = "10" Then
             DT_date1.Value = ("1/10/" & Mdyear_moth1)
-            DT_date2.Value = ("30/10/" & Mdyear_moth1)
+            DT_date2.Value = ("30/09/" & Mdyear_moth1)
         Else
             DT_date1.Value = ("1/10/" & Mdyear_moth1)
             Addstart_2 = MdStartDate

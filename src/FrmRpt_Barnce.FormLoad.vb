@@ -243,7 +243,7 @@ Partial Public Class FrmRpt_Barnce
             Me.DT_date2.Value = DayBefore
         ElseIf MM = "10" Then
             Me.DT_date1.Value = "1/10/" & CrntYer
-            Me.DT_date2.Value = "30/10/" & CrntYer
+            Me.DT_date2.Value = "30/09/" & CrntYer
         Else
             ' For November or December, the range ends the day before the month. November 2024
             ' gives 1/10/2024 to 31/10/2024.

@@ -180,7 +180,7 @@ Partial Public Class FrmRpt_Barnce_10Col
             DT_date2.Value = nextday
         ElseIf mm = "10" Then
             DT_date1.Value = CDate("1/10/" & yyyy)
-            DT_date2.Value = CDate("30/10/" & yyyy)
+            DT_date2.Value = CDate("30/09/" & yyyy)
         Else
             DT_date1.Value = CDate("1/10/" & yyyy)
             Dim nextday As Date

@@ -59,7 +59,7 @@ Partial Public Class FrmRpt_Budget_Expence
             DT_date2.Value = DtThis
         ElseIf month = "10" Then
             DT_date1.Value = "1/10/" & VarYear
-            DT_date2.Value = "30/10/" & VarYear
+            DT_date2.Value = "30/09/" & VarYear
         Else
             DT_date1.Value = "1/10/" & VarYear
             DtThisS = MdStartDate

@@ -265,7 +265,7 @@ Partial Public Class FrmRpt_CVM
             DT_date2.Value = mmdToDate
         ElseIf iMonth = "10" Then
             DT_date1.Value = "1" & "/" & "10" & "/" & dThisYear
-            DT_date2.Value = "30" & "/" & "10" & "/" & dThisYear
+            DT_date2.Value = "30" & "/" & "09" & "/" & dThisYear
         Else
             DT_date1.Value = "1" & "/" & "10" & "/" & dThisYear
             Dim mmdToDate As Date

@@ -56,7 +56,7 @@ Partial Public Class FrmRpt_Declining
             DT_date2.Value = Modate
         ElseIf mMonth = "10" Then
             DT_date1.Value = CDate("1/10/" & mYear_int)
-            DT_date2.Value = CDate("30/10/" & mYear_int)
+            DT_date2.Value = CDate("30/09/" & mYear_int)
         Else
             ' In November and December, the fiscal year began on 1 October of the same year. For
             ' 12/2024 the range is 01/10/2024 to 30/11/2024.

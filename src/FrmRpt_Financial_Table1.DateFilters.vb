@@ -53,7 +53,7 @@ Partial Public Class FrmRpt_Financial_Table1
             DT_date2.Value = from
         ElseIf start = "10" Then
             DT_date1.Value = ("1" & "/" & "10" & "/" & lnyr)
-            DT_date2.Value = ("30" & "/" & "10" & "/" & lnyr)
+            DT_date2.Value = ("30" & "/" & "09" & "/" & lnyr)
         Else
             ' November and December fall in the fiscal year that began this October. Example:
             ' 12/2024 gives 01/10/2024 to 30/11/2024.

@@ -48,7 +48,7 @@ Partial Public Class FrmRpt_Financial_Table1
             DT_date2.Value = dtp
         ElseIf Mnh = "10" Then
             DT_date1.Value = CDate("1/10/" & MnDDe)
-            DT_date2.Value = CDate("30/10/" & MnDDe)
+            DT_date2.Value = CDate("30/09/" & MnDDe)
         Else
             ' For November and December the range starts 1 October of the same year. Example:
             ' 11/2020 gives 01/10/2020 to 31/10/2020.

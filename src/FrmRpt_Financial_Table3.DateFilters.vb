@@ -50,7 +50,7 @@ Partial Class FrmRpt_Financial_Table3
             DT_date2.Value = datetext2
         ElseIf MonthNo = "10" Then
             DT_date1.Value = CDate("1/10/" & (Year2))
-            DT_date2.Value = CDate("30/10/" & Year2)
+            DT_date2.Value = CDate("30/09/" & Year2)
         Else
             ' For November and December the range starts 1 October of the same year. For 12/2024
             ' that is 01/10/2024 to 30/11/2024.

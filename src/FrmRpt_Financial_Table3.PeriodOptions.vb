@@ -56,7 +56,7 @@ Partial Public Class FrmRpt_Financial_Table3
             DT_date2.Value = m2
         ElseIf month_mm = "10" Then
             DT_date1.Value = CDate("1" & "/" & "10" & "/" & year_mm)
-            DT_date2.Value = CDate("30" & "/" & "10" & "/" & year_mm)
+            DT_date2.Value = CDate("30" & "/" & "09" & "/" & year_mm)
         Else
             DT_date1.Value = CDate("1" & "/" & "10" & "/" & year_mm)
             m2 = MdStartDate

@@ -63,7 +63,7 @@ Partial Public Class FrmRpt_Financial_statment
             DT_date2.Value = tmpGrid1
         ElseIf i = "10" Then
             DT_date1.Value = CDate("1/10/" & j)
-            DT_date2.Value = CDate("30/10/" & j)
+            DT_date2.Value = CDate("30/09/" & j)
         Else
             ' For November and December the prior period starts on 1 October of the same year and
             ' ends the day before the chosen month. For example, November gives 1/10 to 31/10.

@@ -50,7 +50,7 @@ Partial Public Class FrmRpt_Gen_jurnal
             DT_date2.Value = tDate
         ElseIf tMonth = "10" Then
             DT_date1.Value = CDate("1" & "/" & "10" & "/" & tYear)
-            DT_date2.Value = CDate("30" & "/" & "10" & "/" & tYear)
+            DT_date2.Value = CDate("30" & "/" & "09" & "/" & tYear)
         Else
             ' November and December start at 1 October of the same year. Example: 12/2024 gives
             ' 01/10/2024 to 30/11/2024.

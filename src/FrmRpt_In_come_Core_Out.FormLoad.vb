@@ -285,7 +285,7 @@ Partial Public Class FrmRpt_In_come_Core_Out
             DT_date2.Value = MdStartDateTo
         ElseIf thisYear = "10" Then
             DT_date1.Value = CDate("1/10/" & thisMonth)
-            DT_date2.Value = CDate("30/10/" & thisMonth)
+            DT_date2.Value = CDate("30/09/" & thisMonth)
         Else
             DT_date1.Value = CDate("1/10/" & thisMonth)
             Dim MdStartDateTo As Date

@@ -53,7 +53,7 @@ Partial Public Class FrmRpt_In_come_budget
             DT_date2.Value = DT_date
         ElseIf II = "10" Then
             DT_date1.Value = CDate("1/10/" & I)
-            DT_date2.Value = CDate("30/10/" & I)
+            DT_date2.Value = CDate("30/09/" & I)
         Else
             DT_date1.Value = CDate("1/10/" & I)
             Dim DT_date As Date

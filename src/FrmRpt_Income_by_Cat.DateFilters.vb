@@ -46,7 +46,7 @@ Partial Public Class FrmRpt_Income_by_Cat
             DT_date2.Value = Dt
         ElseIf mm = "10" Then
             DT_date1.Value = "1/10/" & YY
-            DT_date2.Value = "30/10/" & YY
+            DT_date2.Value = "30/09/" & YY
         Else
             ' For November and December the fiscal year opened on 1 October of the same year. For
             ' example, November 2024 gives 01/10/2024 to 31/10/2024.

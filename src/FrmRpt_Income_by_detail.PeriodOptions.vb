@@ -52,7 +52,7 @@ Partial Public Class FrmRpt_Income_by_detail
             DT_date2.Value = CDate(MTemp_date3)
         ElseIf mmonth = "10" Then
             DT_date1.Value = "1/10/" & myear
-            DT_date2.Value = "30/10/" & myear
+            DT_date2.Value = "30/09/" & myear
         Else
             DT_date1.Value = "1/10/" & myear
 

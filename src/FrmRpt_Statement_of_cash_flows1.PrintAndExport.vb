@@ -200,7 +200,7 @@ Partial Public Class FrmRpt_Statement_of_cash_flows1
             DT_date2.Value = D_date
         ElseIf Month_Value = "10" Then
             DT_date1.Value = CDate("1/10/" & YearNow)
-            DT_date2.Value = CDate("30/10/" & YearNow)
+            DT_date2.Value = CDate("30/09/" & YearNow)
 
         Else
             DT_date1.Value = CDate("1/10/" & YearNow)

@@ -285,7 +285,7 @@ Partial Public Class FrmRpt_Table_money
 
         ElseIf iMonth = Val("10") Then
             DT_date1.Value = ("1" & "/" & "10" & "/" & iYear)
-            DT_date2.Value = ("30" & "/" & "10" & "/" & iYear)
+            DT_date2.Value = ("30" & "/" & "09" & "/" & iYear)
         Else
             ' November or December keep 1 October of the same year and end the day before the
             ' chosen month, so November 2023 gives 01/10/2023 to 31/10/2023.

@@ -187,7 +187,7 @@ ErrHandle:
             Me.DT_date2.Value = starts
         ElseIf datetime = "10" Then
             Me.DT_date1.Value = CDate("1/10/" & Yey)
-            Me.DT_date2.Value = CDate("30/10/" & Yey)
+            Me.DT_date2.Value = CDate("30/09/" & Yey)
         Else
             Me.DT_date1.Value = CDate("1/10/" & Yey)
             Dim dt As Date = MdStartDate

@@ -161,7 +161,7 @@ Partial Public Class FrmRpt_flows_kong
             DT_date2.Value = AA_Save_Date1
         ElseIf MonthX = "10" Then
             DT_date1.Value = CDate("1/10/" & YearX)
-            DT_date2.Value = CDate("30/10/" & YearX)
+            DT_date2.Value = CDate("30/09/" & YearX)
         Else
             DT_date1.Value = CDate("1/10/" & YearX)
             AA_Save_Date2 = MdStartDate
