@@ -143,7 +143,7 @@ Partial Public Class FrmRpt_Acc_payable
 
             ElseIf m = "10" Then
                 DT_date1.Value = "1" & "/" & "10" & "/" & y
-                DT_date2.Value = "30" & "/" & "10" & "/" & y
+                DT_date2.Value = "30" & "/" & "09" & "/" & y
 
 
             Else
@@ -223,7 +223,7 @@ Partial Public Class FrmRpt_Acc_payable
 
             ElseIf m = "10" Then
                 DT_date1.Value = "1" & "/" & "10" & "/" & y
-                DT_date2.Value = "30" & "/" & "10" & "/" & y
+                DT_date2.Value = "30" & "/" & "09" & "/" & y
 
 
             Else

@@ -140,7 +140,7 @@ Partial Class FrmRpt_BLS
                 DT_date2.Value = dpToDate.Value
             ElseIf nMonth = "10" Then
                 DT_date1.Value = CDate("1" & "/" & "10" & "/" & nYear)
-                DT_date2.Value = CDate("30" & "/" & "10" & "/" & nYear)
+                DT_date2.Value = CDate("30" & "/" & "09" & "/" & nYear)
             Else
                 DT_date1.Value = CDate("1" & "/" & "10" & "/" & nYear)
                 stDate = DateAdd("d", -1, MdStartDate)
@@ -215,7 +215,7 @@ Partial Class FrmRpt_BLS
                 DT_date2.Value = dpToDate.Value
             ElseIf nMonth = "10" Then
                 DT_date1.Value = CDate("1" & "/" & "10" & "/" & nYear)
-                DT_date2.Value = CDate("30" & "/" & "10" & "/" & nYear)
+                DT_date2.Value = CDate("30" & "/" & "09" & "/" & nYear)
             Else
                 DT_date1.Value = CDate("1" & "/" & "10" & "/" & nYear)
                 stDate = DateAdd("d", -1, MdStartDate)

@@ -285,7 +285,7 @@ Partial Public Class FrmRpt_BLS
 
             ElseIf MonDayD = "10" Then
                 Me.DT_date1.Value = "1/10/" & YearD
-                Me.DT_date2.Value = "30/10/" & YearD
+                Me.DT_date2.Value = "30/09/" & YearD
 
             Else
                 Me.DT_date1.Value = "1/10/" & YearD

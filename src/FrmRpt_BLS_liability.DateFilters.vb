@@ -127,7 +127,7 @@ Partial Public Class FrmRpt_BLS_liability
                 DT_date2.Value = dpToDate.Value
             ElseIf MOUTH1 = "10" Then
                 DT_date1.Value = "1/10/" & YEAR1
-                DT_date2.Value = "30/10/" & YEAR1
+                DT_date2.Value = "30/09/" & YEAR1
             Else
                 DT_date1.Value = "1/10/" & YEAR1
                 DT = MdStartDate
@@ -193,7 +193,7 @@ Partial Public Class FrmRpt_BLS_liability
                 DT_date2.Value = dpToDate.Value
             ElseIf MOUTH1 = "10" Then
                 DT_date1.Value = "1/10/" & YEAR1
-                DT_date2.Value = "30/10/" & YEAR1
+                DT_date2.Value = "30/09/" & YEAR1
             Else
                 DT_date1.Value = "1/10/" & YEAR1
                 DT = MdStartDate

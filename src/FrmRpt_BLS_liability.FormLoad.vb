@@ -263,7 +263,7 @@ Partial Public Class FrmRpt_BLS_liability
                 DT_date2.Value = dpToDate.Value
             ElseIf Da_MT = "10" Then
                 DT_date1.Value = "1/10/" & Da_YR
-                DT_date2.Value = "30/10/" & Da_YR
+                DT_date2.Value = "30/09/" & Da_YR
             Else
                 ' For November and December, the period runs from 1 October up to the day before
                 ' the work month starts. For example, a work date in November of Y gives 1/10/Y to

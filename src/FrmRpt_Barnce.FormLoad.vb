@@ -178,7 +178,7 @@ Partial Public Class FrmRpt_Barnce
                 Me.DT_date2.Value = Me.dpToDate.Value
             ElseIf MM = "10" Then
                 Me.DT_date1.Value = "1/10/" & CrntYer
-                Me.DT_date2.Value = "30/10/" & CrntYer
+                Me.DT_date2.Value = "30/09/" & CrntYer
             Else
                 Me.DT_date1.Value = "1/10/" & CrntYer
                 CDat = MdStartDate

@@ -206,7 +206,7 @@ Partial Public Class FrmRpt_Barnce2
                 DT_date2.Value = dpToDate.Value
             ElseIf smonth_1 = "10" Then
                 DT_date1.Value = CDate("1" & "/" & "10" & "/" & syear_1)
-                DT_date2.Value = CDate("30" & "/" & "10" & "/" & syear_1)
+                DT_date2.Value = CDate("30" & "/" & "09" & "/" & syear_1)
             Else
                 DT_date1.Value = CDate("1" & "/" & "10" & "/" & syear_1)
                 Dim roww_date2 As Date = MdStartDate

@@ -222,7 +222,7 @@ Partial Public Class FrmRpt_Barnce2
 
             ElseIf mmonth = "10" Then
                 DT_date1.Value = CDate("1/10/" & myear)
-                DT_date2.Value = CDate("30/10/" & myear)
+                DT_date2.Value = CDate("30/09/" & myear)
             Else
                 DT_date1.Value = CDate("1/10/" & myear)
                 Dates = MdStartDate

@@ -244,7 +244,7 @@ Partial Public Class FrmRpt_Barnce_10Col
             ElseIf mm = "10" Then
 
                 DT_date1.Value = CDate("1/10/" & yyyy)
-                DT_date2.Value = CDate("30/10/" & yyyy)
+                DT_date2.Value = CDate("30/09/" & yyyy)
 
             Else
 

@@ -58,7 +58,7 @@ Partial Public Class FrmRpt_Barnce_10Col
                     DT_date2.Value = dpToDate.Value
                 ElseIf X1 = "10" Then
                     DT_date1.Value = CDate("1/10/" & X)
-                    DT_date2.Value = CDate("30/10/" & X)
+                    DT_date2.Value = CDate("30/09/" & X)
                 Else
                     DT_date1.Value = CDate("1/10/" & X)
                     Dim A As Date = MdStartDate

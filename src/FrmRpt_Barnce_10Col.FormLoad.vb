@@ -164,7 +164,7 @@ Partial Public Class FrmRpt_Barnce_10Col
                 DT_date2.Value = dpToDate.Value
             ElseIf StartY = "10" Then
                 DT_date1.Value = "1/10/" & EndY
-                DT_date2.Value = "30/10/" & EndY
+                DT_date2.Value = "30/09/" & EndY
             Else
                 DT_date1.Value = "1/10/" & EndY
                 Dim tmp = MdStartDate

@@ -267,7 +267,7 @@ Partial Public Class FrmRpt_Budget_Expence
                 DT_date2.Value = dpToDate.Value
             ElseIf MnMonth = 10 Then
                 DT_date1.Value = "1/10/" & MnYear
-                DT_date2.Value = "30/10/" & MnYear
+                DT_date2.Value = "30/09/" & MnYear
             Else
                 DT_date1.Value = "1/10/" & MnYear
                 DT_date2.Value = DateAdd("d", -1, MdStartDate)

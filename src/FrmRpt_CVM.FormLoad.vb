@@ -201,7 +201,7 @@ Partial Public Class FrmRpt_CVM
             MdStartDate = Format(CDate("01" & "/" & iMonth & "/" & Year(dpFromDate.Value)), "dd-MM-yyyy")
             MdToDate = Format(CDate("31" & "/" & "07" & "/" & Year(dpToDate.Value)), "dd-MM-yyyy")
             ' With Option Strict off, iMonth is compared as a number. From month 3/2024,
-            ' DT_date1..DT_date2 runs from 01/10/2023 to dpToDate. Month 10 gives 01/10 to 30/10
+            ' DT_date1..DT_date2 runs from 01/10/2023 to dpToDate. Month 10 gives 01/10 to 30/09
             ' of the same year. Months 11 and 12 run from 01/10 of that year to the day before the
             ' month starts.
             If iMonth < "10" Then
@@ -212,7 +212,7 @@ Partial Public Class FrmRpt_CVM
                 DT_date2.Value = dpToDate.Value
             ElseIf iMonth = "10" Then
                 DT_date1.Value = "1" & "/" & "10" & "/" & dThisYear
-                DT_date2.Value = "30" & "/" & "10" & "/" & dThisYear
+                DT_date2.Value = "30" & "/" & "09" & "/" & dThisYear
             Else
                 DT_date1.Value = "1" & "/" & "10" & "/" & dThisYear
                 Dim mmdToDate As Date

@@ -214,7 +214,7 @@ Partial Public Class FrmRpt_CVM
             ElseIf MM = "10" Then
 
                 DT_date1.Value = CDate("1/10/" & yy)
-                DT_date2.Value = CDate("30/10/" & yy)
+                DT_date2.Value = CDate("30/09/" & yy)
 
             Else
                 DT_date1.Value = CDate("1/10/" & yy)

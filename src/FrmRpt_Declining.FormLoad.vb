@@ -269,7 +269,7 @@ Partial Public Class FrmRpt_Declining
             ElseIf TotalMonth = "10" Then
 
                 DT_date1.Value = "1/10/" & CInt(TotalYear)
-                DT_date2.Value = "30/10/" & CInt(TotalYear)
+                DT_date2.Value = "30/09/" & CInt(TotalYear)
             Else
                 DT_date1.Value = "1/10/" & CInt(TotalYear)
                 Year_start = MdStartDate

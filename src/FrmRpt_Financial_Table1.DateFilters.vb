@@ -124,7 +124,7 @@ Partial Public Class FrmRpt_Financial_Table1
                 DT_date2.Value = dpToDate.Value
             ElseIf start = "10" Then
                 DT_date1.Value = ("1" & "/" & "10" & "/" & lnyr)
-                DT_date2.Value = ("30" & "/" & "10" & "/" & lnyr)
+                DT_date2.Value = ("30" & "/" & "09" & "/" & lnyr)
             Else
                 DT_date1.Value = ("1" & "/" & "10" & "/" & lnyr)
                 Dim From_date1 As Date = MdStartDate
@@ -189,7 +189,7 @@ Partial Public Class FrmRpt_Financial_Table1
                 DT_date2.Value = dpToDate.Value
             ElseIf start = "10" Then
                 DT_date1.Value = ("1" & "/" & "10" & "/" & lnyr)
-                DT_date2.Value = ("30" & "/" & "10" & "/" & lnyr)
+                DT_date2.Value = ("30" & "/" & "09" & "/" & lnyr)
             Else
                 DT_date1.Value = ("1" & "/" & "10" & "/" & lnyr)
                 Dim From_date1 As Date = MdStartDate

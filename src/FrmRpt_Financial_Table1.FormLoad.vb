@@ -225,7 +225,7 @@ Partial Public Class FrmRpt_Financial_Table1
             ' MdToDate is always 31 July of the to-date year.
             MdToDate = CDate(Format(CDate("31/07/" & Year(dpToDate.Value)), "dd-MM-yyyy"))
             ' Months 1 to 9 run from 1 October of the previous year to the work date. October runs
-            ' from 1/10 to 30/10. November and December run from 1 October to the day before the
+            ' from 1/10 to 30/09. November and December run from 1 October to the day before the
             ' current month starts, so 15/12/2024 gives 1/10/2024 to 30/11/2024.
             If a < "10" Then
                 DT_date1.Value = CDate(Format(CDate("1/10/" & (b - 1)), "dd/MM/yyyy"))
@@ -234,7 +234,7 @@ Partial Public Class FrmRpt_Financial_Table1
                 DT_date2.Value = dpToDate.Value
             ElseIf a = "10" Then
                 DT_date1.Value = CDate("1/10/" & b)
-                DT_date2.Value = CDate("30/10/" & b)
+                DT_date2.Value = CDate("30/09/" & b)
             Else
                 DT_date1.Value = CDate("1/10/" & b)
                 d = MdStartDate

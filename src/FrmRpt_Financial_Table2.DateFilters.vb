@@ -120,7 +120,7 @@ Partial Public Class FrmRpt_Financial_Table2
                 DT_date2.Value = dpToDate.Value
             ElseIf F = "10" Then
                 DT_date1.Value = CDate("1/10/" & y)
-                DT_date2.Value = CDate("30/10/" & y)
+                DT_date2.Value = CDate("30/09/" & y)
             Else
                 DT_date1.Value = CDate("1/10/" & y)
                 Dim MD As Date
@@ -184,7 +184,7 @@ Partial Public Class FrmRpt_Financial_Table2
                 DT_date2.Value = dpToDate.Value
             ElseIf F = "10" Then
                 DT_date1.Value = CDate("1/10/" & y)
-                DT_date2.Value = CDate("30/10/" & y)
+                DT_date2.Value = CDate("30/09/" & y)
             Else
                 DT_date1.Value = CDate("1/10/" & y)
                 Dim MD As Date

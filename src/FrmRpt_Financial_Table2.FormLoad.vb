@@ -246,7 +246,7 @@ Partial Public Class FrmRpt_Financial_Table2
 
             ElseIf MmToMonth = "10" Then
                 DT_date1.Value = "1/10/" & MmToMonthCurentYear
-                DT_date2.Value = "30/10/" & MmToMonthCurentYear
+                DT_date2.Value = "30/09/" & MmToMonthCurentYear
 
             Else
                 DT_date1.Value = "1/10/" & MmToMonthCurentYear

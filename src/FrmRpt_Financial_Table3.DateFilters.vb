@@ -112,7 +112,7 @@ Partial Class FrmRpt_Financial_Table3
                 DT_date2.Value = dpToDate.Value
             ElseIf MonthNo = "10" Then
                 DT_date1.Value = CDate("1/10/" & (Year2))
-                DT_date2.Value = CDate("30/10/" & Year2)
+                DT_date2.Value = CDate("30/09/" & Year2)
             Else
                 DT_date1.Value = CDate("1/10/" & Year2)
                 datetext2 = MdStartDate
@@ -176,7 +176,7 @@ Partial Class FrmRpt_Financial_Table3
                 DT_date2.Value = dpToDate.Value
             ElseIf MonthNo = "10" Then
                 DT_date1.Value = CDate("1/10/" & (Year2))
-                DT_date2.Value = CDate("30/10/" & Year2)
+                DT_date2.Value = CDate("30/09/" & Year2)
             Else
                 DT_date1.Value = CDate("1/10/" & Year2)
                 datetext2 = MdStartDate

@@ -255,7 +255,7 @@ Partial Public Class FrmRpt_Financial_Table3
                 DT_date2.Value = dpToDate.Value
             ElseIf intM = "10" Then
                 DT_date1.Value = CDate("1/10/" & intY)
-                DT_date2.Value = CDate("30/10/" & intY)
+                DT_date2.Value = CDate("30/09/" & intY)
             Else
                 DT_date1.Value = CDate("1/10/" & intY)
                 Dim dt As Date

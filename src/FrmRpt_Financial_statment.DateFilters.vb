@@ -131,7 +131,7 @@ Partial Public Class FrmRpt_Financial_statment
                 DT_date2.Value = dpToDate.Value
             ElseIf Month = "10" Then
                 DT_date1.Value = CDate("1/10/" & yeartext)
-                DT_date2.Value = CDate("30/10/" & yeartext)
+                DT_date2.Value = CDate("30/09/" & yeartext)
             Else
                 DT_date1.Value = CDate("1/10/" & yeartext)
                 Dim dt5 As Date = MdStartDate
@@ -202,7 +202,7 @@ Partial Public Class FrmRpt_Financial_statment
                 DT_date2.Value = dpToDate.Value
             ElseIf Month = "10" Then
                 DT_date1.Value = CDate("1/10/" & yeartext)
-                DT_date2.Value = CDate("30/10/" & yeartext)
+                DT_date2.Value = CDate("30/09/" & yeartext)
             Else
                 DT_date1.Value = CDate("1/10/" & yeartext)
                 Dim dt5 As Date = MdStartDate

@@ -281,7 +281,7 @@ Partial Public Class FrmRpt_Financial_statment
                 DT_date2.Value = dpToDate.Value
             ElseIf Month = "10" Then
                 DT_date1.Value = "1/10/" & DateAd
-                DT_date2.Value = "30/10/" & DateAd
+                DT_date2.Value = "30/09/" & DateAd
             Else
                 ' November and December end DT_date2 on the day before the chosen month. For month
                 ' 11 of year Y the range runs from 1/10/Y to 31/10/Y.

@@ -290,7 +290,7 @@ Partial Public Class FrmRpt_Fixacc
                 DT_date2.Value = dpToDate.Value
             ElseIf INDEX = "10" Then
                 DT_date1.Value = "1/10/" & MYear
-                DT_date2.Value = "30/10/" & MYear
+                DT_date2.Value = "30/09/" & MYear
             Else
                 DT_date1.Value = "1/10/" & MYear
                 Dim MdEndDate As Date

@@ -85,7 +85,7 @@ Partial Public Class FrmRpt_Gen_jurnal
                 DT_date2.Value = dpToDate.Value
             ElseIf tmnt = "10" Then
                 DT_date1.Value = CDate("1" & "/" & "10" & "/" & mYEAR)
-                DT_date2.Value = CDate("30" & "/" & "10" & "/" & mYEAR)
+                DT_date2.Value = CDate("30" & "/" & "09" & "/" & mYEAR)
 
             Else
                 ' For November and December, the range runs from 1 October of the same year to the
@@ -173,7 +173,7 @@ Partial Public Class FrmRpt_Gen_jurnal
                 DT_date2.Value = dpToDate.Value
             ElseIf tmnt = "10" Then
                 DT_date1.Value = CDate("1" & "/" & "10" & "/" & mYEAR)
-                DT_date2.Value = CDate("30" & "/" & "10" & "/" & mYEAR)
+                DT_date2.Value = CDate("30" & "/" & "09" & "/" & mYEAR)
 
             Else
                 DT_date1.Value = CDate("1" & "/" & "10" & "/" & mYEAR)

@@ -226,7 +226,7 @@ Partial Public Class FrmRpt_Gen_jurnal
                 DT_date2.Value = dpToDate.Value
             ElseIf lMonth = "10" Then
                 DT_date1.Value = "1/10/" & lYear
-                DT_date2.Value = "30/10/" & lYear
+                DT_date2.Value = "30/09/" & lYear
             Else
                 DT_date1.Value = "1/10/" & lYear
                 Dim lDayBefore As Date = DateAdd("d", -1, MdStartDate)

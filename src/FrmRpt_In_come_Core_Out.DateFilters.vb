@@ -38,7 +38,7 @@ Partial Public Class FrmRpt_In_come_Core_Out
                 DT_date2.Value = dpToDate.Value
             ElseIf mm = "10" Then
                 DT_date1.Value = "1/10/" & yy
-                DT_date2.Value = "30/10/" & yy
+                DT_date2.Value = "30/09/" & yy
             Else
                 DT_date1.Value = "1/10/" & yy
                 Dim ct_DATE As Date = MdStartDate
@@ -94,7 +94,7 @@ Partial Public Class FrmRpt_In_come_Core_Out
                 DT_date2.Value = dpToDate.Value
             ElseIf mm = "10" Then
                 DT_date1.Value = "1/10/" & yy
-                DT_date2.Value = "30/10/" & yy
+                DT_date2.Value = "30/09/" & yy
             Else
                 DT_date1.Value = "1/10/" & yy
                 Dim ct_DATE As Date = MdStartDate

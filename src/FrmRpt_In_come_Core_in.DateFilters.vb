@@ -26,7 +26,7 @@ Partial Public Class FrmRpt_In_come_Core_in
 
     ''' <summary>
     ''' With OptDuring checked, the range runs from 1 October. A start month before October uses 1
-    ''' October of the previous year up to dpToDate. October alone uses 1 to 30 October. November
+    ''' October of the previous year up to dpToDate. October ends on 30 September. November
     ''' and December end the day before the start month. For example, 15/12/2023 gives 01/10/2023 to
     ''' 30/11/2023. dpToDate_ValueChanged repeats this block, so keep both the same.
     ''' </summary>
@@ -62,7 +62,7 @@ Partial Public Class FrmRpt_In_come_Core_in
                 DT_date2.Value = dpToDate.Value
             ElseIf mo = "10" Then
                 DT_date1.Value = CDate("1/10/" & d)
-                DT_date2.Value = CDate("30/10/" & d)
+                DT_date2.Value = CDate("30/09/" & d)
             Else
                 DT_date1.Value = CDate("1/10/" & d)
                 Dim sd As Date
@@ -150,7 +150,7 @@ Partial Public Class FrmRpt_In_come_Core_in
                 DT_date2.Value = dpToDate.Value
             ElseIf mo = "10" Then
                 DT_date1.Value = CDate("1/10/" & d)
-                DT_date2.Value = CDate("30/10/" & d)
+                DT_date2.Value = CDate("30/09/" & d)
             Else
                 DT_date1.Value = CDate("1/10/" & d)
                 Dim sd As Date

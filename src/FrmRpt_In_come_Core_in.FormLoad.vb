@@ -260,7 +260,7 @@ Partial Public Class FrmRpt_In_come_Core_in
                 DT_date2.Value = dpToDate.Value
             ElseIf Month_1 = "10" Then
                 DT_date1.Value = "1/10/" & Year1
-                DT_date2.Value = "30/10/" & Year1
+                DT_date2.Value = "30/09/" & Year1
             Else
                 DT_date1.Value = "1/10/" & Year1
                 EndDate = MdStartDate

@@ -117,7 +117,7 @@ Partial Public Class FrmRpt_In_come_budget
                 DT_date2.Value = dpToDate.Value
             ElseIf II = "10" Then
                 DT_date1.Value = CDate("1/10/" & I)
-                DT_date2.Value = CDate("30/10/" & I)
+                DT_date2.Value = CDate("30/09/" & I)
             Else
                 DT_date1.Value = CDate("1/10/" & I)
                 Dim DT_date As Date
@@ -184,7 +184,7 @@ Partial Public Class FrmRpt_In_come_budget
                 DT_date2.Value = dpToDate.Value
             ElseIf II = "10" Then
                 DT_date1.Value = CDate("1/10/" & I)
-                DT_date2.Value = CDate("30/10/" & I)
+                DT_date2.Value = CDate("30/09/" & I)
             Else
                 DT_date1.Value = CDate("1/10/" & I)
                 Dim DT_date As Date

@@ -38,7 +38,7 @@ Partial Public Class FrmRpt_In_come_budget
                 DT_date2.Value = dpToDate.Value
             ElseIf Current_Month = "10" Then
                 DT_date1.Value = "1/10/" & current_year
-                DT_date2.Value = "30/10/" & current_year
+                DT_date2.Value = "30/09/" & current_year
             Else
                 DT_date1.Value = "1/10/" & current_year
                 ' From November on, the range ends the day before the month starts. For example,

@@ -115,7 +115,7 @@ Partial Public Class FrmRpt_Income_by_Cat
                 DT_date2.Value = dpToDate.Value
             ElseIf mm = "10" Then
                 DT_date1.Value = "1/10/" & YY
-                DT_date2.Value = "30/10/" & YY
+                DT_date2.Value = "30/09/" & YY
             Else
                 DT_date1.Value = "1/10/" & YY
                 Dim dtt As Date
@@ -177,7 +177,7 @@ Partial Public Class FrmRpt_Income_by_Cat
                 DT_date2.Value = dpToDate.Value
             ElseIf mm = "10" Then
                 DT_date1.Value = "1/10/" & YY
-                DT_date2.Value = "30/10/" & YY
+                DT_date2.Value = "30/09/" & YY
             Else
                 DT_date1.Value = "1/10/" & YY
                 Dim dtt As Date

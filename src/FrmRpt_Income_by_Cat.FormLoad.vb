@@ -280,7 +280,7 @@ Partial Public Class FrmRpt_Income_by_Cat
             MdToDate = Format(CDate("31/07/" & Year(dpToDate.Value)), "dd-MM-yyyy")
 
             ' January to September run from 1 October of the previous year to the working date.
-            ' October covers 1 to 30 October. November and December end the day before the first
+            ' October ends on 30 September. November and December end the day before the first
             ' of the working month, e.g. 20/11/2024 gives 1/10/2024 to 31/10/2024.
             If Rmonth < "10" Then
 
@@ -295,7 +295,7 @@ Partial Public Class FrmRpt_Income_by_Cat
                 ' A string assigned to a date property is converted implicitly with the current
                 ' culture, as Option Strict is off.
                 DT_date1.Value = ("1/10/" & RYear)
-                DT_date2.Value = ("30/10/" & RYear)
+                DT_date2.Value = ("30/09/" & RYear)
             Else
                 DT_date1.Value = ("1/10/" & RYear)
                 Dim i As Date

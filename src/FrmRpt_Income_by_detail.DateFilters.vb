@@ -117,7 +117,7 @@ Partial Public Class FrmRpt_Income_by_detail
                 DT_date2.Value = dpToDate.Value
             ElseIf m = "10" Then
                 DT_date1.Value = "1/10/" & y
-                DT_date2.Value = "30/10/" & y
+                DT_date2.Value = "30/09/" & y
             Else
                 DT_date1.Value = "1/10/" & y
                 Dim MyDate As Date
@@ -181,7 +181,7 @@ Partial Public Class FrmRpt_Income_by_detail
                 DT_date2.Value = dpToDate.Value
             ElseIf m = "10" Then
                 DT_date1.Value = "1/10/" & y
-                DT_date2.Value = "30/10/" & y
+                DT_date2.Value = "30/09/" & y
             Else
                 DT_date1.Value = "1/10/" & y
                 Dim MyDate As Date

@@ -271,7 +271,7 @@ Partial Public Class FrmRpt_Income_by_detail
             ElseIf MMonth = "10" Then
                 DT_date1.Value = "1/10/" & MYear
 
-                DT_date2.Value = "30/10/" & MYear
+                DT_date2.Value = "30/09/" & MYear
 
             Else
 

@@ -28,7 +28,7 @@ Partial Public Class FrmRpt_Statement_of_cash_flows1
                 DT_date2.Value = dpToDate.Value
             ElseIf B_MM = "10" Then
                 DT_date1.Value = "1/10/" & B_YY1
-                DT_date2.Value = "30/10/" & B_YY1
+                DT_date2.Value = "30/09/" & B_YY1
             Else
                 ' Only November and December reach here. DT_date2 is the day before the from-month
                 ' begins: a from-date of 15/12/2024 gives MdStartDate 01-12-2024 and DT_date2
@@ -91,7 +91,7 @@ Partial Public Class FrmRpt_Statement_of_cash_flows1
                 DT_date2.Value = dpToDate.Value
             ElseIf B_MM = "10" Then
                 DT_date1.Value = "1/10/" & B_YY1
-                DT_date2.Value = "30/10/" & B_YY1
+                DT_date2.Value = "30/09/" & B_YY1
             Else
                 DT_date1.Value = "1/10/" & B_YY1
                 Dim dateval As Date = MdStartDate : dateval = DateAdd("d", -1, MdStartDate)

@@ -236,7 +236,7 @@ Partial Public Class FrmRpt_Statement_of_cash_flows1
                 If i = "10" Then
 
                     DT_date1.Value = CDate("1/10/" & n)
-                    DT_date2.Value = CDate("30/10/" & n)
+                    DT_date2.Value = CDate("30/09/" & n)
                 Else
 
                     ' For November and December the range ends the day before the chosen month:

@@ -50,7 +50,7 @@ Partial Public Class FrmRpt_Table_money
             MdStartDate = Format(CDate("01/" & intMonth & "/" & DateAndTime.Year(dpFromDate.Value)), "dd-MM-yyyy")
             MdToDate = Format(CDate("31/07/" & DateAndTime.Year(dpToDate.Value)), "dd-MM-yyyy")
             ' intMonth is compared with the string as a number. Months 1 to 9 start the span on 1
-            ' October of the previous year. Month 10 covers 1 to 30 October. Months 11 and 12 run
+            ' October of the previous year. Month 10 ends on 30 September. Months 11 and 12 run
             ' from 1 October to the day before the from-month, so from-month 11 of 2024 gives
             ' 01/10/2024 to 31/10/2024.
             If intMonth < "10" Then
@@ -60,7 +60,7 @@ Partial Public Class FrmRpt_Table_money
                 DT_date2.Value = dpToDate.Value
             ElseIf intMonth = "10" Then
                 DT_date1.Value = CDate("1/10/" & intyear)
-                DT_date2.Value = CDate("30/10/" & intyear)
+                DT_date2.Value = CDate("30/09/" & intyear)
             Else
                 DT_date1.Value = CDate("1/10/" & intyear)
                 date2 = MdStartDate
@@ -130,7 +130,7 @@ Partial Public Class FrmRpt_Table_money
                 DT_date2.Value = dpToDate.Value
             ElseIf intMonth = "10" Then
                 DT_date1.Value = CDate("1/10/" & intyear)
-                DT_date2.Value = CDate("30/10/" & intyear)
+                DT_date2.Value = CDate("30/09/" & intyear)
             Else
                 DT_date1.Value = CDate("1/10/" & intyear)
                 date2 = MdStartDate

@@ -215,7 +215,7 @@ Partial Public Class FrmRpt_Table_money
 
             ElseIf iMonth = Val("10") Then
                 DT_date1.Value = ("1" & "/" & "10" & "/" & iYear)
-                DT_date2.Value = ("30" & "/" & "10" & "/" & iYear)
+                DT_date2.Value = ("30" & "/" & "09" & "/" & iYear)
             Else
                 DT_date1.Value = ("1" & "/" & "10" & "/" & iYear)
                 dLastDate = MdStartDate

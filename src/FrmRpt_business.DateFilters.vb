@@ -32,7 +32,7 @@ Partial Public Class FrmRpt_business
                 DT_date2.Value = Me.dpToDate.Value
             ElseIf no_mont = "10" Then
                 DT_date1.Value = "1/10/" & YRS
-                DT_date2.Value = "30/10/" & YRS
+                DT_date2.Value = "30/09/" & YRS
             Else
                 DT_date1.Value = "1/10/" & YRS
                 Day_Star1 = MdStartDate
@@ -98,7 +98,7 @@ Partial Public Class FrmRpt_business
                 DT_date2.Value = Me.dpToDate.Value
             ElseIf No_mont = "10" Then
                 DT_date1.Value = "1/10/" & YRS
-                DT_date2.Value = "30/10/" & YRS
+                DT_date2.Value = "30/09/" & YRS
             Else
                 DT_date1.Value = "1/10/" & YRS
                 Day_Star1 = MdStartDate

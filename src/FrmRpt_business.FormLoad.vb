@@ -224,7 +224,7 @@ Partial Public Class FrmRpt_business
                 DT_date2.Value = dpToDate.Value
             ElseIf MM = "10" Then
                 DT_date1.Value = "1/10/" & YY
-                DT_date2.Value = "30/10/" & YY
+                DT_date2.Value = "30/09/" & YY
             Else
                 DT_date1.Value = "1/10/" & (YY)
                 dToDate = MdStartDate

@@ -232,7 +232,7 @@ Partial Public Class FrmRpt_flows_aom
 
             ElseIf nmonth = "10" Then
                 DT_date1.Value = "1/10/" & nyear
-                DT_date2.Value = "30/10/" & nyear
+                DT_date2.Value = "30/09/" & nyear
             Else
 
                 DT_date1.Value = "1/10/" & nyear

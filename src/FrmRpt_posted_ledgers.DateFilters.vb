@@ -63,7 +63,7 @@ Partial Public Class FrmRpt_posted_ledgers
 
             ElseIf month_select = "10" Then
                 DT_date1.Value = "1/10/" & year_only
-                DT_date2.Value = "30/10/" & year_only
+                DT_date2.Value = "30/09/" & year_only
 
             Else
                 ' After October the span runs from 1 October to the day before the chosen start
@@ -154,7 +154,7 @@ Partial Public Class FrmRpt_posted_ledgers
 
             ElseIf month_select = "10" Then
                 DT_date1.Value = "1/10/" & year_only
-                DT_date2.Value = "30/10/" & year_only
+                DT_date2.Value = "30/09/" & year_only
 
             Else
                 DT_date1.Value = "1/10/" & year_only

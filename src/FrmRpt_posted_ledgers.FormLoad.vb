@@ -205,7 +205,7 @@ ExitSub:
 
             ElseIf i = "10" Then
                 DT_date1.Value = CDate("1/10/" & Y_year)
-                DT_date2.Value = CDate("30/10/" & Y_year)
+                DT_date2.Value = CDate("30/09/" & Y_year)
             Else
                 DT_date1.Value = CDate("1/10/" & Y_year)
                 Dim d As Date = MdStartDate

@@ -76,7 +76,7 @@ Partial Public Class FrmRpt_posted_ledgers_Curr
                 DT_date2.Value = dpToDate.Value
             ElseIf ThanYear1 = "10" Then
                 DT_date1.Value = CDate("1/10/" & Thanyear2)
-                DT_date2.Value = CDate("30/10/" & Thanyear2)
+                DT_date2.Value = CDate("30/09/" & Thanyear2)
             Else
                 DT_date1.Value = CDate("1/10/" & Thanyear2)
                 Tdate1 = MdStartDate

@@ -214,7 +214,7 @@ Partial Public Class FrmRpt_posted_ledgers_Curr
                 DT_date2.Value = dpToDate.Value
             ElseIf mmonth = "10" Then
                 DT_date1.Value = "1/10/" & mYear
-                DT_date2.Value = "30/10/" & mYear
+                DT_date2.Value = "30/09/" & mYear
             Else
                 DT_date1.Value = "1/10/" & mYear
                 ' One day before the first of the selected month gives the last day of the

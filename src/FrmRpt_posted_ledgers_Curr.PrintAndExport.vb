@@ -270,7 +270,7 @@ Partial Public Class FrmRpt_posted_ledgers_Curr
                 DT_date2.Value = dpToDate.Value
             ElseIf iMonth = "10" Then
                 DT_date1.Value = CDate("1/10/" & iYear)
-                DT_date2.Value = CDate("30/10/" & iYear)
+                DT_date2.Value = CDate("30/09/" & iYear)
             Else
                 DT_date1.Value = CDate("1/10/" & iYear)
                 Dim mdate As Date = MdStartDate

@@ -62,7 +62,7 @@ Partial Public Class FrmRpt_posted_ledgers_Form2
                     DT_date2.Value = dpToDate.Value
                 ElseIf Mmm = "10" Then
                     DT_date1.Value = "1/10/" & Yyyy
-                    DT_date2.Value = "30/10/" & Yyyy
+                    DT_date2.Value = "30/09/" & Yyyy
                 Else
                     DT_date1.Value = "1/10/" & Yyyy
                     Dim DT_date22 As Date

@@ -225,7 +225,7 @@ Partial Public Class FrmRpt_posted_ledgers_Form2
 
             ElseIf stm = "10" Then
                 DT_date1.Value = "1" & "/" & "10" & "/" & stdate
-                DT_date2.Value = "30" & "/" & "10" & "/" & stdate
+                DT_date2.Value = "30" & "/" & "09" & "/" & stdate
 
             Else
                 DT_date1.Value = "1" & "/" & "10" & "/" & (stdate)

@@ -316,7 +316,7 @@ Partial Public Class FrmRpt_posted_ledgers_Form2
             ElseIf intMonth = ("10") Then
 
                 DT_date1.Value = CDate("1" & "/" & "10" & "/" & intYear)
-                DT_date2.Value = CDate("30" & "/" & "10" & "/" & intYear)
+                DT_date2.Value = CDate("30" & "/" & "09" & "/" & intYear)
             Else
 
                 DT_date1.Value = CDate("1" & "/" & "10" & "/" & intYear)

@@ -62,10 +62,10 @@ Partial Public Class FrmRpt_posted_ledgers_Form2_Original
                     d1 = DateAdd("d", -1, MdStartDate)
                     DT_date2.Value = dpToDate.Value
                 Else
-                    ' From month 10 covers only October of that year.
+                    ' From month 10 ends on 30 September, the day before it starts.
                     If nDat = "10" Then
                         DT_date1.Value = CDate("1/10/" & nDay)
-                        DT_date2.Value = CDate("30/10/" & nDay)
+                        DT_date2.Value = CDate("30/09/" & nDay)
                     Else
                         ' From months 11 and 12 run from 1 October to the day before the From
                         ' month starts. November of Y gives 1 October to 31 October of Y.

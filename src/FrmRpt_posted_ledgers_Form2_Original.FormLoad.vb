@@ -232,7 +232,7 @@ Partial Public Class FrmRpt_posted_ledgers_Form2_Original
             ElseIf d = "10" Then
 
                 DT_date1.Value = CDate("1/10/" & m)
-                DT_date2.Value = CDate("30/10/" & m)
+                DT_date2.Value = CDate("30/09/" & m)
 
             Else
 

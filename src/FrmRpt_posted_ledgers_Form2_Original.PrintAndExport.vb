@@ -257,7 +257,7 @@ Partial Public Class FrmRpt_posted_ledgers_Form2_Original
                 DT_date2.Value = dpToDate.Value
             ElseIf NowMonth = "10" Then
                 DT_date1.Value = "1/10/" & NowYear
-                DT_date2.Value = "30/10/" & NowYear
+                DT_date2.Value = "30/09/" & NowYear
             Else
                 DT_date1.Value = "1/10/" & NowYear
                 DT2 = MdStartDate

@@ -206,7 +206,7 @@ Partial Public Class FrmRpt_water_install
                 DT_date2.Value = dpToDate.Value
             ElseIf Thismonth = "10" Then
                 DT_date1.Value = "1" & "/10/" & Thisyear
-                DT_date2.Value = "30/10/" & Thisyear
+                DT_date2.Value = "30/09/" & Thisyear
             Else
                 DT_date1.Value = "1" & "/10/" & Thisyear
                 DATE_1 = MdStartDate

@@ -37,7 +37,7 @@ Partial Public Class FrmRpt_water_install
                 Me.DT_date2.Value = Me.dpToDate.Value
             ElseIf vMonth1 = "10" Then
                 Me.DT_date1.Value = "1/10/" & vMonth
-                Me.DT_date2.Value = "30/10/" & vMonth
+                Me.DT_date2.Value = "30/09/" & vMonth
             Else
                 Me.DT_date1.Value = "1/10/" & vMonth
                 vFromDate = MdStartDate

@@ -216,7 +216,7 @@ Partial Public Class FrmRpt_water_install
                 DT_date2.Value = dpToDate.Value
             ElseIf month1 = "10" Then
                 DT_date1.Value = "1/10/" & D_year
-                DT_date2.Value = "30/10/" & D_year
+                DT_date2.Value = "30/09/" & D_year
             Else
                 DT_date1.Value = "1/10/" & D_year
                 DY_2 = MdStartDate

@@ -36,7 +36,7 @@ Partial Public Class FrmRpt_water_volume
 
             ElseIf (MiRunning_Month = "10") Then
                 DT_date1.Value = CDate("1" & "/" & "10" & "/" & MiRunning_Year)
-                DT_date2.Value = CDate("30" & "/" & "10" & "/" & MiRunning_Year)
+                DT_date2.Value = CDate("30" & "/" & "09" & "/" & MiRunning_Year)
 
             Else
                 ' In November or December the range runs from 1 October to the day before the From

@@ -218,7 +218,7 @@ Partial Public Class FrmRpt_water_volume
                 DT_date2.Value = dpToDate.Value
             ElseIf xx = "10" Then
                 DT_date1.Value = "1/10/" & yy
-                DT_date2.Value = "30/10/" & yy
+                DT_date2.Value = "30/09/" & yy
             Else
                 DT_date1.Value = "1/10/" & yy
                 DT_date2.Value = DateAdd("d", -1, MdStartDate)
