@@ -242,18 +242,15 @@ Partial Public Class Frm_Acc_Gen_List
         Select Case e.KeyCode
             Case Keys.Enter
 
+                ' An empty box runs no search, as CDbl cannot read it.
                 If txtSamt.Text = "" Then
                 Else
+                    sql2 = " AND AP_ACC_Gen.amount=" & CDbl(txtSamt.Text) & " "
+                    P = 1
+                    PageCnt(StrSQL, ConString, P, 500)
+                    lblpage_total.Text = "1/" & Last_page
+                    Me.Enabled = True
                 End If
-
-
-                ' CDbl raises an exception for empty or non-numeric text, so the search runs only
-                ' when the box holds a number.
-                sql2 = " AND AP_ACC_Gen.amount=" & CDbl(txtSamt.Text) & " "
-                P = 1
-                PageCnt(StrSQL, ConString, P, 500)
-                lblpage_total.Text = "1/" & Last_page
-                Me.Enabled = True
 
         End Select
     End Sub
@@ -266,12 +263,12 @@ Partial Public Class Frm_Acc_Gen_List
 
         If txtSamt.Text = "" Then
         Else
+            sql2 = " AND AP_ACC_Gen.amount=" & CDbl(txtSamt.Text) & " "
+            P = 1
+            PageCnt(StrSQL, ConString, P, 500)
+            lblpage_total.Text = "1/" & Last_page
+            Me.Enabled = True
         End If
-        sql2 = " AND AP_ACC_Gen.amount=" & CDbl(txtSamt.Text) & " "
-        P = 1
-        PageCnt(StrSQL, ConString, P, 500)
-        lblpage_total.Text = "1/" & Last_page
-        Me.Enabled = True
     End Sub
 
     Private Sub Button12_Click(sender As Object, e As EventArgs) Handles Button12.Click
