@@ -242,8 +242,8 @@ Partial Public Class Frm_Acc_Gen_List
         Select Case e.KeyCode
             Case Keys.Enter
 
-                ' An empty box runs no search, as CDbl cannot read it.
-                If txtSamt.Text = "" Then
+                ' A box that holds no number runs no search, as CDbl cannot read it.
+                If Not IsNumeric(txtSamt.Text) Then
                 Else
                     sql2 = " AND AP_ACC_Gen.amount=" & CDbl(txtSamt.Text) & " "
                     P = 1
@@ -261,7 +261,7 @@ Partial Public Class Frm_Acc_Gen_List
 
     Private Sub Button13_Click(sender As Object, e As EventArgs) Handles Button13.Click
 
-        If txtSamt.Text = "" Then
+        If Not IsNumeric(txtSamt.Text) Then
         Else
             sql2 = " AND AP_ACC_Gen.amount=" & CDbl(txtSamt.Text) & " "
             P = 1

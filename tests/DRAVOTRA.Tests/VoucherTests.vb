@@ -261,12 +261,13 @@ Public Class VoucherTests
                 Assert.Equal("1111", f.Fg2.TextMatrix(1, 1))
                 Assert.Equal("4111", f.Fg2.TextMatrix(2, 2))
                 Assert.Equal("700.00", f.Fg2.TextMatrix(2, 11))
-                ' The amount box finds by amount; left empty, Enter and its button keep the list.
+                ' The amount box finds by amount; holding no number, Enter and its button keep the list.
                 f.txtSamt.Text = "800"
                 Key(f.txtSamt, Keys.Enter)
                 Assert.Equal(other, f.Fg1.TextMatrix(1, 2))
                 f.txtSamt.Text = ""
                 Key(f.txtSamt, Keys.Enter)
+                f.txtSamt.Text = "abc"
                 f.Button13.PerformClick()
                 Assert.Equal(2, f.Fg1.Rows)
                 f.Close()
