@@ -87,9 +87,9 @@ Partial Public Class FrmRpt_Acc_payable
             Else
                 ' An unticked row while the user is editing makes the "all" box false. ch_cmb is 1
                 ' here, so Check_ALL_CUS keeps the remaining ticks instead of clearing them all.
-                If ch_cmb = 1 Then
+                If ch_cmb = 1 And CheckBox1.Checked Then
 
-                    CheckBox1.Checked = False
+                    CheckBox1.Checked = False : Exit Sub
                 End If
             End If
             i = i + 1

@@ -83,8 +83,8 @@ Partial Public Class FrmRpt_BLS_liability
             Else
                 ' After a tick-all, unticking one row clears CheckBox1. Because ch_cmb is already
                 ' 1, Check_ALL_CUS then leaves the remaining ticks in place.
-                If ch_cmb = 1 Then
-                    CheckBox1.Checked = False
+                If ch_cmb = 1 And CheckBox1.Checked Then
+                    CheckBox1.Checked = False : Exit Sub
                 End If
             End If
             i = i + 1

@@ -76,9 +76,9 @@ Partial Public Class FrmRpt_Budget_Expence
             Else
                 ' When a single row is unticked, the "all" box is cleared too.
                 ' CheckBox1_CheckedChanged then runs with ch_cmb = 1, so Check_ALL_CUS leaves the
-                ' other ticks as they are.
-                If ch_cmb = 1 Then
-                    CheckBox1.Checked = False
+                ' other ticks as they are, and rebuilds the whole filter, so this pass ends.
+                If ch_cmb = 1 And CheckBox1.Checked Then
+                    CheckBox1.Checked = False : Exit Sub
 
                 End If
             End If

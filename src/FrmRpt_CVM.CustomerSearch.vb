@@ -342,8 +342,8 @@ Partial Public Class FrmRpt_CVM
 
             ElseIf FG2.get_TextMatrix(i, 0) = "0" Then
                 ' In a mixed state, any unticked row clears the FG2 tick-all box.
-                If ch_cmb = 1 Then
-                    CheckBox1.Checked = False
+                If ch_cmb = 1 And CheckBox1.Checked Then
+                    CheckBox1.Checked = False : Exit Sub
                 End If
 
 

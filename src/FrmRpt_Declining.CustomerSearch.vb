@@ -71,8 +71,8 @@ Partial Public Class FrmRpt_Declining
                     b = 0
                 End If
             Else
-                If ch_cmb = 1 Then
-                    CheckBox1.Checked = False
+                If ch_cmb = 1 And CheckBox1.Checked Then
+                    CheckBox1.Checked = False : Exit Sub
                 End If
 
             End If

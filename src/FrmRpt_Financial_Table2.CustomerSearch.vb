@@ -78,10 +78,10 @@ Partial Public Class FrmRpt_Financial_Table2
                 End If
             Else
                 ' Setting CheckBox1.Checked to False while it was checked raises its
-                ' CheckedChanged handler. That handler rebuilds both filter texts before this
-                ' loop carries on.
-                If ch_cmb = 1 Then
-                    CheckBox1.Checked = False
+                ' CheckedChanged handler. That handler rebuilds both filter texts from all the
+                ' ticks, so this pass ends there.
+                If ch_cmb = 1 And CheckBox1.Checked Then
+                    CheckBox1.Checked = False : Exit Sub
                 End If
 
             End If

@@ -41,8 +41,8 @@ Partial Public Class FrmRpt_Financial_statment
             Else
                 ' After a grid click (ch_cmb = 1), an unticked row clears the select-all box
                 ' without Check_ALL_CUS unticking every row.
-                If ch_cmb = 1 Then
-                    CheckBox1.Checked = False
+                If ch_cmb = 1 And CheckBox1.Checked Then
+                    CheckBox1.Checked = False : Exit Sub
                 End If
             End If
         Next

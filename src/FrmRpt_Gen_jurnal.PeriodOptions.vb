@@ -406,8 +406,8 @@ Partial Public Class FrmRpt_Gen_jurnal
                     txtSearch_cus_name.Text &= "    WHERE   AP_Suppliers.Supp_nmL=N'" & Replace(FG2.TextMatrix(i, 1), "'", "''") & "' "
                     ch = 0
                 End If
-            ElseIf ch_cmb = 1 Then
-                CheckBox1.Checked = False
+            ElseIf ch_cmb = 1 And CheckBox1.Checked Then
+                CheckBox1.Checked = False : Exit Sub
             End If
         Next
     End Sub

@@ -368,8 +368,8 @@ Partial Public Class FrmRpt_In_come_Core_Out
                 End If
             ElseIf FG2.get_TextMatrix(i, 0) = "0" Then
                 ' CheckBox1 is cleared only while ch_cmb is 1, that is after a per-row change.
-                If ch_cmb = 1 Then
-                    CheckBox1.Checked = False
+                If ch_cmb = 1 And CheckBox1.Checked Then
+                    CheckBox1.Checked = False : Exit Sub
                 End If
             End If
             i = i + 1

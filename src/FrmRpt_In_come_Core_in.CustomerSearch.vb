@@ -338,8 +338,8 @@ Partial Public Class FrmRpt_In_come_Core_in
                     cuscorr = 0
                 End If
             Else
-                If ch_cmb = 1 Then
-                    CheckBox1.Checked = False
+                If ch_cmb = 1 And CheckBox1.Checked Then
+                    CheckBox1.Checked = False : Exit Sub
                 End If
             End If
             i = i + 1

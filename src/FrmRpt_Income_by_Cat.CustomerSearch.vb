@@ -83,8 +83,8 @@ Partial Public Class FrmRpt_Income_by_Cat
             Else
                 ' When a row is unticked after a manual edit, the select-all box is cleared.
                 ' Because ch_cmb is 1, Check_ALL_CUS then keeps the other ticks.
-                If ch_cmb = 1 Then
-                    CheckBox1.Checked = False
+                If ch_cmb = 1 And CheckBox1.Checked Then
+                    CheckBox1.Checked = False : Exit Sub
                 End If
             End If
             i += 1

@@ -56,8 +56,8 @@ Partial Public Class FrmRpt_Income_by_detail
                 ' ch_cmb = 1 means the change came from editing the grid. An unticked row clears
                 ' CheckBox1, which raises CheckedChanged again and rebuilds both filters while the
                 ' row ticks stay.
-                If ch_cmb = 1 Then
-                    CheckBox1.Checked = False
+                If ch_cmb = 1 And CheckBox1.Checked Then
+                    CheckBox1.Checked = False : Exit Sub
                 End If
             End If
 

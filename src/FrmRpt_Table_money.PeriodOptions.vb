@@ -442,8 +442,8 @@ Partial Public Class FrmRpt_Table_money
                 End If
             Else
                 ' An unticked row after a grid-driven untick (ch_cmb = 1) also clears CheckBox1.
-                If ch_cmb = 1 Then
-                    Me.CheckBox1.Checked = False
+                If ch_cmb = 1 And Me.CheckBox1.Checked Then
+                    Me.CheckBox1.Checked = False : Exit Sub
                 End If
             End If
 

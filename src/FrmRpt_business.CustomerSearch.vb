@@ -302,7 +302,7 @@ Partial Public Class FrmRpt_business
                 ' Unticking CheckBox1 raises its CheckedChanged, which runs Check_ALL_CUS and both
                 ' query builders again. With ch_cmb at 1, Check_ALL_CUS leaves the row ticks as
                 ' they are.
-                If ch_cmb = 1 Then CheckBox1.Checked = False
+                If ch_cmb = 1 And CheckBox1.Checked Then CheckBox1.Checked = False : Exit Sub
             End If
             RowIndex = RowIndex + 1
         End While

@@ -350,10 +350,10 @@ Partial Public Class FrmRpt_posted_ledgers
                     w = 0
                 End If
             Else
-                If ch_cmb = 1 Then
+                If ch_cmb = 1 And CheckBox1.Checked Then
                     ' Clearing CheckBox1 from a ticked state raises its CheckedChanged event,
-                    ' which rebuilds this text again.
-                    CheckBox1.Checked = False
+                    ' which rebuilds this text in full, so this pass ends.
+                    CheckBox1.Checked = False : Exit Sub
                 End If
             End If
             i += 1

@@ -339,10 +339,10 @@ Partial Public Class FrmRpt_posted_ledgers_Curr
                     j = 0
                 End If
             ElseIf FG2.get_TextMatrix(i, 0) = "0" Then
-                If ch_cmb = 1 Then
+                If ch_cmb = 1 And CheckBox1.Checked Then
                     ' When CheckBox1 was ticked, clearing it raises CheckBox1_CheckedChanged,
-                    ' which rebuilds this text and the customer filters before this loop goes on.
-                    CheckBox1.Checked = False
+                    ' which rebuilds this text and the customer filters in full, so this pass ends.
+                    CheckBox1.Checked = False : Exit Sub
                 End If
             End If
             i = i + 1

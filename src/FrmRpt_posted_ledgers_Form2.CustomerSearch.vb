@@ -363,8 +363,8 @@ Partial Public Class FrmRpt_posted_ledgers_Form2
             ElseIf FG2.get_TextMatrix(I, 0) = "0" Then
                 ' ch_cmb = 1 means the change came from a single tick, so an unticked supplier
                 ' clears CheckBox1.
-                If ch_cmb = 1 Then
-                    Me.CheckBox1.Checked = False
+                If ch_cmb = 1 And Me.CheckBox1.Checked Then
+                    Me.CheckBox1.Checked = False : Exit Sub
                 End If
             End If
             I = I + 1

@@ -342,8 +342,8 @@ Partial Public Class FrmRpt_posted_ledgers_Form2_Original
             ElseIf FG2.get_TextMatrix(i, 0) = "0" Then
                 ' An unticked row clears CheckBox1 only when the change came from a row click
                 ' (ch_cmb = 1).
-                If ch_cmb = 1 Then
-                    CheckBox1.Checked = False
+                If ch_cmb = 1 And CheckBox1.Checked Then
+                    CheckBox1.Checked = False : Exit Sub
                 End If
             End If
             i = i + 1

@@ -458,8 +458,8 @@ Public Class Frm_notifications_Show
             Else
                 ' Any unmarked row unchecks CheckBox1, but only when ch_cmb says the change came
                 ' from a row rather than from the user.
-                If ch_cmb = 1 Then
-                    CheckBox1.Checked = False
+                If ch_cmb = 1 And CheckBox1.Checked Then
+                    CheckBox1.Checked = False : Exit Sub
                 End If
             End If
             i = i + 1

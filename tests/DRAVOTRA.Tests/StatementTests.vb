@@ -448,7 +448,8 @@ Public Class StatementTests
 
     ''' <summary>
     ''' A supplier found by typing its ID, key by key, is the only one listed, and ticked in both
-    ''' lists gives the by-customer filter its bills' customer ID, and only that supplier's.
+    ''' lists gives the by-customer filter its bills' customer ID, and only that supplier's; so
+    ''' does the one left ticked after all were ticked by the box and the first unticked.
     ''' </summary>
     <Fact>
     Public Sub TickingASupplierFindsItsBillsCustomerId()
@@ -467,6 +468,14 @@ Public Class StatementTests
                        Raise(C(f, g).Controls(0), "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
                    Next
                    Assert.Equal("   AND    Cus_ID=N'SP81'  ", CType(C(f, "txtcus_ID"), TextBox).Text)
+                   ' Both listed, ticked by the box for all, then the first unticked: the other's ID alone.
+                   box.Text = "SP8"
+                   For row As Integer = 0 To 1 : C(f, "FG1").TextMatrix(row, 0) = "1" : Next
+                   Raise(C(f, "FG1").Controls(0), "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
+                   CType(C(f, "CheckBox1"), CheckBox).Checked = True
+                   C(f, "FG2").TextMatrix(0, 0) = "0"
+                   Raise(C(f, "FG2").Controls(0), "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
+                   Assert.Equal("   AND    Cus_ID=N'SP82'  ", CType(C(f, "txtcus_ID"), TextBox).Text)
                End Sub)
     End Sub
 
