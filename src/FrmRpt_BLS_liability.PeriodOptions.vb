@@ -74,7 +74,7 @@ Partial Public Class FrmRpt_BLS_liability
 
         ElseIf mo = "10" Then
             DT_date1.Value = CDate("1/10" & "/" & mYear)
-            DT_date2.Value = CDate("30/10" & "/" & mYear)
+            DT_date2.Value = CDate("30/09" & "/" & mYear)
         Else
             ' November and December start on 1 October of the same year, so 12/2023 gives
             ' 01/10/2023 to 30/11/2023.

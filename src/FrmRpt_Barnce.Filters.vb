@@ -38,7 +38,7 @@ Partial Public Class FrmRpt_Barnce
                 DT_date2.Value = dpToDate.Value
             ElseIf mAMonth = "10" Then
                 DT_date1.Value = "1/10" & "/" & mAYear
-                DT_date2.Value = "30/10" & "/" & mAYear
+                DT_date2.Value = "30/09" & "/" & mAYear
             Else
                 ' For November and December, the range runs from 1 October up to the day before
                 ' dpFromDate's month. For example, December 2024 gives 01/10/2024 to 30/11/2024.

@@ -226,7 +226,7 @@ Partial Public Class FrmRpt_Barnce
             DT_date2.Value = CST3
         ElseIf Mnth = "10" Then
             DT_date1.Value = "1/10" & "/" & Yr
-            DT_date2.Value = "30/10" & "/" & Yr
+            DT_date2.Value = "30/09" & "/" & Yr
 
         Else
             DT_date1.Value = "1/10" & "/" & Yr
@@ -278,7 +278,7 @@ Partial Public Class FrmRpt_Barnce
                 DT_date2.Value = dpToDate.Value
             ElseIf Mnth = "10" Then
                 DT_date1.Value = "1/10" & "/" & Yr
-                DT_date2.Value = "30/10" & "/" & Yr
+                DT_date2.Value = "30/09" & "/" & Yr
 
             Else
                 DT_date1.Value = "1/10" & "/" & Yr

@@ -63,7 +63,7 @@ Partial Public Class FrmRpt_Barnce2
 
             ElseIf month1 = "10" Then
                 DT_date1.Value = CDate("1/10" & "/" & yearNo)
-                DT_date2.Value = CDate("30/10" & "/" & yearNo)
+                DT_date2.Value = CDate("30/09" & "/" & yearNo)
 
             Else
                 DT_date1.Value = CDate("1/10" & "/" & yearNo)

@@ -64,7 +64,7 @@ Partial Public Class FrmRpt_Budget_Expence
             DT_date2.Value = Date6
         ElseIf M_Month = "10" Then
             DT_date1.Value = CDate("1/10" & "/" & Year_1)
-            DT_date2.Value = CDate("30/10" & "/" & Year_1)
+            DT_date2.Value = CDate("30/09" & "/" & Year_1)
         Else
             ' November and December use the fiscal year that starts on 1 October of the same year.
             ' For December 2023, this gives 01/10/2023 to 30/11/2023.
@@ -151,7 +151,7 @@ Partial Public Class FrmRpt_Budget_Expence
                 DT_date2.Value = dpToDate.Value
             ElseIf M_Month = "10" Then
                 DT_date1.Value = CDate("1/10" & "/" & Year_1)
-                DT_date2.Value = CDate("30/10" & "/" & Year_1)
+                DT_date2.Value = CDate("30/09" & "/" & Year_1)
             Else
                 DT_date1.Value = CDate("1/10" & "/" & Year_1)
 
@@ -227,7 +227,7 @@ Partial Public Class FrmRpt_Budget_Expence
                 DT_date2.Value = dpToDate.Value
             ElseIf M_Month = "10" Then
                 DT_date1.Value = CDate("1/10" & "/" & Year_1)
-                DT_date2.Value = CDate("30/10" & "/" & Year_1)
+                DT_date2.Value = CDate("30/09" & "/" & Year_1)
             Else
                 DT_date1.Value = CDate("1/10" & "/" & Year_1)
 

@@ -60,7 +60,7 @@ Partial Public Class FrmRpt_CVM
                         DT_date2.Value = dpToDate.Value
                     Case "10"
                         DT_date1.Value = CDate("1/10" & "/" & mdYear)
-                        DT_date2.Value = CDate("30/10" & "/" & mdYear)
+                        DT_date2.Value = CDate("30/09" & "/" & mdYear)
                     ' For November and December, the range runs from 1 October of the same year to
                     ' the day before the first of the from-month. For November 2024 that is 1 Oct
                     ' 2024 to 31 Oct 2024.

@@ -57,7 +57,7 @@ Partial Public Class FrmRpt_Declining
             DT_date2.Value = xyz
         ElseIf MyMth = "10" Then
             DT_date1.Value = CDate("1/10" & "/" & MyYr)
-            DT_date2.Value = CDate("30/10" & "/" & MyYr)
+            DT_date2.Value = CDate("30/09" & "/" & MyYr)
         Else
             ' November and December fall in the fiscal year that began this October. For December
             ' 2018: 1/10/2018 to 30/11/2018.
@@ -133,7 +133,7 @@ Partial Public Class FrmRpt_Declining
                 DT_date2.Value = dpToDate.Value
             ElseIf MyMth = "10" Then
                 DT_date1.Value = CDate("1/10" & "/" & MyYr)
-                DT_date2.Value = CDate("30/10" & "/" & MyYr)
+                DT_date2.Value = CDate("30/09" & "/" & MyYr)
             Else
                 DT_date1.Value = CDate("1/10" & "/" & MyYr)
                 DtFrm = MdStartDate
@@ -199,7 +199,7 @@ Partial Public Class FrmRpt_Declining
                 DT_date2.Value = dpToDate.Value
             ElseIf MyMth = "10" Then
                 DT_date1.Value = CDate("1/10" & "/" & MyYr)
-                DT_date2.Value = CDate("30/10" & "/" & MyYr)
+                DT_date2.Value = CDate("30/09" & "/" & MyYr)
             Else
                 DT_date1.Value = CDate("1/10" & "/" & MyYr)
                 DtFrm = MdStartDate

@@ -57,7 +57,7 @@ Partial Public Class FrmRpt_Fixacc
 
         ElseIf mmMonths = "10" Then
             DT_date1.Value = "1" & "/10/" & mmYears
-            DT_date2.Value = "30" & "/10/" & mmYears
+            DT_date2.Value = "30" & "/09/" & mmYears
         Else
             ' November and December give a range from 1 October of the same year to the day before
             ' the selected month. For example, December 2024 gives 1/10/2024 to 30/11/2024.
@@ -126,7 +126,7 @@ Partial Public Class FrmRpt_Fixacc
 
             ElseIf mmMonths = "10" Then
                 DT_date1.Value = "1" & "/10/" & mmYears
-                DT_date2.Value = "30" & "/10/" & mmYears
+                DT_date2.Value = "30" & "/09/" & mmYears
             Else
                 DT_date1.Value = "1" & "/10/" & mmYears
                 Dim _Y As Date = MdStartDate
@@ -195,7 +195,7 @@ Partial Public Class FrmRpt_Fixacc
 
             ElseIf mmMonths = "10" Then
                 DT_date1.Value = "1" & "/10/" & mmYears
-                DT_date2.Value = "30" & "/10/" & mmYears
+                DT_date2.Value = "30" & "/09/" & mmYears
             Else
                 DT_date1.Value = "1" & "/10/" & mmYears
                 Dim _Y As Date = MdStartDate

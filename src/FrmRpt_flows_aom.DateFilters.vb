@@ -37,7 +37,7 @@ Partial Public Class FrmRpt_flows_aom
                 DT_date2.Value = dpToDate.Value
             ElseIf iMonth = "10" Then
                 DT_date1.Value = "1" & "/10/" & Yr
-                DT_date2.Value = "30" & "/10/" & Yr
+                DT_date2.Value = "30" & "/09/" & Yr
             Else
                 DT_date1.Value = "1" & "/10/" & Yr
 
@@ -127,7 +127,7 @@ Partial Public Class FrmRpt_flows_aom
                 DT_date2.Value = dpToDate.Value
             ElseIf iMonth = "10" Then
                 DT_date1.Value = "1" & "/10/" & Yr
-                DT_date2.Value = "30" & "/10/" & Yr
+                DT_date2.Value = "30" & "/09/" & Yr
             Else
                 DT_date1.Value = "1" & "/10/" & Yr
 

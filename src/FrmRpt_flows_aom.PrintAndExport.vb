@@ -217,7 +217,7 @@ Partial Public Class FrmRpt_flows_aom
 
             DT_date1.Value = ("1/10" & "/" & BeginYear)
 
-            DT_date2.Value = ("30/10" & "/" & BeginYear)
+            DT_date2.Value = ("30/09" & "/" & BeginYear)
 
         Else
             DT_date1.Value = ("1/10" & "/" & BeginYear)

@@ -33,7 +33,7 @@ Partial Public Class FrmRpt_flows_kong
                     DT_date2.Value = dpToDate.Value
                 Case "10"
                     DT_date1.Value = "1" & "/10/" & MiYear
-                    DT_date2.Value = "30" & "/10/" & MiYear
+                    DT_date2.Value = "30" & "/09/" & MiYear
 
                 ' Worked example: a From date of 15 Dec 2023 gives a MdStartDate of 1 Dec 2023.
                 ' DT_date1 becomes 1 Oct 2023 and DT_date2 becomes 30 Nov 2023, the day before the
@@ -118,7 +118,7 @@ Partial Public Class FrmRpt_flows_kong
                     DT_date2.Value = dpToDate.Value
                 Case "10"
                     DT_date1.Value = "1" & "/10/" & MiYear
-                    DT_date2.Value = "30" & "/10/" & MiYear
+                    DT_date2.Value = "30" & "/09/" & MiYear
 
                 Case Else
                     DT_date1.Value = "1" & "/10/" & MiYear

@@ -233,7 +233,7 @@ Partial Public Class FrmRpt_flows_kong
             ElseIf MIMonth = "10" Then
 
                 DT_date1.Value = CDate("1/10" & "/" & MIYear)
-                DT_date2.Value = CDate("30/10" & "/" & MIYear)
+                DT_date2.Value = CDate("30/09" & "/" & MIYear)
 
             Else
                 DT_date1.Value = CDate("1/10" & "/" & MIYear)
@@ -283,7 +283,7 @@ Partial Public Class FrmRpt_flows_kong
         ElseIf MIMonth = "10" Then
 
             DT_date1.Value = CDate("1/10" & "/" & MIYear)
-            DT_date2.Value = CDate("30/10" & "/" & MIYear)
+            DT_date2.Value = CDate("30/09" & "/" & MIYear)
         Else
             DT_date1.Value = CDate("1/10" & "/" & MIYear)
             ' For November and December, the prior period is the fiscal-year start up to the end

@@ -125,7 +125,7 @@ Partial Public Class FrmRpt_water_volume
             DT_date2.Value = dtEnd
         ElseIf MonthStar = "10" Then
             DT_date1.Value = CDate("1" + "/10/" + CStr(MdYear))
-            DT_date2.Value = CDate("30" + "/10/" + CStr(MdYear))
+            DT_date2.Value = CDate("30" + "/09/" + CStr(MdYear))
         Else
             DT_date1.Value = CDate("1" + "/10/" + CStr(MdYear))
             Dim dtEnd As DateTime
@@ -173,7 +173,7 @@ Partial Public Class FrmRpt_water_volume
                 DT_date2.Value = dpToDate.Value
             ElseIf MonthStar = "10" Then
                 DT_date1.Value = CDate("1" + "/10/" + CStr(MdYear))
-                DT_date2.Value = CDate("30" + "/10/" + CStr(MdYear))
+                DT_date2.Value = CDate("30" + "/09/" + CStr(MdYear))
             Else
                 DT_date1.Value = CDate("1" + "/10/" + CStr(MdYear))
                 Dim dtEnd As DateTime
