@@ -323,9 +323,9 @@ Partial Public Class FrmRpt_Acc_payable
     Private Sub dpAllYear_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dpAllYear.ValueChanged
         Dim NOW_YEAR As Date = Now
 
-        ' Puts today's day and time into the year before dpAllYear's year, e.g. dpAllYear 2024
+        ' Puts today's date into the year before dpAllYear's year, e.g. dpAllYear 2024
         ' sets dpYear to today's date in 2023.
-        NOW_YEAR = Format(DateTime.Now, "dd/MM/" + CStr(CDbl(dpAllYear.Text) - 1) + " hh:mm:ss tt")
+        NOW_YEAR = Today.AddYears(Year(dpAllYear.Value) - 1 - Today.Year)
 
         dpYear.Value = NOW_YEAR
 

@@ -104,9 +104,8 @@ Partial Public Class FrmRpt_Acc_payable
     End Sub
     Private Sub dpYear_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles dpYear.ValueChanged
         Dim nowdate As Date = Now
-        ' dpYear.Text is a string, so adding 1 is numeric: "2023" + 1 gives 2024. The new value
-        ' keeps today's day and month.
-        nowdate = Format(System.DateTime.Now, "dd/MM/" & (dpYear.Text + 1) & " hh:mm:ss tt")
+        ' Today's date in the year after dpYear's: 2023 gives 2024.
+        nowdate = Today.AddYears(Year(dpYear.Value) + 1 - Today.Year)
         dpAllYear.Value = nowdate
         dpFromDate.Value = "1" & "/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy")
         ' Setting DTmonth_from raises its handler, which recomputes dpToDate.

@@ -53,7 +53,7 @@ Partial Public Class FrmRpt_Acc_payable
         Their = Now
         ' Builds today's day and month with the year one less than DT6month2, so DT6month always
         ' sits one year before it.
-        Their = Format(Date.Now, "dd/MM/" & DT6month2.Text - 1 & " hh:mm:ss tt")
+        Their = Today.AddYears(Year(DT6month2.Value) - 1 - Today.Year)
         DT6month.Value = Their
         ' For year Y in DT6month2: index 0 covers 1/10 of Y-1 through 31/03 of Y. Any other index
         ' covers 1/04 through 30/09 of Y.

@@ -102,7 +102,7 @@ Partial Class FrmRpt_BLS
         Dim next_year As Date
         next_year = Now
 
-        next_year = CDate(Format(System.DateTime.Now, "dd/MM/" & CDbl(dpYear.Text) + 1.0 & " " & "hh:mm:ss tt")) 'AM;PM
+        next_year = Today.AddYears(Year(dpYear.Value) + 1 - Today.Year)
 
         dpAllYear.Value = next_year
 

@@ -44,9 +44,8 @@ Partial Public Class FrmRpt_BLS
 
     Private Sub DT6month2_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles DT6month2.ValueChanged
         Dim DD As Date = Now
-        ' In VB, "-" binds tighter than "&", so the text of DT6month2 (a bare year) minus 1
-        ' becomes the year. DT6month takes today's day and month in the previous year.
-        DD = Format(Date.Now, "dd/MM/" & (DT6month2.Text) - 1 & " hh:mm:ss tt")
+        ' DT6month takes today's day and month in the year before DT6month2's.
+        DD = Today.AddYears(Year(DT6month2.Value) - 1 - Today.Year)
         DT6month.Value = DD
         ' Index 0 is the half year that starts in October of the earlier year. For example,
         ' DT6month2 = Y gives 01/10/(Y-1) to 31/03/Y. Otherwise the range is 01/04/Y to 30/09/Y.

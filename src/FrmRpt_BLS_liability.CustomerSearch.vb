@@ -201,9 +201,8 @@ Partial Public Class FrmRpt_BLS_liability
 
     Private Sub dpAllYear_ValueChanged(sender As Object, e As EventArgs) Handles dpAllYear.ValueChanged
         Dim bdate As DateTime = Now
-        ' Takes today's day and month in the year before dpAllYear. For year N this gives N-1. The
-        ' string is parsed with the current culture, so the order must be day-first.
-        bdate = Format(Date.Now, "dd/MM/" & CDbl(dpAllYear.Text) - 1 & " hh:mm:ss tt")
+        ' Takes today's day and month in the year before dpAllYear. For year N this gives N-1.
+        bdate = Today.AddYears(Year(dpAllYear.Value) - 1 - Today.Year)
         dpYear.Value = bdate
         ' The first day of dpMonth's month, in dpYear's year.
         dpFromDate.Value = "1" & "/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy")

@@ -94,7 +94,7 @@ Partial Public Class FrmRpt_BLS_liability
         I = Now
         ' Only the year of this value is used. It is dpYear plus one, for the January–September
         ' months of the fiscal year.
-        I = Format(Date.Now, "dd/MM/" & CDbl(dpYear.Text) + 1 & " hh:mm:ss tt")
+        I = Today.AddYears(Year(dpYear.Value) + 1 - Today.Year)
         dpAllYear.Value = I
 
         ' Re-derives the from-date and month so they follow the newly picked year.

@@ -48,9 +48,8 @@ Partial Public Class FrmRpt_BLS_liability
     End Sub
     Private Sub DT6month2_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DT6month2.ValueChanged
         Dim dd As Date = Now
-        ' DT6month2.Text must hold just a year. DT6month is moved to the year before it, so the
-        ' two pickers span one fiscal year.
-        dd = Format(System.DateTime.Now, "dd/MM/" & CDbl(DT6month2.Text) - 1 & " hh:mm:ss tt")
+        ' DT6month is moved to the year before DT6month2, so the two pickers span one fiscal year.
+        dd = Today.AddYears(Year(DT6month2.Value) - 1 - Today.Year)
         DT6month.Value = dd
         ' Index 0 is October of the earlier year to the end of March. Otherwise the range is April
         ' to the end of September of DT6month2's year.

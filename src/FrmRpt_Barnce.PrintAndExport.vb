@@ -144,7 +144,7 @@ Partial Public Class FrmRpt_Barnce
     Private Sub dpAllYear_ValueChanged(sender As Object, e As EventArgs) Handles dpAllYear.ValueChanged
         Dim troll As Date
         troll = Now
-        troll = Format(Date.Now, "dd/MM/" & CDbl(dpAllYear.Text) - 1 & " hh:mm:ss tt")
+        troll = Today.AddYears(Year(dpAllYear.Value) - 1 - Today.Year)
         dpYear.Value = troll
         dpFromDate.Value = "1/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy")
         DTmonth_from.Value = dpMonth.Value
@@ -247,7 +247,7 @@ Partial Public Class FrmRpt_Barnce
     Private Sub dpYear_ValueChanged(sender As Object, e As EventArgs) Handles dpYear.ValueChanged
         Dim troll As Date
         troll = Now
-        troll = Format(Date.Now, "dd/MM/" & CDbl(dpYear.Text) + 1 & " hh:mm:ss tt")
+        troll = Today.AddYears(Year(dpYear.Value) + 1 - Today.Year)
         dpAllYear.Value = troll
         dpFromDate.Value = "1/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy")
         DTmonth_from.Value = dpMonth.Value

@@ -103,7 +103,7 @@ Partial Public Class FrmRpt_Barnce_10Col
 
     Private Sub dpAllYear_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dpAllYear.ValueChanged
         Dim D_NOW As Date = Now
-        D_NOW = Format(DateTime.Now, "dd/MM/" & CDbl(dpAllYear.Text) - 1 & " hh:mm:ss tt")
+        D_NOW = Today.AddYears(Year(dpAllYear.Value) - 1 - Today.Year)
         dpYear.Value = D_NOW
         dpFromDate.Value = CDate("1/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy"))
         DTmonth_from.Value = dpMonth.Value
@@ -209,7 +209,7 @@ Partial Public Class FrmRpt_Barnce_10Col
 
     Private Sub dpYear_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dpYear.ValueChanged
         Dim D_NOW As Date = Now
-        D_NOW = Format(DateTime.Now, "dd/MM/" & CDbl(dpYear.Text) + 1 & " hh:mm:ss tt")
+        D_NOW = Today.AddYears(Year(dpYear.Value) + 1 - Today.Year)
         dpAllYear.Value = D_NOW
         dpFromDate.Value = CDate("1/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy"))
         DTmonth_from.Value = dpMonth.Value

@@ -320,9 +320,9 @@ Partial Public Class FrmRpt_Budget_Expence
 
     Private Sub dpAllYear_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dpAllYear.ValueChanged
         Dim yearDate As Date = Now()
-        ' This gives today's day, month and time in the year before dpAllYear; year N gives year
-        ' N-1.
-        yearDate = Format(Date.Now, "dd/MM/" & dpAllYear.Text - 1 & " hh:mm:ss tt")
+        ' This gives today's date in the year before dpAllYear; year N gives year N-1, and 29
+        ' February gives the 28th.
+        yearDate = Today.AddYears(Year(dpAllYear.Value) - 1 - Today.Year)
         dpYear.Value = yearDate
 
         ' From-date is day 1 of dpMonth's month in dpYear's year.

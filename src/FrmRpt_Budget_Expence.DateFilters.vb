@@ -109,9 +109,8 @@ Partial Public Class FrmRpt_Budget_Expence
 
         Dim s_date As Date = Now
 
-        ' dpYear.Text + 1 adds numerically before the & concatenation. With dpYear 2023 and today
-        ' 15/03, dpAllYear becomes 15/03/2024 at the current time.
-        s_date = (CDate(Format(DateTime.Now, "dd/MM/" & dpYear.Text + 1 & " hh:mm:ss tt")))
+        ' With dpYear 2023 and today 15/03, dpAllYear becomes 15/03/2024.
+        s_date = Today.AddYears(Year(dpYear.Value) + 1 - Today.Year)
 
         dpAllYear.Value = s_date
 

@@ -50,9 +50,8 @@ Partial Public Class FrmRpt_Budget_Expence
     Private Sub DT6month2_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DT6month2.ValueChanged
         Dim Time_1 As Date
         Time_1 = Now ' “Time_1 ແມ່ນຕົວປ່ຽນທີ່ໃຊ້ ເກັບຄ່າວັນທີ ທີ່ໄດ້ຈາກການກຳນົດ
-        ' The year is the text of DT6month2 minus one, so that text must be a plain year. Day and
-        ' month come from today.
-        Time_1 = Format(Date.Now, "dd/MM/" & Me.DT6month2.Text - 1 & " hh:mm:ss tt")
+        ' The year is DT6month2's year minus one. Day and month come from today.
+        Time_1 = Today.AddYears(Year(Me.DT6month2.Value) - 1 - Today.Year)
         Me.DT6month.Value = Time_1
         ' Index 0 is the October half, which crosses the year end. If DT6month2 shows 2024,
         ' DT6month holds 2023 and the period is 01/10/2023 to 31/03/2024. Otherwise the period is

@@ -272,9 +272,8 @@ Partial Public Class FrmRpt_CVM
     Private Sub DT6month2_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DT6month2.ValueChanged
         Dim mdDate As Date
         mdDate = Now()
-        ' This builds today's day and month in the year before DT6month2's year. CDbl needs the
-        ' picker text to be a bare year.
-        mdDate = Format(System.DateTime.Now, "dd/MM/" & CDbl(DT6month2.Text) - 1 & " hh:mm:ss tt")
+        ' This builds today's day and month in the year before DT6month2's year.
+        mdDate = Today.AddYears(Year(DT6month2.Value) - 1 - Today.Year)
         ' Setting DT6month runs DT6month_ValueChanged, which sets a calendar half-year and
         ' reloads. The assignments below then overwrite that range, so they must stay after this
         ' line.

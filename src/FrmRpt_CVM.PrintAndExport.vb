@@ -89,7 +89,7 @@ Partial Public Class FrmRpt_CVM
     End Sub
     Private Sub dpAllYear_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles dpAllYear.ValueChanged
         Dim MdAllyear As Date = Now()
-        MdAllyear = Format(DateTime.Now, "dd/MM/" & dpAllYear.Text - 1 & " hh:mm:ss tt")
+        MdAllyear = Today.AddYears(Year(dpAllYear.Value) - 1 - Today.Year)
 
         dpYear.Value = MdAllyear
         dpFromDate.Value = CDate("1/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy"))
@@ -184,7 +184,7 @@ Partial Public Class FrmRpt_CVM
     End Sub
     Private Sub dpYear_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles dpYear.ValueChanged
         Dim MdAllyear As Date = Now()
-        MdAllyear = Format(DateTime.Now, "dd/MM/" & dpYear.Text + 1 & " hh:mm:ss tt")
+        MdAllyear = Today.AddYears(Year(dpYear.Value) + 1 - Today.Year)
 
         dpAllYear.Value = MdAllyear
         dpFromDate.Value = CDate("1/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy"))

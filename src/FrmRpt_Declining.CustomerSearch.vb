@@ -289,7 +289,7 @@ Partial Public Class FrmRpt_Declining
     Private Sub dpAllYear_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dpAllYear.ValueChanged
         Dim _
             DD As Date = Now
-        DD = Format(Now, "dd/MM/" & dpAllYear.Text - 1 & " hh:mm:ss tt")
+        DD = Today.AddYears(Year(dpAllYear.Value) - 1 - Today.Year)
         dpYear.Value = DD
         dpFromDate.Value = CDate("1/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy"))
         DTmonth_from.Value = dpMonth.Value

@@ -50,9 +50,8 @@ Partial Public Class FrmRpt_Declining
 
     Private Sub DT6month2_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DT6month2.ValueChanged
         Dim DateFr As Date = Now
-        ' Moves today's day and month into the year before DT6month2's year. CDbl needs
-        ' DT6month2.Text to be a bare year or it throws.
-        DateFr = CDate(Format(DateTime.Now, "dd/MM/" & (CDbl(DT6month2.Text) - 1) & " hh:mm:ss tt"))
+        ' Moves today's day and month into the year before DT6month2's year.
+        DateFr = Today.AddYears(Year(DT6month2.Value) - 1 - Today.Year)
         DT6month.Value = DateFr
 
         ' Index 0 spans October of the earlier year through March. Any other index spans April

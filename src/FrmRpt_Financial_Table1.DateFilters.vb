@@ -88,9 +88,8 @@ Partial Public Class FrmRpt_Financial_Table1
 
     Private Sub dpYear_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dpYear.ValueChanged
         Dim D_date As Date = Now
-        ' CDbl requires dpYear's display to show the year alone. The built string is parsed back
-        ' with the current culture.
-        D_date = Format(System.DateTime.Now, "dd/MM/" & CDbl(dpYear.Text) + 1 & " hh:mm:ss tt")
+        ' Today's date in the year after dpYear's.
+        D_date = Today.AddYears(Year(dpYear.Value) + 1 - Today.Year)
         dpAllYear.Value = D_date
         dpFromDate.Value = "1" & "/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy")
         ' Setting DTmonth_from raises its handler only if the value changes. That handler

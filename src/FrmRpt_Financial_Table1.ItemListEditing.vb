@@ -61,9 +61,9 @@ Partial Public Class FrmRpt_Financial_Table1
     Private Sub DT6month2_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DT6month2.ValueChanged
         Dim d1 As Date
         d1 = Now
-        ' The result is a date one year before the year typed in DT6month2, keeping today's day
-        ' and month. CDbl needs the picker text to be a bare year number.
-        d1 = Format(System.DateTime.Now, "dd/MM/" & (CDbl(DT6month2.Text) - 1) & " hh:mm:ss tt")
+        ' The result is a date one year before the year in DT6month2, keeping today's day and
+        ' month.
+        d1 = Today.AddYears(Year(DT6month2.Value) - 1 - Today.Year)
         DT6month.Value = d1
         ' Index 0 is the half from October of the earlier year to March; any other index is April
         ' to September. For year Y, index 0 gives 1 October Y-1 to 31 March Y, and index 1 gives 1

@@ -316,14 +316,12 @@ Partial Public Class FrmRpt_Financial_Table2
     End Sub
 
     ''' <summary>
-    ''' The year picker sets dpYear to the same moment one year earlier (year N gives N-1). The
-    ''' string is in "dd/MM/yyyy" form and is parsed with the current culture, so that culture
-    ''' must read the day first.
+    ''' The year picker sets dpYear to today's date one year earlier (year N gives N-1).
     ''' </summary>
     Private Sub dpAllYear_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dpAllYear.ValueChanged
         Dim dtToday As Date = Now
 
-        dtToday = Format(DateTime.Now, "dd/MM/" & dpAllYear.Text - 1 & " hh:mm:ss tt")
+        dtToday = Today.AddYears(Year(dpAllYear.Value) - 1 - Today.Year)
 
         dpYear.Value = dtToday
         dpFromDate.Value = CDate("1/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy"))

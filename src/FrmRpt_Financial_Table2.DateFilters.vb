@@ -86,10 +86,9 @@ Partial Public Class FrmRpt_Financial_Table2
     Private Sub dpYear_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dpYear.ValueChanged
         Dim DTToT1 As Date
         DTToT1 = Now()
-        ' Keeps today's day, month and time and only changes the year to dpYear + 1. On 29
-        ' February the built string can name a day the target year lacks, and CDate then raises an
-        ' error.
-        DTToT1 = CDate(Format(System.DateTime.Now, "dd/MM/" & CDbl(dpYear.Text) + 1 & " hh:mm:ss tt"))
+        ' Keeps today's day and month and only changes the year to dpYear + 1; 29 February gives
+        ' the 28th in a year without it.
+        DTToT1 = Today.AddYears(Year(dpYear.Value) + 1 - Today.Year)
         dpAllYear.Value = DTToT1
 
         dpFromDate.Value = CDate("1/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy"))

@@ -66,9 +66,8 @@ Partial Public Class FrmRpt_Financial_Table2
     Private Sub DT6month2_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles DT6month2.ValueChanged
         Dim dt As Date
         dt = Now()
-        ' DT6month is set to the year before DT6month2. This needs DT6month2.Text to show only the
-        ' year, so that Text - 1 is a year number.
-        dt = Format(Date.Now, "dd/MM/" & (DT6month2.Text - 1) & " hh:mm:ss tt")
+        ' DT6month is set to the year before DT6month2.
+        dt = Today.AddYears(Year(DT6month2.Value) - 1 - Today.Year)
         DT6month.Value = dt
         ' Index 0 is the first half of the fiscal year, October through March. For DT6month2 =
         ' 2024 that is 01/10/2023 to 31/03/2024. The other index is 01/04/2024 to 30/09/2024.

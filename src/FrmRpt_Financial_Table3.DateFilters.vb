@@ -84,9 +84,8 @@ Partial Class FrmRpt_Financial_Table3
     Private Sub dpYear_ValueChanged(sender As Object, e As EventArgs) Handles dpYear.ValueChanged
         Dim NewDate As Date
         NewDate = Now
-        ' dpYear.Text + 1 adds numerically, so dpAllYear gets today's day and month in the
-        ' following year.
-        NewDate = Format(System.DateTime.Now, "dd/MM/" & dpYear.Text + 1 & " hh:mm:ss tt")
+        ' dpAllYear gets today's day and month in the year after dpYear's.
+        NewDate = Today.AddYears(Year(dpYear.Value) + 1 - Today.Year)
         dpAllYear.Value = NewDate
         ' Re-setting dpFromDate and DTmonth_from recomputes the to-date against the new year.
         dpFromDate.Value = CDate("1/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy"))

@@ -59,7 +59,7 @@ Partial Public Class FrmRpt_Financial_Table3
 
         ' Moves DT6month to the same day and month one year before the year in DT6month2, e.g.
         ' 2024 gives 2023.
-        str_dat_6 = Format(System.DateTime.Now, "dd/MM/" & CDbl(DT6month2.Text) - 1 & " hh:mm:ss tt")
+        str_dat_6 = Today.AddYears(Year(DT6month2.Value) - 1 - Today.Year)
 
         DT6month.Value = str_dat_6
 

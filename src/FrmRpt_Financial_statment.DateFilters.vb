@@ -92,9 +92,8 @@ Partial Public Class FrmRpt_Financial_statment
         Dim graYear As Date = Now
 
 
-        ' Keeps today's day, month and time and replaces only the year with dpYear + 1. The text
-        ' is parsed back into a Date under the current culture.
-        graYear = Format(DateTime.Now, "dd/MM/" & CDbl(dpYear.Text) + 1 & " hh:mm:ss tt")
+        ' Keeps today's day and month and replaces only the year with dpYear + 1.
+        graYear = Today.AddYears(Year(dpYear.Value) + 1 - Today.Year)
 
         dpAllYear.Value = graYear
         ' Re-applies the month so the start pickers follow the new year. DTmonth_from's handler

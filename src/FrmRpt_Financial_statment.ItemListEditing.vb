@@ -52,9 +52,8 @@ Partial Public Class FrmRpt_Financial_statment
     ''' </summary>
     Private Sub DT6month2_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DT6month2.ValueChanged
         Dim d As Date = Now
-        ' DT6month2.Text must hold only a year, because one is subtracted from it. The day, month
-        ' and time are taken from the current clock.
-        d = CDate(Format(System.DateTime.Now, "dd/MM/" & DT6month2.Text - 1 & " hh:mm:ss tt"))
+        ' One year before DT6month2's year, with today's day and month.
+        d = Today.AddYears(Year(DT6month2.Value) - 1 - Today.Year)
         DT6month.Value = d
         If Cmb6month.SelectedIndex = 0 Then
             ' First half: 1 October of the earlier year, plus 6 months minus 1 day. For DT6month2

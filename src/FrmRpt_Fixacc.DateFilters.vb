@@ -87,9 +87,8 @@ Partial Public Class FrmRpt_Fixacc
     Private Sub dpYear_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles dpYear.ValueChanged
         Dim ddnow As Date
         ddnow = Now
-        ' Only the year part matters downstream. dpYear.Text + 1 is added as a number, so 2024
-        ' becomes 2025.
-        ddnow = Format(Date.Now, "dd/MM/" & dpYear.Text + 1 & " hh:mm:ss tt")
+        ' Only the year part matters downstream: dpYear 2024 gives 2025.
+        ddnow = Today.AddYears(Year(dpYear.Value) + 1 - Today.Year)
         dpAllYear.Value = ddnow
         dpFromDate.Value = "1" & "/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy")
         ' Assigning a different value raises DTmonth_from_ValueChanged, which recalculates

@@ -35,8 +35,7 @@ Partial Public Class FrmRpt_Fixacc
     Private Sub DT6month2_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DT6month2.ValueChanged
         Dim PrevYearDate As Date = Now
         ' DT6month gets today's day and month in the year before DT6month2's year.
-        ' CDbl(DT6month2.Text) only works while that picker shows the year alone.
-        PrevYearDate = Format(Date.Now, "dd/MM/" & CDbl(DT6month2.Text) - 1 & " hh:mm:ss tt")
+        PrevYearDate = Today.AddYears(Year(DT6month2.Value) - 1 - Today.Year)
         DT6month.Value = PrevYearDate
 
         ' Index 0 covers 01/10 of year Y−1 up to the day before 01/04 of Y. Any other index covers

@@ -32,10 +32,8 @@ Partial Public Class FrmRpt_Gen_jurnal
         Dim mnt As Date
         mnt = Now
 
-        ' String plus Integer adds numerically, so "2024" + 1 becomes 2025. Those digits are
-        ' copied as literal text into the format. CDate throws if the built day does not exist in
-        ' that year, such as 29/02 from a leap year.
-        mnt = CDate(Format(Now, "dd/MM/" & dpYear.Text + 1 & " hh:mm:ss tt"))
+        ' Today's date in the year after dpYear's; 29 February gives the 28th in a year without it.
+        mnt = Today.AddYears(Year(dpYear.Value) + 1 - Today.Year)
         dpAllYear.Value = mnt
 
 

@@ -9,9 +9,8 @@ Partial Public Class FrmRpt_Gen_jurnal
 
     Private Sub DT6month2_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles DT6month2.ValueChanged
         Dim NowDate As Date = Now
-        ' The picker's text must be only a year. The new value is the same day and time one year
-        ' earlier, and it becomes DT6month.
-        NowDate = Format(DateTime.Now, "dd/MM/" & DT6month2.Text - 1 & " hh:mm:ss tt")
+        ' The new value is today's date one year before DT6month2's year, and it becomes DT6month.
+        NowDate = Today.AddYears(Year(DT6month2.Value) - 1 - Today.Year)
         DT6month.Value = NowDate
         ' Index 0 is 1 October of the earlier year to the day before 1 April. For 2024 that gives
         ' 01/10/2023 to 31/03/2024. Otherwise it is 01/04/2024 to 30/09/2024.

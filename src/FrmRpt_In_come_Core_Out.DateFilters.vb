@@ -12,7 +12,7 @@ Partial Public Class FrmRpt_In_come_Core_Out
 
     Private Sub dpYear_ValueChanged(sender As System.Object, e As System.EventArgs) Handles dpYear.ValueChanged
         Dim dteEndDate As Date = Now()
-        dteEndDate = Format(Date.Now, "dd/MM/" & dpYear.Text + 1 & " hh:mm:ss tt")
+        dteEndDate = Today.AddYears(Year(dpYear.Value) + 1 - Today.Year)
         dpAllYear.Value = dteEndDate
         ' The start date is the first of dpMonth's month in dpYear's year, e.g. March and 2024
         ' give 1/03/2024.

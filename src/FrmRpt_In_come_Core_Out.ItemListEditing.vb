@@ -52,9 +52,8 @@ Partial Public Class FrmRpt_In_come_Core_Out
 
     Private Sub DT6month2_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DT6month2.ValueChanged
         Dim d As DateTime = Now()
-        ' DT6month2 must show only a year, because its Text is used as a number. DT6month gets
-        ' today's day and month in the year before.
-        d = Format(DateTime.Now, "dd/MM/" & DT6month2.Text - 1 & " hh:mm:ss tt")
+        ' DT6month gets today's day and month in the year before DT6month2's.
+        d = Today.AddYears(Year(DT6month2.Value) - 1 - Today.Year)
         DT6month.Value = d
         ' Index 0 covers October of the earlier year through March. For example, DT6month2 = 2024
         ' gives 01/10/2023 to 31/03/2024. Any other index gives 01/04 to 30/09 of the DT6month2

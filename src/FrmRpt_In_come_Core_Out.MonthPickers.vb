@@ -136,7 +136,7 @@ Partial Public Class FrmRpt_In_come_Core_Out
     Private Sub dpAllYear_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dpAllYear.ValueChanged
         Dim AA_newDate2 As New DateTime
         AA_newDate2 = Now
-        AA_newDate2 = Format(Date.Now, "dd/MM/" & dpAllYear.Text - 1 & " hh:mm:ss tt")
+        AA_newDate2 = Today.AddYears(Year(dpAllYear.Value) - 1 - Today.Year)
         dpYear.Value = AA_newDate2
         dpFromDate.Value = CDate("1/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy"))
         DTmonth_from.Value = dpMonth.Value

@@ -17,7 +17,7 @@ Partial Public Class FrmRpt_In_come_Core_in
     ''' </summary>
     Private Sub dpYear_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dpYear.ValueChanged
         Dim tim As Date = Now()
-        tim = Format(Date.Now, "dd/MM/" & dpYear.Text + 1 & " hh:mm:ss tt")
+        tim = Today.AddYears(Year(dpYear.Value) + 1 - Today.Year)
 
         dpAllYear.Value = tim
         dpFromDate.Value = CDate("1/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy"))

@@ -50,9 +50,8 @@ Partial Public Class FrmRpt_In_come_Core_in
     Private Sub DT6month2_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DT6month2.ValueChanged
         Dim d_date As Date
         d_date = Now
-        ' DT6month2 holds the closing year and DT6month is set to the year before it. The year is
-        ' written into the format string as literal digits.
-        d_date = Format(Date.Now, "dd/MM/" & DT6month2.Text - 1 & " hh:mm:ss tt")
+        ' DT6month2 holds the closing year and DT6month is set to the year before it.
+        d_date = Today.AddYears(Year(DT6month2.Value) - 1 - Today.Year)
         DT6month.Value = d_date
         ' Index 0 covers 1 Oct of the earlier year to 31 Mar, six months less one day. For
         ' example, DT6month2 = 2024 gives 01/10/2023 to 31/03/2024. Any other index covers 1 Apr

@@ -86,9 +86,8 @@ Partial Public Class FrmRpt_In_come_budget
 
     Private Sub dpYear_ValueChanged(ByVal sender As Object, ByVal e As EventArgs) Handles dpYear.ValueChanged
         Dim dt_all_year As Date = Now
-        ' The + adds numerically because dpYear.Text converts to a number, so "2023" gives 2024.
-        ' Today's day and month are kept.
-        dt_all_year = Format(Date.Now, "dd/MM/" & dpYear.Text + 1 & " hh:mm:ss tt")
+        ' dpYear 2023 gives 2024. Today's day and month are kept.
+        dt_all_year = Today.AddYears(Year(dpYear.Value) + 1 - Today.Year)
         dpAllYear.Value = dt_all_year
 
         dpFromDate.Value = CDate("1/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy"))

@@ -73,10 +73,9 @@ Partial Public Class FrmRpt_In_come_budget
     Private Sub DT6month2_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DT6month2.ValueChanged
         Dim FromDate As Date
         FromDate = Now
-        ' DT6month2.Text must convert to a year number. DT6month becomes the current day and time
-        ' in the year before. On 29 February that earlier year has no such day, and the conversion
-        ' throws.
-        FromDate = Format(Date.Now, "dd/MM/" & DT6month2.Text - 1 & " hh:mm:ss tt")
+        ' DT6month becomes today's date in the year before DT6month2's; 29 February gives the 28th
+        ' in a year without it.
+        FromDate = Today.AddYears(Year(DT6month2.Value) - 1 - Today.Year)
 
         DT6month.Value = FromDate
 

@@ -335,10 +335,9 @@ Partial Public Class FrmRpt_Income_by_Cat
 
     Private Sub dpAllYear_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dpAllYear.ValueChanged
         Dim DateNow As Date = Now
-        ' Builds today's day and time in the year before dpAllYear, for example 15/03 with
-        ' dpAllYear 2024 gives 15/03/2023. The string is day-first, so CDate depends on the
-        ' current culture.
-        DateNow = CDate(Format(System.DateTime.Now, "dd/MM/" & dpAllYear.Text - 1 & " hh:mm:ss tt"))
+        ' Builds today's date in the year before dpAllYear, for example 15/03 with dpAllYear 2024
+        ' gives 15/03/2023.
+        DateNow = Today.AddYears(Year(dpAllYear.Value) - 1 - Today.Year)
         dpYear.Value = DateNow
         ' Gives the first day of dpMonth's month in dpYear's year, for example March with 2023
         ' gives "1/03/2023".

@@ -81,9 +81,8 @@ Partial Public Class FrmRpt_Income_by_Cat
 
     Private Sub dpYear_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dpYear.ValueChanged
         Dim dd As DateTime = Now
-        ' "+" binds tighter than "&", so the year text is added to as a number; dpYear must show
-        ' the year alone. The digits then sit in the format string as literal characters.
-        dd = Format(DateTime.Now, "dd/MM/" & dpYear.Text + 1 & " hh:mm:ss tt")
+        ' Today's date in the year after dpYear's.
+        dd = Today.AddYears(Year(dpYear.Value) + 1 - Today.Year)
         dpAllYear.Value = dd
         dpFromDate.Value = "1/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy")
         ' dpAllYear is set before this line because DTmonth_from's handler reads it to work out

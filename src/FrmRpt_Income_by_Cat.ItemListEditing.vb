@@ -53,8 +53,7 @@ Partial Public Class FrmRpt_Income_by_Cat
     Private Sub DT6month2_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DT6month2.ValueChanged
         Dim ddt As Date = Now
         ' The day and month of today are kept, and the year is one less than DT6month2's year.
-        ' DT6month2.Text must show only the year for the subtraction to work.
-        ddt = Format(DateTime.Now, "dd/MM/" & DT6month2.Text - 1 & " hh:mm:ss tt")
+        ddt = Today.AddYears(Year(DT6month2.Value) - 1 - Today.Year)
         DT6month.Value = ddt
         '    txtNo_id" 6 ເດືອນ2  ສົກປິ 2007-2008
         If Cmb6month.SelectedIndex = 0 Then

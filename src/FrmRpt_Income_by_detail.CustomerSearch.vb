@@ -363,12 +363,11 @@ Partial Public Class FrmRpt_Income_by_detail
     Private Sub dpAllYear_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles dpAllYear.ValueChanged
         Dim D As DateTime
         D = Now
-        ' dpYear gets today's day, month and time in the year before dpAllYear; the "dd/MM/yyyy"
-        ' string is converted to a date with the current culture, so it needs day-first parsing.
-        D = Format(DateTime.Now, "dd/MM/" & dpAllYear.Text - 1 & " hh:mm:ss tt")
+        ' dpYear gets today's date in the year before dpAllYear.
+        D = Today.AddYears(Year(dpAllYear.Value) - 1 - Today.Year)
 
         dpYear.Value = D
-        ' From date is day 1 of dpMonth's month in dpYear's year, again parsed day-first.
+        ' From date is day 1 of dpMonth's month in dpYear's year, parsed day-first.
         dpFromDate.Value = "1/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy")
         DTmonth_from.Value = dpMonth.Value
         ' DateDiff of a value with itself is 0, so this takes the first of DTmonth_from's month in

@@ -84,10 +84,9 @@ Partial Public Class FrmRpt_Income_by_detail
 
     Private Sub dpYear_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles dpYear.ValueChanged
         Dim _Date As Date = Now
-        ' The date string is day-first, so CDate relies on a day-first culture. The result is
-        ' today's day and month in the year after dpYear. For example, dpYear 2024 gives today's
-        ' date in 2025.
-        _Date = Format(DateTime.Now, "dd/MM/" & dpYear.Text + 1 & " hh:mm:ss tt")
+        ' The result is today's day and month in the year after dpYear. For example, dpYear 2024
+        ' gives today's date in 2025.
+        _Date = Today.AddYears(Year(dpYear.Value) + 1 - Today.Year)
         dpAllYear.Value = _Date
         dpFromDate.Value = CDate("1/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy"))
         DTmonth_from.Value = dpMonth.Value

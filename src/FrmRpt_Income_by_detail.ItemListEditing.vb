@@ -55,9 +55,9 @@ Partial Public Class FrmRpt_Income_by_detail
 
     Private Sub DT6month2_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles DT6month2.ValueChanged
         Dim day1 As Date = Now
-        ' DT6month2.Text is treated as a bare year number. DT6month gets today's day and month in
-        ' the year before it, e.g. DT6month2 showing Y gives today's date in Y-1.
-        day1 = Format(DateTime.Now, "dd/MM/" & DT6month2.Text - 1 & " hh:mm:ss tt")
+        ' DT6month gets today's day and month in the year before DT6month2's, e.g. DT6month2
+        ' showing Y gives today's date in Y-1.
+        day1 = Today.AddYears(Year(DT6month2.Value) - 1 - Today.Year)
         DT6month.Value = day1
 
         ' Index 0 runs from 01/10 of DT6month's year for six months, so 01/10/Y-1 to 31/03/Y. The

@@ -302,9 +302,8 @@ Partial Public Class FrmRpt_Statement_of_cash_flows1
 
     Private Sub DT6month2_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles DT6month2.ValueChanged
         Dim dateval As Date = Now
-        ' DT6month2.Text must be just a year number, or the subtraction fails to convert. DT6month
-        ' is moved to today's day and month in the previous year.
-        dateval = Format(Now, "dd/MM/" & (DT6month2.Text - 1) & " hh:mm:ss tt")
+        ' DT6month is moved to today's day and month in the year before DT6month2's.
+        dateval = Today.AddYears(Year(DT6month2.Value) - 1 - Today.Year)
         DT6month.Value = dateval
         If Cmb6month.SelectedIndex = 0 Then
             ' For index 0, DT6month2 = 2025 gives 01/10/2024 to 31/03/2025. For the other choice,

@@ -134,7 +134,7 @@ Partial Public Class FrmRpt_Statement_of_cash_flows1
 
     Private Sub dpAllYear_ValueChanged(sender As Object, e As EventArgs) Handles dpAllYear.ValueChanged
         Dim D As Date = DateAndTime.Now
-        D = Format(DateTime.Now, "dd/MM/" & (CDbl(dpAllYear.Text) - 1) & " hh:mm:ss tt")
+        D = Today.AddYears(Year(dpAllYear.Value) - 1 - Today.Year)
         dpYear.Value = D
 
         dpFromDate.Value = CDate("1/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy"))
@@ -235,7 +235,7 @@ Partial Public Class FrmRpt_Statement_of_cash_flows1
     Private Sub dpYear_ValueChanged(sender As Object, e As EventArgs) Handles dpYear.ValueChanged
 
         Dim D As Date = DateAndTime.Now
-        D = Format(DateTime.Now, "dd/MM/" & (CDbl(dpYear.Text) + 1) & " hh:mm:ss tt")
+        D = Today.AddYears(Year(dpYear.Value) + 1 - Today.Year)
         dpAllYear.Value = D
 
 

@@ -115,9 +115,8 @@ Partial Public Class FrmRpt_Table_money
 
     Private Sub dpAllYear_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dpAllYear.ValueChanged
         Dim D As Date = Now
-        ' This keeps today's day and month in the year before dpAllYear. dpAllYear.Text must be a
-        ' bare year, and the dd/MM string must parse day-first.
-        D = CDate(Format(DateTime.Now, "dd/MM/" & CStr(dpAllYear.Text - 1) & " hh:mm:ss tt"))
+        ' This keeps today's day and month in the year before dpAllYear.
+        D = Today.AddYears(Year(dpAllYear.Value) - 1 - Today.Year)
         dpYear.Value = D
         ' This is the first day of dpMonth's month in dpYear's year, parsed day-first.
         dpFromDate.Value = CDate("1/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy"))

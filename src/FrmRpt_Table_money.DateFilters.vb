@@ -28,7 +28,7 @@ Partial Public Class FrmRpt_Table_money
 
     Private Sub dpYear_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dpYear.ValueChanged
         Dim DT As Date = Now
-        DT = CDate(Format(Date.Now, "dd/MM/" & dpYear.Text + 1 & " hh:mm:ss tt"))
+        DT = Today.AddYears(Year(dpYear.Value) + 1 - Today.Year)
         dpAllYear.Value = DT
         dpFromDate.Value = CDate("1/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy"))
         ' dpAllYear is set before this line because copying the month fires

@@ -9,10 +9,9 @@ Partial Public Class FrmRpt_Table_money
     Private Sub DT6month2_ValueChanged(sender As Object, e As EventArgs) Handles DT6month2.ValueChanged
 
         Dim d6 As Date = Now
-        ' DT6month2 must show just a year, because its text is used as a number; non-numeric text
-        ' throws InvalidCastException. The result keeps today's day, month and time in the year
-        ' before, so a 2024 selection puts 2023 into DT6month.
-        d6 = Format(Date.Now, "dd/MM/" & DT6month2.Text - 1 & " hh:mm:ss tt")
+        ' The result keeps today's day and month in the year before, so a 2024 selection puts
+        ' 2023 into DT6month.
+        d6 = Today.AddYears(Year(DT6month2.Value) - 1 - Today.Year)
         DT6month.Value = d6
         If Cmb6month.SelectedIndex = 0 Then
             ' The literal is day first, so 01/10 means 1 October only under a day/month culture.

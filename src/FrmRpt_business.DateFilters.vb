@@ -338,9 +338,8 @@ Partial Public Class FrmRpt_business
 
     Private Sub DT6month2_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DT6month2.ValueChanged
         Dim da As Date = Now
-        ' The subtraction needs DT6month2.Text to read as a number. The result is today's day and
-        ' month in the year before DT6month2's year.
-        da = Format$(DateTime.Now, "dd/MM/" & DT6month2.Text - 1 & " hh:mm:ss tt")
+        ' The result is today's day and month in the year before DT6month2's year.
+        da = Today.AddYears(Year(DT6month2.Value) - 1 - Today.Year)
         ' Assigning DT6month runs DT6month_ValueChanged. The range set below must come after it to
         ' take effect.
         DT6month.Value = da

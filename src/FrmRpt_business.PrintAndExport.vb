@@ -128,7 +128,7 @@ ErrHandle:
 
     Private Sub dpAllYear_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dpAllYear.ValueChanged
         Dim Y As DateTime = Now
-        Y = Format(System.DateTime.Now, "dd/MM/" & dpAllYear.Text - 1 & " hh:mm:ss tt")
+        Y = Today.AddYears(Year(dpAllYear.Value) - 1 - Today.Year)
         Me.dpYear.Value = Y
         Me.dpFromDate.Value = CDate("1/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy"))
         DTmonth_from.Value = dpMonth.Value
@@ -212,7 +212,7 @@ ErrHandle:
 
     Private Sub dpYear_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dpYear.ValueChanged
         Dim F As DateTime = Now
-        F = Format(System.DateTime.Now, "dd/MM/" & dpYear.Text + 1 & " hh:mm:ss tt")
+        F = Today.AddYears(Year(dpYear.Value) + 1 - Today.Year)
         Me.dpAllYear.Value = F
         Me.dpFromDate.Value = CDate("1/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy"))
         DTmonth_from.Value = dpMonth.Value

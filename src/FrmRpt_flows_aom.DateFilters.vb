@@ -379,9 +379,9 @@ Partial Public Class FrmRpt_flows_aom
         Dim dteDate As DateTime
         dteDate = Now()
 
-        ' Takes today's day and month with the year one before DT6month2's text, which must be
-        ' numeric, e.g. 2025 gives a date in 2024.
-        dteDate = Format(Date.Now(), "dd/MM/" & DT6month2.Text - 1 & " hh:mm:ss tt")
+        ' Takes today's day and month in the year before DT6month2's, e.g. 2025 gives a date in
+        ' 2024.
+        dteDate = Today.AddYears(Year(DT6month2.Value) - 1 - Today.Year)
         ' This raises DT6month_ValueChanged, which sets its own half-year dates. The lines below
         ' run afterwards, so their dates are the ones that remain.
         DT6month.Value = dteDate

@@ -133,7 +133,7 @@ Partial Public Class FrmRpt_flows_aom
     Private Sub dpAllYear_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dpAllYear.ValueChanged
         Dim NewDate As Date
         NewDate = Now
-        NewDate = Format(Date.Now, "dd/MM/" & (dpAllYear.Text - 1) & " hh:mm:ss tt")
+        NewDate = Today.AddYears(Year(dpAllYear.Value) - 1 - Today.Year)
         dpYear.Value = NewDate
         dpFromDate.Value = "1/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy")
         DTmonth_from.Value = dpMonth.Value
@@ -249,7 +249,7 @@ Partial Public Class FrmRpt_flows_aom
     Private Sub dpYear_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dpYear.ValueChanged
         Dim NewDate As Date
         NewDate = Now
-        NewDate = Format(Date.Now, "dd/MM/" & (dpYear.Text + 1) & " hh:mm:ss tt")
+        NewDate = Today.AddYears(Year(dpYear.Value) + 1 - Today.Year)
         dpAllYear.Value = NewDate
         dpFromDate.Value = "1/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy")
         DTmonth_from.Value = dpMonth.Value

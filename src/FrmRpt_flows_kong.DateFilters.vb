@@ -355,7 +355,7 @@ Partial Public Class FrmRpt_flows_kong
     Private Sub DT6month2_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles DT6month2.ValueChanged
         Dim d As Date
         d = Now
-        d = Format(Date.Now, "dd/MM/" & DT6month2.Text - 1 & " hh:mm:ss tt")
+        d = Today.AddYears(Year(DT6month2.Value) - 1 - Today.Year)
         DT6month.Value = d
 
 

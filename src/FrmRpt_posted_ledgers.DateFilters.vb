@@ -19,9 +19,8 @@ Partial Public Class FrmRpt_posted_ledgers
  
     Private Sub dpYear_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dpYear.ValueChanged
         Dim tDate As Date = Now()
-        ' The built string is turned back into a Date under the current culture, so the culture
-        ' must read dd/MM. The result keeps today's day and month in the year after dpYear.
-        tDate = Format(Date.Now(), "dd/MM/" & dpYear.Text + 1 & " hh:mm:ss tt")
+        ' The result keeps today's day and month in the year after dpYear.
+        tDate = Today.AddYears(Year(dpYear.Value) + 1 - Today.Year)
         dpAllYear.Value = tDate
         ' Setting dpFromDate raises dpFromDate_ValueChanged, which rewrites txtNo_id and the
         ' DT_date range.
@@ -387,7 +386,7 @@ Partial Public Class FrmRpt_posted_ledgers
     Private Sub DateTimePicker2_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DateTimePicker2.ValueChanged
         Dim tDate As Date = Now()
         ' DateTimePicker1 takes the year before DateTimePicker2, keeping today's day and month.
-        tDate = Format(Date.Now(), "dd/MM/" & DateTimePicker2.Text - 1 & " hh:mm:ss tt")
+        tDate = Today.AddYears(Year(DateTimePicker2.Value) - 1 - Today.Year)
         DateTimePicker1.Value = tDate
     End Sub
 
@@ -435,7 +434,7 @@ Partial Public Class FrmRpt_posted_ledgers
         Dim tDate As Date = Now()
         ' DT6month is set to the year before DT6month2. The first half then starts on 1 October of
         ' that earlier year.
-        tDate = Format(Date.Now(), "dd/MM/" & DT6month2.Text - 1 & " hh:mm:ss tt")
+        tDate = Today.AddYears(Year(DT6month2.Value) - 1 - Today.Year)
         DT6month.Value = tDate
 
         If Cmb6month.SelectedIndex = 0 Then

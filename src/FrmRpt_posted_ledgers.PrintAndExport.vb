@@ -143,7 +143,7 @@ Partial Public Class FrmRpt_posted_ledgers
 
     Private Sub dpAllYear_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dpAllYear.ValueChanged
         Dim time As DateTime = Now
-        time = Format(DateTime.Now, "dd/MM/" & dpAllYear.Text - 1 & " hh:mm:ss tt")
+        time = Today.AddYears(Year(dpAllYear.Value) - 1 - Today.Year)
         dpYear.Value = time
         dpFromDate.Value = CDate("1/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy"))
         DTmonth_from.Value = dpMonth.Value

@@ -299,10 +299,9 @@ Partial Public Class FrmRpt_posted_ledgers_Curr
     Private Sub DateTimePicker2_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DateTimePicker2.ValueChanged
         Dim MmDate As Date
         MmDate = Now
-        ' The year is DateTimePicker2.Text minus 1, so Text must convert to a bare year number.
-        ' Today's day and month are kept, and assigning the result re-runs
-        ' DateTimePicker1_ValueChanged, which recomputes the quarter.
-        MmDate = Format(Date.Now, "dd/MM/" & DateTimePicker2.Text - 1 & " hh:mm:ss tt")
+        ' The year is DateTimePicker2's year minus 1. Today's day and month are kept, and
+        ' assigning the result re-runs DateTimePicker1_ValueChanged, which recomputes the quarter.
+        MmDate = Today.AddYears(Year(DateTimePicker2.Value) - 1 - Today.Year)
         DateTimePicker1.Value = MmDate
 
     End Sub
@@ -361,7 +360,7 @@ Partial Public Class FrmRpt_posted_ledgers_Curr
         ' Assigning DT6month.Value raises DT6month_ValueChanged first, which sets a January or
         ' July half-year. The branches below run afterwards and overwrite dpFromDate and dpToDate,
         ' so this handler's range is the one that remains.
-        MmDate = Format(Date.Now, "dd/MM/" & DT6month2.Text - 1 & " hh:mm:ss tt")
+        MmDate = Today.AddYears(Year(DT6month2.Value) - 1 - Today.Year)
 
         DT6month.Value = MmDate
 

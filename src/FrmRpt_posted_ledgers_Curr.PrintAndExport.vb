@@ -161,7 +161,7 @@ Partial Public Class FrmRpt_posted_ledgers_Curr
     Private Sub dpAllYear_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dpAllYear.ValueChanged
         Dim date1 As Date
         date1 = Now
-        date1 = Format(DateTime.Now, "dd/MM/" & (dpAllYear.Text - 1) & " hh:mm:ss tt")
+        date1 = Today.AddYears(Year(dpAllYear.Value) - 1 - Today.Year)
         dpYear.Value = date1
         dpFromDate.Value = CDate("1/" + Format(dpMonth.Value, "MM") + "/" + Format(dpYear.Value, "yyyy"))
         DTmonth_from.Value = dpMonth.Value
@@ -246,7 +246,7 @@ Partial Public Class FrmRpt_posted_ledgers_Curr
     Private Sub dpYear_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dpYear.ValueChanged
         Dim date1 As Date
         date1 = Now
-        date1 = Format(DateTime.Now, "dd/MM/" & (dpYear.Text + 1) & " hh:mm:ss tt")
+        date1 = Today.AddYears(Year(dpYear.Value) + 1 - Today.Year)
         dpAllYear.Value = date1
         dpFromDate.Value = CDate("1/" + Format(dpMonth.Value, "MM") + "/" + Format(dpYear.Value, "yyyy"))
         DTmonth_from.Value = dpMonth.Value

@@ -276,9 +276,9 @@ Partial Public Class FrmRpt_posted_ledgers_Form2
 
     Private Sub DateTimePicker2_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles DateTimePicker2.ValueChanged
         Dim dt As Date = Now
-        ' DateTimePicker2.Text is taken as the year alone. DateTimePicker1 gets today's day and
-        ' month in the year before; picking 2025 gives a date in 2024.
-        dt = Format(Date.Now, "dd/MM/" & DateTimePicker2.Text - 1 & " hh:mm:ss tt")
+        ' DateTimePicker1 gets today's day and month in the year before DateTimePicker2's;
+        ' picking 2025 gives a date in 2024.
+        dt = Today.AddYears(Year(DateTimePicker2.Value) - 1 - Today.Year)
         DateTimePicker1.Value = dt
     End Sub
 
@@ -322,7 +322,7 @@ Partial Public Class FrmRpt_posted_ledgers_Form2
         Dim dt As Date = Now
         ' Setting DT6month raises DT6month_ValueChanged, which writes calendar halves. The lines
         ' below run afterwards and overwrite the range.
-        dt = Format(Date.Now, "dd/MM/" & DT6month2.Text - 1 & " hh:mm:ss tt")
+        dt = Today.AddYears(Year(DT6month2.Value) - 1 - Today.Year)
         DT6month.Value = dt
 
         ' Index 0 is the half from 1 October of the year before the picked one. For picking 2025

@@ -186,7 +186,7 @@ Partial Public Class FrmRpt_posted_ledgers_Form2
     Private Sub dpAllYear_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dpAllYear.ValueChanged
         Dim dtpnow1 As DateTime
         dtpnow1 = Now
-        dtpnow1 = Format$(DateTime.Now, "dd/MM/" & CDbl(dpAllYear.Text) - 1 & " hh:mm:ss tt")
+        dtpnow1 = Today.AddYears(Year(dpAllYear.Value) - 1 - Today.Year)
 
         dpYear.Value = dtpnow1
 
@@ -284,7 +284,7 @@ Partial Public Class FrmRpt_posted_ledgers_Form2
     Private Sub dpYear_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dpYear.ValueChanged
         Dim dtpnow1 As DateTime
         dtpnow1 = Now
-        dtpnow1 = Format$(DateTime.Now, "dd/MM/" & CDbl(dpYear.Text) + 1 & " hh:mm:ss tt")
+        dtpnow1 = Today.AddYears(Year(dpYear.Value) + 1 - Today.Year)
         dpAllYear.Value = dtpnow1
 
         dpFromDate.Value = CDate("1/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy"))

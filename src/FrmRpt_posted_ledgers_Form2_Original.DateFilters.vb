@@ -294,7 +294,7 @@ Partial Public Class FrmRpt_posted_ledgers_Form2_Original
     ''' </summary>
     Private Sub DateTimePicker2_ValueChanged(sender As Object, e As EventArgs) Handles DateTimePicker2.ValueChanged
         Dim A As Date = Now
-        A = Format(DateTime.Now, "dd/MM/" & (DateTimePicker2.Text - 1) & " hh:mm:ss tt")
+        A = Today.AddYears(Year(DateTimePicker2.Value) - 1 - Today.Year)
         DateTimePicker1.Value = A
     End Sub
 
@@ -348,7 +348,7 @@ Partial Public Class FrmRpt_posted_ledgers_Form2_Original
     ''' </summary>
     Private Sub DT6month2_ValueChanged(sender As Object, e As EventArgs) Handles DT6month2.ValueChanged
         Dim A As Date = Now
-        A = Format(DateTime.Now, "dd/MM/" & (DT6month2.Text - 1) & " hh:mm:ss tt")
+        A = Today.AddYears(Year(DT6month2.Value) - 1 - Today.Year)
         DT6month.Value = A
         ' Index 0 gives 1 October of the year before DT6month2's year through 31 March. Any other
         ' index gives 1 April through 30 September of DT6month2's year.

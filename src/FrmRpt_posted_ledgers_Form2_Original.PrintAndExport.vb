@@ -143,7 +143,7 @@ Partial Public Class FrmRpt_posted_ledgers_Form2_Original
 
     Private Sub dpAllYear_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dpAllYear.ValueChanged
         Dim UDDay As Date = Now()
-        UDDay = Format(Date.Now, "dd/MM/" & dpAllYear.Text - 1 & " hh:mm:ss tt")
+        UDDay = Today.AddYears(Year(dpAllYear.Value) - 1 - Today.Year)
 
         dpYear.Value = UDDay
         dpFromDate.Value = CDate("1/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy"))
@@ -230,7 +230,7 @@ Partial Public Class FrmRpt_posted_ledgers_Form2_Original
     Private Sub dpYear_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles dpYear.ValueChanged
 
         Dim UDDay As Date = Now()
-        UDDay = Format(Date.Now, "dd/MM/" & dpYear.Text + 1 & " hh:mm:ss tt")
+        UDDay = Today.AddYears(Year(dpYear.Value) + 1 - Today.Year)
         dpAllYear.Value = UDDay
         dpFromDate.Value = CDate("1/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy"))
         DTmonth_from.Value = dpMonth.Value

@@ -61,7 +61,7 @@ Partial Public Class FrmRpt_water_install
         Dim DATE_1 As Date
         Dim Thisyear As String
         DATE_1 = Now
-        DATE_1 = Format(Date.Now, "dd/MM/" & dpAllYear.Text - 1 & " hh:mm:ss tt")
+        DATE_1 = Today.AddYears(Year(dpAllYear.Value) - 1 - Today.Year)
         dpYear.Value = DATE_1
 
         dpFromDate.Value = "1" & "/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy")
@@ -171,7 +171,7 @@ Partial Public Class FrmRpt_water_install
         Dim Thisyear As String
         Dim ThisMonth As String
         DATE_1 = Now
-        DATE_1 = Format(Date.Now, "dd/MM/" & Me.dpYear.Text + 1 & " hh:mm:ss tt")
+        DATE_1 = Today.AddYears(Year(Me.dpYear.Value) + 1 - Today.Year)
         dpAllYear.Value = DATE_1
 
         dpFromDate.Value = "1" & "/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy")

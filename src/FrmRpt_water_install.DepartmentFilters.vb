@@ -268,9 +268,9 @@ Partial Public Class FrmRpt_water_install
         Dim vTime As Date
 
         vTime = Now
-        ' This keeps today's day, month and time but uses the year before DT6month2. For example,
-        ' 15 March with DT6month2 at 2025 gives 15/03/2024.
-        vTime = Format(DateTime.Now, "dd/MM/" & DT6month2.Text - 1 & " hh:mm:ss tt")
+        ' This keeps today's day and month but uses the year before DT6month2. For example, 15
+        ' March with DT6month2 at 2025 gives 15/03/2024.
+        vTime = Today.AddYears(Year(DT6month2.Value) - 1 - Today.Year)
         DT6month.Value = vTime
         ' Index 0 is the first half: 1 October of the DT6month year through 31 March. The other
         ' index is 1 April to 30 September of the DT6month2 year. With DT6month2 at 2025, these

@@ -69,7 +69,7 @@ Partial Public Class FrmRpt_water_volume
     Private Sub dpAllYear_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles dpAllYear.ValueChanged
         Dim md As Date
         md = Now
-        md = Format(DateTime.Now, "dd/MM/" & dpAllYear.Text - 1 & " hh:mm:ss tt")
+        md = Today.AddYears(Year(dpAllYear.Value) - 1 - Today.Year)
         Me.dpYear.Value = md
         dpFromDate.Value = CDate("1/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy"))
         DTmonth_from.Value = dpMonth.Value
@@ -152,7 +152,7 @@ Partial Public Class FrmRpt_water_volume
     Private Sub dpYear_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles dpYear.ValueChanged
         Dim md As Date
         md = Now
-        md = Format(DateTime.Now, "dd/MM/" & dpYear.Text + 1 & " hh:mm:ss tt")
+        md = Today.AddYears(Year(dpYear.Value) + 1 - Today.Year)
         Me.dpAllYear.Value = md
         dpFromDate.Value = CDate("1/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy"))
         DTmonth_from.Value = dpMonth.Value

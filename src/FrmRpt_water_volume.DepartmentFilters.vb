@@ -302,9 +302,8 @@ Partial Public Class FrmRpt_water_volume
     Private Sub DT6month2_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DT6month2.ValueChanged
         Dim dateTime1 As Date
         dateTime1 = Now
-        ' DT6month gets today's day and month in the year before DT6month2. DT6month2.Text must be
-        ' a plain number such as "2024", or CDbl throws.
-        dateTime1 = CDate(Format(DateTime.Now, "dd/MM/" & CDbl((DT6month2.Text)) - 1 & " hh:mm:ss tt"))
+        ' DT6month gets today's day and month in the year before DT6month2.
+        dateTime1 = Today.AddYears(Year(DT6month2.Value) - 1 - Today.Year)
         DT6month.Value = dateTime1
         ' Index 0 is October to March across two years, e.g. 1/10/2023 to 31/3/2024. Any other
         ' index is April to September of DT6month2's year, e.g. 1/4/2024 to 30/9/2024.
