@@ -99,9 +99,8 @@ Partial Public Class FrmRpt_Declining
         Dim DateValue As Date
         DateValue = Now
         ' Builds today's day and month in the year after dpYear. For dpYear 2018 this gives
-        ' today's date in 2019. On 29 February the target year may have no such day, and CDate
-        ' then throws.
-        DateValue = CDate(Format(DateTime.Now, "dd" & "/" & "MM" & "/" & dpYear.Text + 1 & " hh:mm:ss tt"))
+        ' today's date in 2019; 29 February gives the 28th in a year without it.
+        DateValue = Today.AddYears(Year(dpYear.Value) + 1 - Today.Year)
         dpAllYear.Value = DateValue
         ' dpAllYear is set first because setting DTmonth_from below fires its handler, which reads
         ' dpAllYear.
