@@ -329,15 +329,16 @@ Partial Public Class FrmRpt_Acc_payable
 
         dpYear.Value = NOW_YEAR
 
-        ' With dpMonth in March and dpAllYear 2024, this gives 1 Mar 2023.
-        dpFromDate.Value = CDate("1/" + Format(dpMonth.Value, "MM") + "/" + Format(dpYear.Value, "yyyy"))
+        ' With dpMonth in March and dpAllYear 2024, this gives 1 Mar 2024; November gives 1 Nov
+        ' 2023.
+        dpFromDate.Value = CDate("1/" + Format(dpMonth.Value, "MM") + "/" + Format(If(Month(dpMonth.Value) < 10, dpAllYear.Value, dpYear.Value), "yyyy"))
 
         DTmonth_from.Value = dpMonth.Value
 
         ' DateDiff of a value with itself is 0, so this is the 1st of the following month minus
-        ' one day: the last day of DTmonth_from's month in dpAllYear's year. March 2024 gives 31
+        ' one day: the last day of DTmonth_from's month in the from-date's year. March 2024 gives 31
         ' Mar 2024, and February 2024 gives 29 Feb 2024.
-        dpToDate.Value = DateAdd("d", -1, DateAdd("m", DateDiff("m", DTmonth_from.Value, DTmonth_from.Value) + 1, CDate(Month(DTmonth_from.Value) & "/" & Year(dpAllYear.Value))))
+        dpToDate.Value = DateAdd("d", -1, DateAdd("m", DateDiff("m", DTmonth_from.Value, DTmonth_from.Value) + 1, CDate(Month(DTmonth_from.Value) & "/" & Year(dpFromDate.Value))))
     End Sub
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)

@@ -107,7 +107,7 @@ Partial Public Class FrmRpt_Acc_payable
         ' Today's date in the year after dpYear's: 2023 gives 2024.
         nowdate = Today.AddYears(Year(dpYear.Value) + 1 - Today.Year)
         dpAllYear.Value = nowdate
-        dpFromDate.Value = "1" & "/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy")
+        dpFromDate.Value = "1" & "/" & Format(dpMonth.Value, "MM") & "/" & Format(If(Month(dpMonth.Value) < 10, dpAllYear.Value, dpYear.Value), "yyyy")
         ' Setting DTmonth_from raises its handler, which recomputes dpToDate.
         DTmonth_from.Value = dpMonth.Value
     End Sub

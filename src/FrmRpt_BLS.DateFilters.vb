@@ -108,7 +108,7 @@ Partial Class FrmRpt_BLS
 
         ' Each assignment raises the matching ValueChanged handler. This cascades into new
         ' dpToDate, heading and fiscal range values.
-        dpFromDate.Value = CDate("1" & "/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy"))
+        dpFromDate.Value = CDate("1" & "/" & Format(dpMonth.Value, "MM") & "/" & Format(If(Month(dpMonth.Value) < 10, dpAllYear.Value, dpYear.Value), "yyyy"))
         DTmonth_from.Value = dpMonth.Value
 
     End Sub

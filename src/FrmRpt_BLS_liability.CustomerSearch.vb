@@ -204,14 +204,14 @@ Partial Public Class FrmRpt_BLS_liability
         ' Takes today's day and month in the year before dpAllYear. For year N this gives N-1.
         bdate = Today.AddYears(Year(dpAllYear.Value) - 1 - Today.Year)
         dpYear.Value = bdate
-        ' The first day of dpMonth's month, in dpYear's year.
-        dpFromDate.Value = "1" & "/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy")
+        ' The first day of dpMonth's month, in dpYear's year for October to December and in
+        ' dpAllYear's for the other months.
+        dpFromDate.Value = "1" & "/" & Format(dpMonth.Value, "MM") & "/" & Format(If(Month(dpMonth.Value) < 10, dpAllYear.Value, dpYear.Value), "yyyy")
         DTmonth_from.Value = dpMonth.Value
         ' DateDiff of a value with itself is 0, so this adds one month to the first of
-        ' DTmonth_from's month in dpAllYear's year and subtracts a day. The result is the last day
-        ' of that month, for example 29 for month 2 in a leap year. The range therefore runs from
-        ' dpYear's year to dpAllYear's year.
-        dpToDate.Value = DateAdd("d", -1, DateAdd("m", DateDiff("m", DTmonth_from.Value, DTmonth_from.Value) + 1, CDate(Month(DTmonth_from.Value) & "/" & Year(dpAllYear.Value))))
+        ' DTmonth_from's month in the from-date's year and subtracts a day. The result is the last
+        ' day of that month, for example 29 for month 2 in a leap year.
+        dpToDate.Value = DateAdd("d", -1, DateAdd("m", DateDiff("m", DTmonth_from.Value, DTmonth_from.Value) + 1, CDate(Month(DTmonth_from.Value) & "/" & Year(dpFromDate.Value))))
     End Sub
 
     Private Sub rdo_All_Cus_MouseClick(sender As Object, e As MouseEventArgs) Handles rdo_All_Cus.MouseClick

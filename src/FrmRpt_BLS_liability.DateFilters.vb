@@ -98,7 +98,7 @@ Partial Public Class FrmRpt_BLS_liability
         dpAllYear.Value = I
 
         ' Re-derives the from-date and month so they follow the newly picked year.
-        dpFromDate.Value = "1/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy")
+        dpFromDate.Value = "1/" & Format(dpMonth.Value, "MM") & "/" & Format(If(Month(dpMonth.Value) < 10, dpAllYear.Value, dpYear.Value), "yyyy")
         DTmonth_from.Value = dpMonth.Value
 
     End Sub

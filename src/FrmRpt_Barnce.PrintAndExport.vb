@@ -146,10 +146,10 @@ Partial Public Class FrmRpt_Barnce
         troll = Now
         troll = Today.AddYears(Year(dpAllYear.Value) - 1 - Today.Year)
         dpYear.Value = troll
-        dpFromDate.Value = "1/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy")
+        dpFromDate.Value = "1/" & Format(dpMonth.Value, "MM") & "/" & Format(If(Month(dpMonth.Value) < 10, dpAllYear.Value, dpYear.Value), "yyyy")
         DTmonth_from.Value = dpMonth.Value
 
-        dpToDate.Value = DateAdd(DateInterval.Day, -1, (DateAdd(DateInterval.Month, DateDiff(DateInterval.Month, DTmonth_from.Value, DTmonth_from.Value) + 1, CDate(Month(DTmonth_from.Value) & "/" & Year(dpAllYear.Value)))))
+        dpToDate.Value = DateAdd(DateInterval.Day, -1, (DateAdd(DateInterval.Month, DateDiff(DateInterval.Month, DTmonth_from.Value, DTmonth_from.Value) + 1, CDate(Month(DTmonth_from.Value) & "/" & Year(dpFromDate.Value)))))
     End Sub
 
     Private Sub Button2_Click(sender As Object, e As EventArgs)
@@ -249,7 +249,7 @@ Partial Public Class FrmRpt_Barnce
         troll = Now
         troll = Today.AddYears(Year(dpYear.Value) + 1 - Today.Year)
         dpAllYear.Value = troll
-        dpFromDate.Value = "1/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy")
+        dpFromDate.Value = "1/" & Format(dpMonth.Value, "MM") & "/" & Format(If(Month(dpMonth.Value) < 10, dpAllYear.Value, dpYear.Value), "yyyy")
         DTmonth_from.Value = dpMonth.Value
 
     End Sub

@@ -82,9 +82,9 @@ Partial Public Class FrmRpt_Barnce2
         Dim DATENOW As Date = Now
         DATENOW = Today.AddYears(Year(dpAllYear.Value) - 1 - Today.Year)
         dpYear.Value = DATENOW
-        dpFromDate.Value = "1/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy")
+        dpFromDate.Value = "1/" & Format(dpMonth.Value, "MM") & "/" & Format(If(Month(dpMonth.Value) < 10, dpAllYear.Value, dpYear.Value), "yyyy")
         DTmonth_from.Value = dpMonth.Value
-        dpToDate.Value = DateAdd("d", -1, DateAdd("m", DateDiff("m", DTmonth_from.Value, DTmonth_from.Value) + 1, CDate(Month(DTmonth_from.Value) & "/" & Year(dpAllYear.Value))))
+        dpToDate.Value = DateAdd("d", -1, DateAdd("m", DateDiff("m", DTmonth_from.Value, DTmonth_from.Value) + 1, CDate(Month(DTmonth_from.Value) & "/" & Year(dpFromDate.Value))))
     End Sub
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
@@ -173,7 +173,7 @@ Partial Public Class FrmRpt_Barnce2
         Dim DATENOW As Date = Now
         DATENOW = Today.AddYears(Year(dpYear.Value) + 1 - Today.Year)
         dpAllYear.Value = DATENOW
-        dpFromDate.Value = "1/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy")
+        dpFromDate.Value = "1/" & Format(dpMonth.Value, "MM") & "/" & Format(If(Month(dpMonth.Value) < 10, dpAllYear.Value, dpYear.Value), "yyyy")
         DTmonth_from.Value = dpMonth.Value
     End Sub
 

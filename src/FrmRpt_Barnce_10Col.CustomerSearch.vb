@@ -105,9 +105,9 @@ Partial Public Class FrmRpt_Barnce_10Col
         Dim D_NOW As Date = Now
         D_NOW = Today.AddYears(Year(dpAllYear.Value) - 1 - Today.Year)
         dpYear.Value = D_NOW
-        dpFromDate.Value = CDate("1/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy"))
+        dpFromDate.Value = CDate("1/" & Format(dpMonth.Value, "MM") & "/" & Format(If(Month(dpMonth.Value) < 10, dpAllYear.Value, dpYear.Value), "yyyy"))
         DTmonth_from.Value = dpMonth.Value
-        dpToDate.Value = DateAdd("d", -1, DateAdd("m", DateDiff("m", DTmonth_from.Value, DTmonth_from.Value) + 1, CDate(Month(DTmonth_from.Value) & "/" & Year(dpAllYear.Value))))
+        dpToDate.Value = DateAdd("d", -1, DateAdd("m", DateDiff("m", DTmonth_from.Value, DTmonth_from.Value) + 1, CDate(Month(DTmonth_from.Value) & "/" & Year(dpFromDate.Value))))
 
 
     End Sub
@@ -211,7 +211,7 @@ Partial Public Class FrmRpt_Barnce_10Col
         Dim D_NOW As Date = Now
         D_NOW = Today.AddYears(Year(dpYear.Value) + 1 - Today.Year)
         dpAllYear.Value = D_NOW
-        dpFromDate.Value = CDate("1/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy"))
+        dpFromDate.Value = CDate("1/" & Format(dpMonth.Value, "MM") & "/" & Format(If(Month(dpMonth.Value) < 10, dpAllYear.Value, dpYear.Value), "yyyy"))
         DTmonth_from.Value = dpMonth.Value
 
     End Sub

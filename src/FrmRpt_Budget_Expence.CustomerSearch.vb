@@ -325,14 +325,15 @@ Partial Public Class FrmRpt_Budget_Expence
         yearDate = Today.AddYears(Year(dpAllYear.Value) - 1 - Today.Year)
         dpYear.Value = yearDate
 
-        ' From-date is day 1 of dpMonth's month in dpYear's year.
-        dpFromDate.Value = "1/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy")
+        ' From-date is day 1 of dpMonth's month, in dpYear's year for October to December and in
+        ' dpAllYear's for the other months.
+        dpFromDate.Value = "1/" & Format(dpMonth.Value, "MM") & "/" & Format(If(Month(dpMonth.Value) < 10, dpAllYear.Value, dpYear.Value), "yyyy")
         DTmonth_from.Value = dpMonth.Value
 
         ' DateDiff of a value with itself is 0, so this adds one month to the first of
-        ' DTmonth_from's month in dpAllYear's year and then goes back one day. The result is that
+        ' DTmonth_from's month in the from-date's year and then goes back one day. The result is that
         ' month's last day; month 2 of a leap year gives the 29th.
-        dpToDate.Value = DateAdd("d", -1, DateAdd("m", DateDiff("m", DTmonth_from.Value, DTmonth_from.Value) + 1, CDate(Month(DTmonth_from.Value) & "/" & Year(dpAllYear.Value))))
+        dpToDate.Value = DateAdd("d", -1, DateAdd("m", DateDiff("m", DTmonth_from.Value, DTmonth_from.Value) + 1, CDate(Month(DTmonth_from.Value) & "/" & Year(dpFromDate.Value))))
     End Sub
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)

@@ -116,7 +116,7 @@ Partial Public Class FrmRpt_Budget_Expence
 
         ' Setting these values fires the dpFromDate and DTmonth_from handlers, which recompute the
         ' end date and the title.
-        dpFromDate.Value = CDate("1/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy"))
+        dpFromDate.Value = CDate("1/" & Format(dpMonth.Value, "MM") & "/" & Format(If(Month(dpMonth.Value) < 10, dpAllYear.Value, dpYear.Value), "yyyy"))
 
         DTmonth_from.Value = dpMonth.Value
 

@@ -104,7 +104,7 @@ Partial Public Class FrmRpt_Declining
         dpAllYear.Value = DateValue
         ' dpAllYear is set first because setting DTmonth_from below fires its handler, which reads
         ' dpAllYear.
-        dpFromDate.Value = CDate("1" & "/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy"))
+        dpFromDate.Value = CDate("1" & "/" & Format(dpMonth.Value, "MM") & "/" & Format(If(Month(dpMonth.Value) < 10, dpAllYear.Value, dpYear.Value), "yyyy"))
         DTmonth_from.Value = dpMonth.Value
     End Sub
 

@@ -91,7 +91,7 @@ Partial Public Class FrmRpt_Financial_Table1
         ' Today's date in the year after dpYear's.
         D_date = Today.AddYears(Year(dpYear.Value) + 1 - Today.Year)
         dpAllYear.Value = D_date
-        dpFromDate.Value = "1" & "/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy")
+        dpFromDate.Value = "1" & "/" & Format(dpMonth.Value, "MM") & "/" & Format(If(Month(dpMonth.Value) < 10, dpAllYear.Value, dpYear.Value), "yyyy")
         ' Setting DTmonth_from raises its handler only if the value changes. That handler
         ' recomputes dpToDate.
         DTmonth_from.Value = dpMonth.Value

@@ -324,12 +324,12 @@ Partial Public Class FrmRpt_Financial_Table2
         dtToday = Today.AddYears(Year(dpAllYear.Value) - 1 - Today.Year)
 
         dpYear.Value = dtToday
-        dpFromDate.Value = CDate("1/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy"))
+        dpFromDate.Value = CDate("1/" & Format(dpMonth.Value, "MM") & "/" & Format(If(Month(dpMonth.Value) < 10, dpAllYear.Value, dpYear.Value), "yyyy"))
         DTmonth_from.Value = dpMonth.Value
         ' DateDiff of a value with itself is 0, so this takes the first of DTmonth_from's
-        ' month in dpAllYear's year, adds one month and steps back a day. That gives the
+        ' month in the from-date's year, adds one month and steps back a day. That gives the
         ' month's last day, for example 29 for February in a leap year.
-        dpToDate.Value = DateAdd("d", -1, DateAdd("m", DateDiff("m", DTmonth_from.Value, DTmonth_from.Value) + 1, CDate(Month(DTmonth_from.Value) & "/" & Year(dpAllYear.Value))))
+        dpToDate.Value = DateAdd("d", -1, DateAdd("m", DateDiff("m", DTmonth_from.Value, DTmonth_from.Value) + 1, CDate(Month(DTmonth_from.Value) & "/" & Year(dpFromDate.Value))))
     End Sub
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)

@@ -91,7 +91,7 @@ Partial Public Class FrmRpt_Financial_Table2
         DTToT1 = Today.AddYears(Year(dpYear.Value) + 1 - Today.Year)
         dpAllYear.Value = DTToT1
 
-        dpFromDate.Value = CDate("1/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy"))
+        dpFromDate.Value = CDate("1/" & Format(dpMonth.Value, "MM") & "/" & Format(If(Month(dpMonth.Value) < 10, dpAllYear.Value, dpYear.Value), "yyyy"))
         ' dpAllYear's handler, raised above, has already moved dpToDate to the new year.
         DTmonth_from.Value = dpMonth.Value
     End Sub

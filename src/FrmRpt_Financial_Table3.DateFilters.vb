@@ -88,7 +88,7 @@ Partial Class FrmRpt_Financial_Table3
         NewDate = Today.AddYears(Year(dpYear.Value) + 1 - Today.Year)
         dpAllYear.Value = NewDate
         ' Re-setting dpFromDate and DTmonth_from recomputes the to-date against the new year.
-        dpFromDate.Value = CDate("1/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy"))
+        dpFromDate.Value = CDate("1/" & Format(dpMonth.Value, "MM") & "/" & Format(If(Month(dpMonth.Value) < 10, dpAllYear.Value, dpYear.Value), "yyyy"))
         DTmonth_from.Value = dpMonth.Value
     End Sub
 

@@ -98,7 +98,7 @@ Partial Public Class FrmRpt_Financial_statment
         dpAllYear.Value = graYear
         ' Re-applies the month so the start pickers follow the new year. DTmonth_from's handler
         ' recomputes dpToDate only if its value actually changes.
-        dpFromDate.Value = CDate("1/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy"))
+        dpFromDate.Value = CDate("1/" & Format(dpMonth.Value, "MM") & "/" & Format(If(Month(dpMonth.Value) < 10, dpAllYear.Value, dpYear.Value), "yyyy"))
         DTmonth_from.Value = dpMonth.Value
 
     End Sub

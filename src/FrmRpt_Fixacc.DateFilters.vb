@@ -90,7 +90,7 @@ Partial Public Class FrmRpt_Fixacc
         ' Only the year part matters downstream: dpYear 2024 gives 2025.
         ddnow = Today.AddYears(Year(dpYear.Value) + 1 - Today.Year)
         dpAllYear.Value = ddnow
-        dpFromDate.Value = "1" & "/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy")
+        dpFromDate.Value = "1" & "/" & Format(dpMonth.Value, "MM") & "/" & Format(If(Month(dpMonth.Value) < 10, dpAllYear.Value, dpYear.Value), "yyyy")
         ' Assigning a different value raises DTmonth_from_ValueChanged, which recalculates
         ' dpToDate.
         DTmonth_from.Value = dpMonth.Value

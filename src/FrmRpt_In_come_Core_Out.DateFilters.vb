@@ -14,9 +14,10 @@ Partial Public Class FrmRpt_In_come_Core_Out
         Dim dteEndDate As Date = Now()
         dteEndDate = Today.AddYears(Year(dpYear.Value) + 1 - Today.Year)
         dpAllYear.Value = dteEndDate
-        ' The start date is the first of dpMonth's month in dpYear's year, e.g. March and 2024
-        ' give 1/03/2024.
-        dpFromDate.Value = "1/" & Format$(dpMonth.Value, "MM") & "/" & Format$(dpYear.Value, "yyyy")
+        ' The start date is the first of dpMonth's month, in dpYear's year for October to
+        ' December and in dpAllYear's for the other months, e.g. March and dpYear 2023 give
+        ' 1/03/2024.
+        dpFromDate.Value = "1/" & Format$(dpMonth.Value, "MM") & "/" & Format(If(Month(dpMonth.Value) < 10, dpAllYear.Value, dpYear.Value), "yyyy")
         DTmonth_from.Value = dpMonth.Value
     End Sub
     Private Sub dpFromDate_ValueChanged(sender As System.Object, e As System.EventArgs) Handles dpFromDate.ValueChanged

@@ -90,7 +90,7 @@ Partial Public Class FrmRpt_In_come_budget
         dt_all_year = Today.AddYears(Year(dpYear.Value) + 1 - Today.Year)
         dpAllYear.Value = dt_all_year
 
-        dpFromDate.Value = CDate("1/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy"))
+        dpFromDate.Value = CDate("1/" & Format(dpMonth.Value, "MM") & "/" & Format(If(Month(dpMonth.Value) < 10, dpAllYear.Value, dpYear.Value), "yyyy"))
         DTmonth_from.Value = dpMonth.Value
     End Sub
 

@@ -339,14 +339,15 @@ Partial Public Class FrmRpt_Income_by_Cat
         ' gives 15/03/2023.
         DateNow = Today.AddYears(Year(dpAllYear.Value) - 1 - Today.Year)
         dpYear.Value = DateNow
-        ' Gives the first day of dpMonth's month in dpYear's year, for example March with 2023
-        ' gives "1/03/2023".
-        dpFromDate.Value = CDate("1" & "/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy"))
+        ' Gives the first day of dpMonth's month, in dpYear's year for October to December and
+        ' in dpAllYear's for the other months, for example March with dpAllYear 2024 gives
+        ' "1/03/2024".
+        dpFromDate.Value = CDate("1" & "/" & Format(dpMonth.Value, "MM") & "/" & Format(If(Month(dpMonth.Value) < 10, dpAllYear.Value, dpYear.Value), "yyyy"))
         DTmonth_from.Value = dpMonth.Value
-        ' DateDiff of a value with itself is 0, so this takes the first of DTmonth_from's month,
-        ' adds one month and steps back a day, giving the last day of that month. For example
-        ' February in 2024 gives 29 Feb 2024.
-        dpToDate.Value = DateAdd("d", -1, DateAdd("m", DateDiff("m", DTmonth_from.Value, DTmonth_from.Value) + 1, CDate(Month(DTmonth_from.Value) & "/" & Year(dpAllYear.Value))))
+        ' DateDiff of a value with itself is 0, so this takes the first of DTmonth_from's month
+        ' in the start date's year, adds one month and steps back a day, giving the last day of
+        ' that month. For example February in 2024 gives 29 Feb 2024.
+        dpToDate.Value = DateAdd("d", -1, DateAdd("m", DateDiff("m", DTmonth_from.Value, DTmonth_from.Value) + 1, CDate(Month(DTmonth_from.Value) & "/" & Year(dpFromDate.Value))))
     End Sub
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)

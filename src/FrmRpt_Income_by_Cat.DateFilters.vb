@@ -84,7 +84,7 @@ Partial Public Class FrmRpt_Income_by_Cat
         ' Today's date in the year after dpYear's.
         dd = Today.AddYears(Year(dpYear.Value) + 1 - Today.Year)
         dpAllYear.Value = dd
-        dpFromDate.Value = "1/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy")
+        dpFromDate.Value = "1/" & Format(dpMonth.Value, "MM") & "/" & Format(If(Month(dpMonth.Value) < 10, dpAllYear.Value, dpYear.Value), "yyyy")
         ' dpAllYear is set before this line because DTmonth_from's handler reads it to work out
         ' the end date.
         DTmonth_from.Value = dpMonth.Value

@@ -367,14 +367,15 @@ Partial Public Class FrmRpt_Income_by_detail
         D = Today.AddYears(Year(dpAllYear.Value) - 1 - Today.Year)
 
         dpYear.Value = D
-        ' From date is day 1 of dpMonth's month in dpYear's year, parsed day-first.
-        dpFromDate.Value = "1/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy")
+        ' From date is day 1 of dpMonth's month, in dpYear's year for October to December and in
+        ' dpAllYear's for the other months, parsed day-first.
+        dpFromDate.Value = "1/" & Format(dpMonth.Value, "MM") & "/" & Format(If(Month(dpMonth.Value) < 10, dpAllYear.Value, dpYear.Value), "yyyy")
         DTmonth_from.Value = dpMonth.Value
         ' DateDiff of a value with itself is 0, so this takes the first of DTmonth_from's month in
-        ' dpAllYear's year, adds one month and steps back a day, giving that month's last day,
+        ' the from date's year, adds one month and steps back a day, giving that month's last day,
         ' e.g. 28 for month 2 in a non-leap year. The "M/yyyy" string is parsed with the current
         ' culture.
-        dpToDate.Value = DateAdd("d", -1, DateAdd("m", DateDiff("m", DTmonth_from.Value, DTmonth_from.Value, VB.FirstDayOfWeek.Sunday, VB.FirstWeekOfYear.Jan1) + 1, CDate(Month(DTmonth_from.Value) & "/" & Year(dpAllYear.Value))))
+        dpToDate.Value = DateAdd("d", -1, DateAdd("m", DateDiff("m", DTmonth_from.Value, DTmonth_from.Value, VB.FirstDayOfWeek.Sunday, VB.FirstWeekOfYear.Jan1) + 1, CDate(Month(DTmonth_from.Value) & "/" & Year(dpFromDate.Value))))
 
     End Sub
 

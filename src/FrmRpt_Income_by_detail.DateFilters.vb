@@ -88,7 +88,7 @@ Partial Public Class FrmRpt_Income_by_detail
         ' gives today's date in 2025.
         _Date = Today.AddYears(Year(dpYear.Value) + 1 - Today.Year)
         dpAllYear.Value = _Date
-        dpFromDate.Value = CDate("1/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy"))
+        dpFromDate.Value = CDate("1/" & Format(dpMonth.Value, "MM") & "/" & Format(If(Month(dpMonth.Value) < 10, dpAllYear.Value, dpYear.Value), "yyyy"))
         DTmonth_from.Value = dpMonth.Value
 
     End Sub

@@ -118,12 +118,13 @@ Partial Public Class FrmRpt_Table_money
         ' This keeps today's day and month in the year before dpAllYear.
         D = Today.AddYears(Year(dpAllYear.Value) - 1 - Today.Year)
         dpYear.Value = D
-        ' This is the first day of dpMonth's month in dpYear's year, parsed day-first.
-        dpFromDate.Value = CDate("1/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy"))
+        ' This is the first day of dpMonth's month, in dpYear's year for October to December and
+        ' in dpAllYear's for the other months, parsed day-first.
+        dpFromDate.Value = CDate("1/" & Format(dpMonth.Value, "MM") & "/" & Format(If(Month(dpMonth.Value) < 10, dpAllYear.Value, dpYear.Value), "yyyy"))
         DTmonth_from.Value = dpMonth.Value
         ' DateDiff of a date with itself is 0, so this is the first of the month plus one month
         ' minus one day, which is the last day. For month 4, 1 May minus a day gives 30 April.
-        dpToDate.Value = DateAdd("d", -1, DateAdd("m", DateDiff("m", DTmonth_from.Value, DTmonth_from.Value) + 1, CDate(Month(DTmonth_from.Value) & "/" & Year(dpAllYear.Value))))
+        dpToDate.Value = DateAdd("d", -1, DateAdd("m", DateDiff("m", DTmonth_from.Value, DTmonth_from.Value) + 1, CDate(Month(DTmonth_from.Value) & "/" & Year(dpFromDate.Value))))
     End Sub
 
     Private Sub rdo_All_Cus_MouseClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles rdo_All_Cus.MouseClick

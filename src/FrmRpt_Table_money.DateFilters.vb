@@ -30,7 +30,7 @@ Partial Public Class FrmRpt_Table_money
         Dim DT As Date = Now
         DT = Today.AddYears(Year(dpYear.Value) + 1 - Today.Year)
         dpAllYear.Value = DT
-        dpFromDate.Value = CDate("1/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy"))
+        dpFromDate.Value = CDate("1/" & Format(dpMonth.Value, "MM") & "/" & Format(If(Month(dpMonth.Value) < 10, dpAllYear.Value, dpYear.Value), "yyyy"))
         ' dpAllYear is set before this line because copying the month fires
         ' DTmonth_from_ValueChanged when the value changes, and that handler reads dpAllYear.
         DTmonth_from.Value = dpMonth.Value

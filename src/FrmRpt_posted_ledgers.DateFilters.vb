@@ -24,7 +24,7 @@ Partial Public Class FrmRpt_posted_ledgers
         dpAllYear.Value = tDate
         ' Setting dpFromDate raises dpFromDate_ValueChanged, which rewrites txtNo_id and the
         ' DT_date range.
-        dpFromDate.Value = "1/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy")
+        dpFromDate.Value = "1/" & Format(dpMonth.Value, "MM") & "/" & Format(If(Month(dpMonth.Value) < 10, dpAllYear.Value, dpYear.Value), "yyyy")
         DTmonth_from.Value = dpMonth.Value
  
 

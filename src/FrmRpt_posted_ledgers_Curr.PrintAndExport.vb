@@ -163,9 +163,9 @@ Partial Public Class FrmRpt_posted_ledgers_Curr
         date1 = Now
         date1 = Today.AddYears(Year(dpAllYear.Value) - 1 - Today.Year)
         dpYear.Value = date1
-        dpFromDate.Value = CDate("1/" + Format(dpMonth.Value, "MM") + "/" + Format(dpYear.Value, "yyyy"))
+        dpFromDate.Value = CDate("1/" + Format(dpMonth.Value, "MM") + "/" + Format(If(Month(dpMonth.Value) < 10, dpAllYear.Value, dpYear.Value), "yyyy"))
         DTmonth_from.Value = dpMonth.Value
-        dpToDate.Value = DateAdd("d", -1, (DateAdd("m", DateDiff("m", Me.DTmonth_from.Value, (Me.DTmonth_from.Value), FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1) + 1, CDate(Month(Me.DTmonth_from.Value) & "/" & Year(Me.dpAllYear.Value)))))
+        dpToDate.Value = DateAdd("d", -1, (DateAdd("m", DateDiff("m", Me.DTmonth_from.Value, (Me.DTmonth_from.Value), FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1) + 1, CDate(Month(Me.DTmonth_from.Value) & "/" & Year(Me.dpFromDate.Value)))))
         Exit Sub
     End Sub
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
@@ -248,7 +248,7 @@ Partial Public Class FrmRpt_posted_ledgers_Curr
         date1 = Now
         date1 = Today.AddYears(Year(dpYear.Value) + 1 - Today.Year)
         dpAllYear.Value = date1
-        dpFromDate.Value = CDate("1/" + Format(dpMonth.Value, "MM") + "/" + Format(dpYear.Value, "yyyy"))
+        dpFromDate.Value = CDate("1/" + Format(dpMonth.Value, "MM") + "/" + Format(If(Month(dpMonth.Value) < 10, dpAllYear.Value, dpYear.Value), "yyyy"))
         DTmonth_from.Value = dpMonth.Value
     End Sub
 

@@ -64,9 +64,9 @@ Partial Public Class FrmRpt_water_install
         DATE_1 = Today.AddYears(Year(dpAllYear.Value) - 1 - Today.Year)
         dpYear.Value = DATE_1
 
-        dpFromDate.Value = "1" & "/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy")
+        dpFromDate.Value = "1" & "/" & Format(dpMonth.Value, "MM") & "/" & Format(If(Month(dpMonth.Value) < 10, dpAllYear.Value, dpYear.Value), "yyyy")
         DTmonth_from.Value = dpMonth.Value
-        dpToDate.Value = DateAdd("d", -1, DateAdd("m", DateDiff("m", DTmonth_from.Value, DTmonth_from.Value, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1) + 1, CDate(CStr(Month(DTmonth_from.Value)) & "/" & CStr(Year(dpAllYear.Value)))))
+        dpToDate.Value = DateAdd("d", -1, DateAdd("m", DateDiff("m", DTmonth_from.Value, DTmonth_from.Value, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1) + 1, CDate(CStr(Month(DTmonth_from.Value)) & "/" & CStr(Year(dpFromDate.Value)))))
 
     End Sub
 
@@ -174,7 +174,7 @@ Partial Public Class FrmRpt_water_install
         DATE_1 = Today.AddYears(Year(Me.dpYear.Value) + 1 - Today.Year)
         dpAllYear.Value = DATE_1
 
-        dpFromDate.Value = "1" & "/" & Format(dpMonth.Value, "MM") & "/" & Format(dpYear.Value, "yyyy")
+        dpFromDate.Value = "1" & "/" & Format(dpMonth.Value, "MM") & "/" & Format(If(Month(dpMonth.Value) < 10, dpAllYear.Value, dpYear.Value), "yyyy")
         DTmonth_from.Value = dpMonth.Value
 
     End Sub

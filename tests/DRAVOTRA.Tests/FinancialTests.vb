@@ -397,6 +397,26 @@ Public Class FinancialTests
                End Sub)
     End Sub
 
+    ''' <summary>
+    ''' The hidden year pickers keep the picked month in its fiscal year: March of the year ending
+    ''' in 2046 is March 2046, and a start year of 2040 gives March 2041.
+    ''' </summary>
+    <Theory>
+    <InlineData("FrmRpt_Financial_Table2")>
+    <InlineData("FrmRpt_Budget_Expence")>
+    <InlineData("FrmRpt_Income_by_Cat")>
+    Public Sub TheYearPickersKeepTheMonthInItsFiscalYear(ByVal form As String)
+        Ui.Run(Sub()
+                   Dim f = Open(form)
+                   C(f, "dpMonth").Value = #3/1/2045#
+                   C(f, "dpAllYear").Value = #6/1/2046#
+                   Assert.Equal("01/03/2046 - 31/03/2046", Period(f))
+                   C(f, "dpYear").Value = #6/1/2040#
+                   Assert.Equal("01/03/2041 - 31/03/2041", Period(f))
+                   Done(f)
+               End Sub)
+    End Sub
+
     ''' <summary>A month's previous period runs to the month before it: January's to December of the year before.</summary>
     <Theory>
     <InlineData("FrmRpt_Financial_statment")>
