@@ -40,8 +40,8 @@ Partial Public Class FrmRpt_Gen_jurnal
         ' The date strings here are built day first, so parsing assumes a dd/MM culture. Under a
         ' month-first culture, "01/07" would read as 7 January.
         dpFromDate.Value = CDate("1" & "/" & Format(dpMonth.Value, "MM") & "/" & Format(If(Month(dpMonth.Value) < 10, dpAllYear.Value, dpYear.Value), "yyyy"))
-        ' Assigning DTmonth_from raises its handler, which recomputes dpToDate after dpFromDate
-        ' has been set.
+        ' The chosen month's last day: DTmonth_from's handler runs only when its value changes.
+        dpToDate.Value = DateAdd(DateInterval.Day, -1, DateAdd(DateInterval.Month, 1, dpFromDate.Value))
         DTmonth_from.Value = dpMonth.Value
 
     End Sub

@@ -405,6 +405,7 @@ Public Class FinancialTests
     <InlineData("FrmRpt_Financial_Table2")>
     <InlineData("FrmRpt_Budget_Expence")>
     <InlineData("FrmRpt_Income_by_Cat")>
+    <InlineData("FrmRpt_Gen_jurnal")>
     Public Sub TheYearPickersKeepTheMonthInItsFiscalYear(ByVal form As String)
         Ui.Run(Sub()
                    Dim f = Open(form)
