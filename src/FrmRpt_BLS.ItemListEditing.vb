@@ -34,11 +34,11 @@ Partial Public Class FrmRpt_BLS
         End If
         Rs28.Close()
         ' Index 0 means no donor filter, so the fragment is empty. Otherwise it is an AND clause
-        ' on AP_Donnor.Don_ID that is added to report queries.
+        ' on Don_ID that is added to report queries.
         If Cmb_donner.SelectedIndex = 0 Then
-            shr_cuntry = ""
+            Shr_Donnor = ""
         Else
-            shr_cuntry = " AND AP_Donnor.Don_ID = N'" & Replace(txtdonner_ID.Text, "'", "''") & "' "
+            Shr_Donnor = " AND Don_ID = N'" & Replace(txtdonner_ID.Text, "'", "''") & "' "
         End If
     End Sub
 

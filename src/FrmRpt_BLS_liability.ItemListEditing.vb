@@ -38,12 +38,12 @@ Partial Public Class FrmRpt_BLS_liability
             txtdonner_ID.Text = Trim(RsTmp.Fields("Don_ID").Value)
         End If
         RsTmp.Close()
-        ' Index 0 means all donors, so no filter fragment is set. Otherwise shr_cuntry holds an
+        ' Index 0 means all donors, so no filter fragment is set. Otherwise Shr_Donnor holds an
         ' AND condition on the donor id.
         If Cmb_donner.SelectedIndex = 0 Then
-            shr_cuntry = ""
+            Shr_Donnor = ""
         Else
-            shr_cuntry = " AND AP_Donnor.Don_ID = N'" & Replace(txtdonner_ID.Text, "'", "''") & "' "
+            Shr_Donnor = " AND Don_ID = N'" & Replace(txtdonner_ID.Text, "'", "''") & "' "
         End If
     End Sub
     Private Sub DT6month2_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DT6month2.ValueChanged

@@ -42,10 +42,10 @@ Partial Public Class FrmRpt_Income_by_Cat
         ' Index 0 clears the filter so no donor restriction applies. Otherwise the filter is kept
         ' as an SQL fragment starting with AND, to be appended to an existing WHERE clause.
         If Cmb_donner.SelectedIndex = 0 Then
-            AllUser.shr_cuntry = ""
+            AllUser.Shr_Donnor = ""
 
         Else
-            AllUser.shr_cuntry = " AND AP_Donnor.Don_ID = N'" & Apostrophe(txtdonner_ID.Text) & "' "
+            AllUser.Shr_Donnor = " AND Don_ID = N'" & Apostrophe(txtdonner_ID.Text) & "' "
 
         End If
     End Sub

@@ -42,12 +42,12 @@ Partial Public Class FrmRpt_Income_by_detail
         End If
         rs.Close()
 
-        ' Index 0 means every donor, so the filter is empty. Any other choice adds a Don_ID clause
-        ' on AP_Donnor to shr_cuntry.
+        ' Index 0 means every donor, so the filter is empty. Any other choice puts a Don_ID clause
+        ' in Shr_Donnor.
         If Cmb_donner.SelectedIndex = 0 Then
-            shr_cuntry = ""
+            Shr_Donnor = ""
         Else
-            shr_cuntry = " AND AP_Donnor.Don_ID = N'" & Apostrophe(txtdonner_ID.Text) & "' "
+            Shr_Donnor = " AND Don_ID = N'" & Apostrophe(txtdonner_ID.Text) & "' "
 
         End If
 

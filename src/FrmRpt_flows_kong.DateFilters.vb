@@ -243,8 +243,6 @@ Partial Public Class FrmRpt_flows_kong
 
         If rs.RecordCount > 0 Then
             txt_Depart_sub_id.Text = Trim(rs.Fields("Depart_sub_id").Value)
-            ' AllUser.shr_cuntry is also written by the donor handler, so whichever runs last
-            ' decides its value.
             AllUser.shr_cuntry = " AND gen_jn.Depart_sub_id = N'" & Replace(txt_Depart_sub_id.Text, "'", "''") & "' "
             AllUser.shr_Department = " AND Opening.Depart_sub_id = N'" & Replace(txt_Depart_sub_id.Text, "'", "''") & "' "
         End If
@@ -345,9 +343,9 @@ Partial Public Class FrmRpt_flows_kong
         ' The first entry sets no donor filter. Any other entry filters on the id looked up just
         ' above.
         If Cmb_donner.SelectedIndex = 0 Then
-            AllUser.shr_cuntry = ""
+            AllUser.Shr_Donnor = ""
         Else
-            AllUser.shr_cuntry = " AND AP_Donnor.Don_ID = N'" & Replace(txtdonner_ID.Text, "'", "''") & "' "
+            AllUser.Shr_Donnor = " AND Don_ID = N'" & Replace(txtdonner_ID.Text, "'", "''") & "' "
         End If
 
     End Sub

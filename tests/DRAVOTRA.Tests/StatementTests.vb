@@ -26,6 +26,7 @@ Public Class StatementTests
         SignIn("stmt", "stmt")
         Assert.Equal("stmt", AllUser.MUserID)
         AllUser.Lang = False
+        AddDonors()
         Return Steps.Open(NewForm(name))
     End Function
 
@@ -443,6 +444,11 @@ Public Class StatementTests
                    Run(f, "ໃບລາຍງານ")
                    CType(C(f, "chk_department"), CheckBox).Checked = False
                    Assert.Equal(1700D, CDec(Scalar("SELECT amt FROM RPT_" & table & " WHERE SF_id = '13'")))
+                   ' Donor D1 picked before sub-department S1: both filters hold, S1's 1000 of D1 alone.
+                   PickDonorThenSubDepartment(f)
+                   Run(f, "ໃບລາຍງານ")
+                   CType(C(f, "chk_department"), CheckBox).Checked = False
+                   Assert.Equal(1000D, CDec(Scalar("SELECT amt FROM RPT_" & table & " WHERE SF_id = '13'")))
                End Sub)
     End Sub
 

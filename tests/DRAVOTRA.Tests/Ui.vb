@@ -260,4 +260,23 @@ Public Module Steps
         C(f, "Cmb_Depart").SelectedItem = "ພະແນກບັນຊີ"
         C(f, "Cmb_Depart").SelectedItem = "ພະແນກ 2"
     End Sub
+
+    ''' <summary>Donors D1 and D2, for the donor list of a form opened after.</summary>
+    Public Sub AddDonors()
+        Q("DELETE FROM AP_Donnor WHERE Don_ID IN ('D1', 'D2')")
+        Q("INSERT INTO AP_Donnor (Don_ID, Don_Sym, Don_Nm_L) VALUES ('D1', 'D1', 'ທຶນ D1'), ('D2', 'D2', 'ທຶນ D2')")
+    End Sub
+
+    ''' <summary>
+    ''' Gives the journal lines to donor D1 and a copy of sub-department S1's lines to donor D2,
+    ''' then, with the sub-department filter off, picks donor D1 and after it sub-department S1,
+    ''' the first of department 1.
+    ''' </summary>
+    Public Sub PickDonorThenSubDepartment(ByVal f As Form)
+        Q("UPDATE gen_jn SET don_id = 'D1'")
+        Q("INSERT INTO gen_jn (ac_code, date_work, com_id, amt_dr, amt_cr, Depart_sub_id, don_id) SELECT ac_code, date_work, com_id, amt_dr, amt_cr, Depart_sub_id, 'D2' FROM gen_jn WHERE Depart_sub_id = 'S1'")
+        C(f, "Cmb_donner").SelectedItem = "D1"
+        C(f, "Cmb_Depart").SelectedItem = "ພະແນກບັນຊີ"
+        C(f, "chk_department").Checked = True
+    End Sub
 End Module
