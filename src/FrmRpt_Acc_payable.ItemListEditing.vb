@@ -39,11 +39,11 @@ Partial Public Class FrmRpt_Acc_payable
         If Rsdonner.RecordCount > 0 Then txtdonner_ID.Text = Trim(Rsdonner.Fields("Don_ID").Value)
         Rsdonner.Close()
 
-        ' Index 0 clears the donor condition in shr_cuntry. Any other index adds a Don_ID match.
+        ' Index 0 clears the donor condition in Shr_Donnor. Any other index adds a Don_ID match.
         If Cmb_donner.SelectedIndex = 0 Then
-            shr_cuntry = ""
+            Shr_Donnor = ""
         Else
-            shr_cuntry = " AND AP_Donnor.Don_ID = N'" & Apostrophe(txtdonner_ID.Text) & "' "
+            Shr_Donnor = " AND Don_ID = N'" & Apostrophe(txtdonner_ID.Text) & "' "
         End If
 
     End Sub

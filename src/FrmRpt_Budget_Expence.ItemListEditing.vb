@@ -38,12 +38,12 @@ Partial Public Class FrmRpt_Budget_Expence
             Me.txtdonner_ID.Text = Trim(Rs!Don_ID)
         End If
         Rs.Close()
-        ' Index 0 clears the donor filter. Any other index restricts shr_cuntry to the looked-up
+        ' Index 0 clears the donor filter. Any other index restricts Shr_Donnor to the looked-up
         ' Don_ID.
         If Me.Cmb_donner.SelectedIndex = 0 Then
-            shr_cuntry = ""
+            Shr_Donnor = ""
         Else
-            shr_cuntry = " AND AP_Donnor.Don_ID = N'" & Replace(txtdonner_ID.Text, "'", "''") & "' "
+            Shr_Donnor = " AND Don_ID = N'" & Replace(txtdonner_ID.Text, "'", "''") & "' "
         End If
     End Sub
 

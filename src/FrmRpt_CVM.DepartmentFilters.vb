@@ -171,8 +171,6 @@ Partial Public Class FrmRpt_CVM
         MDConnection.LoadRs("Select * From Depart_sub Where Depart_sub_nm=N'" & Replace(Trim(Cmb_Depart_sub.Text), "'", "''") & "'   ", RsSub)
         If RsSub.RecordCount > 0 Then
             txt_Depart_sub_id.Text = Trim(RsSub.Fields("Depart_sub_id").Value)
-            ' shr_cuntry is also written by the donor combo, so whichever selection changed last
-            ' decides this filter.
             shr_cuntry = " AND gen_jn.Depart_sub_id = N'" & Replace(txt_Depart_sub_id.Text, "'", "''") & "' "
             shr_Department = " AND Opening.Depart_sub_id = N'" & Replace(txt_Depart_sub_id.Text, "'", "''") & "' "
         End If
@@ -262,9 +260,9 @@ Partial Public Class FrmRpt_CVM
         RsDon.Close()
         ' The first donor entry clears the donor filter instead of filtering by its id.
         If Cmb_donner.SelectedIndex = 0 Then
-            shr_cuntry = ""
+            Shr_Donnor = ""
         Else
-            shr_cuntry = " AND AP_Donnor.Don_ID = N'" & Replace(txtdonner_ID.Text, "'", "''") & "' "
+            Shr_Donnor = " AND Don_ID = N'" & Replace(txtdonner_ID.Text, "'", "''") & "' "
         End If
     End Sub
 

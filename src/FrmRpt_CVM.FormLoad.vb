@@ -59,6 +59,7 @@ Partial Public Class FrmRpt_CVM
         Cmb_donner.Items.Add("All")
         load_Cmb("select Don_Sym from AP_Donnor   ", "Don_Sym", Cmb_donner)
         If Cmb_donner.Items.Count > 0 Then Cmb_donner.SelectedIndex = 0
+        shr_cuntry = ""
         ' Load_Header has to run before OptMonth is checked. Checking it raises
         ' OptMonth_CheckedChanged, which fills txtNo_id and the totals, so that later text is what
         ' stays on screen.

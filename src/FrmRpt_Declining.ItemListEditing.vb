@@ -38,12 +38,12 @@ Partial Public Class FrmRpt_Declining
         ' filter below.
         If Rs.RecordCount > 0 Then txtdonner_ID.Text = Trim(Rs.Fields("Don_ID").Value)
         Rs.Close()
-        ' Index 0 means all donors. shr_cuntry is left empty, so no donor condition is added to
+        ' Index 0 means all donors. Shr_Donnor is left empty, so no donor condition is added to
         ' the report query.
         If Cmb_donner.SelectedIndex = 0 Then
-            shr_cuntry = ""
+            Shr_Donnor = ""
         Else
-            shr_cuntry = " AND AP_Donnor.Don_ID = N'" & Apostrophe(txtdonner_ID.Text) & "' "
+            Shr_Donnor = " AND Don_ID = N'" & Apostrophe(txtdonner_ID.Text) & "' "
 
         End If
     End Sub

@@ -47,12 +47,12 @@ Partial Public Class FrmRpt_Financial_Table1
         ' If no donor matches, txtdonner_ID keeps its previous value.
         If MRs.RecordCount > 0 Then txtdonner_ID.Text = Trim(MRs("Don_ID").Value)
         MRs.Close()
-        ' shr_cuntry holds a SQL fragment that begins with AND. Index 0 leaves it empty, which
+        ' Shr_Donnor holds a SQL fragment that begins with AND. Index 0 leaves it empty, which
         ' means no donor filter.
         If Cmb_donner.SelectedIndex = 0 Then
-            shr_cuntry = ""
+            Shr_Donnor = ""
         Else
-            shr_cuntry = " AND AP_Donnor.Don_ID = N'" & Apostrophe(txtdonner_ID.Text) & "' "
+            Shr_Donnor = " AND Don_ID = N'" & Apostrophe(txtdonner_ID.Text) & "' "
         End If
 
 

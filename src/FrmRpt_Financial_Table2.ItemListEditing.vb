@@ -49,13 +49,13 @@ Partial Public Class FrmRpt_Financial_Table2
         End If
         rs_1.Close()
 
-        ' Index 0 means all donors, and an empty shr_cuntry applies no filter. Any other entry is
+        ' Index 0 means all donors, and an empty Shr_Donnor applies no filter. Any other entry is
         ' an AND clause, so it must be appended after a WHERE.
         If Cmb_donner.SelectedIndex = 0 Then
-            shr_cuntry = ""
+            Shr_Donnor = ""
             Exit Sub
         Else
-            shr_cuntry = " AND AP_Donnor.Don_ID = N'" & Apostrophe(txtdonner_ID.Text) & "' "
+            Shr_Donnor = " AND Don_ID = N'" & Apostrophe(txtdonner_ID.Text) & "' "
 
         End If
 

@@ -42,12 +42,12 @@ Partial Public Class FrmRpt_Financial_Table3
         rs.Close()
 
         ' Index 0 clears the donor filter. Any other choice builds an AND clause on
-        ' AP_Donnor.Don_ID for later queries.
+        ' Don_ID for later queries.
         If Cmb_donner.SelectedIndex = 0 Then
-            shr_cuntry = ""
+            Shr_Donnor = ""
 
         Else
-            shr_cuntry = " AND AP_Donnor.Don_ID = N'" & Functions.Apostrophe(txtdonner_ID.Text) & "' "
+            Shr_Donnor = " AND Don_ID = N'" & Functions.Apostrophe(txtdonner_ID.Text) & "' "
 
         End If
 

@@ -37,12 +37,12 @@ Partial Public Class FrmRpt_Financial_statment
             txtdonner_ID.Text = Trim(MRs.Fields("Don_ID").Value)
         End If
         MRs.Close()
-        ' Index 0 means all donors, so the filter is left empty. Otherwise shr_cuntry is a
+        ' Index 0 means all donors, so the filter is left empty. Otherwise Shr_Donnor is a
         ' fragment starting with " AND", to be appended to a report WHERE clause.
         If Cmb_donner.SelectedIndex = 0 Then
-            shr_cuntry = ""
+            Shr_Donnor = ""
         Else
-            shr_cuntry = " AND AP_Donnor.Don_ID = N'" & Apostrophe(txtdonner_ID.Text) & "' "
+            Shr_Donnor = " AND Don_ID = N'" & Apostrophe(txtdonner_ID.Text) & "' "
         End If
     End Sub
 

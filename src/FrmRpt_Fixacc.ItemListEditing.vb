@@ -28,9 +28,9 @@ Partial Public Class FrmRpt_Fixacc
         If Rec.RecordCount > 0 Then txtdonner_ID.Text = Trim(Rec.Fields("Don_ID").Value)
         Rec.Close()
         ' Index 0 means all donors, so the filter is empty. Any other index adds a clause on
-        ' AP_Donnor.Don_ID for the chosen donor.
-        If Cmb_donner.SelectedIndex = 0 Then shr_cuntry = ""
-        If Cmb_donner.SelectedIndex <> 0 Then shr_cuntry = " AND AP_Donnor.Don_ID = N'" & Apostrophe(txtdonner_ID.Text) & "' "
+        ' Don_ID for the chosen donor.
+        If Cmb_donner.SelectedIndex = 0 Then Shr_Donnor = ""
+        If Cmb_donner.SelectedIndex <> 0 Then Shr_Donnor = " AND Don_ID = N'" & Apostrophe(txtdonner_ID.Text) & "' "
     End Sub
     Private Sub DT6month2_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DT6month2.ValueChanged
         Dim PrevYearDate As Date = Now

@@ -12,6 +12,7 @@ Public Class FinancialTests
         Q("DELETE FROM AP_Users WHERE usr_id = 'fin'")
         Q("INSERT INTO AP_Users (usr_id, usr_nm, usr_pwd, usr_status, off_id, depart_id, usr_write, usr_edit, usr_delete) VALUES ('fin', 'ບັນຊີ', 'fin', 'Admin', '0101', '01', 1, 1, 1)")
         SignIn("fin", "fin")
+        AddDonors()
         Return Steps.Open(f)
     End Function
 
@@ -111,6 +112,10 @@ Public Class FinancialTests
                    TickSubDepartment(f) : Run(f)
                    Assert.Equal(1000D, CDec(Scalar("SELECT amt FROM RPT_BLS_liability WHERE SF_id = 'II'")))
                    f.chk_department.Checked = False
+                   ' Donor D1 picked before sub-department S1: both filters hold.
+                   PickDonorThenSubDepartment(f) : Run(f)
+                   Assert.Equal(1000D, CDec(Scalar("SELECT amt FROM RPT_BLS_liability WHERE SF_id = 'II'")))
+                   f.chk_department.Checked = False
                    Done(f)
                End Sub)
     End Sub
@@ -175,6 +180,10 @@ Public Class FinancialTests
                    SwitchToDepartmentWithoutSubDepartments(f)
                    Run(f)
                    Assert.Equal(1500D, CDec(Scalar("SELECT amt FROM RPT_In_come_by_cat WHERE SF_id = 'I'")))
+                   ' Donor D1 picked before sub-department S1: both filters hold.
+                   PickDonorThenSubDepartment(f)
+                   Run(f)
+                   Assert.Equal(1000D, CDec(Scalar("SELECT amt FROM RPT_In_come_by_cat WHERE SF_id = 'I'")))
                    C(f, "chk_department").Checked = False
                    Done(f)
                End Sub)
@@ -225,6 +234,11 @@ Public Class FinancialTests
                    f.Button3.PerformClick()
                    Assert.Equal(1000D, CDec(Scalar("SELECT Curr_ton FROM RPT_Budget_Expence WHERE ac_code = '1101'")))
                    f.chk_department.Checked = False
+                   ' Donor D1 picked before sub-department S1: both filters hold.
+                   PickDonorThenSubDepartment(f)
+                   f.Button3.PerformClick()
+                   Assert.Equal(1000D, CDec(Scalar("SELECT Curr_ton FROM RPT_Budget_Expence WHERE ac_code = '1101'")))
+                   f.chk_department.Checked = False
                    Done(f)
                End Sub)
     End Sub
@@ -255,6 +269,10 @@ Public Class FinancialTests
                    ' Sub-department S1 ticked: line 02 takes only its capital of 1000.
                    f.txtQty_lit.Text = "100"
                    TickSubDepartment(f) : Run(f)
+                   Assert.Equal(1000D, CDec(Scalar("SELECT Income FROM CVM WHERE SF_id = '02'")))
+                   f.chk_department.Checked = False
+                   ' Donor D1 picked before sub-department S1: both filters hold.
+                   PickDonorThenSubDepartment(f) : Run(f)
                    Assert.Equal(1000D, CDec(Scalar("SELECT Income FROM CVM WHERE SF_id = '02'")))
                    f.chk_department.Checked = False
                    Done(f)
