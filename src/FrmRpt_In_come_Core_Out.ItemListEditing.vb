@@ -41,12 +41,12 @@ Partial Public Class FrmRpt_In_come_Core_Out
             txtdonner_ID.Text = Trim(rs("Don_ID").Value)
         End If
         If rs.State = 1 Then rs.Close()
-        ' Index 0 means all donors and clears the filter. Otherwise shr_cuntry holds a clause that
+        ' Index 0 means all donors and clears the filter. Otherwise Shr_Donnor holds a clause that
         ' starts with AND, so it has to follow an existing WHERE condition.
         If Cmb_donner.SelectedIndex = 0 Then
-            shr_cuntry = ""
+            Shr_Donnor = ""
         Else
-            shr_cuntry = " AND AP_Donnor.Don_ID = N'" & Replace(txtdonner_ID.Text, "'", "''") & "' "
+            Shr_Donnor = " AND Don_ID = N'" & Replace(txtdonner_ID.Text, "'", "''") & "' "
         End If
     End Sub
 

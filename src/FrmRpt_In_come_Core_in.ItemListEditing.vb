@@ -37,12 +37,12 @@ Partial Public Class FrmRpt_In_come_Core_in
             txtdonner_ID.Text = Trim(Rs_cate.Fields("Don_ID").Value)
         End If
         Rs_cate.Close()
-        ' Index 0 clears the donor filter. Otherwise shr_cuntry holds an SQL fragment starting
+        ' Index 0 clears the donor filter. Otherwise Shr_Donnor holds an SQL fragment starting
         ' with AND that limits rows to this donor.
         If Cmb_donner.SelectedIndex = 0 Then
-            AllUser.shr_cuntry = ""
+            AllUser.Shr_Donnor = ""
         Else
-            AllUser.shr_cuntry = " AND AP_Donnor.Don_ID = N'" & Apostrophe(txtdonner_ID.Text) & "' "
+            AllUser.Shr_Donnor = " AND Don_ID = N'" & Apostrophe(txtdonner_ID.Text) & "' "
         End If
 
     End Sub

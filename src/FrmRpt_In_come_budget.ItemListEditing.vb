@@ -58,13 +58,13 @@ Partial Public Class FrmRpt_In_come_budget
             txtdonner_ID.Text = Trim(RsP.Fields("Don_ID").Value)
         End If
         RsP.Close()
-        ' Index 0 means all donors, so the filter is empty. Otherwise shr_cuntry is a SQL fragment
-        ' that joins on AP_Donnor. When no donor row matches, txtdonner_ID keeps its earlier
+        ' Index 0 means all donors, so the filter is empty. Otherwise Shr_Donnor is a SQL fragment
+        ' on Don_ID. When no donor row matches, txtdonner_ID keeps its earlier
         ' value, and that value is used here.
         If Cmb_donner.SelectedIndex = 0 Then
-            shr_cuntry = ""
+            Shr_Donnor = ""
         Else
-            shr_cuntry = " AND AP_Donnor.Don_ID = N'" & Apostrophe(txtdonner_ID.Text) & "' "
+            Shr_Donnor = " AND Don_ID = N'" & Apostrophe(txtdonner_ID.Text) & "' "
         End If
 
     End Sub

@@ -183,8 +183,6 @@ Partial Public Class FrmRpt_Statement_of_cash_flows1
                     ' Raises Cmb_Depart_sub_SelectedIndexChanged, so txt_Depart_sub_id is already
                     ' current when the filters below are built.
                     Cmb_Depart_sub.SelectedIndex = 0
-                    ' shr_cuntry is also written by the donor combo, so whichever of the two
-                    ' changed last replaces the other's filter.
                     shr_cuntry = " AND gen_jn.Depart_sub_id = N'" & txt_Depart_sub_id.Text & "' "
                     shr_Department = " AND Opening.Depart_sub_id = N'" & txt_Depart_sub_id.Text & "' "
                 Else
@@ -294,9 +292,9 @@ Partial Public Class FrmRpt_Statement_of_cash_flows1
         ' The first item clears the donor filter. If the lookup above finds nothing, txtdonner_ID
         ' keeps its earlier value.
         If Cmb_donner.SelectedIndex = 0 Then
-            shr_cuntry = ""
+            Shr_Donnor = ""
         Else
-            shr_cuntry = " AND AP_Donnor.Don_ID = N'" & txtdonner_ID.Text & "' "
+            Shr_Donnor = " AND Don_ID = N'" & txtdonner_ID.Text & "' "
         End If
     End Sub
 

@@ -222,8 +222,7 @@ Partial Public Class FrmRpt_business
         LoadRs("Select * From Depart_sub Where Depart_sub_nm=N'" & Replace(Trim(Cmb_Depart_sub.Text), "'", "''") & "'   ", rsDepartSub)
         If rsDepartSub.RecordCount > 0 Then
             txt_Depart_sub_id.Text = Trim(rsDepartSub!Depart_sub_id)
-            ' The same sub-department id filters both gen_jn and Opening rows. shr_cuntry is also
-            ' written by Cmb_donner, so the most recent of the two selections decides its value.
+            ' The same sub-department id filters both gen_jn and Opening rows.
             shr_cuntry = " AND gen_jn.Depart_sub_id = N'" & Replace(txt_Depart_sub_id.Text, "'", "''") & "' "
             shr_Department = " AND Opening.Depart_sub_id = N'" & Replace(txt_Depart_sub_id.Text, "'", "''") & "' "
         End If
@@ -330,9 +329,9 @@ Partial Public Class FrmRpt_business
         ' The first entry removes the donor filter. Any other entry filters by the looked-up
         ' Don_ID, which keeps its previous value if no row matches.
         If Cmb_donner.SelectedIndex = 0 Then
-            shr_cuntry = ""
+            Shr_Donnor = ""
         Else
-            shr_cuntry = " AND AP_Donnor.Don_ID = N'" & Replace(txtdonner_ID.Text, "'", "''") & "' "
+            Shr_Donnor = " AND Don_ID = N'" & Replace(txtdonner_ID.Text, "'", "''") & "' "
         End If
     End Sub
 

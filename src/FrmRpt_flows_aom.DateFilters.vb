@@ -234,8 +234,6 @@ Partial Public Class FrmRpt_flows_aom
                 Call load_Cmb("select  *  from Depart_sub   where Depart_id=N'" & Replace(Trim(txtdepart_ID.Text), "'", "''") & "' ", "Depart_sub_nm", Cmb_Depart_sub)
                 If Cmb_Depart_sub.Items.Count > 0 Then
                     Cmb_Depart_sub.SelectedIndex = 0
-                    ' AllUser.shr_cuntry is also written by the donor handler, so whichever
-                    ' handler runs last decides its value.
                     AllUser.shr_cuntry = " AND gen_jn.Depart_sub_id = N'" & Replace(txt_Depart_sub_id.Text, "'", "''") & "' "
                     AllUser.shr_Department = " AND Opening.Depart_sub_id = N'" & Replace(txt_Depart_sub_id.Text, "'", "''") & "' "
                 Else
@@ -369,9 +367,9 @@ Partial Public Class FrmRpt_flows_aom
         ' The first entry removes the donor condition and any other entry adds a Don_ID match. The
         ' id comes from Don_Sym, not the display index.
         If Cmb_donner.SelectedIndex = 0 Then
-            AllUser.shr_cuntry = ""
+            AllUser.Shr_Donnor = ""
         Else
-            AllUser.shr_cuntry = " AND AP_Donnor.Don_ID = N'" & Replace(txtdonner_ID.Text, "'", "''") & "' "
+            AllUser.Shr_Donnor = " AND Don_ID = N'" & Replace(txtdonner_ID.Text, "'", "''") & "' "
         End If
     End Sub
 

@@ -452,6 +452,27 @@ Public Class StatementTests
                End Sub)
     End Sub
 
+    ''' <summary>A donor picked takes only its own lines: D1's opening 200 and 1000 of unit 010601, not D2's 500.</summary>
+    <Theory>
+    <InlineData("FrmRpt_In_come_budget", "In_come_by_Budget", "{0}|{2}|{3}|", "")>
+    <InlineData("FrmRpt_In_come_Core_in", "In_come_by_Core_in", "{0}|{2}|{3}|", "")>
+    <InlineData("FrmRpt_In_come_Core_Out", "In_come_by_Core_out", "{0}|{2}|{3}|", "")>
+    <InlineData("FrmRpt_business", "business", "{0}|{2}|{3}|", "")>
+    <InlineData("FrmRpt_Statement_of_cash_flows1", "Cash_flow", "{0}|{2}|{3}", "+")>
+    <InlineData("FrmRpt_flows_aom", "Cash_flow_aom", "{0}|{2}|{3}|", "")>
+    Public Sub AStatementForADonorTakesOnlyItsLines(ByVal form As String, ByVal table As String, ByVal cells As String, ByVal direct As String)
+        Ui.Run(Sub()
+                   Dim f = Open(form)
+                   Journal(f)
+                   Q("UPDATE gen_jn SET don_id = CASE com_id WHEN '010602' THEN 'D2' ELSE 'D1' END WHERE ac_code IN ('1191', '4191')")
+                   Q("UPDATE Opening SET don_id = 'D1' WHERE acc_code IN ('1191', '4191')")
+                   Lines(f, table & "_Item", String.Format(cells, "13", "2", "ທຶນ", "Capital") & ";4191 CR" & direct)
+                   CType(C(f, "Cmb_donner"), ComboBox).SelectedItem = "D1"
+                   Run(f, "ໃບລາຍງານ")
+                   Assert.Equal(1200D, CDec(Scalar("SELECT amt FROM RPT_" & table & " WHERE SF_id = '13'")))
+               End Sub)
+    End Sub
+
     ''' <summary>
     ''' A supplier found by typing its ID, key by key, is the only one listed, and ticked in both
     ''' lists gives the by-customer filter its bills' customer ID, and only that supplier's; so
