@@ -241,8 +241,7 @@ Partial Public Class FrmRpt_Table_money
                     Cmb_Depart_sub.SelectedIndex = 0
                     ' Setting SelectedIndex above fires Cmb_Depart_sub_SelectedIndexChanged, which
                     ' fills txt_Depart_sub_id first, so these filters use the newly selected
-                    ' sub-department. shr_cuntry is also written by the donor combo, so whichever
-                    ' event runs last decides that filter.
+                    ' sub-department.
                     shr_cuntry = " AND gen_jn.Depart_sub_id = N'" & Replace(txt_Depart_sub_id.Text, "'", "''") & "' "
                     shr_Department = " AND Opening.Depart_sub_id = N'" & Replace(txt_Depart_sub_id.Text, "'", "''") & "' "
                 Else
@@ -356,11 +355,9 @@ Partial Public Class FrmRpt_Table_money
         rsDonner.Close()
         ' Index 0 means no donor filter.
         If Cmb_donner.SelectedIndex = 0 Then
-            shr_cuntry = ""
+            Shr_Donnor = ""
         Else
-            ' This shares shr_cuntry with the sub-department filter on gen_jn, so selecting a
-            ' donor replaces that filter and selecting a sub-department replaces this one.
-            shr_cuntry = " AND AP_Donnor.Don_ID = N'" & Replace(txtdonner_ID.Text, "'", "''") & "' "
+            Shr_Donnor = " AND Don_ID = N'" & Replace(txtdonner_ID.Text, "'", "''") & "' "
         End If
     End Sub
 

@@ -145,10 +145,6 @@ Partial Public Class FrmRpt_water_install
             End If
         End If
     End Sub
-    ''' <summary>
-    ''' shr_cuntry is also written by the donor combo, so whichever of the two changed last decides
-    ''' its value.
-    ''' </summary>
     Private Sub Cmb_Depart_sub_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cmb_Depart_sub.SelectedIndexChanged
         Dim rs1 As ADODB.Recordset
         rs1 = New ADODB.Recordset
@@ -257,9 +253,9 @@ Partial Public Class FrmRpt_water_install
         End If
         rs1.Close()
         If Cmb_donner.SelectedIndex = 0 Then
-            shr_cuntry = ""
+            Shr_Donnor = ""
         Else
-            shr_cuntry = " AND AP_Donnor.Don_ID = N'" & Replace(txtdonner_ID.Text, "'", "''") & "' "
+            Shr_Donnor = " AND Don_ID = N'" & Replace(txtdonner_ID.Text, "'", "''") & "' "
         End If
 
     End Sub

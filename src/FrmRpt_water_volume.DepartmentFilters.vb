@@ -148,8 +148,6 @@ Partial Public Class FrmRpt_water_volume
 
                 If Cmb_Depart_sub.Items.Count > 0 Then
                     Cmb_Depart_sub.SelectedIndex = 0
-                    ' shr_cuntry is also written by the donor handler. Whichever handler runs last
-                    ' decides its value.
                     shr_cuntry = " AND gen_jn.Depart_sub_id = N'" & Replace(txt_Depart_sub_id.Text, "'", "''") & "' "
                     shr_Department = " AND Opening.Depart_sub_id = N'" & Replace(txt_Depart_sub_id.Text, "'", "''") & "' "
                 Else
@@ -290,11 +288,10 @@ Partial Public Class FrmRpt_water_volume
         Rs_Common.Close()
         ' The first donor entry means no donor filter.
         If Cmb_donner.SelectedIndex = 0 Then
-            shr_cuntry = ""
+            Shr_Donnor = ""
 
         Else
-            ' This replaces any sub-department filter held in shr_cuntry.
-            shr_cuntry = " AND AP_Donnor.Don_ID = N'" & Replace(txtdonner_ID.Text, "'", "''") & "' "
+            Shr_Donnor = " AND Don_ID = N'" & Replace(txtdonner_ID.Text, "'", "''") & "' "
         End If
 
     End Sub

@@ -204,6 +204,11 @@ Public Class FinancialTests
                    Assert.Equal(10D, CDec(Scalar("SELECT amt FROM " & table & " WHERE SF_id = ?", qtyLine)))
                    Assert.Equal(1149.9D, CDec(Scalar("SELECT amt2 FROM " & table & " WHERE SF_id = '01.1'")))
                    Assert.Contains(report, Preview().Text)
+                   ' Donor D1 picked: the lines of office 010101 alone.
+                   Q("UPDATE gen_jn SET don_id = CASE com_id WHEN '010101' THEN 'D1' ELSE 'D2' END")
+                   C(f, "Cmb_donner").SelectedItem = "D1"
+                   Run(f)
+                   Assert.Equal(1000D, CDec(Scalar("SELECT amt FROM " & table & " WHERE SF_id = '01.1'")))
                    Done(f)
                End Sub)
     End Sub
@@ -309,6 +314,11 @@ Public Class FinancialTests
                    Assert.Equal(1500D, CDec(Scalar("SELECT amt FROM KPI_Table_Item WHERE K_id = 'II'")))
                    Assert.Contains("Text24: ຫົວ FrmRpt_Table_money", Preview().Text)
                    Assert.Equal(2, Preview().Grid.Rows.Count)
+                   ' Donor D1 picked: the lines of office 010101 alone.
+                   Q("UPDATE gen_jn SET don_id = CASE com_id WHEN '010101' THEN 'D1' ELSE 'D2' END")
+                   f.Cmb_donner.SelectedItem = "D1"
+                   Run(f)
+                   Assert.Equal(1000D, CDec(Scalar("SELECT amt FROM KPI_Table_Item WHERE K_id = 'I'")))
                    Done(f)
                End Sub)
     End Sub
