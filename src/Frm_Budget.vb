@@ -321,6 +321,8 @@ Public Class Frm_Budget
         Y = DT_year1.Value.Year
         ' The plan starts on 1 January of the picked year; Save stores this as DT_Year1.
         dpFromDate.Value = Format(CDate("1/01/" & Y), "dd/MM/yyyy")
+        ' A new plan's number takes the picked year and that year's counter; edit keeps the loaded one.
+        If AllUser.EditActive = False Then Call AutoNumber()
     End Sub
     Private Sub DT_year2_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DT_year2.ValueChanged
         Dim Y As Integer

@@ -135,14 +135,17 @@ Public Class OtherScreenTests
                    f.Button2.PerformClick()
                    Assert.Contains("ມີແລ້ວ", Ui.Shown(0))
                    Dim no = f.txt_no.Text
-                   ' A second plan added after it and saved without Enter keeps no half-year sums of the first.
+                   ' A second plan added after it and saved without Enter keeps no half-year sums of the first;
+                   ' picked for the next year, it takes that year's first number.
                    f.Badd.PerformClick()
+                   f.DT_year1.Value = f.DT_year1.Value.AddYears(1)
                    f.txtAcc_code.Text = "6804"
                    Key(f.txtAcc_code, Keys.Enter)
                    f.txtAmt.Text = "600"
                    f.Button2.PerformClick()
                    f.Close()
                    Assert.Equal(0.0, CDbl(Scalar("SELECT sum6_ton FROM AP_Budget WHERE Ac_code = ?", "6804")))
+                   Assert.Equal(Year(CDate(AllUser.MWorkSetting)) + 1 & "-000001", Scalar("SELECT Auto_no FROM AP_Budget WHERE Ac_code = ?", "6804"))
 
                    Dim rs = Q("SELECT * FROM AP_Budget WHERE Ac_code = ? AND com_ID = ?", "6801", "010801")
                    Assert.Equal(1, rs.RecordCount)
