@@ -384,12 +384,12 @@ Partial Public Class FrmRpt_business
         sqlStringCom = " delete RPT_business_sum "
         MDConnection.Conn.Execute(sqlStringCom)
 
-        sqlStringCom = "   insert into  RPT_business_sum (SF_id,amt,amt2,close_amt,lck) " & _
-                        "  select LEFT (SF_id ,4) ,amt,amt2,close_amt,0 from RPT_business where LEFT (SF_id ,4)='I.1.'    "
+        sqlStringCom = "   insert into  RPT_business_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck) " & _
+                        "  select LEFT (SF_id ,4) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_business where LEFT (SF_id ,4)='I.1.'    "
         MDConnection.Conn.Execute(sqlStringCom)
 
-        sqlStringCom = "   insert into  RPT_business_sum ( SF_id,amt,amt2,close_amt,lck) " & _
-                        "  select SF_id,sum(amt),sum(amt2),sum(close_amt),1 from RPT_business_sum  group by SF_id   "
+        sqlStringCom = "   insert into  RPT_business_sum ( SF_id,amt,amt2,close_amt,open_amt,Total,lck) " & _
+                        "  select SF_id,sum(amt),sum(amt2),sum(close_amt),sum(open_amt),sum(Total),1 from RPT_business_sum  group by SF_id   "
         ' Grouping on the shortened key gives exactly one row. Example: 'I.1.1' with amt 100 and
         ' 'I.1.2' with amt 50 both become 'I.1.', and the grouped row holds 150.
         MDConnection.Conn.Execute(sqlStringCom)
@@ -400,42 +400,42 @@ Partial Public Class FrmRpt_business
         ' This update has no join condition between the two tables, so it relies on
         ' RPT_business_sum holding exactly one row. If the section has no children the table is
         ' empty and the parent keeps its earlier amounts.
-        sqlStringCom = "  update  RPT_business set RPT_business.amt= RPT_business_sum.amt ,RPT_business.amt2= RPT_business_sum.amt2 ,RPT_business.close_amt= RPT_business_sum.close_amt  from  RPT_business_sum where RPT_business.SF_id='I.1'"
+        sqlStringCom = "  update  RPT_business set RPT_business.amt= RPT_business_sum.amt ,RPT_business.amt2= RPT_business_sum.amt2 ,RPT_business.close_amt= RPT_business_sum.close_amt ,RPT_business.open_amt= RPT_business_sum.open_amt ,RPT_business.Total= RPT_business_sum.Total  from  RPT_business_sum where RPT_business.SF_id='I.1'"
         MDConnection.Conn.Execute(sqlStringCom)
 
 
         sqlStringCom = " delete RPT_business_sum "
         MDConnection.Conn.Execute(sqlStringCom)
 
-        sqlStringCom = "   insert into  RPT_business_sum (SF_id,amt,amt2,close_amt,lck) " & _
-                        "  select LEFT (SF_id ,4) ,amt,amt2,close_amt,0 from RPT_business where LEFT (SF_id ,4)='I.2.'    "
+        sqlStringCom = "   insert into  RPT_business_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck) " & _
+                        "  select LEFT (SF_id ,4) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_business where LEFT (SF_id ,4)='I.2.'    "
         MDConnection.Conn.Execute(sqlStringCom)
 
-        sqlStringCom = "   insert into  RPT_business_sum ( SF_id,amt,amt2,close_amt,lck) " & _
-                        "  select SF_id,sum(amt),sum(amt2),sum(close_amt),1 from RPT_business_sum  group by SF_id   "
+        sqlStringCom = "   insert into  RPT_business_sum ( SF_id,amt,amt2,close_amt,open_amt,Total,lck) " & _
+                        "  select SF_id,sum(amt),sum(amt2),sum(close_amt),sum(open_amt),sum(Total),1 from RPT_business_sum  group by SF_id   "
         MDConnection.Conn.Execute(sqlStringCom)
 
         sqlStringCom = " delete RPT_business_sum where lck=0 "
         MDConnection.Conn.Execute(sqlStringCom)
 
-        sqlStringCom = "  update  RPT_business set RPT_business.amt= RPT_business_sum.amt ,RPT_business.amt2= RPT_business_sum.amt2 ,RPT_business.close_amt= RPT_business_sum.close_amt  from  RPT_business_sum where RPT_business.SF_id='I.2'"
+        sqlStringCom = "  update  RPT_business set RPT_business.amt= RPT_business_sum.amt ,RPT_business.amt2= RPT_business_sum.amt2 ,RPT_business.close_amt= RPT_business_sum.close_amt ,RPT_business.open_amt= RPT_business_sum.open_amt ,RPT_business.Total= RPT_business_sum.Total  from  RPT_business_sum where RPT_business.SF_id='I.2'"
         MDConnection.Conn.Execute(sqlStringCom)
 
         sqlStringCom = " delete RPT_business_sum "
         MDConnection.Conn.Execute(sqlStringCom)
 
-        sqlStringCom = "   insert into  RPT_business_sum (SF_id,amt,amt2,close_amt,lck) " & _
-                        "  select LEFT (SF_id ,4) ,amt,amt2,close_amt,0 from RPT_business where LEFT (SF_id ,4)='I.3.'    "
+        sqlStringCom = "   insert into  RPT_business_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck) " & _
+                        "  select LEFT (SF_id ,4) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_business where LEFT (SF_id ,4)='I.3.'    "
         MDConnection.Conn.Execute(sqlStringCom)
 
-        sqlStringCom = "   insert into  RPT_business_sum ( SF_id,amt,amt2,close_amt,lck) " & _
-                        "  select SF_id,sum(amt),sum(amt2),sum(close_amt),1 from RPT_business_sum  group by SF_id   "
+        sqlStringCom = "   insert into  RPT_business_sum ( SF_id,amt,amt2,close_amt,open_amt,Total,lck) " & _
+                        "  select SF_id,sum(amt),sum(amt2),sum(close_amt),sum(open_amt),sum(Total),1 from RPT_business_sum  group by SF_id   "
         MDConnection.Conn.Execute(sqlStringCom)
 
         sqlStringCom = " delete RPT_business_sum where lck=0 "
         MDConnection.Conn.Execute(sqlStringCom)
 
-        sqlStringCom = "  update  RPT_business set RPT_business.amt= RPT_business_sum.amt ,RPT_business.amt2= RPT_business_sum.amt2 ,RPT_business.close_amt= RPT_business_sum.close_amt  from  RPT_business_sum where RPT_business.SF_id='I.3'"
+        sqlStringCom = "  update  RPT_business set RPT_business.amt= RPT_business_sum.amt ,RPT_business.amt2= RPT_business_sum.amt2 ,RPT_business.close_amt= RPT_business_sum.close_amt ,RPT_business.open_amt= RPT_business_sum.open_amt ,RPT_business.Total= RPT_business_sum.Total  from  RPT_business_sum where RPT_business.SF_id='I.3'"
         MDConnection.Conn.Execute(sqlStringCom)
 
         sqlStringCom = " delete RPT_business_sum "
@@ -444,24 +444,24 @@ Partial Public Class FrmRpt_business
         ' The group total for 'I' is built from the section totals just written to 'I.1', 'I.2'
         ' and 'I.3', so those three roll-ups must run first. LEFT(...,2) turns all three ids into
         ' 'I.', and they group into one row.
-        sqlStringCom = "   insert into  RPT_business_sum (SF_id,amt,amt2,close_amt,lck) " & _
-                        "  select LEFT (SF_id ,2) ,amt,amt2,close_amt,0 from RPT_business where SF_id='I.1'    "
+        sqlStringCom = "   insert into  RPT_business_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck) " & _
+                        "  select LEFT (SF_id ,2) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_business where SF_id='I.1'    "
         MDConnection.Conn.Execute(sqlStringCom)
-        sqlStringCom = "   insert into  RPT_business_sum (SF_id,amt,amt2,close_amt,lck) " & _
-                        "  select LEFT (SF_id ,2) ,amt,amt2,close_amt,0 from RPT_business where SF_id='I.2'    "
+        sqlStringCom = "   insert into  RPT_business_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck) " & _
+                        "  select LEFT (SF_id ,2) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_business where SF_id='I.2'    "
         MDConnection.Conn.Execute(sqlStringCom)
-        sqlStringCom = "   insert into  RPT_business_sum (SF_id,amt,amt2,close_amt,lck) " & _
-                        "  select LEFT (SF_id ,2) ,amt,amt2,close_amt,0 from RPT_business where SF_id='I.3'    "
+        sqlStringCom = "   insert into  RPT_business_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck) " & _
+                        "  select LEFT (SF_id ,2) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_business where SF_id='I.3'    "
         MDConnection.Conn.Execute(sqlStringCom)
 
-        sqlStringCom = "   insert into  RPT_business_sum ( SF_id,amt,amt2,close_amt,lck) " & _
-                        "  select SF_id,sum(amt),sum(amt2),sum(close_amt),1 from RPT_business_sum  group by SF_id   "
+        sqlStringCom = "   insert into  RPT_business_sum ( SF_id,amt,amt2,close_amt,open_amt,Total,lck) " & _
+                        "  select SF_id,sum(amt),sum(amt2),sum(close_amt),sum(open_amt),sum(Total),1 from RPT_business_sum  group by SF_id   "
         MDConnection.Conn.Execute(sqlStringCom)
 
         sqlStringCom = " delete RPT_business_sum where lck=0 "
         MDConnection.Conn.Execute(sqlStringCom)
 
-        sqlStringCom = "  update  RPT_business set RPT_business.amt= RPT_business_sum.amt ,RPT_business.amt2= RPT_business_sum.amt2 ,RPT_business.close_amt= RPT_business_sum.close_amt  from  RPT_business_sum where RPT_business.SF_id='I'"
+        sqlStringCom = "  update  RPT_business set RPT_business.amt= RPT_business_sum.amt ,RPT_business.amt2= RPT_business_sum.amt2 ,RPT_business.close_amt= RPT_business_sum.close_amt ,RPT_business.open_amt= RPT_business_sum.open_amt ,RPT_business.Total= RPT_business_sum.Total  from  RPT_business_sum where RPT_business.SF_id='I'"
         MDConnection.Conn.Execute(sqlStringCom)
 
 
@@ -470,34 +470,34 @@ Partial Public Class FrmRpt_business
 
         ' This prefix matches every id starting with 'II.' at any depth, so all lines under II are
         ' summed directly. 'III' rows are left out because their third character is 'I'.
-        sqlStringCom = "   insert into  RPT_business_sum (SF_id,amt,amt2,close_amt,lck) " & _
-                        "  select LEFT (SF_id ,3) ,amt,amt2,close_amt,0 from RPT_business where LEFT (SF_id ,3)='II.'    "
+        sqlStringCom = "   insert into  RPT_business_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck) " & _
+                        "  select LEFT (SF_id ,3) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_business where LEFT (SF_id ,3)='II.'    "
         MDConnection.Conn.Execute(sqlStringCom)
 
-        sqlStringCom = "   insert into  RPT_business_sum ( SF_id,amt,amt2,close_amt,lck) " & _
-                        "  select SF_id,sum(amt),sum(amt2),sum(close_amt),1 from RPT_business_sum  group by SF_id   "
+        sqlStringCom = "   insert into  RPT_business_sum ( SF_id,amt,amt2,close_amt,open_amt,Total,lck) " & _
+                        "  select SF_id,sum(amt),sum(amt2),sum(close_amt),sum(open_amt),sum(Total),1 from RPT_business_sum  group by SF_id   "
         MDConnection.Conn.Execute(sqlStringCom)
 
         sqlStringCom = " delete RPT_business_sum where lck=0 "
         MDConnection.Conn.Execute(sqlStringCom)
 
-        sqlStringCom = "  update  RPT_business set RPT_business.amt= RPT_business_sum.amt ,RPT_business.amt2= RPT_business_sum.amt2 ,RPT_business.close_amt= RPT_business_sum.close_amt  from  RPT_business_sum where RPT_business.SF_id='II'"
+        sqlStringCom = "  update  RPT_business set RPT_business.amt= RPT_business_sum.amt ,RPT_business.amt2= RPT_business_sum.amt2 ,RPT_business.close_amt= RPT_business_sum.close_amt ,RPT_business.open_amt= RPT_business_sum.open_amt ,RPT_business.Total= RPT_business_sum.Total  from  RPT_business_sum where RPT_business.SF_id='II'"
         MDConnection.Conn.Execute(sqlStringCom)
 
         sqlStringCom = " delete RPT_business_sum "
         MDConnection.Conn.Execute(sqlStringCom)
-        sqlStringCom = "   insert into  RPT_business_sum (SF_id,amt,amt2,close_amt,lck) " & _
-                        "  select LEFT (SF_id ,4) ,amt,amt2,close_amt,0 from RPT_business where LEFT (SF_id ,4)='III.'    "
+        sqlStringCom = "   insert into  RPT_business_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck) " & _
+                        "  select LEFT (SF_id ,4) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_business where LEFT (SF_id ,4)='III.'    "
         MDConnection.Conn.Execute(sqlStringCom)
 
-        sqlStringCom = "   insert into  RPT_business_sum ( SF_id,amt,amt2,close_amt,lck) " & _
-                        "  select SF_id,sum(amt),sum(amt2),sum(close_amt),1 from RPT_business_sum  group by SF_id   "
+        sqlStringCom = "   insert into  RPT_business_sum ( SF_id,amt,amt2,close_amt,open_amt,Total,lck) " & _
+                        "  select SF_id,sum(amt),sum(amt2),sum(close_amt),sum(open_amt),sum(Total),1 from RPT_business_sum  group by SF_id   "
         MDConnection.Conn.Execute(sqlStringCom)
 
         sqlStringCom = " delete RPT_business_sum where lck=0 "
         MDConnection.Conn.Execute(sqlStringCom)
 
-        sqlStringCom = "  update  RPT_business set RPT_business.amt= RPT_business_sum.amt ,RPT_business.amt2= RPT_business_sum.amt2 ,RPT_business.close_amt= RPT_business_sum.close_amt  from  RPT_business_sum where RPT_business.SF_id='III'"
+        sqlStringCom = "  update  RPT_business set RPT_business.amt= RPT_business_sum.amt ,RPT_business.amt2= RPT_business_sum.amt2 ,RPT_business.close_amt= RPT_business_sum.close_amt ,RPT_business.open_amt= RPT_business_sum.open_amt ,RPT_business.Total= RPT_business_sum.Total  from  RPT_business_sum where RPT_business.SF_id='III'"
         MDConnection.Conn.Execute(sqlStringCom)
 
     End Sub

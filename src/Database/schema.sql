@@ -1590,6 +1590,8 @@ CREATE TABLE RPT_business_sum (
     amt numeric,
     amt2 numeric,
     close_amt numeric,
+    open_amt numeric,
+    Total numeric,
     lck integer
 );
 

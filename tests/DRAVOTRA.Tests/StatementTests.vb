@@ -411,6 +411,25 @@ Public Class StatementTests
     End Sub
 
     ''' <summary>
+    ''' In kip, a section (I.1) and its group (I) take their lines' opening and total with the
+    ''' amount, as the line has them: 200 opening of cash and its total.
+    ''' </summary>
+    <Theory>
+    <InlineData("FrmRpt_business", "business", "{0}|{2}|{3}|")>
+    Public Sub ASectionAndItsGroupTakeTheirLinesOpeningAndTotal(ByVal form As String, ByVal table As String, ByVal cells As String)
+        Ui.Run(Sub()
+                   Dim f = Open(form)
+                   Journal(f)
+                   Lines(f, table & "_Item", String.Format(cells, "I.1.1", "1", "ເງິນສົດ", "Cash") & ";1191 DR", String.Format(cells, "I.1", "2", "ໝວດ", "Section") & ";6191 DR", String.Format(cells, "I", "3", "ກຸ່ມ", "Group") & ";6191 DR")
+                   Run(f, "ໃບລາຍງານ")
+                   Dim sql = "SELECT concat_ws('/', amt, open_amt, Total) FROM RPT_" & table & " WHERE SF_id = ?"
+                   Assert.Equal(200D, CDec(Scalar("SELECT open_amt FROM RPT_" & table & " WHERE SF_id = 'I.1.1'")))
+                   Assert.Equal(Scalar(sql, "I.1.1"), Scalar(sql, "I.1"))
+                   Assert.Equal(Scalar(sql, "I.1.1"), Scalar(sql, "I"))
+               End Sub)
+    End Sub
+
+    ''' <summary>
     ''' A ticked sub-department takes only its own journal lines: unit 010602's lines are in
     ''' sub-department S2, the others in S1, which the ticks pick; capital then takes 1000.
     ''' </summary>
