@@ -688,16 +688,16 @@ Partial Public Class FrmRpt_BLS_liability
         ' the I.1 row itself, so the total never counts itself. Each copied row gets the
         ' 4-character prefix as its id, so the next statement groups them into one row. Example:
         ' I.1.1 at 100 and I.1.2 at 40 give I.1 = 140.
-        StrSql = "   insert into  RPT_BLS_liability_sum (SF_id,amt,amt2,close_amt,lck)  " & _
-                   " select LEFT (SF_id ,4) ,amt,amt2,close_amt,0 from RPT_BLS_liability where LEFT (SF_id ,4)='I.1.'    "
+        StrSql = "   insert into  RPT_BLS_liability_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+                   " select LEFT (SF_id ,4) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_BLS_liability where LEFT (SF_id ,4)='I.1.'    "
         MDConnection.Conn.Execute(StrSql)
 
 
         ' This uses the same marker pattern as the item tables. The grouped total is added with
         ' lck=1, then the lck=0 detail rows are deleted, leaving one row. Deleting first would
         ' leave nothing to sum.
-        StrSql = "   insert into  RPT_BLS_liability_sum ( SF_id,amt,amt2,close_amt,lck)  " & _
-                " select SF_id,sum(amt),sum(amt2),sum(close_amt),1 from RPT_BLS_liability_sum  group by SF_id   "
+        StrSql = "   insert into  RPT_BLS_liability_sum ( SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+                " select SF_id,sum(amt),sum(amt2),sum(close_amt),sum(open_amt),sum(Total),1 from RPT_BLS_liability_sum  group by SF_id   "
         MDConnection.Conn.Execute(StrSql)
 
 
@@ -707,47 +707,47 @@ Partial Public Class FrmRpt_BLS_liability
         ' This update has no join condition. It relies on the sum table holding exactly the one
         ' lck=1 row left by the steps above. If no row matched the prefix, the table is empty and
         ' the I.1 row keeps its existing values.
-        StrSql = "  update  RPT_BLS_liability set RPT_BLS_liability.amt= RPT_BLS_liability_sum.amt ,RPT_BLS_liability.amt2= RPT_BLS_liability_sum.amt2 ,RPT_BLS_liability.close_amt= RPT_BLS_liability_sum.close_amt  " & _
+        StrSql = "  update  RPT_BLS_liability set RPT_BLS_liability.amt= RPT_BLS_liability_sum.amt ,RPT_BLS_liability.amt2= RPT_BLS_liability_sum.amt2 ,RPT_BLS_liability.close_amt= RPT_BLS_liability_sum.close_amt ,RPT_BLS_liability.open_amt= RPT_BLS_liability_sum.open_amt ,RPT_BLS_liability.Total= RPT_BLS_liability_sum.Total  " & _
             "from  RPT_BLS_liability_sum where RPT_BLS_liability.SF_id='I.1'"
         MDConnection.Conn.Execute(StrSql)
         '*******&A
         StrSql = " delete RPT_BLS_liability_sum "
         MDConnection.Conn.Execute(StrSql)
 
-        StrSql = "   insert into  RPT_BLS_liability_sum (SF_id,amt,amt2,close_amt,lck)  " & _
-                   " select LEFT (SF_id ,4) ,amt,amt2,close_amt,0 from RPT_BLS_liability where LEFT (SF_id ,4)='I.2.'    "
+        StrSql = "   insert into  RPT_BLS_liability_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+                   " select LEFT (SF_id ,4) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_BLS_liability where LEFT (SF_id ,4)='I.2.'    "
         MDConnection.Conn.Execute(StrSql)
 
 
-        StrSql = "   insert into  RPT_BLS_liability_sum ( SF_id,amt,amt2,close_amt,lck)  " & _
-                " select SF_id,sum(amt),sum(amt2),sum(close_amt),1 from RPT_BLS_liability_sum  group by SF_id   "
+        StrSql = "   insert into  RPT_BLS_liability_sum ( SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+                " select SF_id,sum(amt),sum(amt2),sum(close_amt),sum(open_amt),sum(Total),1 from RPT_BLS_liability_sum  group by SF_id   "
         MDConnection.Conn.Execute(StrSql)
 
 
         StrSql = " delete RPT_BLS_liability_sum where lck=0 "
         MDConnection.Conn.Execute(StrSql)
 
-        StrSql = "  update  RPT_BLS_liability set RPT_BLS_liability.amt= RPT_BLS_liability_sum.amt ,RPT_BLS_liability.amt2= RPT_BLS_liability_sum.amt2 ,RPT_BLS_liability.close_amt= RPT_BLS_liability_sum.close_amt  " & _
+        StrSql = "  update  RPT_BLS_liability set RPT_BLS_liability.amt= RPT_BLS_liability_sum.amt ,RPT_BLS_liability.amt2= RPT_BLS_liability_sum.amt2 ,RPT_BLS_liability.close_amt= RPT_BLS_liability_sum.close_amt ,RPT_BLS_liability.open_amt= RPT_BLS_liability_sum.open_amt ,RPT_BLS_liability.Total= RPT_BLS_liability_sum.Total  " & _
             "from  RPT_BLS_liability_sum where RPT_BLS_liability.SF_id='I.2'"
         MDConnection.Conn.Execute(StrSql)
         '*******&A
         StrSql = " delete RPT_BLS_liability_sum "
         MDConnection.Conn.Execute(StrSql)
 
-        StrSql = "   insert into  RPT_BLS_liability_sum (SF_id,amt,amt2,close_amt,lck)  " & _
-                   " select LEFT (SF_id ,4) ,amt,amt2,close_amt,0 from RPT_BLS_liability where LEFT (SF_id ,4)='I.3.'    "
+        StrSql = "   insert into  RPT_BLS_liability_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+                   " select LEFT (SF_id ,4) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_BLS_liability where LEFT (SF_id ,4)='I.3.'    "
         MDConnection.Conn.Execute(StrSql)
 
 
-        StrSql = "   insert into  RPT_BLS_liability_sum ( SF_id,amt,amt2,close_amt,lck)  " & _
-                " select SF_id,sum(amt),sum(amt2),sum(close_amt),1 from RPT_BLS_liability_sum  group by SF_id   "
+        StrSql = "   insert into  RPT_BLS_liability_sum ( SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+                " select SF_id,sum(amt),sum(amt2),sum(close_amt),sum(open_amt),sum(Total),1 from RPT_BLS_liability_sum  group by SF_id   "
         MDConnection.Conn.Execute(StrSql)
 
 
         StrSql = " delete RPT_BLS_liability_sum where lck=0 "
         MDConnection.Conn.Execute(StrSql)
 
-        StrSql = "  update  RPT_BLS_liability set RPT_BLS_liability.amt= RPT_BLS_liability_sum.amt ,RPT_BLS_liability.amt2= RPT_BLS_liability_sum.amt2 ,RPT_BLS_liability.close_amt= RPT_BLS_liability_sum.close_amt  " & _
+        StrSql = "  update  RPT_BLS_liability set RPT_BLS_liability.amt= RPT_BLS_liability_sum.amt ,RPT_BLS_liability.amt2= RPT_BLS_liability_sum.amt2 ,RPT_BLS_liability.close_amt= RPT_BLS_liability_sum.close_amt ,RPT_BLS_liability.open_amt= RPT_BLS_liability_sum.open_amt ,RPT_BLS_liability.Total= RPT_BLS_liability_sum.Total  " & _
             "from  RPT_BLS_liability_sum where RPT_BLS_liability.SF_id='I.3'"
         MDConnection.Conn.Execute(StrSql)
 
@@ -756,27 +756,27 @@ Partial Public Class FrmRpt_BLS_liability
         StrSql = " delete RPT_BLS_liability_sum "
         MDConnection.Conn.Execute(StrSql)
 
-        StrSql = "   insert into  RPT_BLS_liability_sum (SF_id,amt,amt2,close_amt,lck)  " & _
-                   " select LEFT (SF_id ,2) ,amt,amt2,close_amt,0 from RPT_BLS_liability where SF_id='I.1'    "
+        StrSql = "   insert into  RPT_BLS_liability_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+                   " select LEFT (SF_id ,2) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_BLS_liability where SF_id='I.1'    "
         MDConnection.Conn.Execute(StrSql)
 
-        StrSql = "   insert into  RPT_BLS_liability_sum (SF_id,amt,amt2,close_amt,lck)  " & _
-                   " select LEFT (SF_id ,2) ,amt,amt2,close_amt,0 from RPT_BLS_liability where SF_id='I.2'    "
+        StrSql = "   insert into  RPT_BLS_liability_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+                   " select LEFT (SF_id ,2) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_BLS_liability where SF_id='I.2'    "
         MDConnection.Conn.Execute(StrSql)
 
-        StrSql = "   insert into  RPT_BLS_liability_sum (SF_id,amt,amt2,close_amt,lck)  " & _
-                   " select LEFT (SF_id ,2) ,amt,amt2,close_amt,0 from RPT_BLS_liability where SF_id='I.3'    "
+        StrSql = "   insert into  RPT_BLS_liability_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+                   " select LEFT (SF_id ,2) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_BLS_liability where SF_id='I.3'    "
         MDConnection.Conn.Execute(StrSql)
 
-        StrSql = "   insert into  RPT_BLS_liability_sum ( SF_id,amt,amt2,close_amt,lck)  " & _
-                " select SF_id,sum(amt),sum(amt2),sum(close_amt),1 from RPT_BLS_liability_sum  group by SF_id   "
+        StrSql = "   insert into  RPT_BLS_liability_sum ( SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+                " select SF_id,sum(amt),sum(amt2),sum(close_amt),sum(open_amt),sum(Total),1 from RPT_BLS_liability_sum  group by SF_id   "
         MDConnection.Conn.Execute(StrSql)
 
 
         StrSql = " delete RPT_BLS_liability_sum where lck=0 "
         MDConnection.Conn.Execute(StrSql)
 
-        StrSql = "  update  RPT_BLS_liability set RPT_BLS_liability.amt= RPT_BLS_liability_sum.amt ,RPT_BLS_liability.amt2= RPT_BLS_liability_sum.amt2 ,RPT_BLS_liability.close_amt= RPT_BLS_liability_sum.close_amt  " & _
+        StrSql = "  update  RPT_BLS_liability set RPT_BLS_liability.amt= RPT_BLS_liability_sum.amt ,RPT_BLS_liability.amt2= RPT_BLS_liability_sum.amt2 ,RPT_BLS_liability.close_amt= RPT_BLS_liability_sum.close_amt ,RPT_BLS_liability.open_amt= RPT_BLS_liability_sum.open_amt ,RPT_BLS_liability.Total= RPT_BLS_liability_sum.Total  " & _
                  "from  RPT_BLS_liability_sum where RPT_BLS_liability.SF_id='I'"
         MDConnection.Conn.Execute(StrSql)
 
@@ -786,20 +786,20 @@ Partial Public Class FrmRpt_BLS_liability
 
         ' The dot in 'II.' keeps the II row out of its own total. III ids begin 'III', so they do
         ' not match this prefix.
-        StrSql = "   insert into  RPT_BLS_liability_sum (SF_id,amt,amt2,close_amt,lck)  " & _
-                   " select LEFT (SF_id ,3) ,amt,amt2,close_amt,0 from RPT_BLS_liability where LEFT (SF_id ,3)='II.'    "
+        StrSql = "   insert into  RPT_BLS_liability_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+                   " select LEFT (SF_id ,3) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_BLS_liability where LEFT (SF_id ,3)='II.'    "
         MDConnection.Conn.Execute(StrSql)
 
 
-        StrSql = "   insert into  RPT_BLS_liability_sum ( SF_id,amt,amt2,close_amt,lck)  " & _
-                " select SF_id,sum(amt),sum(amt2),sum(close_amt),1 from RPT_BLS_liability_sum  group by SF_id   "
+        StrSql = "   insert into  RPT_BLS_liability_sum ( SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+                " select SF_id,sum(amt),sum(amt2),sum(close_amt),sum(open_amt),sum(Total),1 from RPT_BLS_liability_sum  group by SF_id   "
         MDConnection.Conn.Execute(StrSql)
 
 
         StrSql = " delete RPT_BLS_liability_sum where lck=0 "
         MDConnection.Conn.Execute(StrSql)
 
-        StrSql = "  update  RPT_BLS_liability set RPT_BLS_liability.amt= RPT_BLS_liability_sum.amt ,RPT_BLS_liability.amt2= RPT_BLS_liability_sum.amt2 ,RPT_BLS_liability.close_amt= RPT_BLS_liability_sum.close_amt  " & _
+        StrSql = "  update  RPT_BLS_liability set RPT_BLS_liability.amt= RPT_BLS_liability_sum.amt ,RPT_BLS_liability.amt2= RPT_BLS_liability_sum.amt2 ,RPT_BLS_liability.close_amt= RPT_BLS_liability_sum.close_amt ,RPT_BLS_liability.open_amt= RPT_BLS_liability_sum.open_amt ,RPT_BLS_liability.Total= RPT_BLS_liability_sum.Total  " & _
                  "from  RPT_BLS_liability_sum where RPT_BLS_liability.SF_id='II'"
         MDConnection.Conn.Execute(StrSql)
 
@@ -809,20 +809,20 @@ Partial Public Class FrmRpt_BLS_liability
         MDConnection.Conn.Execute(StrSql)
 
         ' The dot in 'III.' keeps the III row out of its own total.
-        StrSql = "   insert into  RPT_BLS_liability_sum (SF_id,amt,amt2,close_amt,lck)  " & _
-                   " select LEFT (SF_id ,4) ,amt,amt2,close_amt,0 from RPT_BLS_liability where LEFT (SF_id ,4)='III.'    "
+        StrSql = "   insert into  RPT_BLS_liability_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+                   " select LEFT (SF_id ,4) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_BLS_liability where LEFT (SF_id ,4)='III.'    "
         MDConnection.Conn.Execute(StrSql)
 
 
-        StrSql = "   insert into  RPT_BLS_liability_sum ( SF_id,amt,amt2,close_amt,lck)  " & _
-                " select SF_id,sum(amt),sum(amt2),sum(close_amt),1 from RPT_BLS_liability_sum  group by SF_id   "
+        StrSql = "   insert into  RPT_BLS_liability_sum ( SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+                " select SF_id,sum(amt),sum(amt2),sum(close_amt),sum(open_amt),sum(Total),1 from RPT_BLS_liability_sum  group by SF_id   "
         MDConnection.Conn.Execute(StrSql)
 
 
         StrSql = " delete RPT_BLS_liability_sum where lck=0 "
         MDConnection.Conn.Execute(StrSql)
 
-        StrSql = "  update  RPT_BLS_liability set RPT_BLS_liability.amt= RPT_BLS_liability_sum.amt ,RPT_BLS_liability.amt2= RPT_BLS_liability_sum.amt2 ,RPT_BLS_liability.close_amt= RPT_BLS_liability_sum.close_amt  " & _
+        StrSql = "  update  RPT_BLS_liability set RPT_BLS_liability.amt= RPT_BLS_liability_sum.amt ,RPT_BLS_liability.amt2= RPT_BLS_liability_sum.amt2 ,RPT_BLS_liability.close_amt= RPT_BLS_liability_sum.close_amt ,RPT_BLS_liability.open_amt= RPT_BLS_liability_sum.open_amt ,RPT_BLS_liability.Total= RPT_BLS_liability_sum.Total  " & _
                 "from  RPT_BLS_liability_sum where RPT_BLS_liability.SF_id='III'"
         MDConnection.Conn.Execute(StrSql)
     End Sub

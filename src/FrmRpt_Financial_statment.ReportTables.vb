@@ -561,16 +561,16 @@ Partial Public Class FrmRpt_Financial_statment
         ' From here on, every branch runs. Each section total uses the same pattern: copy the
         ' matching lines into RPT_BLS_liability_sum with SF_id cut to the prefix and lck=0, add
         ' one summed row with lck=1, delete the lck=0 rows, then write the sum into the header
-        ' line. Only amt, amt2 and close_amt are rolled up.
+        ' line. It rolls up amt, amt2, close_amt, open_amt and Total.
         str_month1 = " delete RPT_BLS_liability_sum "
         Conn.Execute(str_month1)
 
-        str_month1 = "   insert into  RPT_BLS_liability_sum (SF_id,amt,amt2,close_amt,lck)  " & _
-                     " select LEFT (SF_id ,4) ,amt,amt2,close_amt,0 from RPT_BLS_liability where LEFT (SF_id ,4)='I.1.'    "
+        str_month1 = "   insert into  RPT_BLS_liability_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+                     " select LEFT (SF_id ,4) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_BLS_liability where LEFT (SF_id ,4)='I.1.'    "
         Conn.Execute(str_month1)
 
-        str_month1 = "   insert into  RPT_BLS_liability_sum ( SF_id,amt,amt2,close_amt,lck)  " & _
-                     " select SF_id,sum(amt),sum(amt2),sum(close_amt),1 from RPT_BLS_liability_sum  group by SF_id   "
+        str_month1 = "   insert into  RPT_BLS_liability_sum ( SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+                     " select SF_id,sum(amt),sum(amt2),sum(close_amt),sum(open_amt),sum(Total),1 from RPT_BLS_liability_sum  group by SF_id   "
         Conn.Execute(str_month1)
 
 
@@ -581,7 +581,7 @@ Partial Public Class FrmRpt_Financial_statment
         ' holding exactly one row at this point. If no line matched the prefix, the table is empty
         ' and I.1 keeps its earlier values.
         str_month1 = "  update  RPT_BLS_liability set RPT_BLS_liability.amt= RPT_BLS_liability_sum.amt ,RPT_BLS_liability.amt2= RPT_BLS_liability_sum.amt2 " & _
-                     ",RPT_BLS_liability.close_amt= RPT_BLS_liability_sum.close_amt " & _
+                     ",RPT_BLS_liability.close_amt= RPT_BLS_liability_sum.close_amt ,RPT_BLS_liability.open_amt= RPT_BLS_liability_sum.open_amt ,RPT_BLS_liability.Total= RPT_BLS_liability_sum.Total " & _
                      " from  RPT_BLS_liability_sum where RPT_BLS_liability.SF_id='I.1'"
         Conn.Execute(str_month1)
 
@@ -589,12 +589,12 @@ Partial Public Class FrmRpt_Financial_statment
         str_month1 = " delete RPT_BLS_liability_sum "
         Conn.Execute(str_month1)
 
-        str_month1 = "   insert into  RPT_BLS_liability_sum (SF_id,amt,amt2,close_amt,lck)  " & _
-                     " select LEFT (SF_id ,4) ,amt,amt2,close_amt,0 from RPT_BLS_liability where LEFT (SF_id ,4)='I.2.'    "
+        str_month1 = "   insert into  RPT_BLS_liability_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+                     " select LEFT (SF_id ,4) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_BLS_liability where LEFT (SF_id ,4)='I.2.'    "
         Conn.Execute(str_month1)
 
-        str_month1 = "   insert into  RPT_BLS_liability_sum ( SF_id,amt,amt2,close_amt,lck)  " & _
-                     " select SF_id,sum(amt),sum(amt2),sum(close_amt),1 from RPT_BLS_liability_sum  group by SF_id   "
+        str_month1 = "   insert into  RPT_BLS_liability_sum ( SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+                     " select SF_id,sum(amt),sum(amt2),sum(close_amt),sum(open_amt),sum(Total),1 from RPT_BLS_liability_sum  group by SF_id   "
         Conn.Execute(str_month1)
 
 
@@ -602,26 +602,26 @@ Partial Public Class FrmRpt_Financial_statment
         Conn.Execute(str_month1)
 
         str_month1 = "  update  RPT_BLS_liability set RPT_BLS_liability.amt= RPT_BLS_liability_sum.amt ,RPT_BLS_liability.amt2= RPT_BLS_liability_sum.amt2 " & _
-                    ",RPT_BLS_liability.close_amt= RPT_BLS_liability_sum.close_amt " & _
+                    ",RPT_BLS_liability.close_amt= RPT_BLS_liability_sum.close_amt ,RPT_BLS_liability.open_amt= RPT_BLS_liability_sum.open_amt ,RPT_BLS_liability.Total= RPT_BLS_liability_sum.Total " & _
                     " from  RPT_BLS_liability_sum where RPT_BLS_liability.SF_id='I.2'"
         Conn.Execute(str_month1)
 
         str_month1 = " delete RPT_BLS_liability_sum "
         Conn.Execute(str_month1)
 
-        str_month1 = "   insert into  RPT_BLS_liability_sum (SF_id,amt,amt2,close_amt,lck)  " & _
-                     " select LEFT (SF_id ,4) ,amt,amt2,close_amt,0 from RPT_BLS_liability where LEFT (SF_id ,4)='I.3.'    "
+        str_month1 = "   insert into  RPT_BLS_liability_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+                     " select LEFT (SF_id ,4) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_BLS_liability where LEFT (SF_id ,4)='I.3.'    "
         Conn.Execute(str_month1)
 
-        str_month1 = "   insert into  RPT_BLS_liability_sum ( SF_id,amt,amt2,close_amt,lck)  " & _
-                     " select SF_id,sum(amt),sum(amt2),sum(close_amt),1 from RPT_BLS_liability_sum  group by SF_id   "
+        str_month1 = "   insert into  RPT_BLS_liability_sum ( SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+                     " select SF_id,sum(amt),sum(amt2),sum(close_amt),sum(open_amt),sum(Total),1 from RPT_BLS_liability_sum  group by SF_id   "
         Conn.Execute(str_month1)
 
         str_month1 = " delete RPT_BLS_liability_sum where lck=0 "
         Conn.Execute(str_month1)
 
         str_month1 = "  update  RPT_BLS_liability set RPT_BLS_liability.amt= RPT_BLS_liability_sum.amt ,RPT_BLS_liability.amt2= RPT_BLS_liability_sum.amt2 " & _
-                    ",RPT_BLS_liability.close_amt= RPT_BLS_liability_sum.close_amt " & _
+                    ",RPT_BLS_liability.close_amt= RPT_BLS_liability_sum.close_amt ,RPT_BLS_liability.open_amt= RPT_BLS_liability_sum.open_amt ,RPT_BLS_liability.Total= RPT_BLS_liability_sum.Total " & _
                     " from  RPT_BLS_liability_sum where RPT_BLS_liability.SF_id='I.3'"
         Conn.Execute(str_month1)
 
@@ -629,26 +629,26 @@ Partial Public Class FrmRpt_Financial_statment
         str_month1 = " delete RPT_BLS_liability_sum "
         Conn.Execute(str_month1)
 
-        str_month1 = "   insert into  RPT_BLS_liability_sum (SF_id,amt,amt2,close_amt,lck)  " & _
-                     " select LEFT (SF_id ,2) ,amt,amt2,close_amt,0 from RPT_BLS_liability where SF_id='I.1'    "
+        str_month1 = "   insert into  RPT_BLS_liability_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+                     " select LEFT (SF_id ,2) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_BLS_liability where SF_id='I.1'    "
         Conn.Execute(str_month1)
-        str_month1 = "   insert into  RPT_BLS_liability_sum (SF_id,amt,amt2,close_amt,lck)  " & _
-                     " select LEFT (SF_id ,2) ,amt,amt2,close_amt,0 from RPT_BLS_liability where SF_id='I.2'    "
+        str_month1 = "   insert into  RPT_BLS_liability_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+                     " select LEFT (SF_id ,2) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_BLS_liability where SF_id='I.2'    "
         Conn.Execute(str_month1)
-        str_month1 = "   insert into  RPT_BLS_liability_sum (SF_id,amt,amt2,close_amt,lck)  " & _
-                     " select LEFT (SF_id ,2) ,amt,amt2,close_amt,0 from RPT_BLS_liability where SF_id='I.3'    "
+        str_month1 = "   insert into  RPT_BLS_liability_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+                     " select LEFT (SF_id ,2) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_BLS_liability where SF_id='I.3'    "
         Conn.Execute(str_month1)
 
 
-        str_month1 = "   insert into  RPT_BLS_liability_sum ( SF_id,amt,amt2,close_amt,lck)  " & _
-                     " select SF_id,sum(amt),sum(amt2),sum(close_amt),1 from RPT_BLS_liability_sum  group by SF_id   "
+        str_month1 = "   insert into  RPT_BLS_liability_sum ( SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+                     " select SF_id,sum(amt),sum(amt2),sum(close_amt),sum(open_amt),sum(Total),1 from RPT_BLS_liability_sum  group by SF_id   "
         Conn.Execute(str_month1)
 
         str_month1 = " delete RPT_BLS_liability_sum where lck=0 "
         Conn.Execute(str_month1)
 
         str_month1 = "  update  RPT_BLS_liability set RPT_BLS_liability.amt= RPT_BLS_liability_sum.amt ,RPT_BLS_liability.amt2= RPT_BLS_liability_sum.amt2 " & _
-                 ",RPT_BLS_liability.close_amt= RPT_BLS_liability_sum.close_amt " & _
+                 ",RPT_BLS_liability.close_amt= RPT_BLS_liability_sum.close_amt ,RPT_BLS_liability.open_amt= RPT_BLS_liability_sum.open_amt ,RPT_BLS_liability.Total= RPT_BLS_liability_sum.Total " & _
                  " from  RPT_BLS_liability_sum where RPT_BLS_liability.SF_id='I'"
         Conn.Execute(str_month1)
 
@@ -657,12 +657,12 @@ Partial Public Class FrmRpt_Financial_statment
         Conn.Execute(str_month1)
         ' The prefix is three characters here. A III.x line starts with 'III', not 'II.', so it is
         ' not counted under II.
-        str_month1 = "   insert into  RPT_BLS_liability_sum (SF_id,amt,amt2,close_amt,lck)  " & _
-                     " select LEFT (SF_id ,3) ,amt,amt2,close_amt,0 from RPT_BLS_liability where LEFT (SF_id ,3)='II.'    "
+        str_month1 = "   insert into  RPT_BLS_liability_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+                     " select LEFT (SF_id ,3) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_BLS_liability where LEFT (SF_id ,3)='II.'    "
         Conn.Execute(str_month1)
 
-        str_month1 = "   insert into  RPT_BLS_liability_sum ( SF_id,amt,amt2,close_amt,lck)  " & _
-                     " select SF_id,sum(amt),sum(amt2),sum(close_amt),1 from RPT_BLS_liability_sum  group by SF_id   "
+        str_month1 = "   insert into  RPT_BLS_liability_sum ( SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+                     " select SF_id,sum(amt),sum(amt2),sum(close_amt),sum(open_amt),sum(Total),1 from RPT_BLS_liability_sum  group by SF_id   "
         Conn.Execute(str_month1)
 
 
@@ -671,7 +671,7 @@ Partial Public Class FrmRpt_Financial_statment
 
 
         str_month1 = "  update  RPT_BLS_liability set RPT_BLS_liability.amt= RPT_BLS_liability_sum.amt ,RPT_BLS_liability.amt2= RPT_BLS_liability_sum.amt2 " & _
-                 ",RPT_BLS_liability.close_amt= RPT_BLS_liability_sum.close_amt " & _
+                 ",RPT_BLS_liability.close_amt= RPT_BLS_liability_sum.close_amt ,RPT_BLS_liability.open_amt= RPT_BLS_liability_sum.open_amt ,RPT_BLS_liability.Total= RPT_BLS_liability_sum.Total " & _
                  " from  RPT_BLS_liability_sum where RPT_BLS_liability.SF_id='II'"
         Conn.Execute(str_month1)
 
@@ -679,12 +679,12 @@ Partial Public Class FrmRpt_Financial_statment
         Conn.Execute(str_month1)
         ' The four-character prefix 'III.' keeps II.x lines, whose first four characters differ,
         ' out of this total.
-        str_month1 = "   insert into  RPT_BLS_liability_sum (SF_id,amt,amt2,close_amt,lck)  " & _
-                     " select LEFT (SF_id ,4) ,amt,amt2,close_amt,0 from RPT_BLS_liability where LEFT (SF_id ,4)='III.'    "
+        str_month1 = "   insert into  RPT_BLS_liability_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+                     " select LEFT (SF_id ,4) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_BLS_liability where LEFT (SF_id ,4)='III.'    "
         Conn.Execute(str_month1)
 
-        str_month1 = "   insert into  RPT_BLS_liability_sum ( SF_id,amt,amt2,close_amt,lck)  " & _
-                     " select SF_id,sum(amt),sum(amt2),sum(close_amt),1 from RPT_BLS_liability_sum  group by SF_id   "
+        str_month1 = "   insert into  RPT_BLS_liability_sum ( SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+                     " select SF_id,sum(amt),sum(amt2),sum(close_amt),sum(open_amt),sum(Total),1 from RPT_BLS_liability_sum  group by SF_id   "
         Conn.Execute(str_month1)
 
 
@@ -692,7 +692,7 @@ Partial Public Class FrmRpt_Financial_statment
         Conn.Execute(str_month1)
 
         str_month1 = "  update  RPT_BLS_liability set RPT_BLS_liability.amt= RPT_BLS_liability_sum.amt ,RPT_BLS_liability.amt2= RPT_BLS_liability_sum.amt2 " & _
-                    ",RPT_BLS_liability.close_amt= RPT_BLS_liability_sum.close_amt " & _
+                    ",RPT_BLS_liability.close_amt= RPT_BLS_liability_sum.close_amt ,RPT_BLS_liability.open_amt= RPT_BLS_liability_sum.open_amt ,RPT_BLS_liability.Total= RPT_BLS_liability_sum.Total " & _
                     " from  RPT_BLS_liability_sum where RPT_BLS_liability.SF_id='III'"
         Conn.Execute(str_month1)
 

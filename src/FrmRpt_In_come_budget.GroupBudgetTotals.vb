@@ -467,9 +467,9 @@ Partial Public Class FrmRpt_In_come_budget
         Conn.Execute(str)
         ' The trailing dot in 'I.1.' keeps 'I.1' itself out of its own subtotal. Example: 'I.1.01'
         ' with amt 100 and 'I.1.02' with amt 40 both become key 'I.1.', and 'I.1' gets amt 140.
-        str = "   insert into  RPT_In_come_by_Budget_sum (SF_id,amt,amt2,close_amt,lck)   select LEFT (SF_id ,4) ,amt,amt2,close_amt,0 from RPT_In_come_by_Budget where LEFT (SF_id ,4)='I.1.'    "
+        str = "   insert into  RPT_In_come_by_Budget_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck)   select LEFT (SF_id ,4) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_In_come_by_Budget where LEFT (SF_id ,4)='I.1.'    "
         Conn.Execute(str)
-        str = "   insert into  RPT_In_come_by_Budget_sum ( SF_id,amt,amt2,close_amt,lck)   select SF_id,sum(amt),sum(amt2),sum(close_amt),1 from RPT_In_come_by_Budget_sum  group by SF_id   "
+        str = "   insert into  RPT_In_come_by_Budget_sum ( SF_id,amt,amt2,close_amt,open_amt,Total,lck)   select SF_id,sum(amt),sum(amt2),sum(close_amt),sum(open_amt),sum(Total),1 from RPT_In_come_by_Budget_sum  group by SF_id   "
         Conn.Execute(str)
 
         str = " delete RPT_In_come_by_Budget_sum where lck=0 "
@@ -477,37 +477,37 @@ Partial Public Class FrmRpt_In_come_budget
         Conn.Execute(str)
         ' This update has no join condition, so every row left in RPT_In_come_by_Budget_sum is a
         ' candidate. It relies on the lck delete having left exactly one row. When no code matched
-        ' 'I.1.', the table is empty and 'I.1' keeps the amt, amt2 and close_amt it already had.
-        str = "  update  RPT_In_come_by_Budget set RPT_In_come_by_Budget.amt= RPT_In_come_by_Budget_sum.amt ,RPT_In_come_by_Budget.amt2= RPT_In_come_by_Budget_sum.amt2 ,RPT_In_come_by_Budget.close_amt= RPT_In_come_by_Budget_sum.close_amt  from  RPT_In_come_by_Budget_sum where RPT_In_come_by_Budget.SF_id='I.1'"
+        ' 'I.1.', the table is empty and 'I.1' keeps the amounts it already had.
+        str = "  update  RPT_In_come_by_Budget set RPT_In_come_by_Budget.amt= RPT_In_come_by_Budget_sum.amt ,RPT_In_come_by_Budget.amt2= RPT_In_come_by_Budget_sum.amt2 ,RPT_In_come_by_Budget.close_amt= RPT_In_come_by_Budget_sum.close_amt ,RPT_In_come_by_Budget.open_amt= RPT_In_come_by_Budget_sum.open_amt ,RPT_In_come_by_Budget.Total= RPT_In_come_by_Budget_sum.Total  from  RPT_In_come_by_Budget_sum where RPT_In_come_by_Budget.SF_id='I.1'"
 
         Conn.Execute(str)
         str = " delete RPT_In_come_by_Budget_sum "
 
         Conn.Execute(str)
-        str = "   insert into  RPT_In_come_by_Budget_sum (SF_id,amt,amt2,close_amt,lck)   select LEFT (SF_id ,4) ,amt,amt2,close_amt,0 from RPT_In_come_by_Budget where LEFT (SF_id ,4)='I.2.'    "
+        str = "   insert into  RPT_In_come_by_Budget_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck)   select LEFT (SF_id ,4) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_In_come_by_Budget where LEFT (SF_id ,4)='I.2.'    "
         Conn.Execute(str)
-        str = "   insert into  RPT_In_come_by_Budget_sum ( SF_id,amt,amt2,close_amt,lck)   select SF_id,sum(amt),sum(amt2),sum(close_amt),1 from RPT_In_come_by_Budget_sum  group by SF_id   "
+        str = "   insert into  RPT_In_come_by_Budget_sum ( SF_id,amt,amt2,close_amt,open_amt,Total,lck)   select SF_id,sum(amt),sum(amt2),sum(close_amt),sum(open_amt),sum(Total),1 from RPT_In_come_by_Budget_sum  group by SF_id   "
         Conn.Execute(str)
 
         str = " delete RPT_In_come_by_Budget_sum where lck=0 "
 
         Conn.Execute(str)
-        str = "  update  RPT_In_come_by_Budget set RPT_In_come_by_Budget.amt= RPT_In_come_by_Budget_sum.amt ,RPT_In_come_by_Budget.amt2= RPT_In_come_by_Budget_sum.amt2 ,RPT_In_come_by_Budget.close_amt= RPT_In_come_by_Budget_sum.close_amt  from  RPT_In_come_by_Budget_sum where RPT_In_come_by_Budget.SF_id='I.2'"
+        str = "  update  RPT_In_come_by_Budget set RPT_In_come_by_Budget.amt= RPT_In_come_by_Budget_sum.amt ,RPT_In_come_by_Budget.amt2= RPT_In_come_by_Budget_sum.amt2 ,RPT_In_come_by_Budget.close_amt= RPT_In_come_by_Budget_sum.close_amt ,RPT_In_come_by_Budget.open_amt= RPT_In_come_by_Budget_sum.open_amt ,RPT_In_come_by_Budget.Total= RPT_In_come_by_Budget_sum.Total  from  RPT_In_come_by_Budget_sum where RPT_In_come_by_Budget.SF_id='I.2'"
 
         '-----------------
         Conn.Execute(str)
         str = " delete RPT_In_come_by_Budget_sum "
 
         Conn.Execute(str)
-        str = "   insert into  RPT_In_come_by_Budget_sum (SF_id,amt,amt2,close_amt,lck)   select LEFT (SF_id ,4) ,amt,amt2,close_amt,0 from RPT_In_come_by_Budget where LEFT (SF_id ,4)='I.3.'    "
+        str = "   insert into  RPT_In_come_by_Budget_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck)   select LEFT (SF_id ,4) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_In_come_by_Budget where LEFT (SF_id ,4)='I.3.'    "
         Conn.Execute(str)
-        str = "   insert into  RPT_In_come_by_Budget_sum ( SF_id,amt,amt2,close_amt,lck)   select SF_id,sum(amt),sum(amt2),sum(close_amt),1 from RPT_In_come_by_Budget_sum  group by SF_id   "
+        str = "   insert into  RPT_In_come_by_Budget_sum ( SF_id,amt,amt2,close_amt,open_amt,Total,lck)   select SF_id,sum(amt),sum(amt2),sum(close_amt),sum(open_amt),sum(Total),1 from RPT_In_come_by_Budget_sum  group by SF_id   "
         Conn.Execute(str)
 
         str = " delete RPT_In_come_by_Budget_sum where lck=0 "
 
         Conn.Execute(str)
-        str = "  update  RPT_In_come_by_Budget set RPT_In_come_by_Budget.amt= RPT_In_come_by_Budget_sum.amt ,RPT_In_come_by_Budget.amt2= RPT_In_come_by_Budget_sum.amt2 ,RPT_In_come_by_Budget.close_amt= RPT_In_come_by_Budget_sum.close_amt  from  RPT_In_come_by_Budget_sum where RPT_In_come_by_Budget.SF_id='I.3'"
+        str = "  update  RPT_In_come_by_Budget set RPT_In_come_by_Budget.amt= RPT_In_come_by_Budget_sum.amt ,RPT_In_come_by_Budget.amt2= RPT_In_come_by_Budget_sum.amt2 ,RPT_In_come_by_Budget.close_amt= RPT_In_come_by_Budget_sum.close_amt ,RPT_In_come_by_Budget.open_amt= RPT_In_come_by_Budget_sum.open_amt ,RPT_In_come_by_Budget.Total= RPT_In_come_by_Budget_sum.Total  from  RPT_In_come_by_Budget_sum where RPT_In_come_by_Budget.SF_id='I.3'"
 
         Conn.Execute(str)
         str = " delete RPT_In_come_by_Budget_sum "
@@ -516,20 +516,20 @@ Partial Public Class FrmRpt_In_come_budget
         ' LEFT(SF_id,2) turns 'I.1', 'I.2' and 'I.3' into the single key 'I.', so 'I' becomes
         ' their sum. This must stay after the three subtotals above, because it reads them.
         ' Example: 100 + 50 + 25 gives 175.
-        str = "   insert into  RPT_In_come_by_Budget_sum (SF_id,amt,amt2,close_amt,lck)   select LEFT (SF_id ,2) ,amt,amt2,close_amt,0 from RPT_In_come_by_Budget where SF_id='I.1'    "
+        str = "   insert into  RPT_In_come_by_Budget_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck)   select LEFT (SF_id ,2) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_In_come_by_Budget where SF_id='I.1'    "
         Conn.Execute(str)
-        str = "   insert into  RPT_In_come_by_Budget_sum (SF_id,amt,amt2,close_amt,lck)   select LEFT (SF_id ,2) ,amt,amt2,close_amt,0 from RPT_In_come_by_Budget where SF_id='I.2'    "
+        str = "   insert into  RPT_In_come_by_Budget_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck)   select LEFT (SF_id ,2) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_In_come_by_Budget where SF_id='I.2'    "
         Conn.Execute(str)
-        str = "   insert into  RPT_In_come_by_Budget_sum (SF_id,amt,amt2,close_amt,lck)   select LEFT (SF_id ,2) ,amt,amt2,close_amt,0 from RPT_In_come_by_Budget where SF_id='I.3'    "
+        str = "   insert into  RPT_In_come_by_Budget_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck)   select LEFT (SF_id ,2) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_In_come_by_Budget where SF_id='I.3'    "
         Conn.Execute(str)
 
-        str = "   insert into  RPT_In_come_by_Budget_sum ( SF_id,amt,amt2,close_amt,lck)   select SF_id,sum(amt),sum(amt2),sum(close_amt),1 from RPT_In_come_by_Budget_sum  group by SF_id   "
+        str = "   insert into  RPT_In_come_by_Budget_sum ( SF_id,amt,amt2,close_amt,open_amt,Total,lck)   select SF_id,sum(amt),sum(amt2),sum(close_amt),sum(open_amt),sum(Total),1 from RPT_In_come_by_Budget_sum  group by SF_id   "
         Conn.Execute(str)
 
         str = " delete RPT_In_come_by_Budget_sum where lck=0 "
 
         Conn.Execute(str)
-        str = "  update  RPT_In_come_by_Budget set RPT_In_come_by_Budget.amt= RPT_In_come_by_Budget_sum.amt ,RPT_In_come_by_Budget.amt2= RPT_In_come_by_Budget_sum.amt2 ,RPT_In_come_by_Budget.close_amt= RPT_In_come_by_Budget_sum.close_amt  from  RPT_In_come_by_Budget_sum where RPT_In_come_by_Budget.SF_id='I'"
+        str = "  update  RPT_In_come_by_Budget set RPT_In_come_by_Budget.amt= RPT_In_come_by_Budget_sum.amt ,RPT_In_come_by_Budget.amt2= RPT_In_come_by_Budget_sum.amt2 ,RPT_In_come_by_Budget.close_amt= RPT_In_come_by_Budget_sum.close_amt ,RPT_In_come_by_Budget.open_amt= RPT_In_come_by_Budget_sum.open_amt ,RPT_In_come_by_Budget.Total= RPT_In_come_by_Budget_sum.Total  from  RPT_In_come_by_Budget_sum where RPT_In_come_by_Budget.SF_id='I'"
 
         Conn.Execute(str)
 
@@ -539,30 +539,30 @@ Partial Public Class FrmRpt_In_come_budget
         Conn.Execute(str)
         ' Three characters are enough here, because a 'III.' code cuts to 'III', not 'II.'. So the
         ' 'III' lines do not count toward 'II'.
-        str = "   insert into  RPT_In_come_by_Budget_sum (SF_id,amt,amt2,close_amt,lck)   select LEFT (SF_id ,3) ,amt,amt2,close_amt,0 from RPT_In_come_by_Budget where LEFT (SF_id ,3)='II.'    "
+        str = "   insert into  RPT_In_come_by_Budget_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck)   select LEFT (SF_id ,3) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_In_come_by_Budget where LEFT (SF_id ,3)='II.'    "
         Conn.Execute(str)
-        str = "   insert into  RPT_In_come_by_Budget_sum ( SF_id,amt,amt2,close_amt,lck)   select SF_id,sum(amt),sum(amt2),sum(close_amt),1 from RPT_In_come_by_Budget_sum  group by SF_id   "
+        str = "   insert into  RPT_In_come_by_Budget_sum ( SF_id,amt,amt2,close_amt,open_amt,Total,lck)   select SF_id,sum(amt),sum(amt2),sum(close_amt),sum(open_amt),sum(Total),1 from RPT_In_come_by_Budget_sum  group by SF_id   "
         Conn.Execute(str)
 
         str = " delete RPT_In_come_by_Budget_sum where lck=0 "
 
         Conn.Execute(str)
-        str = "  update  RPT_In_come_by_Budget set RPT_In_come_by_Budget.amt= RPT_In_come_by_Budget_sum.amt ,RPT_In_come_by_Budget.amt2= RPT_In_come_by_Budget_sum.amt2 ,RPT_In_come_by_Budget.close_amt= RPT_In_come_by_Budget_sum.close_amt  from  RPT_In_come_by_Budget_sum where RPT_In_come_by_Budget.SF_id='II'"
+        str = "  update  RPT_In_come_by_Budget set RPT_In_come_by_Budget.amt= RPT_In_come_by_Budget_sum.amt ,RPT_In_come_by_Budget.amt2= RPT_In_come_by_Budget_sum.amt2 ,RPT_In_come_by_Budget.close_amt= RPT_In_come_by_Budget_sum.close_amt ,RPT_In_come_by_Budget.open_amt= RPT_In_come_by_Budget_sum.open_amt ,RPT_In_come_by_Budget.Total= RPT_In_come_by_Budget_sum.Total  from  RPT_In_come_by_Budget_sum where RPT_In_come_by_Budget.SF_id='II'"
 
         Conn.Execute(str)
         str = " delete RPT_In_come_by_Budget_sum "
 
         Conn.Execute(str)
-        str = "   insert into  RPT_In_come_by_Budget_sum (SF_id,amt,amt2,close_amt,lck)   select LEFT (SF_id ,4) ,amt,amt2,close_amt,0 from RPT_In_come_by_Budget where LEFT (SF_id ,4)='III.'    "
+        str = "   insert into  RPT_In_come_by_Budget_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck)   select LEFT (SF_id ,4) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_In_come_by_Budget where LEFT (SF_id ,4)='III.'    "
         Conn.Execute(str)
 
-        str = "   insert into  RPT_In_come_by_Budget_sum ( SF_id,amt,amt2,close_amt,lck)   select SF_id,sum(amt),sum(amt2),sum(close_amt),1 from RPT_In_come_by_Budget_sum  group by SF_id   "
+        str = "   insert into  RPT_In_come_by_Budget_sum ( SF_id,amt,amt2,close_amt,open_amt,Total,lck)   select SF_id,sum(amt),sum(amt2),sum(close_amt),sum(open_amt),sum(Total),1 from RPT_In_come_by_Budget_sum  group by SF_id   "
         Conn.Execute(str)
 
         str = " delete RPT_In_come_by_Budget_sum where lck=0 "
 
         Conn.Execute(str)
-        str = "  update  RPT_In_come_by_Budget set RPT_In_come_by_Budget.amt= RPT_In_come_by_Budget_sum.amt ,RPT_In_come_by_Budget.amt2= RPT_In_come_by_Budget_sum.amt2 ,RPT_In_come_by_Budget.close_amt= RPT_In_come_by_Budget_sum.close_amt  from  RPT_In_come_by_Budget_sum where RPT_In_come_by_Budget.SF_id='III'"
+        str = "  update  RPT_In_come_by_Budget set RPT_In_come_by_Budget.amt= RPT_In_come_by_Budget_sum.amt ,RPT_In_come_by_Budget.amt2= RPT_In_come_by_Budget_sum.amt2 ,RPT_In_come_by_Budget.close_amt= RPT_In_come_by_Budget_sum.close_amt ,RPT_In_come_by_Budget.open_amt= RPT_In_come_by_Budget_sum.open_amt ,RPT_In_come_by_Budget.Total= RPT_In_come_by_Budget_sum.Total  from  RPT_In_come_by_Budget_sum where RPT_In_come_by_Budget.SF_id='III'"
 
         Conn.Execute(str)
 

@@ -829,11 +829,11 @@ Partial Public Class FrmRpt_In_come_budget
 
         ' The trailing dot in 'I.1.' keeps the parent 'I.1', which has only three characters, and
         ' siblings such as 'I.10' out of the sum. Deeper ids that start with 'I.1.' are included.
-        StrSQL1 = "   insert into  RPT_In_come_by_Budget_sum (SF_id,amt,amt2,close_amt,lck)  " & _
-                 " select LEFT (SF_id ,4) ,amt,amt2,close_amt,0 from RPT_In_come_by_Budget where LEFT (SF_id ,4)='I.1.'    "
+        StrSQL1 = "   insert into  RPT_In_come_by_Budget_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+                 " select LEFT (SF_id ,4) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_In_come_by_Budget where LEFT (SF_id ,4)='I.1.'    "
         MDConnection.Conn.Execute(StrSQL1)
-        StrSQL1 = "   insert into  RPT_In_come_by_Budget_sum ( SF_id,amt,amt2,close_amt,lck)  " & _
-                 " select SF_id,sum(amt),sum(amt2),sum(close_amt),1 from RPT_In_come_by_Budget_sum  group by SF_id   "
+        StrSQL1 = "   insert into  RPT_In_come_by_Budget_sum ( SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+                 " select SF_id,sum(amt),sum(amt2),sum(close_amt),sum(open_amt),sum(Total),1 from RPT_In_come_by_Budget_sum  group by SF_id   "
         MDConnection.Conn.Execute(StrSQL1)
         StrSQL1 = " delete RPT_In_come_by_Budget_sum where lck=0 "
         MDConnection.Conn.Execute(StrSQL1)
@@ -844,7 +844,7 @@ Partial Public Class FrmRpt_In_come_budget
         ' amt 400.
         StrSQL1 = "  update  RPT_In_come_by_Budget set RPT_In_come_by_Budget.amt= RPT_In_come_by_Budget_sum.amt" & _
                  " ,RPT_In_come_by_Budget.amt2= RPT_In_come_by_Budget_sum.amt2" & _
-                 " ,RPT_In_come_by_Budget.close_amt= RPT_In_come_by_Budget_sum.close_amt " & _
+                 " ,RPT_In_come_by_Budget.close_amt= RPT_In_come_by_Budget_sum.close_amt ,RPT_In_come_by_Budget.open_amt= RPT_In_come_by_Budget_sum.open_amt ,RPT_In_come_by_Budget.Total= RPT_In_come_by_Budget_sum.Total " & _
                  " from  RPT_In_come_by_Budget_sum where RPT_In_come_by_Budget.SF_id='I.1'"
         MDConnection.Conn.Execute(StrSQL1)
 
@@ -853,34 +853,34 @@ Partial Public Class FrmRpt_In_come_budget
         StrSQL1 = " delete RPT_In_come_by_Budget_sum "
         MDConnection.Conn.Execute(StrSQL1)
 
-        StrSQL1 = "   insert into  RPT_In_come_by_Budget_sum (SF_id,amt,amt2,close_amt,lck)  " & _
-                 " select LEFT (SF_id ,4) ,amt,amt2,close_amt,0 from RPT_In_come_by_Budget where LEFT (SF_id ,4)='I.2.'    "
+        StrSQL1 = "   insert into  RPT_In_come_by_Budget_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+                 " select LEFT (SF_id ,4) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_In_come_by_Budget where LEFT (SF_id ,4)='I.2.'    "
         MDConnection.Conn.Execute(StrSQL1)
-        StrSQL1 = "   insert into  RPT_In_come_by_Budget_sum ( SF_id,amt,amt2,close_amt,lck)  " & _
-                 " select SF_id,sum(amt),sum(amt2),sum(close_amt),1 from RPT_In_come_by_Budget_sum  group by SF_id   "
+        StrSQL1 = "   insert into  RPT_In_come_by_Budget_sum ( SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+                 " select SF_id,sum(amt),sum(amt2),sum(close_amt),sum(open_amt),sum(Total),1 from RPT_In_come_by_Budget_sum  group by SF_id   "
         MDConnection.Conn.Execute(StrSQL1)
         StrSQL1 = " delete RPT_In_come_by_Budget_sum where lck=0 "
         MDConnection.Conn.Execute(StrSQL1)
         StrSQL1 = "  update  RPT_In_come_by_Budget set RPT_In_come_by_Budget.amt= RPT_In_come_by_Budget_sum.amt" & _
                  " ,RPT_In_come_by_Budget.amt2= RPT_In_come_by_Budget_sum.amt2" & _
-                 " ,RPT_In_come_by_Budget.close_amt= RPT_In_come_by_Budget_sum.close_amt " & _
+                 " ,RPT_In_come_by_Budget.close_amt= RPT_In_come_by_Budget_sum.close_amt ,RPT_In_come_by_Budget.open_amt= RPT_In_come_by_Budget_sum.open_amt ,RPT_In_come_by_Budget.Total= RPT_In_come_by_Budget_sum.Total " & _
                  " from  RPT_In_come_by_Budget_sum where RPT_In_come_by_Budget.SF_id='I.2'"
         MDConnection.Conn.Execute(StrSQL1)
 
         StrSQL1 = " delete RPT_In_come_by_Budget_sum "
         MDConnection.Conn.Execute(StrSQL1)
 
-        StrSQL1 = "   insert into  RPT_In_come_by_Budget_sum (SF_id,amt,amt2,close_amt,lck)  " & _
-                 " select LEFT (SF_id ,4) ,amt,amt2,close_amt,0 from RPT_In_come_by_Budget where LEFT (SF_id ,4)='I.3.'    "
+        StrSQL1 = "   insert into  RPT_In_come_by_Budget_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+                 " select LEFT (SF_id ,4) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_In_come_by_Budget where LEFT (SF_id ,4)='I.3.'    "
         MDConnection.Conn.Execute(StrSQL1)
-        StrSQL1 = "   insert into  RPT_In_come_by_Budget_sum ( SF_id,amt,amt2,close_amt,lck)  " & _
-                 " select SF_id,sum(amt),sum(amt2),sum(close_amt),1 from RPT_In_come_by_Budget_sum  group by SF_id   "
+        StrSQL1 = "   insert into  RPT_In_come_by_Budget_sum ( SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+                 " select SF_id,sum(amt),sum(amt2),sum(close_amt),sum(open_amt),sum(Total),1 from RPT_In_come_by_Budget_sum  group by SF_id   "
         MDConnection.Conn.Execute(StrSQL1)
         StrSQL1 = " delete RPT_In_come_by_Budget_sum where lck=0 "
         MDConnection.Conn.Execute(StrSQL1)
         StrSQL1 = "  update  RPT_In_come_by_Budget set RPT_In_come_by_Budget.amt= RPT_In_come_by_Budget_sum.amt" & _
                  " ,RPT_In_come_by_Budget.amt2= RPT_In_come_by_Budget_sum.amt2" & _
-                 " ,RPT_In_come_by_Budget.close_amt= RPT_In_come_by_Budget_sum.close_amt " & _
+                 " ,RPT_In_come_by_Budget.close_amt= RPT_In_come_by_Budget_sum.close_amt ,RPT_In_come_by_Budget.open_amt= RPT_In_come_by_Budget_sum.open_amt ,RPT_In_come_by_Budget.Total= RPT_In_come_by_Budget_sum.Total " & _
                  " from  RPT_In_come_by_Budget_sum where RPT_In_come_by_Budget.SF_id='I.3'"
         MDConnection.Conn.Execute(StrSQL1)
 
@@ -890,26 +890,26 @@ Partial Public Class FrmRpt_In_come_budget
         ' 'I' is the sum of 'I.1', 'I.2' and 'I.3', so this block must run after the three blocks
         ' above have written them. All three are stored under LEFT(SF_id,2), which is 'I.', so the
         ' grouping yields one row. Example: 500, 300 and 200 give 'I' 1,000.
-        StrSQL1 = "   insert into  RPT_In_come_by_Budget_sum (SF_id,amt,amt2,close_amt,lck)  " & _
-                 " select LEFT (SF_id ,2) ,amt,amt2,close_amt,0 from RPT_In_come_by_Budget where SF_id='I.1'    "
+        StrSQL1 = "   insert into  RPT_In_come_by_Budget_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+                 " select LEFT (SF_id ,2) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_In_come_by_Budget where SF_id='I.1'    "
         MDConnection.Conn.Execute(StrSQL1)
 
-        StrSQL1 = "   insert into  RPT_In_come_by_Budget_sum (SF_id,amt,amt2,close_amt,lck)  " & _
-                " select LEFT (SF_id ,2) ,amt,amt2,close_amt,0 from RPT_In_come_by_Budget where SF_id='I.2'    "
+        StrSQL1 = "   insert into  RPT_In_come_by_Budget_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+                " select LEFT (SF_id ,2) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_In_come_by_Budget where SF_id='I.2'    "
         MDConnection.Conn.Execute(StrSQL1)
 
-        StrSQL1 = "   insert into  RPT_In_come_by_Budget_sum (SF_id,amt,amt2,close_amt,lck)  " & _
-                " select LEFT (SF_id ,2) ,amt,amt2,close_amt,0 from RPT_In_come_by_Budget where SF_id='I.3'    "
+        StrSQL1 = "   insert into  RPT_In_come_by_Budget_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+                " select LEFT (SF_id ,2) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_In_come_by_Budget where SF_id='I.3'    "
         MDConnection.Conn.Execute(StrSQL1)
 
-        StrSQL1 = "   insert into  RPT_In_come_by_Budget_sum ( SF_id,amt,amt2,close_amt,lck)  " & _
-                 " select SF_id,sum(amt),sum(amt2),sum(close_amt),1 from RPT_In_come_by_Budget_sum  group by SF_id   "
+        StrSQL1 = "   insert into  RPT_In_come_by_Budget_sum ( SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+                 " select SF_id,sum(amt),sum(amt2),sum(close_amt),sum(open_amt),sum(Total),1 from RPT_In_come_by_Budget_sum  group by SF_id   "
         MDConnection.Conn.Execute(StrSQL1)
         StrSQL1 = " delete RPT_In_come_by_Budget_sum where lck=0 "
         MDConnection.Conn.Execute(StrSQL1)
         StrSQL1 = "  update  RPT_In_come_by_Budget set RPT_In_come_by_Budget.amt= RPT_In_come_by_Budget_sum.amt" & _
                  " ,RPT_In_come_by_Budget.amt2= RPT_In_come_by_Budget_sum.amt2" & _
-                 " ,RPT_In_come_by_Budget.close_amt= RPT_In_come_by_Budget_sum.close_amt " & _
+                 " ,RPT_In_come_by_Budget.close_amt= RPT_In_come_by_Budget_sum.close_amt ,RPT_In_come_by_Budget.open_amt= RPT_In_come_by_Budget_sum.open_amt ,RPT_In_come_by_Budget.Total= RPT_In_come_by_Budget_sum.Total " & _
                  " from  RPT_In_come_by_Budget_sum where RPT_In_come_by_Budget.SF_id='I'"
         MDConnection.Conn.Execute(StrSQL1)
 
@@ -918,17 +918,17 @@ Partial Public Class FrmRpt_In_come_budget
 
         ' LEFT(SF_id,3) = 'II.' picks the 'II.' children but not the 'III' rows, whose first three
         ' characters are 'III'.
-        StrSQL1 = "   insert into  RPT_In_come_by_Budget_sum (SF_id,amt,amt2,close_amt,lck)  " & _
-                 " select LEFT (SF_id ,3) ,amt,amt2,close_amt,0 from RPT_In_come_by_Budget where LEFT (SF_id ,3)='II.'    "
+        StrSQL1 = "   insert into  RPT_In_come_by_Budget_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+                 " select LEFT (SF_id ,3) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_In_come_by_Budget where LEFT (SF_id ,3)='II.'    "
         MDConnection.Conn.Execute(StrSQL1)
-        StrSQL1 = "   insert into  RPT_In_come_by_Budget_sum ( SF_id,amt,amt2,close_amt,lck)  " & _
-                 " select SF_id,sum(amt),sum(amt2),sum(close_amt),1 from RPT_In_come_by_Budget_sum  group by SF_id   "
+        StrSQL1 = "   insert into  RPT_In_come_by_Budget_sum ( SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+                 " select SF_id,sum(amt),sum(amt2),sum(close_amt),sum(open_amt),sum(Total),1 from RPT_In_come_by_Budget_sum  group by SF_id   "
         MDConnection.Conn.Execute(StrSQL1)
         StrSQL1 = " delete RPT_In_come_by_Budget_sum where lck=0 "
         MDConnection.Conn.Execute(StrSQL1)
         StrSQL1 = "  update  RPT_In_come_by_Budget set RPT_In_come_by_Budget.amt= RPT_In_come_by_Budget_sum.amt" & _
                  " ,RPT_In_come_by_Budget.amt2= RPT_In_come_by_Budget_sum.amt2" & _
-                 " ,RPT_In_come_by_Budget.close_amt= RPT_In_come_by_Budget_sum.close_amt " & _
+                 " ,RPT_In_come_by_Budget.close_amt= RPT_In_come_by_Budget_sum.close_amt ,RPT_In_come_by_Budget.open_amt= RPT_In_come_by_Budget_sum.open_amt ,RPT_In_come_by_Budget.Total= RPT_In_come_by_Budget_sum.Total " & _
                  " from  RPT_In_come_by_Budget_sum where RPT_In_come_by_Budget.SF_id='II'"
         MDConnection.Conn.Execute(StrSQL1)
 
@@ -936,17 +936,17 @@ Partial Public Class FrmRpt_In_come_budget
         MDConnection.Conn.Execute(StrSQL1)
 
         ' The 'III.' prefix needs four characters, so LEFT takes 4 here.
-        StrSQL1 = "   insert into  RPT_In_come_by_Budget_sum (SF_id,amt,amt2,close_amt,lck)  " & _
-                 " select LEFT (SF_id ,4) ,amt,amt2,close_amt,0 from RPT_In_come_by_Budget where LEFT (SF_id ,4)='III.'    "
+        StrSQL1 = "   insert into  RPT_In_come_by_Budget_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+                 " select LEFT (SF_id ,4) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_In_come_by_Budget where LEFT (SF_id ,4)='III.'    "
         MDConnection.Conn.Execute(StrSQL1)
-        StrSQL1 = "   insert into  RPT_In_come_by_Budget_sum ( SF_id,amt,amt2,close_amt,lck)  " & _
-                 " select SF_id,sum(amt),sum(amt2),sum(close_amt),1 from RPT_In_come_by_Budget_sum  group by SF_id   "
+        StrSQL1 = "   insert into  RPT_In_come_by_Budget_sum ( SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+                 " select SF_id,sum(amt),sum(amt2),sum(close_amt),sum(open_amt),sum(Total),1 from RPT_In_come_by_Budget_sum  group by SF_id   "
         MDConnection.Conn.Execute(StrSQL1)
         StrSQL1 = " delete RPT_In_come_by_Budget_sum where lck=0 "
         MDConnection.Conn.Execute(StrSQL1)
         StrSQL1 = "  update  RPT_In_come_by_Budget set RPT_In_come_by_Budget.amt= RPT_In_come_by_Budget_sum.amt" & _
                  " ,RPT_In_come_by_Budget.amt2= RPT_In_come_by_Budget_sum.amt2" & _
-                 " ,RPT_In_come_by_Budget.close_amt= RPT_In_come_by_Budget_sum.close_amt " & _
+                 " ,RPT_In_come_by_Budget.close_amt= RPT_In_come_by_Budget_sum.close_amt ,RPT_In_come_by_Budget.open_amt= RPT_In_come_by_Budget_sum.open_amt ,RPT_In_come_by_Budget.Total= RPT_In_come_by_Budget_sum.Total " & _
                  " from  RPT_In_come_by_Budget_sum where RPT_In_come_by_Budget.SF_id='III'"
         MDConnection.Conn.Execute(StrSQL1)
 

@@ -818,15 +818,15 @@ Partial Public Class FrmRpt_In_come_budget
         Conn.Execute(SQL)
         ' The prefix keeps its trailing dot, so the I.1 row itself is left out and only SF_ids
         ' that continue past I.1. are summed.
-        SQL = "   insert into  RPT_In_come_by_Budget_sum (SF_id,amt,amt2,close_amt,lck)  " & _
-              " select LEFT (SF_id ,4) ,amt,amt2,close_amt,0 from RPT_In_come_by_Budget where LEFT (SF_id ,4)='I.1.'   " & _
+        SQL = "   insert into  RPT_In_come_by_Budget_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+              " select LEFT (SF_id ,4) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_In_come_by_Budget where LEFT (SF_id ,4)='I.1.'   " & _
               " "
         Conn.Execute(SQL)
 
         ' All copied rows now share the key I.1., so this produces one summed row. The lck 0
         ' copies are deleted next.
-        SQL = "   insert into  RPT_In_come_by_Budget_sum ( SF_id,amt,amt2,close_amt,lck)  " & _
-              " select SF_id,sum(amt),sum(amt2),sum(close_amt),1 from RPT_In_come_by_Budget_sum  group by SF_id  " & _
+        SQL = "   insert into  RPT_In_come_by_Budget_sum ( SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+              " select SF_id,sum(amt),sum(amt2),sum(close_amt),sum(open_amt),sum(Total),1 from RPT_In_come_by_Budget_sum  group by SF_id  " & _
               " "
         Conn.Execute(SQL)
 
@@ -838,19 +838,19 @@ Partial Public Class FrmRpt_In_come_budget
         ' the update changes nothing, so I.1 keeps its values.
         SQL = "  update  RPT_In_come_by_Budget set RPT_In_come_by_Budget.amt= RPT_In_come_by_Budget_sum.amt " & _
             ",RPT_In_come_by_Budget.amt2= RPT_In_come_by_Budget_sum.amt2 " & _
-            ",RPT_In_come_by_Budget.close_amt= RPT_In_come_by_Budget_sum.close_amt " & _
+            ",RPT_In_come_by_Budget.close_amt= RPT_In_come_by_Budget_sum.close_amt ,RPT_In_come_by_Budget.open_amt= RPT_In_come_by_Budget_sum.open_amt ,RPT_In_come_by_Budget.Total= RPT_In_come_by_Budget_sum.Total " & _
             " from  RPT_In_come_by_Budget_sum where RPT_In_come_by_Budget.SF_id='I.1'"
         Conn.Execute(SQL)
 
         SQL = " delete RPT_In_come_by_Budget_sum "
         Conn.Execute(SQL)
-        SQL = "   insert into  RPT_In_come_by_Budget_sum (SF_id,amt,amt2,close_amt,lck)  " & _
-              " select LEFT (SF_id ,4) ,amt,amt2,close_amt,0 from RPT_In_come_by_Budget where LEFT (SF_id ,4)='I.2.'   " & _
+        SQL = "   insert into  RPT_In_come_by_Budget_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+              " select LEFT (SF_id ,4) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_In_come_by_Budget where LEFT (SF_id ,4)='I.2.'   " & _
               " "
         Conn.Execute(SQL)
 
-        SQL = "   insert into  RPT_In_come_by_Budget_sum ( SF_id,amt,amt2,close_amt,lck)  " & _
-              " select SF_id,sum(amt),sum(amt2),sum(close_amt),1 from RPT_In_come_by_Budget_sum  group by SF_id  " & _
+        SQL = "   insert into  RPT_In_come_by_Budget_sum ( SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+              " select SF_id,sum(amt),sum(amt2),sum(close_amt),sum(open_amt),sum(Total),1 from RPT_In_come_by_Budget_sum  group by SF_id  " & _
               " "
         Conn.Execute(SQL)
 
@@ -859,19 +859,19 @@ Partial Public Class FrmRpt_In_come_budget
 
         SQL = "  update  RPT_In_come_by_Budget set RPT_In_come_by_Budget.amt= RPT_In_come_by_Budget_sum.amt " & _
             ",RPT_In_come_by_Budget.amt2= RPT_In_come_by_Budget_sum.amt2 " & _
-            ",RPT_In_come_by_Budget.close_amt= RPT_In_come_by_Budget_sum.close_amt " & _
+            ",RPT_In_come_by_Budget.close_amt= RPT_In_come_by_Budget_sum.close_amt ,RPT_In_come_by_Budget.open_amt= RPT_In_come_by_Budget_sum.open_amt ,RPT_In_come_by_Budget.Total= RPT_In_come_by_Budget_sum.Total " & _
             " from  RPT_In_come_by_Budget_sum where RPT_In_come_by_Budget.SF_id='I.2'"
         Conn.Execute(SQL)
 
         SQL = " delete RPT_In_come_by_Budget_sum "
         Conn.Execute(SQL)
-        SQL = "   insert into  RPT_In_come_by_Budget_sum (SF_id,amt,amt2,close_amt,lck)  " & _
-              " select LEFT (SF_id ,4) ,amt,amt2,close_amt,0 from RPT_In_come_by_Budget where LEFT (SF_id ,4)='I.3.'   " & _
+        SQL = "   insert into  RPT_In_come_by_Budget_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+              " select LEFT (SF_id ,4) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_In_come_by_Budget where LEFT (SF_id ,4)='I.3.'   " & _
               " "
         Conn.Execute(SQL)
 
-        SQL = "   insert into  RPT_In_come_by_Budget_sum ( SF_id,amt,amt2,close_amt,lck)  " & _
-              " select SF_id,sum(amt),sum(amt2),sum(close_amt),1 from RPT_In_come_by_Budget_sum  group by SF_id  " & _
+        SQL = "   insert into  RPT_In_come_by_Budget_sum ( SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+              " select SF_id,sum(amt),sum(amt2),sum(close_amt),sum(open_amt),sum(Total),1 from RPT_In_come_by_Budget_sum  group by SF_id  " & _
               " "
         Conn.Execute(SQL)
 
@@ -880,29 +880,29 @@ Partial Public Class FrmRpt_In_come_budget
 
         SQL = "  update  RPT_In_come_by_Budget set RPT_In_come_by_Budget.amt= RPT_In_come_by_Budget_sum.amt " & _
             ",RPT_In_come_by_Budget.amt2= RPT_In_come_by_Budget_sum.amt2 " & _
-            ",RPT_In_come_by_Budget.close_amt= RPT_In_come_by_Budget_sum.close_amt " & _
+            ",RPT_In_come_by_Budget.close_amt= RPT_In_come_by_Budget_sum.close_amt ,RPT_In_come_by_Budget.open_amt= RPT_In_come_by_Budget_sum.open_amt ,RPT_In_come_by_Budget.Total= RPT_In_come_by_Budget_sum.Total " & _
             " from  RPT_In_come_by_Budget_sum where RPT_In_come_by_Budget.SF_id='I.3'"
         Conn.Execute(SQL)
 
         SQL = " delete RPT_In_come_by_Budget_sum "
         Conn.Execute(SQL)
-        SQL = "   insert into  RPT_In_come_by_Budget_sum (SF_id,amt,amt2,close_amt,lck)  " & _
-              " select LEFT (SF_id ,2) ,amt,amt2,close_amt,0 from RPT_In_come_by_Budget where SF_id='I.1'   " & _
+        SQL = "   insert into  RPT_In_come_by_Budget_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+              " select LEFT (SF_id ,2) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_In_come_by_Budget where SF_id='I.1'   " & _
               " "
         Conn.Execute(SQL)
 
-        SQL = "   insert into  RPT_In_come_by_Budget_sum (SF_id,amt,amt2,close_amt,lck)  " & _
-              " select LEFT (SF_id ,2) ,amt,amt2,close_amt,0 from RPT_In_come_by_Budget where SF_id='I.2'   " & _
+        SQL = "   insert into  RPT_In_come_by_Budget_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+              " select LEFT (SF_id ,2) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_In_come_by_Budget where SF_id='I.2'   " & _
               " "
         Conn.Execute(SQL)
 
-        SQL = "   insert into  RPT_In_come_by_Budget_sum (SF_id,amt,amt2,close_amt,lck)  " & _
-              " select LEFT (SF_id ,2) ,amt,amt2,close_amt,0 from RPT_In_come_by_Budget where SF_id='I.3'   " & _
+        SQL = "   insert into  RPT_In_come_by_Budget_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+              " select LEFT (SF_id ,2) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_In_come_by_Budget where SF_id='I.3'   " & _
               " "
         Conn.Execute(SQL)
 
-        SQL = "   insert into  RPT_In_come_by_Budget_sum ( SF_id,amt,amt2,close_amt,lck)  " & _
-              " select SF_id,sum(amt),sum(amt2),sum(close_amt),1 from RPT_In_come_by_Budget_sum  group by SF_id  " & _
+        SQL = "   insert into  RPT_In_come_by_Budget_sum ( SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+              " select SF_id,sum(amt),sum(amt2),sum(close_amt),sum(open_amt),sum(Total),1 from RPT_In_come_by_Budget_sum  group by SF_id  " & _
               " "
         Conn.Execute(SQL)
 
@@ -911,7 +911,7 @@ Partial Public Class FrmRpt_In_come_budget
 
         SQL = "  update  RPT_In_come_by_Budget set RPT_In_come_by_Budget.amt= RPT_In_come_by_Budget_sum.amt " & _
             ",RPT_In_come_by_Budget.amt2= RPT_In_come_by_Budget_sum.amt2 " & _
-            ",RPT_In_come_by_Budget.close_amt= RPT_In_come_by_Budget_sum.close_amt " & _
+            ",RPT_In_come_by_Budget.close_amt= RPT_In_come_by_Budget_sum.close_amt ,RPT_In_come_by_Budget.open_amt= RPT_In_come_by_Budget_sum.open_amt ,RPT_In_come_by_Budget.Total= RPT_In_come_by_Budget_sum.Total " & _
             " from  RPT_In_come_by_Budget_sum where RPT_In_come_by_Budget.SF_id='I'"
         Conn.Execute(SQL)
 
@@ -919,13 +919,13 @@ Partial Public Class FrmRpt_In_come_budget
         Conn.Execute(SQL)
         ' The three-character prefix II. does not match III rows, whose third character is I, so
         ' the II and III sections stay apart.
-        SQL = "   insert into  RPT_In_come_by_Budget_sum (SF_id,amt,amt2,close_amt,lck)  " & _
-              " select LEFT (SF_id ,3) ,amt,amt2,close_amt,0 from RPT_In_come_by_Budget where LEFT (SF_id ,3)='II.'   " & _
+        SQL = "   insert into  RPT_In_come_by_Budget_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+              " select LEFT (SF_id ,3) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_In_come_by_Budget where LEFT (SF_id ,3)='II.'   " & _
               " "
         Conn.Execute(SQL)
 
-        SQL = "   insert into  RPT_In_come_by_Budget_sum ( SF_id,amt,amt2,close_amt,lck)  " & _
-              " select SF_id,sum(amt),sum(amt2),sum(close_amt),1 from RPT_In_come_by_Budget_sum  group by SF_id  " & _
+        SQL = "   insert into  RPT_In_come_by_Budget_sum ( SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+              " select SF_id,sum(amt),sum(amt2),sum(close_amt),sum(open_amt),sum(Total),1 from RPT_In_come_by_Budget_sum  group by SF_id  " & _
               " "
         Conn.Execute(SQL)
 
@@ -934,19 +934,19 @@ Partial Public Class FrmRpt_In_come_budget
 
         SQL = "  update  RPT_In_come_by_Budget set RPT_In_come_by_Budget.amt= RPT_In_come_by_Budget_sum.amt " & _
             ",RPT_In_come_by_Budget.amt2= RPT_In_come_by_Budget_sum.amt2 " & _
-            ",RPT_In_come_by_Budget.close_amt= RPT_In_come_by_Budget_sum.close_amt " & _
+            ",RPT_In_come_by_Budget.close_amt= RPT_In_come_by_Budget_sum.close_amt ,RPT_In_come_by_Budget.open_amt= RPT_In_come_by_Budget_sum.open_amt ,RPT_In_come_by_Budget.Total= RPT_In_come_by_Budget_sum.Total " & _
             " from  RPT_In_come_by_Budget_sum where RPT_In_come_by_Budget.SF_id='II'"
         Conn.Execute(SQL)
 
         SQL = " delete RPT_In_come_by_Budget_sum "
         Conn.Execute(SQL)
-        SQL = "   insert into  RPT_In_come_by_Budget_sum (SF_id,amt,amt2,close_amt,lck)  " & _
-              " select LEFT (SF_id ,4) ,amt,amt2,close_amt,0 from RPT_In_come_by_Budget where LEFT (SF_id ,4)='III.'   " & _
+        SQL = "   insert into  RPT_In_come_by_Budget_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+              " select LEFT (SF_id ,4) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_In_come_by_Budget where LEFT (SF_id ,4)='III.'   " & _
               " "
         Conn.Execute(SQL)
 
-        SQL = "   insert into  RPT_In_come_by_Budget_sum ( SF_id,amt,amt2,close_amt,lck)  " & _
-              " select SF_id,sum(amt),sum(amt2),sum(close_amt),1 from RPT_In_come_by_Budget_sum  group by SF_id  " & _
+        SQL = "   insert into  RPT_In_come_by_Budget_sum ( SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+              " select SF_id,sum(amt),sum(amt2),sum(close_amt),sum(open_amt),sum(Total),1 from RPT_In_come_by_Budget_sum  group by SF_id  " & _
               " "
         Conn.Execute(SQL)
 
@@ -955,7 +955,7 @@ Partial Public Class FrmRpt_In_come_budget
 
         SQL = "  update  RPT_In_come_by_Budget set RPT_In_come_by_Budget.amt= RPT_In_come_by_Budget_sum.amt " & _
             ",RPT_In_come_by_Budget.amt2= RPT_In_come_by_Budget_sum.amt2 " & _
-            ",RPT_In_come_by_Budget.close_amt= RPT_In_come_by_Budget_sum.close_amt " & _
+            ",RPT_In_come_by_Budget.close_amt= RPT_In_come_by_Budget_sum.close_amt ,RPT_In_come_by_Budget.open_amt= RPT_In_come_by_Budget_sum.open_amt ,RPT_In_come_by_Budget.Total= RPT_In_come_by_Budget_sum.Total " & _
             " from  RPT_In_come_by_Budget_sum where RPT_In_come_by_Budget.SF_id='III'"
         Conn.Execute(SQL)
 

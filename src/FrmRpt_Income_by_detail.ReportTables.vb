@@ -1199,14 +1199,14 @@ Partial Public Class FrmRpt_Income_by_detail
 		' The trailing dot in 'I.1.' keeps the target line 'I.1' out of its own sum, and it also
 		' excludes ids such as 'I.10', whose first four characters are 'I.10'. Every matching row
 		' is keyed as 'I.1.' so the grouping at the next statement collapses them into one row.
-		StrSql = "   insert into  RPT_In_come_by_detail_sum (SF_id,amt,amt2,close_amt,lck)  " & _
-				 " select LEFT (SF_id ,4) ,amt,amt2,close_amt,0 from RPT_In_come_by_detail where LEFT (SF_id ,4)='I.1.'    "
+		StrSql = "   insert into  RPT_In_come_by_detail_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+				 " select LEFT (SF_id ,4) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_In_come_by_detail where LEFT (SF_id ,4)='I.1.'    "
 		MDConnection.Conn.Execute(StrSql)
 
 		' Grouping by SF_id produces one lck=1 total per prefix. The next statement deletes the
 		' lck=0 source rows, so only the total is left for the update.
-		StrSql = "   insert into  RPT_In_come_by_detail_sum ( SF_id,amt,amt2,close_amt,lck)  " & _
-			 " select SF_id,sum(amt),sum(amt2),sum(close_amt),1 from RPT_In_come_by_detail_sum  group by SF_id   "
+		StrSql = "   insert into  RPT_In_come_by_detail_sum ( SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+			 " select SF_id,sum(amt),sum(amt2),sum(close_amt),sum(open_amt),sum(Total),1 from RPT_In_come_by_detail_sum  group by SF_id   "
 		MDConnection.Conn.Execute(StrSql)
 
 		StrSql = " delete RPT_In_come_by_detail_sum where lck=0 "
@@ -1215,7 +1215,7 @@ Partial Public Class FrmRpt_Income_by_detail
 		' There is no join condition here. The update relies on RPT_In_come_by_detail_sum holding
 		' exactly one row, the grouped 'I.1.' total. If no detail row has the 'I.1.' prefix, the
 		' table is empty, nothing is updated, and 'I.1' keeps its previous amounts.
-		StrSql = "  update  RPT_In_come_by_detail set RPT_In_come_by_detail.amt= RPT_In_come_by_detail_sum.amt ,RPT_In_come_by_detail.amt2= RPT_In_come_by_detail_sum.amt2 ,RPT_In_come_by_detail.close_amt= RPT_In_come_by_detail_sum.close_amt  from  RPT_In_come_by_detail_sum where RPT_In_come_by_detail.SF_id='I.1'"
+		StrSql = "  update  RPT_In_come_by_detail set RPT_In_come_by_detail.amt= RPT_In_come_by_detail_sum.amt ,RPT_In_come_by_detail.amt2= RPT_In_come_by_detail_sum.amt2 ,RPT_In_come_by_detail.close_amt= RPT_In_come_by_detail_sum.close_amt ,RPT_In_come_by_detail.open_amt= RPT_In_come_by_detail_sum.open_amt ,RPT_In_come_by_detail.Total= RPT_In_come_by_detail_sum.Total  from  RPT_In_come_by_detail_sum where RPT_In_come_by_detail.SF_id='I.1'"
 		MDConnection.Conn.Execute(StrSql)
 
 		'====================================================================
@@ -1224,18 +1224,18 @@ Partial Public Class FrmRpt_Income_by_detail
 		StrSql = " delete RPT_In_come_by_detail_sum "
 		MDConnection.Conn.Execute(StrSql)
 
-		StrSql = "   insert into  RPT_In_come_by_detail_sum (SF_id,amt,amt2,close_amt,lck)  " & _
-				 " select LEFT (SF_id ,4) ,amt,amt2,close_amt,0 from RPT_In_come_by_detail where LEFT (SF_id ,4)='I.2.'    "
+		StrSql = "   insert into  RPT_In_come_by_detail_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+				 " select LEFT (SF_id ,4) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_In_come_by_detail where LEFT (SF_id ,4)='I.2.'    "
 		MDConnection.Conn.Execute(StrSql)
 
-		StrSql = "   insert into  RPT_In_come_by_detail_sum ( SF_id,amt,amt2,close_amt,lck)  " & _
-			 " select SF_id,sum(amt),sum(amt2),sum(close_amt),1 from RPT_In_come_by_detail_sum  group by SF_id   "
+		StrSql = "   insert into  RPT_In_come_by_detail_sum ( SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+			 " select SF_id,sum(amt),sum(amt2),sum(close_amt),sum(open_amt),sum(Total),1 from RPT_In_come_by_detail_sum  group by SF_id   "
 		MDConnection.Conn.Execute(StrSql)
 
 		StrSql = " delete RPT_In_come_by_detail_sum where lck=0 "
 		MDConnection.Conn.Execute(StrSql)
 
-		StrSql = "  update  RPT_In_come_by_detail set RPT_In_come_by_detail.amt= RPT_In_come_by_detail_sum.amt ,RPT_In_come_by_detail.amt2= RPT_In_come_by_detail_sum.amt2 ,RPT_In_come_by_detail.close_amt= RPT_In_come_by_detail_sum.close_amt  from  RPT_In_come_by_detail_sum where RPT_In_come_by_detail.SF_id='I.2'"
+		StrSql = "  update  RPT_In_come_by_detail set RPT_In_come_by_detail.amt= RPT_In_come_by_detail_sum.amt ,RPT_In_come_by_detail.amt2= RPT_In_come_by_detail_sum.amt2 ,RPT_In_come_by_detail.close_amt= RPT_In_come_by_detail_sum.close_amt ,RPT_In_come_by_detail.open_amt= RPT_In_come_by_detail_sum.open_amt ,RPT_In_come_by_detail.Total= RPT_In_come_by_detail_sum.Total  from  RPT_In_come_by_detail_sum where RPT_In_come_by_detail.SF_id='I.2'"
 		MDConnection.Conn.Execute(StrSql)
 
 		'====================================================================
@@ -1243,18 +1243,18 @@ Partial Public Class FrmRpt_Income_by_detail
 		StrSql = " delete RPT_In_come_by_detail_sum "
 		MDConnection.Conn.Execute(StrSql)
 
-		StrSql = "   insert into  RPT_In_come_by_detail_sum (SF_id,amt,amt2,close_amt,lck)  " & _
-				 " select LEFT (SF_id ,4) ,amt,amt2,close_amt,0 from RPT_In_come_by_detail where LEFT (SF_id ,4)='I.3.'    "
+		StrSql = "   insert into  RPT_In_come_by_detail_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+				 " select LEFT (SF_id ,4) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_In_come_by_detail where LEFT (SF_id ,4)='I.3.'    "
 		MDConnection.Conn.Execute(StrSql)
 
-		StrSql = "   insert into  RPT_In_come_by_detail_sum ( SF_id,amt,amt2,close_amt,lck)  " & _
-			 " select SF_id,sum(amt),sum(amt2),sum(close_amt),1 from RPT_In_come_by_detail_sum  group by SF_id   "
+		StrSql = "   insert into  RPT_In_come_by_detail_sum ( SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+			 " select SF_id,sum(amt),sum(amt2),sum(close_amt),sum(open_amt),sum(Total),1 from RPT_In_come_by_detail_sum  group by SF_id   "
 		MDConnection.Conn.Execute(StrSql)
 
 		StrSql = " delete RPT_In_come_by_detail_sum where lck=0 "
 		MDConnection.Conn.Execute(StrSql)
 
-		StrSql = "  update  RPT_In_come_by_detail set RPT_In_come_by_detail.amt= RPT_In_come_by_detail_sum.amt ,RPT_In_come_by_detail.amt2= RPT_In_come_by_detail_sum.amt2 ,RPT_In_come_by_detail.close_amt= RPT_In_come_by_detail_sum.close_amt  from  RPT_In_come_by_detail_sum where RPT_In_come_by_detail.SF_id='I.3'"
+		StrSql = "  update  RPT_In_come_by_detail set RPT_In_come_by_detail.amt= RPT_In_come_by_detail_sum.amt ,RPT_In_come_by_detail.amt2= RPT_In_come_by_detail_sum.amt2 ,RPT_In_come_by_detail.close_amt= RPT_In_come_by_detail_sum.close_amt ,RPT_In_come_by_detail.open_amt= RPT_In_come_by_detail_sum.open_amt ,RPT_In_come_by_detail.Total= RPT_In_come_by_detail_sum.Total  from  RPT_In_come_by_detail_sum where RPT_In_come_by_detail.SF_id='I.3'"
 		MDConnection.Conn.Execute(StrSql)
 
 		'====================================================================
@@ -1267,26 +1267,26 @@ Partial Public Class FrmRpt_Income_by_detail
 		' 'I.1.x' detail rows and count them twice. LEFT(SF_id,2) turns 'I.1', 'I.2' and 'I.3'
 		' into the same key 'I.', so they group into a single row. For example 100, 50 and 25 give
 		' 175 on line 'I'.
-		StrSql = "   insert into  RPT_In_come_by_detail_sum (SF_id,amt,amt2,close_amt,lck)  " & _
-				 " select LEFT (SF_id ,2) ,amt,amt2,close_amt,0 from RPT_In_come_by_detail where SF_id='I.1'    "
+		StrSql = "   insert into  RPT_In_come_by_detail_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+				 " select LEFT (SF_id ,2) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_In_come_by_detail where SF_id='I.1'    "
 		MDConnection.Conn.Execute(StrSql)
 
-		StrSql = "   insert into  RPT_In_come_by_detail_sum (SF_id,amt,amt2,close_amt,lck)  " & _
-				 " select LEFT (SF_id ,2) ,amt,amt2,close_amt,0 from RPT_In_come_by_detail where SF_id='I.2'    "
+		StrSql = "   insert into  RPT_In_come_by_detail_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+				 " select LEFT (SF_id ,2) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_In_come_by_detail where SF_id='I.2'    "
 		MDConnection.Conn.Execute(StrSql)
 
-		StrSql = "   insert into  RPT_In_come_by_detail_sum (SF_id,amt,amt2,close_amt,lck)  " & _
-				 " select LEFT (SF_id ,2) ,amt,amt2,close_amt,0 from RPT_In_come_by_detail where SF_id='I.3'    "
+		StrSql = "   insert into  RPT_In_come_by_detail_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+				 " select LEFT (SF_id ,2) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_In_come_by_detail where SF_id='I.3'    "
 		MDConnection.Conn.Execute(StrSql)
 
-		StrSql = "   insert into  RPT_In_come_by_detail_sum ( SF_id,amt,amt2,close_amt,lck)  " & _
-			 " select SF_id,sum(amt),sum(amt2),sum(close_amt),1 from RPT_In_come_by_detail_sum  group by SF_id   "
+		StrSql = "   insert into  RPT_In_come_by_detail_sum ( SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+			 " select SF_id,sum(amt),sum(amt2),sum(close_amt),sum(open_amt),sum(Total),1 from RPT_In_come_by_detail_sum  group by SF_id   "
 		MDConnection.Conn.Execute(StrSql)
 
 		StrSql = " delete RPT_In_come_by_detail_sum where lck=0 "
 		MDConnection.Conn.Execute(StrSql)
 
-		StrSql = "  update  RPT_In_come_by_detail set RPT_In_come_by_detail.amt= RPT_In_come_by_detail_sum.amt ,RPT_In_come_by_detail.amt2= RPT_In_come_by_detail_sum.amt2 ,RPT_In_come_by_detail.close_amt= RPT_In_come_by_detail_sum.close_amt  from  RPT_In_come_by_detail_sum where RPT_In_come_by_detail.SF_id='I'"
+		StrSql = "  update  RPT_In_come_by_detail set RPT_In_come_by_detail.amt= RPT_In_come_by_detail_sum.amt ,RPT_In_come_by_detail.amt2= RPT_In_come_by_detail_sum.amt2 ,RPT_In_come_by_detail.close_amt= RPT_In_come_by_detail_sum.close_amt ,RPT_In_come_by_detail.open_amt= RPT_In_come_by_detail_sum.open_amt ,RPT_In_come_by_detail.Total= RPT_In_come_by_detail_sum.Total  from  RPT_In_come_by_detail_sum where RPT_In_come_by_detail.SF_id='I'"
 		MDConnection.Conn.Execute(StrSql)
 
 		'=====================================================================
@@ -1296,18 +1296,18 @@ Partial Public Class FrmRpt_Income_by_detail
 
 		' A three-character 'II.' prefix matches 'II.1' and similar ids but not 'II' itself. It
 		' also does not match 'III' rows, whose first three characters are 'III'.
-		StrSql = "   insert into  RPT_In_come_by_detail_sum (SF_id,amt,amt2,close_amt,lck)  " & _
-				 " select LEFT (SF_id ,3) ,amt,amt2,close_amt,0 from RPT_In_come_by_detail where LEFT (SF_id ,3)='II.'    "
+		StrSql = "   insert into  RPT_In_come_by_detail_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+				 " select LEFT (SF_id ,3) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_In_come_by_detail where LEFT (SF_id ,3)='II.'    "
 		MDConnection.Conn.Execute(StrSql)
 
-		StrSql = "   insert into  RPT_In_come_by_detail_sum ( SF_id,amt,amt2,close_amt,lck)  " & _
-			 " select SF_id,sum(amt),sum(amt2),sum(close_amt),1 from RPT_In_come_by_detail_sum  group by SF_id   "
+		StrSql = "   insert into  RPT_In_come_by_detail_sum ( SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+			 " select SF_id,sum(amt),sum(amt2),sum(close_amt),sum(open_amt),sum(Total),1 from RPT_In_come_by_detail_sum  group by SF_id   "
 		MDConnection.Conn.Execute(StrSql)
 
 		StrSql = " delete RPT_In_come_by_detail_sum where lck=0 "
 		MDConnection.Conn.Execute(StrSql)
 
-		StrSql = "  update  RPT_In_come_by_detail set RPT_In_come_by_detail.amt= RPT_In_come_by_detail_sum.amt ,RPT_In_come_by_detail.amt2= RPT_In_come_by_detail_sum.amt2 ,RPT_In_come_by_detail.close_amt= RPT_In_come_by_detail_sum.close_amt  from  RPT_In_come_by_detail_sum where RPT_In_come_by_detail.SF_id='II'"
+		StrSql = "  update  RPT_In_come_by_detail set RPT_In_come_by_detail.amt= RPT_In_come_by_detail_sum.amt ,RPT_In_come_by_detail.amt2= RPT_In_come_by_detail_sum.amt2 ,RPT_In_come_by_detail.close_amt= RPT_In_come_by_detail_sum.close_amt ,RPT_In_come_by_detail.open_amt= RPT_In_come_by_detail_sum.open_amt ,RPT_In_come_by_detail.Total= RPT_In_come_by_detail_sum.Total  from  RPT_In_come_by_detail_sum where RPT_In_come_by_detail.SF_id='II'"
 		MDConnection.Conn.Execute(StrSql)
 
 		'====================================================================
@@ -1317,18 +1317,18 @@ Partial Public Class FrmRpt_Income_by_detail
 
 		' 'III.' needs four characters, one more than the 'II.' prefix, so that 'III' itself stays
 		' out of the sum.
-		StrSql = "   insert into  RPT_In_come_by_detail_sum (SF_id,amt,amt2,close_amt,lck)  " & _
-				 " select LEFT (SF_id ,4) ,amt,amt2,close_amt,0 from RPT_In_come_by_detail where LEFT (SF_id ,4)='III.'    "
+		StrSql = "   insert into  RPT_In_come_by_detail_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+				 " select LEFT (SF_id ,4) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_In_come_by_detail where LEFT (SF_id ,4)='III.'    "
 		MDConnection.Conn.Execute(StrSql)
 
-		StrSql = "   insert into  RPT_In_come_by_detail_sum ( SF_id,amt,amt2,close_amt,lck)  " & _
-			 " select SF_id,sum(amt),sum(amt2),sum(close_amt),1 from RPT_In_come_by_detail_sum  group by SF_id   "
+		StrSql = "   insert into  RPT_In_come_by_detail_sum ( SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+			 " select SF_id,sum(amt),sum(amt2),sum(close_amt),sum(open_amt),sum(Total),1 from RPT_In_come_by_detail_sum  group by SF_id   "
 		MDConnection.Conn.Execute(StrSql)
 
 		StrSql = " delete RPT_In_come_by_detail_sum where lck=0 "
 		MDConnection.Conn.Execute(StrSql)
 
-		StrSql = "  update  RPT_In_come_by_detail set RPT_In_come_by_detail.amt= RPT_In_come_by_detail_sum.amt ,RPT_In_come_by_detail.amt2= RPT_In_come_by_detail_sum.amt2 ,RPT_In_come_by_detail.close_amt= RPT_In_come_by_detail_sum.close_amt  from  RPT_In_come_by_detail_sum where RPT_In_come_by_detail.SF_id='III'"
+		StrSql = "  update  RPT_In_come_by_detail set RPT_In_come_by_detail.amt= RPT_In_come_by_detail_sum.amt ,RPT_In_come_by_detail.amt2= RPT_In_come_by_detail_sum.amt2 ,RPT_In_come_by_detail.close_amt= RPT_In_come_by_detail_sum.close_amt ,RPT_In_come_by_detail.open_amt= RPT_In_come_by_detail_sum.open_amt ,RPT_In_come_by_detail.Total= RPT_In_come_by_detail_sum.Total  from  RPT_In_come_by_detail_sum where RPT_In_come_by_detail.SF_id='III'"
 		MDConnection.Conn.Execute(StrSql)
 
 	End Sub

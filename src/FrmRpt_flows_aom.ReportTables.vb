@@ -590,20 +590,20 @@ Partial Public Class FrmRpt_flows_aom
         ' I.1 itself out of its own sum. The update below has no join key and relies on the sum
         ' table holding exactly that one row. If no line matches, the table is empty and I.1 keeps
         ' its values. Example: I.1.1 with amt 100 and I.1.2 with amt 250 give I.1 an amt of 350.
-        strSQL = "   insert into  RPT_Cash_flow_aom_sum (SF_id,amt,amt2,close_amt,lck)  " & _
-             " select LEFT (SF_id ,4) ,amt,amt2,close_amt,0 from RPT_Cash_flow_aom where LEFT (SF_id ,4)='I.1.'    "
+        strSQL = "   insert into  RPT_Cash_flow_aom_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+             " select LEFT (SF_id ,4) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_Cash_flow_aom where LEFT (SF_id ,4)='I.1.'    "
         Conn.Execute(strSQL)
 
         ' Same lck pattern as the item rollup. The grouped row is inserted with lck 1, and the
         ' copies with lck 0 are deleted right after.
-        strSQL = "   insert into  RPT_Cash_flow_aom_sum ( SF_id,amt,amt2,close_amt,lck)  " & _
-          " select SF_id,sum(amt),sum(amt2),sum(close_amt),1 from RPT_Cash_flow_aom_sum  group by SF_id   "
+        strSQL = "   insert into  RPT_Cash_flow_aom_sum ( SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+          " select SF_id,sum(amt),sum(amt2),sum(close_amt),sum(open_amt),sum(Total),1 from RPT_Cash_flow_aom_sum  group by SF_id   "
         Conn.Execute(strSQL)
 
         strSQL = " delete RPT_Cash_flow_aom_sum where lck=0 "
         Conn.Execute(strSQL)
 
-        strSQL = "  update  RPT_Cash_flow_aom set RPT_Cash_flow_aom.amt= RPT_Cash_flow_aom_sum.amt ,RPT_Cash_flow_aom.amt2= RPT_Cash_flow_aom_sum.amt2 ,RPT_Cash_flow_aom.close_amt= RPT_Cash_flow_aom_sum.close_amt  from  RPT_Cash_flow_aom_sum where RPT_Cash_flow_aom.SF_id='I.1'"
+        strSQL = "  update  RPT_Cash_flow_aom set RPT_Cash_flow_aom.amt= RPT_Cash_flow_aom_sum.amt ,RPT_Cash_flow_aom.amt2= RPT_Cash_flow_aom_sum.amt2 ,RPT_Cash_flow_aom.close_amt= RPT_Cash_flow_aom_sum.close_amt ,RPT_Cash_flow_aom.open_amt= RPT_Cash_flow_aom_sum.open_amt ,RPT_Cash_flow_aom.Total= RPT_Cash_flow_aom_sum.Total  from  RPT_Cash_flow_aom_sum where RPT_Cash_flow_aom.SF_id='I.1'"
         Conn.Execute(strSQL)
 
         ' The sum table is cleared before each group so totals from the previous group cannot
@@ -611,60 +611,60 @@ Partial Public Class FrmRpt_flows_aom
         strSQL = " delete RPT_Cash_flow_aom_sum "
         Conn.Execute(strSQL)
 
-        strSQL = "   insert into  RPT_Cash_flow_aom_sum (SF_id,amt,amt2,close_amt,lck)  " & _
-              " select LEFT (SF_id ,4) ,amt,amt2,close_amt,0 from RPT_Cash_flow_aom where LEFT (SF_id ,4)='I.2.'    "
+        strSQL = "   insert into  RPT_Cash_flow_aom_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+              " select LEFT (SF_id ,4) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_Cash_flow_aom where LEFT (SF_id ,4)='I.2.'    "
         Conn.Execute(strSQL)
 
-        strSQL = "   insert into  RPT_Cash_flow_aom_sum ( SF_id,amt,amt2,close_amt,lck)  " & _
-         " select SF_id,sum(amt),sum(amt2),sum(close_amt),1 from RPT_Cash_flow_aom_sum  group by SF_id   "
+        strSQL = "   insert into  RPT_Cash_flow_aom_sum ( SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+         " select SF_id,sum(amt),sum(amt2),sum(close_amt),sum(open_amt),sum(Total),1 from RPT_Cash_flow_aom_sum  group by SF_id   "
         Conn.Execute(strSQL)
 
         strSQL = " delete RPT_Cash_flow_aom_sum where lck=0 "
         Conn.Execute(strSQL)
 
-        strSQL = "  update  RPT_Cash_flow_aom set RPT_Cash_flow_aom.amt= RPT_Cash_flow_aom_sum.amt ,RPT_Cash_flow_aom.amt2= RPT_Cash_flow_aom_sum.amt2 ,RPT_Cash_flow_aom.close_amt= RPT_Cash_flow_aom_sum.close_amt  from  RPT_Cash_flow_aom_sum where RPT_Cash_flow_aom.SF_id='I.2'"
+        strSQL = "  update  RPT_Cash_flow_aom set RPT_Cash_flow_aom.amt= RPT_Cash_flow_aom_sum.amt ,RPT_Cash_flow_aom.amt2= RPT_Cash_flow_aom_sum.amt2 ,RPT_Cash_flow_aom.close_amt= RPT_Cash_flow_aom_sum.close_amt ,RPT_Cash_flow_aom.open_amt= RPT_Cash_flow_aom_sum.open_amt ,RPT_Cash_flow_aom.Total= RPT_Cash_flow_aom_sum.Total  from  RPT_Cash_flow_aom_sum where RPT_Cash_flow_aom.SF_id='I.2'"
         Conn.Execute(strSQL)
 
 
         strSQL = " delete RPT_Cash_flow_aom_sum "
         Conn.Execute(strSQL)
 
-        strSQL = "   insert into  RPT_Cash_flow_aom_sum (SF_id,amt,amt2,close_amt,lck)  " & _
-              " select LEFT (SF_id ,4) ,amt,amt2,close_amt,0 from RPT_Cash_flow_aom where LEFT (SF_id ,4)='I.3.'    "
+        strSQL = "   insert into  RPT_Cash_flow_aom_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+              " select LEFT (SF_id ,4) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_Cash_flow_aom where LEFT (SF_id ,4)='I.3.'    "
         Conn.Execute(strSQL)
 
-        strSQL = "   insert into  RPT_Cash_flow_aom_sum ( SF_id,amt,amt2,close_amt,lck)  " & _
-         " select SF_id,sum(amt),sum(amt2),sum(close_amt),1 from RPT_Cash_flow_aom_sum  group by SF_id   "
+        strSQL = "   insert into  RPT_Cash_flow_aom_sum ( SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+         " select SF_id,sum(amt),sum(amt2),sum(close_amt),sum(open_amt),sum(Total),1 from RPT_Cash_flow_aom_sum  group by SF_id   "
         Conn.Execute(strSQL)
 
         strSQL = " delete RPT_Cash_flow_aom_sum where lck=0 "
         Conn.Execute(strSQL)
 
-        strSQL = "  update  RPT_Cash_flow_aom set RPT_Cash_flow_aom.amt= RPT_Cash_flow_aom_sum.amt ,RPT_Cash_flow_aom.amt2= RPT_Cash_flow_aom_sum.amt2 ,RPT_Cash_flow_aom.close_amt= RPT_Cash_flow_aom_sum.close_amt  from  RPT_Cash_flow_aom_sum where RPT_Cash_flow_aom.SF_id='I.3'"
+        strSQL = "  update  RPT_Cash_flow_aom set RPT_Cash_flow_aom.amt= RPT_Cash_flow_aom_sum.amt ,RPT_Cash_flow_aom.amt2= RPT_Cash_flow_aom_sum.amt2 ,RPT_Cash_flow_aom.close_amt= RPT_Cash_flow_aom_sum.close_amt ,RPT_Cash_flow_aom.open_amt= RPT_Cash_flow_aom_sum.open_amt ,RPT_Cash_flow_aom.Total= RPT_Cash_flow_aom_sum.Total  from  RPT_Cash_flow_aom_sum where RPT_Cash_flow_aom.SF_id='I.3'"
         Conn.Execute(strSQL)
 
 
         strSQL = " delete RPT_Cash_flow_aom_sum "
         Conn.Execute(strSQL)
 
-        strSQL = "   insert into  RPT_Cash_flow_aom_sum (SF_id,amt,amt2,close_amt,lck)  " & _
-             " select LEFT (SF_id ,2) ,amt,amt2,close_amt,0 from RPT_Cash_flow_aom where SF_id='I.1'    "
+        strSQL = "   insert into  RPT_Cash_flow_aom_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+             " select LEFT (SF_id ,2) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_Cash_flow_aom where SF_id='I.1'    "
         Conn.Execute(strSQL)
-        strSQL = "   insert into  RPT_Cash_flow_aom_sum (SF_id,amt,amt2,close_amt,lck)  " & _
-           " select LEFT (SF_id ,2) ,amt,amt2,close_amt,0 from RPT_Cash_flow_aom where SF_id='I.2'    "
+        strSQL = "   insert into  RPT_Cash_flow_aom_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+           " select LEFT (SF_id ,2) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_Cash_flow_aom where SF_id='I.2'    "
         Conn.Execute(strSQL)
-        strSQL = "   insert into  RPT_Cash_flow_aom_sum (SF_id,amt,amt2,close_amt,lck)  " & _
-           " select LEFT (SF_id ,2) ,amt,amt2,close_amt,0 from RPT_Cash_flow_aom where SF_id='I.3'    "
+        strSQL = "   insert into  RPT_Cash_flow_aom_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+           " select LEFT (SF_id ,2) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_Cash_flow_aom where SF_id='I.3'    "
         Conn.Execute(strSQL)
 
-        strSQL = "   insert into  RPT_Cash_flow_aom_sum ( SF_id,amt,amt2,close_amt,lck)  " & _
-         " select SF_id,sum(amt),sum(amt2),sum(close_amt),1 from RPT_Cash_flow_aom_sum  group by SF_id   "
+        strSQL = "   insert into  RPT_Cash_flow_aom_sum ( SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+         " select SF_id,sum(amt),sum(amt2),sum(close_amt),sum(open_amt),sum(Total),1 from RPT_Cash_flow_aom_sum  group by SF_id   "
         Conn.Execute(strSQL)
 
         strSQL = " delete RPT_Cash_flow_aom_sum where lck=0 "
         Conn.Execute(strSQL)
 
-        strSQL = "  update  RPT_Cash_flow_aom set RPT_Cash_flow_aom.amt= RPT_Cash_flow_aom_sum.amt ,RPT_Cash_flow_aom.amt2= RPT_Cash_flow_aom_sum.amt2 ,RPT_Cash_flow_aom.close_amt= RPT_Cash_flow_aom_sum.close_amt  from  RPT_Cash_flow_aom_sum where RPT_Cash_flow_aom.SF_id='I'"
+        strSQL = "  update  RPT_Cash_flow_aom set RPT_Cash_flow_aom.amt= RPT_Cash_flow_aom_sum.amt ,RPT_Cash_flow_aom.amt2= RPT_Cash_flow_aom_sum.amt2 ,RPT_Cash_flow_aom.close_amt= RPT_Cash_flow_aom_sum.close_amt ,RPT_Cash_flow_aom.open_amt= RPT_Cash_flow_aom_sum.open_amt ,RPT_Cash_flow_aom.Total= RPT_Cash_flow_aom_sum.Total  from  RPT_Cash_flow_aom_sum where RPT_Cash_flow_aom.SF_id='I'"
         Conn.Execute(strSQL)
 
         strSQL = " delete RPT_Cash_flow_aom_sum "
@@ -672,36 +672,36 @@ Partial Public Class FrmRpt_flows_aom
 
         ' The three-character prefix with its dot matches lines under II but not II itself. It
         ' also skips lines under III, whose first three characters are 'III'.
-        strSQL = "   insert into  RPT_Cash_flow_aom_sum (SF_id,amt,amt2,close_amt,lck)  " & _
-             " select LEFT (SF_id ,3) ,amt,amt2,close_amt,0 from RPT_Cash_flow_aom where LEFT (SF_id ,3)='II.'    "
+        strSQL = "   insert into  RPT_Cash_flow_aom_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+             " select LEFT (SF_id ,3) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_Cash_flow_aom where LEFT (SF_id ,3)='II.'    "
         Conn.Execute(strSQL)
 
-        strSQL = "   insert into  RPT_Cash_flow_aom_sum ( SF_id,amt,amt2,close_amt,lck)  " & _
-         " select SF_id,sum(amt),sum(amt2),sum(close_amt),1 from RPT_Cash_flow_aom_sum  group by SF_id   "
+        strSQL = "   insert into  RPT_Cash_flow_aom_sum ( SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+         " select SF_id,sum(amt),sum(amt2),sum(close_amt),sum(open_amt),sum(Total),1 from RPT_Cash_flow_aom_sum  group by SF_id   "
         Conn.Execute(strSQL)
 
         strSQL = " delete RPT_Cash_flow_aom_sum where lck=0 "
         Conn.Execute(strSQL)
 
-        strSQL = "  update  RPT_Cash_flow_aom set RPT_Cash_flow_aom.amt= RPT_Cash_flow_aom_sum.amt ,RPT_Cash_flow_aom.amt2= RPT_Cash_flow_aom_sum.amt2 ,RPT_Cash_flow_aom.close_amt= RPT_Cash_flow_aom_sum.close_amt  from  RPT_Cash_flow_aom_sum where RPT_Cash_flow_aom.SF_id='II'"
+        strSQL = "  update  RPT_Cash_flow_aom set RPT_Cash_flow_aom.amt= RPT_Cash_flow_aom_sum.amt ,RPT_Cash_flow_aom.amt2= RPT_Cash_flow_aom_sum.amt2 ,RPT_Cash_flow_aom.close_amt= RPT_Cash_flow_aom_sum.close_amt ,RPT_Cash_flow_aom.open_amt= RPT_Cash_flow_aom_sum.open_amt ,RPT_Cash_flow_aom.Total= RPT_Cash_flow_aom_sum.Total  from  RPT_Cash_flow_aom_sum where RPT_Cash_flow_aom.SF_id='II'"
         Conn.Execute(strSQL)
 
         strSQL = " delete RPT_Cash_flow_aom_sum "
         Conn.Execute(strSQL)
 
         ' Lines under III are matched by 'III.', so III itself is left out of its own sum.
-        strSQL = "   insert into  RPT_Cash_flow_aom_sum (SF_id,amt,amt2,close_amt,lck)  " & _
-             " select LEFT (SF_id ,4) ,amt,amt2,close_amt,0 from RPT_Cash_flow_aom where LEFT (SF_id ,4)='III.'    "
+        strSQL = "   insert into  RPT_Cash_flow_aom_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+             " select LEFT (SF_id ,4) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_Cash_flow_aom where LEFT (SF_id ,4)='III.'    "
         Conn.Execute(strSQL)
 
-        strSQL = "   insert into  RPT_Cash_flow_aom_sum ( SF_id,amt,amt2,close_amt,lck)  " & _
-         " select SF_id,sum(amt),sum(amt2),sum(close_amt),1 from RPT_Cash_flow_aom_sum  group by SF_id   "
+        strSQL = "   insert into  RPT_Cash_flow_aom_sum ( SF_id,amt,amt2,close_amt,open_amt,Total,lck)  " & _
+         " select SF_id,sum(amt),sum(amt2),sum(close_amt),sum(open_amt),sum(Total),1 from RPT_Cash_flow_aom_sum  group by SF_id   "
         Conn.Execute(strSQL)
 
         strSQL = " delete RPT_Cash_flow_aom_sum where lck=0 "
         Conn.Execute(strSQL)
 
-        strSQL = "  update  RPT_Cash_flow_aom set RPT_Cash_flow_aom.amt= RPT_Cash_flow_aom_sum.amt ,RPT_Cash_flow_aom.amt2= RPT_Cash_flow_aom_sum.amt2 ,RPT_Cash_flow_aom.close_amt= RPT_Cash_flow_aom_sum.close_amt  from  RPT_Cash_flow_aom_sum where RPT_Cash_flow_aom.SF_id='III'"
+        strSQL = "  update  RPT_Cash_flow_aom set RPT_Cash_flow_aom.amt= RPT_Cash_flow_aom_sum.amt ,RPT_Cash_flow_aom.amt2= RPT_Cash_flow_aom_sum.amt2 ,RPT_Cash_flow_aom.close_amt= RPT_Cash_flow_aom_sum.close_amt ,RPT_Cash_flow_aom.open_amt= RPT_Cash_flow_aom_sum.open_amt ,RPT_Cash_flow_aom.Total= RPT_Cash_flow_aom_sum.Total  from  RPT_Cash_flow_aom_sum where RPT_Cash_flow_aom.SF_id='III'"
         Conn.Execute(strSQL)
 
     End Sub

@@ -437,15 +437,15 @@ Partial Public Class FrmRpt_flows_kong
         ' Every line under I.1, at any depth, is copied with its id cut to 'I.1.', so the group by
         ' below yields one total row. The trailing dot keeps the 'I.1' row itself out of its own
         ' total.
-        Str_1 = "   insert into  RPT_Cash_flow_sum (SF_id,amt,amt2,close_amt,lck) " & _
-          "  select LEFT (SF_id ,4) ,amt,amt2,close_amt,0 from RPT_Cash_flow where LEFT (SF_id ,4)='I.1.'    " & _
+        Str_1 = "   insert into  RPT_Cash_flow_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck) " & _
+          "  select LEFT (SF_id ,4) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_Cash_flow where LEFT (SF_id ,4)='I.1.'    " & _
           ""
         Conn.Execute(Str_1)
 
         ' Summary rows go into the same table and are marked lck=1, so the lck=0 detail rows can
         ' be deleted afterwards. Deleting first would lose the figures.
-        Str_1 = "   insert into  RPT_Cash_flow_sum ( SF_id,amt,amt2,close_amt,lck) " & _
-                "  select SF_id,sum(amt),sum(amt2),sum(close_amt),1 from RPT_Cash_flow_sum  group by SF_id   "
+        Str_1 = "   insert into  RPT_Cash_flow_sum ( SF_id,amt,amt2,close_amt,open_amt,Total,lck) " & _
+                "  select SF_id,sum(amt),sum(amt2),sum(close_amt),sum(open_amt),sum(Total),1 from RPT_Cash_flow_sum  group by SF_id   "
         Conn.Execute(Str_1)
 
 
@@ -455,7 +455,7 @@ Partial Public Class FrmRpt_flows_kong
         ' This update has no join condition. It is right only because the lck=0 delete leaves at
         ' most one row in RPT_Cash_flow_sum, keyed 'I.1.'. If no line starts with 'I.1.', the
         ' table is empty and 'I.1' keeps the amounts it already had.
-        Str_1 = "  update  RPT_Cash_flow set RPT_Cash_flow.amt= RPT_Cash_flow_sum.amt ,RPT_Cash_flow.amt2= RPT_Cash_flow_sum.amt2 ,RPT_Cash_flow.close_amt= RPT_Cash_flow_sum.close_amt " & _
+        Str_1 = "  update  RPT_Cash_flow set RPT_Cash_flow.amt= RPT_Cash_flow_sum.amt ,RPT_Cash_flow.amt2= RPT_Cash_flow_sum.amt2 ,RPT_Cash_flow.close_amt= RPT_Cash_flow_sum.close_amt ,RPT_Cash_flow.open_amt= RPT_Cash_flow_sum.open_amt ,RPT_Cash_flow.Total= RPT_Cash_flow_sum.Total " & _
            " from  RPT_Cash_flow_sum where RPT_Cash_flow.SF_id='I.1'"
         Conn.Execute(Str_1)
 
@@ -465,20 +465,20 @@ Partial Public Class FrmRpt_flows_kong
         Str_1 = " delete RPT_Cash_flow_sum "
         Conn.Execute(Str_1)
 
-        Str_1 = "   insert into  RPT_Cash_flow_sum (SF_id,amt,amt2,close_amt,lck) " & _
-          "  select LEFT (SF_id ,4) ,amt,amt2,close_amt,0 from RPT_Cash_flow where LEFT (SF_id ,4)='I.2.'    " & _
+        Str_1 = "   insert into  RPT_Cash_flow_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck) " & _
+          "  select LEFT (SF_id ,4) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_Cash_flow where LEFT (SF_id ,4)='I.2.'    " & _
           ""
         Conn.Execute(Str_1)
 
-        Str_1 = "   insert into  RPT_Cash_flow_sum ( SF_id,amt,amt2,close_amt,lck) " & _
-                "  select SF_id,sum(amt),sum(amt2),sum(close_amt),1 from RPT_Cash_flow_sum  group by SF_id   "
+        Str_1 = "   insert into  RPT_Cash_flow_sum ( SF_id,amt,amt2,close_amt,open_amt,Total,lck) " & _
+                "  select SF_id,sum(amt),sum(amt2),sum(close_amt),sum(open_amt),sum(Total),1 from RPT_Cash_flow_sum  group by SF_id   "
         Conn.Execute(Str_1)
 
 
         Str_1 = " delete RPT_Cash_flow_sum where lck=0 "
         Conn.Execute(Str_1)
 
-        Str_1 = "  update  RPT_Cash_flow set RPT_Cash_flow.amt= RPT_Cash_flow_sum.amt ,RPT_Cash_flow.amt2= RPT_Cash_flow_sum.amt2 ,RPT_Cash_flow.close_amt= RPT_Cash_flow_sum.close_amt " & _
+        Str_1 = "  update  RPT_Cash_flow set RPT_Cash_flow.amt= RPT_Cash_flow_sum.amt ,RPT_Cash_flow.amt2= RPT_Cash_flow_sum.amt2 ,RPT_Cash_flow.close_amt= RPT_Cash_flow_sum.close_amt ,RPT_Cash_flow.open_amt= RPT_Cash_flow_sum.open_amt ,RPT_Cash_flow.Total= RPT_Cash_flow_sum.Total " & _
            " from  RPT_Cash_flow_sum where RPT_Cash_flow.SF_id='I.2'"
         Conn.Execute(Str_1)
 
@@ -487,45 +487,45 @@ Partial Public Class FrmRpt_flows_kong
         Str_1 = " delete RPT_Cash_flow_sum "
         Conn.Execute(Str_1)
 
-        Str_1 = "   insert into  RPT_Cash_flow_sum (SF_id,amt,amt2,close_amt,lck) " & _
-          "  select LEFT (SF_id ,4) ,amt,amt2,close_amt,0 from RPT_Cash_flow where LEFT (SF_id ,4)='I.3.'    " & _
+        Str_1 = "   insert into  RPT_Cash_flow_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck) " & _
+          "  select LEFT (SF_id ,4) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_Cash_flow where LEFT (SF_id ,4)='I.3.'    " & _
           ""
         Conn.Execute(Str_1)
 
-        Str_1 = "   insert into  RPT_Cash_flow_sum ( SF_id,amt,amt2,close_amt,lck) " & _
-                "  select SF_id,sum(amt),sum(amt2),sum(close_amt),1 from RPT_Cash_flow_sum  group by SF_id   "
+        Str_1 = "   insert into  RPT_Cash_flow_sum ( SF_id,amt,amt2,close_amt,open_amt,Total,lck) " & _
+                "  select SF_id,sum(amt),sum(amt2),sum(close_amt),sum(open_amt),sum(Total),1 from RPT_Cash_flow_sum  group by SF_id   "
         Conn.Execute(Str_1)
 
 
         Str_1 = " delete RPT_Cash_flow_sum where lck=0 "
         Conn.Execute(Str_1)
 
-        Str_1 = "  update  RPT_Cash_flow set RPT_Cash_flow.amt= RPT_Cash_flow_sum.amt ,RPT_Cash_flow.amt2= RPT_Cash_flow_sum.amt2 ,RPT_Cash_flow.close_amt= RPT_Cash_flow_sum.close_amt " & _
+        Str_1 = "  update  RPT_Cash_flow set RPT_Cash_flow.amt= RPT_Cash_flow_sum.amt ,RPT_Cash_flow.amt2= RPT_Cash_flow_sum.amt2 ,RPT_Cash_flow.close_amt= RPT_Cash_flow_sum.close_amt ,RPT_Cash_flow.open_amt= RPT_Cash_flow_sum.open_amt ,RPT_Cash_flow.Total= RPT_Cash_flow_sum.Total " & _
            " from  RPT_Cash_flow_sum where RPT_Cash_flow.SF_id='I.3'"
         Conn.Execute(Str_1)
         ' end I.3
         Str_1 = " delete RPT_Cash_flow_sum "
         Conn.Execute(Str_1)
 
-        Str_1 = "   insert into  RPT_Cash_flow_sum (SF_id,amt,amt2,close_amt,lck) " & _
-        "  select LEFT (SF_id ,2) ,amt,amt2,close_amt,0 from RPT_Cash_flow where SF_id='I.1'    " & _
+        Str_1 = "   insert into  RPT_Cash_flow_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck) " & _
+        "  select LEFT (SF_id ,2) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_Cash_flow where SF_id='I.1'    " & _
         ""
         Conn.Execute(Str_1)
-        Str_1 = "   insert into  RPT_Cash_flow_sum (SF_id,amt,amt2,close_amt,lck) " & _
-                "  select LEFT (SF_id ,2) ,amt,amt2,close_amt,0 from RPT_Cash_flow where SF_id='I.2'    "
+        Str_1 = "   insert into  RPT_Cash_flow_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck) " & _
+                "  select LEFT (SF_id ,2) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_Cash_flow where SF_id='I.2'    "
         Conn.Execute(Str_1)
-        Str_1 = "   insert into  RPT_Cash_flow_sum (SF_id,amt,amt2,close_amt,lck) " & _
-        "  select LEFT (SF_id ,2) ,amt,amt2,close_amt,0 from RPT_Cash_flow where SF_id='I.3'    " & _
+        Str_1 = "   insert into  RPT_Cash_flow_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck) " & _
+        "  select LEFT (SF_id ,2) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_Cash_flow where SF_id='I.3'    " & _
         ""
         Conn.Execute(Str_1)
 
-        Str_1 = "   insert into  RPT_Cash_flow_sum ( SF_id,amt,amt2,close_amt,lck) " & _
-        "  select SF_id,sum(amt),sum(amt2),sum(close_amt),1 from RPT_Cash_flow_sum  group by SF_id   "
+        Str_1 = "   insert into  RPT_Cash_flow_sum ( SF_id,amt,amt2,close_amt,open_amt,Total,lck) " & _
+        "  select SF_id,sum(amt),sum(amt2),sum(close_amt),sum(open_amt),sum(Total),1 from RPT_Cash_flow_sum  group by SF_id   "
         Conn.Execute(Str_1)
 
         Str_1 = " delete RPT_Cash_flow_sum where lck=0 "
         Conn.Execute(Str_1)
-        Str_1 = "  update  RPT_Cash_flow set RPT_Cash_flow.amt= RPT_Cash_flow_sum.amt ,RPT_Cash_flow.amt2= RPT_Cash_flow_sum.amt2 ,RPT_Cash_flow.close_amt= RPT_Cash_flow_sum.close_amt " & _
+        Str_1 = "  update  RPT_Cash_flow set RPT_Cash_flow.amt= RPT_Cash_flow_sum.amt ,RPT_Cash_flow.amt2= RPT_Cash_flow_sum.amt2 ,RPT_Cash_flow.close_amt= RPT_Cash_flow_sum.close_amt ,RPT_Cash_flow.open_amt= RPT_Cash_flow_sum.open_amt ,RPT_Cash_flow.Total= RPT_Cash_flow_sum.Total " & _
            " from  RPT_Cash_flow_sum where RPT_Cash_flow.SF_id='I'"
         Conn.Execute(Str_1)
 
@@ -534,20 +534,20 @@ Partial Public Class FrmRpt_flows_kong
 
         ' Every row starting 'II.' is summed directly, whatever its depth. 'III.' ids do not
         ' match, because their third character is 'I', not a dot.
-        Str_1 = "   insert into  RPT_Cash_flow_sum (SF_id,amt,amt2,close_amt,lck) " & _
-          "  select LEFT (SF_id ,3) ,amt,amt2,close_amt,0 from RPT_Cash_flow where LEFT (SF_id ,3)='II.'    " & _
+        Str_1 = "   insert into  RPT_Cash_flow_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck) " & _
+          "  select LEFT (SF_id ,3) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_Cash_flow where LEFT (SF_id ,3)='II.'    " & _
           ""
         Conn.Execute(Str_1)
 
-        Str_1 = "   insert into  RPT_Cash_flow_sum ( SF_id,amt,amt2,close_amt,lck) " & _
-                "  select SF_id,sum(amt),sum(amt2),sum(close_amt),1 from RPT_Cash_flow_sum  group by SF_id   "
+        Str_1 = "   insert into  RPT_Cash_flow_sum ( SF_id,amt,amt2,close_amt,open_amt,Total,lck) " & _
+                "  select SF_id,sum(amt),sum(amt2),sum(close_amt),sum(open_amt),sum(Total),1 from RPT_Cash_flow_sum  group by SF_id   "
         Conn.Execute(Str_1)
 
 
         Str_1 = " delete RPT_Cash_flow_sum where lck=0 "
         Conn.Execute(Str_1)
 
-        Str_1 = "  update  RPT_Cash_flow set RPT_Cash_flow.amt= RPT_Cash_flow_sum.amt ,RPT_Cash_flow.amt2= RPT_Cash_flow_sum.amt2 ,RPT_Cash_flow.close_amt= RPT_Cash_flow_sum.close_amt " & _
+        Str_1 = "  update  RPT_Cash_flow set RPT_Cash_flow.amt= RPT_Cash_flow_sum.amt ,RPT_Cash_flow.amt2= RPT_Cash_flow_sum.amt2 ,RPT_Cash_flow.close_amt= RPT_Cash_flow_sum.close_amt ,RPT_Cash_flow.open_amt= RPT_Cash_flow_sum.open_amt ,RPT_Cash_flow.Total= RPT_Cash_flow_sum.Total " & _
            " from  RPT_Cash_flow_sum where RPT_Cash_flow.SF_id='II'"
         Conn.Execute(Str_1)
 
@@ -555,20 +555,20 @@ Partial Public Class FrmRpt_flows_kong
         Conn.Execute(Str_1)
 
         ' Every row starting 'III.' is summed directly, whatever its depth.
-        Str_1 = "   insert into  RPT_Cash_flow_sum (SF_id,amt,amt2,close_amt,lck) " & _
-          "  select LEFT (SF_id ,4) ,amt,amt2,close_amt,0 from RPT_Cash_flow where LEFT (SF_id ,4)='III.'    " & _
+        Str_1 = "   insert into  RPT_Cash_flow_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck) " & _
+          "  select LEFT (SF_id ,4) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_Cash_flow where LEFT (SF_id ,4)='III.'    " & _
           ""
         Conn.Execute(Str_1)
 
-        Str_1 = "   insert into  RPT_Cash_flow_sum ( SF_id,amt,amt2,close_amt,lck) " & _
-                "  select SF_id,sum(amt),sum(amt2),sum(close_amt),1 from RPT_Cash_flow_sum  group by SF_id   "
+        Str_1 = "   insert into  RPT_Cash_flow_sum ( SF_id,amt,amt2,close_amt,open_amt,Total,lck) " & _
+                "  select SF_id,sum(amt),sum(amt2),sum(close_amt),sum(open_amt),sum(Total),1 from RPT_Cash_flow_sum  group by SF_id   "
         Conn.Execute(Str_1)
 
 
         Str_1 = " delete RPT_Cash_flow_sum where lck=0 "
         Conn.Execute(Str_1)
 
-        Str_1 = "  update  RPT_Cash_flow set RPT_Cash_flow.amt= RPT_Cash_flow_sum.amt ,RPT_Cash_flow.amt2= RPT_Cash_flow_sum.amt2 ,RPT_Cash_flow.close_amt= RPT_Cash_flow_sum.close_amt " & _
+        Str_1 = "  update  RPT_Cash_flow set RPT_Cash_flow.amt= RPT_Cash_flow_sum.amt ,RPT_Cash_flow.amt2= RPT_Cash_flow_sum.amt2 ,RPT_Cash_flow.close_amt= RPT_Cash_flow_sum.close_amt ,RPT_Cash_flow.open_amt= RPT_Cash_flow_sum.open_amt ,RPT_Cash_flow.Total= RPT_Cash_flow_sum.Total " & _
            " from  RPT_Cash_flow_sum where RPT_Cash_flow.SF_id='III'"
         Conn.Execute(Str_1)
 

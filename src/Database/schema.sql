@@ -1545,6 +1545,8 @@ CREATE TABLE RPT_BLS_liability_sum (
     amt numeric,
     amt2 numeric,
     close_amt numeric,
+    open_amt numeric,
+    Total numeric,
     lck integer
 );
 
@@ -1642,6 +1644,8 @@ CREATE TABLE RPT_Cash_flow_aom_sum (
     amt numeric,
     amt2 numeric,
     close_amt numeric,
+    open_amt numeric,
+    Total numeric,
     lck integer
 );
 
@@ -1666,6 +1670,8 @@ CREATE TABLE RPT_Cash_flow_sum (
     amt numeric,
     amt2 numeric,
     close_amt numeric,
+    open_amt numeric,
+    Total numeric,
     lck integer
 );
 
@@ -1756,6 +1762,8 @@ CREATE TABLE RPT_In_come_by_Budget_sum (
     amt numeric,
     amt2 numeric,
     close_amt numeric,
+    open_amt numeric,
+    Total numeric,
     lck integer
 );
 
@@ -2015,6 +2023,8 @@ CREATE TABLE RPT_In_come_by_detail_sum (
     amt numeric,
     amt2 numeric,
     close_amt numeric,
+    open_amt numeric,
+    Total numeric,
     lck integer
 );
 

@@ -361,6 +361,22 @@ Public Class FinancialTests
                End Sub)
     End Sub
 
+    ''' <summary>Section I.1 takes its line's opening (200) and total with the amount.</summary>
+    <Fact>
+    Public Sub StatementSectionTakesItsLinesOpeningAndTotal()
+        Ui.Run(Sub()
+                   Dim f = Open(New FrmRpt_Financial_statment)
+                   Journal(f.dpFromDate.Value.AddDays(35))
+                   Q("INSERT INTO Opening (com_ID, acc_code, date_work, amt_dr, amt_cr) VALUES ('010101', '1101', ?, 200, 0)", Format(f.dpFromDate.Value, "yyyy-MM-dd"))
+                   SetUp(f, "I.1.1,I.1")
+                   Run(f)
+                   Dim sql = "SELECT concat_ws('/', amt, open_amt, Total) FROM RPT_BLS_liability WHERE SF_id = ?"
+                   Assert.Equal(200D, CDec(Scalar("SELECT open_amt FROM RPT_BLS_liability WHERE SF_id = 'I.1.1'")))
+                   Assert.Equal(Scalar(sql, "I.1.1"), Scalar(sql, "I.1"))
+                   Done(f)
+               End Sub)
+    End Sub
+
     <Fact>
     Public Sub StatementWithNoLinesSaysDataEmptyOpensNoPreviewAndKeepsOneHeader()
         Ui.Run(Sub()

@@ -416,6 +416,11 @@ Public Class StatementTests
     ''' </summary>
     <Theory>
     <InlineData("FrmRpt_business", "business", "{0}|{2}|{3}|")>
+    <InlineData("FrmRpt_BLS_liability", "BLS_liability", "{0}|{1}|{2}|{3}|")>
+    <InlineData("FrmRpt_Income_by_detail", "In_come_by_detail", "{0}|{1}|{2}|{3}|")>
+    <InlineData("FrmRpt_In_come_budget", "In_come_by_Budget", "{0}|{2}|{3}|")>
+    <InlineData("FrmRpt_flows_kong", "Cash_flow", "{0}|{2}|{3}|")>
+    <InlineData("FrmRpt_flows_aom", "Cash_flow_aom", "{0}|{2}|{3}|")>
     Public Sub ASectionAndItsGroupTakeTheirLinesOpeningAndTotal(ByVal form As String, ByVal table As String, ByVal cells As String)
         Ui.Run(Sub()
                    Dim f = Open(form)
