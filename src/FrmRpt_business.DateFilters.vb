@@ -184,6 +184,7 @@ Partial Public Class FrmRpt_business
                 Else
                     Cmb_Depart_sub.Text = ""
                     txt_Depart_sub_id.Text = ""
+                    shr_cuntry = ""
                     shr_Department = ""
 
                 End If
@@ -207,6 +208,7 @@ Partial Public Class FrmRpt_business
                 Else
                     Cmb_Depart_sub.Text = ""
                     txt_Depart_sub_id.Text = ""
+                    shr_cuntry = ""
                     shr_Department = ""
                 End If
             Else

@@ -64,7 +64,7 @@ Partial Public Class FrmRpt_business
             ' This checks for journal postings inside the period. BETWEEN includes both ends, and
             ' the earlier-postings query uses a strict less-than, so a posting dated on the start
             ' day counts as movement, not opening.
-            MDConnection.LoadRs("SELECT ac_code  FROM gen_jn  where  date_work BETWEEN '" & Format(Me.dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(Me.dpToDate.Value, "yyyy-MM-dd") & "'" & AllUser.shr_Department & "   " & AllUser.Shr_Donnor & "     " & AllUser.Office_com2 & "   ", RSC)
+            MDConnection.LoadRs("SELECT ac_code  FROM gen_jn  where  date_work BETWEEN '" & Format(Me.dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(Me.dpToDate.Value, "yyyy-MM-dd") & "'" & AllUser.shr_cuntry & "   " & AllUser.Shr_Donnor & "     " & AllUser.Office_com2 & "   ", RSC)
 
             If RSC.RecordCount > 0 Then
                 ' Period movements go to amt_dr/amt_cr. Postings before the start date are added
@@ -72,19 +72,19 @@ Partial Public Class FrmRpt_business
                 ' postings. One account can have several rows here; they are merged by the later
                 ' group-by.
                 sqlStringCom = "     insert into  RPT_Barande_1 (ac_code,amt_dr,amt_cr) " & _
-                                       " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  from  gen_jn  where  date_work BETWEEN '" & Format(Me.dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(Me.dpToDate.Value, "yyyy-MM-dd") & "'  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com2 & "    group by  ac_code   "
+                                       " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  from  gen_jn  where  date_work BETWEEN '" & Format(Me.dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(Me.dpToDate.Value, "yyyy-MM-dd") & "'  " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com2 & "    group by  ac_code   "
                 MDConnection.Conn.Execute(sqlStringCom)
 
 
                 sqlStringCom = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr) " & _
-                 " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  from  gen_jn  where  date_work < '" & Format(Me.dpFromDate.Value, "yyyy-MM-dd") & "'  " & AllUser.Shr_Donnor & "     " & AllUser.Office_com2 & "    group by  ac_code   "
+                 " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  from  gen_jn  where  date_work < '" & Format(Me.dpFromDate.Value, "yyyy-MM-dd") & "'  " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "     " & AllUser.Office_com2 & "    group by  ac_code   "
                 MDConnection.Conn.Execute(sqlStringCom)
 
             Else
                 ' With no postings in the period, only earlier postings are added to opening, and
                 ' the amt columns are left null until the next step.
                 sqlStringCom = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr) " & _
-                    " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  from  gen_jn  where  date_work < '" & Format(Me.dpFromDate.Value, "yyyy-MM-dd") & "'  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com2 & "      group by  ac_code   "
+                    " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  from  gen_jn  where  date_work < '" & Format(Me.dpFromDate.Value, "yyyy-MM-dd") & "'  " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com2 & "      group by  ac_code   "
                 MDConnection.Conn.Execute(sqlStringCom)
             End If
  
@@ -237,19 +237,19 @@ Partial Public Class FrmRpt_business
                                      "     SELECT  acc_code,amt_USD_dr,amt_USD_cr  from  Opening    where  date_work < '" & Format(Me.dpFromDate.Value, "yyyy-MM-dd") & "'" & AllUser.shr_Department & "  " & AllUser.Shr_Donnor & ""
                 MDConnection.Conn.Execute(sqlStringCom)
             End If
-            sqlStringCom = "SELECT ac_code  FROM gen_jn  where  date_work BETWEEN '" & Format(Me.dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(Me.dpToDate.Value, "yyyy-MM-dd") & "'" & AllUser.shr_Department & "   " & AllUser.Shr_Donnor & "   " & AllUser.Office_com & "  "
+            sqlStringCom = "SELECT ac_code  FROM gen_jn  where  date_work BETWEEN '" & Format(Me.dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(Me.dpToDate.Value, "yyyy-MM-dd") & "'" & AllUser.shr_cuntry & "   " & AllUser.Shr_Donnor & "   " & AllUser.Office_com & "  "
             MDConnection.LoadRs(sqlStringCom, RSC)
             If RSC.RecordCount > 0 Then
                 sqlStringCom = "     insert into  RPT_Barande_1 (ac_code,amt_dr,amt_cr) " & _
-                                       " SELECT  ac_code,SUM (amt_USD_dr),SUM (amt_USD_cr)  from  gen_jn  where  date_work BETWEEN '" & Format(Me.dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(Me.dpToDate.Value, "yyyy-MM-dd") & "'  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com & "     group by  ac_code   "
+                                       " SELECT  ac_code,SUM (amt_USD_dr),SUM (amt_USD_cr)  from  gen_jn  where  date_work BETWEEN '" & Format(Me.dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(Me.dpToDate.Value, "yyyy-MM-dd") & "'  " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com & "     group by  ac_code   "
                 MDConnection.Conn.Execute(sqlStringCom)
                 sqlStringCom = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr) " & _
-                       " SELECT  ac_code,SUM (amt_USD_dr),SUM (amt_USD_cr)  from  gen_jn  where  date_work < '" & Format(Me.dpFromDate.Value, "yyyy-MM-dd") & "'   " & AllUser.Shr_Donnor & "    " & AllUser.Office_com & "     group by  ac_code   "
+                       " SELECT  ac_code,SUM (amt_USD_dr),SUM (amt_USD_cr)  from  gen_jn  where  date_work < '" & Format(Me.dpFromDate.Value, "yyyy-MM-dd") & "'   " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com & "     group by  ac_code   "
                 MDConnection.Conn.Execute(sqlStringCom)
 
             Else
                 sqlStringCom = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr) " & _
-                             " SELECT  ac_code,SUM (amt_USD_dr),SUM (amt_USD_cr)  from  gen_jn  where  date_work < '" & Format(Me.dpFromDate.Value, "yyyy-MM-dd") & "'   " & AllUser.Shr_Donnor & "    " & AllUser.Office_com & "    group by  ac_code   "
+                             " SELECT  ac_code,SUM (amt_USD_dr),SUM (amt_USD_cr)  from  gen_jn  where  date_work < '" & Format(Me.dpFromDate.Value, "yyyy-MM-dd") & "'   " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com & "    group by  ac_code   "
                 MDConnection.Conn.Execute(sqlStringCom)
             End If
             sqlStringCom = "  update RPT_Barande set open_amt_dr=0    " & _

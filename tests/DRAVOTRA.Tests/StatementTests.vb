@@ -444,6 +444,7 @@ Public Class StatementTests
     <InlineData("FrmRpt_Income_by_detail", "In_come_by_detail", "{0}|{1}|{2}|{3}|")>
     <InlineData("FrmRpt_Income_by_Cat", "In_come_by_cat", "{0}|{1}|{2}|{3}|")>
     <InlineData("FrmRpt_flows_kong", "Cash_flow", "{0}|{2}|{3}|")>
+    <InlineData("FrmRpt_business", "business", "{0}|{2}|{3}|")>
     Public Sub AStatementForASubDepartmentTakesOnlyItsLines(ByVal form As String, ByVal table As String, ByVal cells As String)
         Ui.Run(Sub()
                    Dim f = Open(form)
