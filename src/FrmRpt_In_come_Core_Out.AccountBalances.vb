@@ -145,12 +145,12 @@ Partial Public Class FrmRpt_In_come_Core_Out
 
             MDConnection.LoadRs("SELECT ac_code " _
             & " FROM gen_jn " _
-            & " where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & AllUser.shr_Department & "   " & AllUser.Shr_Donnor & "     " & AllUser.Office_com2 & "   ", Me.RSC)
+            & " where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & AllUser.shr_cuntry & "   " & AllUser.Shr_Donnor & "     " & AllUser.Office_com2 & "   ", Me.RSC)
             If Me.RSC.RecordCount > 0 Then
                 Str = ""
                 Str = "     insert into  RPT_Barande_1 (ac_code,amt_dr,amt_cr) " _
                       & " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  from  gen_jn " _
-                      & " where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com2 & "   " _
+                      & " where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'  " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com2 & "   " _
                       & " group by  ac_code   "
 
                 MDConnection.Conn.Execute(Str)
@@ -161,14 +161,14 @@ Partial Public Class FrmRpt_In_come_Core_Out
                 ' amounts.
                 Str = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr) " _
                       & " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  from  gen_jn " _
-                      & " where  year(date_work) = '" & txty0.Text.Replace("'", "''") & "'" & "    " & AllUser.Shr_Donnor & "   " & AllUser.Office_com2 & "   " _
+                      & " where  year(date_work) = '" & txty0.Text.Replace("'", "''") & "'" & "    " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "   " & AllUser.Office_com2 & "   " _
                       & " group by  ac_code   "
                 MDConnection.Conn.Execute(Str)
             Else
                 Str = ""
                 Str = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr) " _
                          & " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  from  gen_jn " _
-                         & " where  year(date_work) = '" & txty0.Text.Replace("'", "''") & "'  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com2 & "     " _
+                         & " where  year(date_work) = '" & txty0.Text.Replace("'", "''") & "'  " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com2 & "     " _
                          & " group by  ac_code   "
                 MDConnection.Conn.Execute(Str)
 
@@ -246,12 +246,12 @@ Partial Public Class FrmRpt_In_come_Core_Out
 
             MDConnection.LoadRs("SELECT ac_code " _
             & " FROM gen_jn " _
-            & " where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & AllUser.shr_Department & "   " & AllUser.Shr_Donnor & "     " & AllUser.Office_com2 & "   ", Me.RSC)
+            & " where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & AllUser.shr_cuntry & "   " & AllUser.Shr_Donnor & "     " & AllUser.Office_com2 & "   ", Me.RSC)
             If Me.RSC.RecordCount > 0 Then
                 Str = ""
                 Str = "     insert into  RPT_Barande_1 (ac_code,amt_dr,amt_cr) " _
                       & " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  from  gen_jn " _
-                      & " where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com2 & "   " _
+                      & " where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'  " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com2 & "   " _
                       & " group by  ac_code   "
 
                 MDConnection.Conn.Execute(Str)
@@ -263,14 +263,14 @@ Partial Public Class FrmRpt_In_come_Core_Out
                 ' it does not change the result.
                 Str = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr) " _
                       & " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  from  gen_jn " _
-                      & " where  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "'  " & AllUser.Shr_Donnor & " and   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "'     " & AllUser.Office_com2 & "   " _
+                      & " where  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "'  " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & " and   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "'     " & AllUser.Office_com2 & "   " _
                       & " group by  ac_code   "
                 MDConnection.Conn.Execute(Str)
             Else
                 Str = ""
                 Str = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr) " _
                          & " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  from  gen_jn " _
-                         & " where  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'  " & AllUser.Shr_Donnor & "  and   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "'   " & AllUser.Office_com2 & "     " _
+                         & " where  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'  " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "  and   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "'   " & AllUser.Office_com2 & "     " _
                          & " group by  ac_code   "
                 MDConnection.Conn.Execute(Str)
 

@@ -175,6 +175,7 @@ Partial Public Class FrmRpt_In_come_Core_Out
                 Else
                     Cmb_Depart_sub.Text = ""
                     txt_Depart_sub_id.Text = ""
+                    AllUser.shr_cuntry = ""
                     AllUser.shr_Department = ""
                 End If
             End If
@@ -196,6 +197,7 @@ Partial Public Class FrmRpt_In_come_Core_Out
                 Else
                     Cmb_Depart_sub.Text = ""
                     txt_Depart_sub_id.Text = ""
+                    AllUser.shr_cuntry = ""
                     AllUser.shr_Department = ""
                 End If
             Else

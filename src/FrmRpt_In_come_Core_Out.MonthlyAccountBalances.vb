@@ -6,14 +6,14 @@ Partial Public Class FrmRpt_In_come_Core_Out
         sql = "    delete RPT_Barande_1 " : Conn.Execute(sql)
         sql = "    delete RPT_Barande " : Conn.Execute(sql)
         LoadRs("SELECT acc_code  FROM Opening  where  year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "' " & shr_Department & " " & Shr_Donnor & " " & Office_Open & "  ", RSC)
-        LoadRs("SELECT ac_code  FROM gen_jn  where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & shr_Department & "   " & Shr_Donnor & "     " & Office_com2 & "   ", RSC)
+        LoadRs("SELECT ac_code  FROM gen_jn  where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & shr_cuntry & "   " & Shr_Donnor & "     " & Office_com2 & "   ", RSC)
         ' With no journal rows in the range, only the opening month is loaded and period amounts
         ' end up zero.
         If RSC.RecordCount > 0 Then
             sql = "     insert into  RPT_Barande_1 (ac_code,amt_dr,amt_cr)  " & _
                   "SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  " & _
                   "from  gen_jn  " & _
-                  "where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'  " & Shr_Donnor & "    " & Office_com2 & "    " & _
+                  "where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'  " & shr_cuntry & "  " & Shr_Donnor & "    " & Office_com2 & "    " & _
                   "group by  ac_code   "
             Conn.Execute(sql)
 
@@ -22,14 +22,14 @@ Partial Public Class FrmRpt_In_come_Core_Out
             sql = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr)  " & _
                   "SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  " & _
                   "from  gen_jn  " & _
-                  "where  month(date_work) ='" & Format(CDate(txty0.Text), "MM") & "' and   year(date_work)='" & Format(CDate(txty0.Text), "yyyy") & "'  " & Shr_Donnor & "    " & Office_com2 & "    " & _
+                  "where  month(date_work) ='" & Format(CDate(txty0.Text), "MM") & "' and   year(date_work)='" & Format(CDate(txty0.Text), "yyyy") & "'  " & shr_cuntry & "  " & Shr_Donnor & "    " & Office_com2 & "    " & _
                   "group by  ac_code   "
             Conn.Execute(sql)
         Else
             sql = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr)  " & _
                   "SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  " & _
                   "from  gen_jn  " & _
-                  "where  month(date_work) ='" & Format(CDate(txty0.Text), "MM") & "' and   year(date_work)='" & Format(CDate(txty0.Text), "yyyy") & "'  " & Shr_Donnor & "    " & Office_com2 & "    " & _
+                  "where  month(date_work) ='" & Format(CDate(txty0.Text), "MM") & "' and   year(date_work)='" & Format(CDate(txty0.Text), "yyyy") & "'  " & shr_cuntry & "  " & Shr_Donnor & "    " & Office_com2 & "    " & _
                   "group by  ac_code   "
             Conn.Execute(sql)
         End If

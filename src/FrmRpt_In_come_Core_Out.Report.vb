@@ -25,20 +25,20 @@ Partial Public Class FrmRpt_In_come_Core_Out
         End If
         ' This count only decides whether period movements are added; the opening sums are
         ' inserted in either branch.
-        LoadRs("SELECT ac_code  FROM gen_jn  where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & shr_Department & "   " & Shr_Donnor & "     " & Office_com2 & "   ", RSC)
+        LoadRs("SELECT ac_code  FROM gen_jn  where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & shr_cuntry & "   " & Shr_Donnor & "     " & Office_com2 & "   ", RSC)
         If RSC.RecordCount > 0 Then
 
-            SSQL2 = "     insert into  RPT_Barande_1 (ac_code,amt_dr,amt_cr)  SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  from  gen_jn  where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'  " & Shr_Donnor & "    " & Office_com2 & "    group by  ac_code   "
+            SSQL2 = "     insert into  RPT_Barande_1 (ac_code,amt_dr,amt_cr)  SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  from  gen_jn  where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'  " & shr_cuntry & "  " & Shr_Donnor & "    " & Office_com2 & "    group by  ac_code   "
             Conn.Execute(SSQL2)
 
 
             ' Opening amounts are the journal sums over DD1 to DD2. They are stored as rows
             ' separate from the period rows of the same account.
-            SSQL2 = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr)  SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  from  gen_jn  where  date_work BETWEEN '" & Format(DD1.Value, "yyyy-MM-dd") & "' and  '" & Format(DD2.Value, "yyyy-MM-dd") & "'  " & Shr_Donnor & "    " & Office_com2 & "    group by  ac_code   "
+            SSQL2 = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr)  SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  from  gen_jn  where  date_work BETWEEN '" & Format(DD1.Value, "yyyy-MM-dd") & "' and  '" & Format(DD2.Value, "yyyy-MM-dd") & "'  " & shr_cuntry & "  " & Shr_Donnor & "    " & Office_com2 & "    group by  ac_code   "
             Conn.Execute(SSQL2)
         Else
 
-            SSQL2 = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr)  SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  from  gen_jn  where  date_work BETWEEN '" & Format(DD1.Value, "yyyy-MM-dd") & "' and  '" & Format(DD2.Value, "yyyy-MM-dd") & "'  " & Shr_Donnor & "    " & Office_com2 & "    group by  ac_code   "
+            SSQL2 = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr)  SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  from  gen_jn  where  date_work BETWEEN '" & Format(DD1.Value, "yyyy-MM-dd") & "' and  '" & Format(DD2.Value, "yyyy-MM-dd") & "'  " & shr_cuntry & "  " & Shr_Donnor & "    " & Office_com2 & "    group by  ac_code   "
             Conn.Execute(SSQL2)
         End If
 

@@ -94,20 +94,20 @@ Partial Public Class FrmRpt_In_come_Core_in
 
             MDConnection.LoadRs("SELECT ac_code " & _
                                 " FROM gen_jn " & _
-                                " where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & AllUser.shr_Department & "   " & AllUser.Shr_Donnor & "     " & AllUser.Office_com2 & "   ", RSC)
+                                " where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & AllUser.shr_cuntry & "   " & AllUser.Shr_Donnor & "     " & AllUser.Office_com2 & "   ", RSC)
 
             If RSC.RecordCount > 0 Then
                 MDConnection.Conn.Execute("     insert into  RPT_Barande_1 (ac_code,amt_dr,amt_cr) " & _
                                     " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr) " & _
                                     " from  gen_jn " & _
-                                    " where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com2 & "    group by  ac_code   ")
+                                    " where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'  " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com2 & "    group by  ac_code   ")
 
 
                 ' Opening in the year branch also adds journal totals for the year held in txty0.
                 MDConnection.Conn.Execute("     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr) " & _
                                     " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr) " & _
                                     " from  gen_jn " & _
-                                    " where  year(date_work) = '" & txty0.Text.Replace("'", "''") & "'    " & AllUser.Shr_Donnor & "   " & AllUser.Office_com2 & "    group by  ac_code   ")
+                                    " where  year(date_work) = '" & txty0.Text.Replace("'", "''") & "'    " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "   " & AllUser.Office_com2 & "    group by  ac_code   ")
 
 
             Else
@@ -115,7 +115,7 @@ Partial Public Class FrmRpt_In_come_Core_in
                 MDConnection.Conn.Execute("     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr) " & _
                                     " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr) " & _
                                     " from  gen_jn " & _
-                                    " where  year(date_work) = '" & txty0.Text.Replace("'", "''") & "'  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com2 & "      group by  ac_code   ")
+                                    " where  year(date_work) = '" & txty0.Text.Replace("'", "''") & "'  " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com2 & "      group by  ac_code   ")
 
             End If
 
@@ -188,14 +188,14 @@ Partial Public Class FrmRpt_In_come_Core_in
 
             MDConnection.LoadRs("SELECT ac_code " & _
                                 " FROM gen_jn " & _
-                                " where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & AllUser.shr_Department & "   " & AllUser.Shr_Donnor & "     " & AllUser.Office_com2 & "   ", RSC)
+                                " where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & AllUser.shr_cuntry & "   " & AllUser.Shr_Donnor & "     " & AllUser.Office_com2 & "   ", RSC)
 
             If RSC.RecordCount > 0 Then
                 ' Period movements span from-date through to-date inclusive.
                 MDConnection.Conn.Execute("     insert into  RPT_Barande_1 (ac_code,amt_dr,amt_cr) " & _
                                     " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr) " & _
                                     " from  gen_jn " & _
-                                    " where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com2 & "    group by  ac_code   ")
+                                    " where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'  " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com2 & "    group by  ac_code   ")
 
 
                 ' In a date range, opening adds journal movements from the start of the
@@ -204,7 +204,7 @@ Partial Public Class FrmRpt_In_come_Core_in
                 MDConnection.Conn.Execute("     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr) " & _
                                     " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr) " & _
                                     " from  gen_jn " & _
-                                    " where  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "'  " & AllUser.Shr_Donnor & " and   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "'     " & AllUser.Office_com2 & "    group by  ac_code   ")
+                                    " where  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "'  " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & " and   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "'     " & AllUser.Office_com2 & "    group by  ac_code   ")
 
 
             Else
@@ -212,7 +212,7 @@ Partial Public Class FrmRpt_In_come_Core_in
                 MDConnection.Conn.Execute("     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr) " & _
                                     " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr) " & _
                                     " from  gen_jn " & _
-                                    " where  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'  " & AllUser.Shr_Donnor & "  and   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "'   " & AllUser.Office_com2 & "      group by  ac_code   ")
+                                    " where  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'  " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "  and   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "'   " & AllUser.Office_com2 & "      group by  ac_code   ")
 
             End If
 

@@ -246,6 +246,7 @@ Partial Public Class FrmRpt_In_come_Core_in
                 Else
                     Cmb_Depart_sub.Text = ""
                     txt_Depart_sub_id.Text = ""
+                    shr_cuntry = ""
                     shr_Department = ""
                 End If
 
@@ -272,6 +273,7 @@ Partial Public Class FrmRpt_In_come_Core_in
                 Else
                     Cmb_Depart_sub.Text = ""
                     txt_Depart_sub_id.Text = ""
+                    shr_cuntry = ""
                     shr_Department = ""
 
                 End If

@@ -26,7 +26,7 @@ Partial Public Class FrmRpt_In_come_Core_in
 
         sql = "SELECT ac_code " & _
                             " FROM gen_jn " & _
-                            " where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & AllUser.shr_Department & "   " & AllUser.Shr_Donnor & _
+                            " where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & AllUser.shr_cuntry & "   " & AllUser.Shr_Donnor & _
                             "     " & AllUser.Office_com2 & "   "
         MDConnection.LoadRs(sql, RSC)
         ' When the range has no journal lines, only the opening month is staged.
@@ -35,20 +35,20 @@ Partial Public Class FrmRpt_In_come_Core_in
             sql = "     insert into  RPT_Barande_1 (ac_code,amt_dr,amt_cr) " & _
                     " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr) " & _
                     " from  gen_jn " & _
-                    " where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'  " & AllUser.Shr_Donnor & _
+                    " where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'  " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & _
                     "    " & AllUser.Office_com2 & "    group by  ac_code   "
             Conn.Execute(sql)
             sql = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr) " & _
                   " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr) " & _
                   " from  gen_jn " & _
-                  " where  month(date_work) ='" & Format(CDate(txty0.Text), "MM") & "' and   year(date_work)='" & Format(CDate(txty0.Text), "yyyy") & "'  " & AllUser.Shr_Donnor & _
+                  " where  month(date_work) ='" & Format(CDate(txty0.Text), "MM") & "' and   year(date_work)='" & Format(CDate(txty0.Text), "yyyy") & "'  " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & _
                   "    " & AllUser.Office_com2 & "    group by  ac_code   "
             Conn.Execute(sql)
         Else
             sql = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr) " & _
                   " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr) " & _
                   " from  gen_jn " & _
-                  " where  month(date_work) ='" & Format(CDate(txty0.Text), "MM") & "' and   year(date_work)='" & Format(CDate(txty0.Text), "yyyy") & "'  " & AllUser.Shr_Donnor & _
+                  " where  month(date_work) ='" & Format(CDate(txty0.Text), "MM") & "' and   year(date_work)='" & Format(CDate(txty0.Text), "yyyy") & "'  " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & _
                   "    " & AllUser.Office_com2 & "    group by  ac_code   "
             Conn.Execute(sql)
         End If

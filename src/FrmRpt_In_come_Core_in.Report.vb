@@ -23,7 +23,7 @@ Partial Public Class FrmRpt_In_come_Core_in
         LoadRs("SELECT ac_code  " & _
                   "FROM gen_jn  where  date_work BETWEEN '" & (Format(dpFromDate.Value, "yyyy-MM-dd")) & "' " & _
                   "and  '" & (Format(dpToDate.Value, "yyyy-MM-dd")) & "'" & _
-                  shr_Department & "   " & Shr_Donnor & "     " & Office_com2 & "   ", RSC)
+                  shr_cuntry & "   " & Shr_Donnor & "     " & Office_com2 & "   ", RSC)
 
 
         ' When the period has journal rows, both period and opening sums are stored. Otherwise
@@ -34,21 +34,21 @@ Partial Public Class FrmRpt_In_come_Core_in
             sql = "     insert into  RPT_Barande_1 (ac_code,amt_dr,amt_cr)  " & _
                  "SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  " & _
                  "from  gen_jn  where  date_work BETWEEN '" & (Format(dpFromDate.Value, "yyyy-MM-dd")) & "' " & _
-                  "and  '" & (Format(dpToDate.Value, "yyyy-MM-dd")) & "'  " & Shr_Donnor & "    " & Office_com2 & "    group by  ac_code   "
+                  "and  '" & (Format(dpToDate.Value, "yyyy-MM-dd")) & "'  " & shr_cuntry & "  " & Shr_Donnor & "    " & Office_com2 & "    group by  ac_code   "
             Conn.Execute(sql)
 
 
             sql = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr)  " & _
                 "SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  " & _
                 "from  gen_jn  where  date_work BETWEEN '" & (Format(DD1.Value, "yyyy-MM-dd")) & "' " & _
-                "and  '" & (Format(DD2.Value, "yyyy-MM-dd")) & "'  " & Shr_Donnor & "    " & Office_com2 & "    group by  ac_code   "
+                "and  '" & (Format(DD2.Value, "yyyy-MM-dd")) & "'  " & shr_cuntry & "  " & Shr_Donnor & "    " & Office_com2 & "    group by  ac_code   "
 
             Conn.Execute(sql)
         Else
             sql = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr)  " & _
       "SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  " & _
       "from  gen_jn  where  date_work BETWEEN '" & (Format(DD1.Value, "yyyy-MM-dd")) & "' " & _
-      "and  '" & (Format(DD2.Value, "yyyy-MM-dd")) & "'  " & Shr_Donnor & "    " & Office_com2 & "    group by  ac_code   "
+      "and  '" & (Format(DD2.Value, "yyyy-MM-dd")) & "'  " & shr_cuntry & "  " & Shr_Donnor & "    " & Office_com2 & "    group by  ac_code   "
             Conn.Execute(sql)
         End If
 

@@ -53,7 +53,7 @@ Partial Public Class FrmRpt_In_come_budget
             Call MDConnection.LoadRs( _
            "SELECT ac_code  " & _
            "FROM gen_jn  " & _
-           "where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & (AllUser.shr_Department) & "   " & (AllUser.Shr_Donnor) & "     " & (AllUser.Office_com2) & "   " _
+           "where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & (AllUser.shr_cuntry) & "   " & (AllUser.Shr_Donnor) & "     " & (AllUser.Office_com2) & "   " _
            , RSC)
             ' Period totals come from journal rows between the two dates, and BETWEEN includes
             ' both ends.
@@ -66,7 +66,7 @@ Partial Public Class FrmRpt_In_come_budget
                                         "from  gen_jn  " & _
                                         "where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & _
                                         "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & _
-                                        "'  " & (AllUser.Shr_Donnor) & _
+                                        "'  " & (AllUser.shr_cuntry) & "  " & (AllUser.Shr_Donnor) & _
                                         "    " & (AllUser.Office_com2) & _
                                         "    group by  ac_code   "
                 MDConnection.Conn.Execute(SSQL)
@@ -75,7 +75,7 @@ Partial Public Class FrmRpt_In_come_budget
                                        "from  gen_jn  " & _
                                        "where  date_work < '" & _
                                         Format(dpFromDate.Value, "yyyy-MM-dd") & _
-                                        "'  " & (AllUser.Shr_Donnor) & _
+                                        "'  " & (AllUser.shr_cuntry) & "  " & (AllUser.Shr_Donnor) & _
                                         "  and   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "'   " & (AllUser.Office_com2) & _
                                        "    group by  ac_code   "
                 MDConnection.Conn.Execute(SSQL)
@@ -89,7 +89,7 @@ Partial Public Class FrmRpt_In_come_budget
                                         "from  gen_jn  " & _
                                        "where  date_work < '" & _
                                         Format(dpFromDate.Value, "yyyy-MM-dd") & _
-                                        "'  " & (AllUser.Shr_Donnor) & _
+                                        "'  " & (AllUser.shr_cuntry) & "  " & (AllUser.Shr_Donnor) & _
                                         "  and   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "'   " & (AllUser.Office_com2) & _
                                        "      group by  ac_code   "
                 MDConnection.Conn.Execute(SSQL)
@@ -156,7 +156,7 @@ Partial Public Class FrmRpt_In_come_budget
             Call MDConnection.LoadRs( _
            "SELECT ac_code  " & _
            "FROM gen_jn  " & _
-           "where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & (AllUser.shr_Department) & "   " & (AllUser.Shr_Donnor) & "     " & (AllUser.Office_com2) & "   " _
+           "where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & (AllUser.shr_cuntry) & "   " & (AllUser.Shr_Donnor) & "     " & (AllUser.Office_com2) & "   " _
            , RSC)
             If RSC.RecordCount > 0 Then
 
@@ -165,7 +165,7 @@ Partial Public Class FrmRpt_In_come_budget
                                         "from  gen_jn  " & _
                                         "where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & _
                                         "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & _
-                                        "'  " & (AllUser.Shr_Donnor) & _
+                                        "'  " & (AllUser.shr_cuntry) & "  " & (AllUser.Shr_Donnor) & _
                                         "    " & (AllUser.Office_com2) & _
                                         "    group by  ac_code   "
                 MDConnection.Conn.Execute(SSQL)
@@ -177,7 +177,7 @@ Partial Public Class FrmRpt_In_come_budget
                                        "where  date_work < '" & _
                                         Format(dpFromDate.Value, "yyyy-MM-dd") & _
                                        "' and   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "' " & _
-                                        " " & (AllUser.Shr_Donnor) & _
+                                        " " & (AllUser.shr_cuntry) & "  " & (AllUser.Shr_Donnor) & _
                                         " and   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "'  " & _
                                         "   " & (AllUser.Office_com2) & _
                                        "    group by  ac_code   "
@@ -189,7 +189,7 @@ Partial Public Class FrmRpt_In_come_budget
                                         "from  gen_jn  " & _
                                        "where  date_work < '" & _
                                         Format(dpFromDate.Value, "yyyy-MM-dd") & _
-                                        "'  " & (AllUser.Shr_Donnor) & _
+                                        "'  " & (AllUser.shr_cuntry) & "  " & (AllUser.Shr_Donnor) & _
                                         "  and   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "'   " & (AllUser.Office_com2) & _
                                        "      group by  ac_code   "
                 MDConnection.Conn.Execute(SSQL)
@@ -244,7 +244,7 @@ Partial Public Class FrmRpt_In_come_budget
         Call MDConnection.LoadRs( _
         "SELECT ac_code  " & _
         "FROM gen_jn  " & _
-        "where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & (AllUser.shr_Department) & "   " & (AllUser.Shr_Donnor) & "     " & (AllUser.Office_com2) & "   " _
+        "where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & (AllUser.shr_cuntry) & "   " & (AllUser.Shr_Donnor) & "     " & (AllUser.Office_com2) & "   " _
         , RSC)
         ' Period totals go in only when the period has journal rows. The DD1 to DD2 opening insert
         ' runs either way.
@@ -254,7 +254,7 @@ Partial Public Class FrmRpt_In_come_budget
                                     "from  gen_jn  " & _
                                     "where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & _
                                     "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & _
-                                    "'  " & (AllUser.Shr_Donnor) & _
+                                    "'  " & (AllUser.shr_cuntry) & "  " & (AllUser.Shr_Donnor) & _
                                     "    " & (AllUser.Office_com2) & _
                                     "    group by  ac_code   "
             MDConnection.Conn.Execute(SSQL)
@@ -263,7 +263,7 @@ Partial Public Class FrmRpt_In_come_budget
                                    "from  gen_jn  " & _
                                    "where  date_work BETWEEN '" & Format(DD1.Value, "yyyy-MM-dd") & _
                                     "' and  '" & Format(DD2.Value, "yyyy-MM-dd") & _
-                                    "'  " & (AllUser.Shr_Donnor) & _
+                                    "'  " & (AllUser.shr_cuntry) & "  " & (AllUser.Shr_Donnor) & _
                                        "    " & (AllUser.Office_com2) & _
                                    "    group by  ac_code   "
             MDConnection.Conn.Execute(SSQL)
@@ -275,7 +275,7 @@ Partial Public Class FrmRpt_In_come_budget
                                     "from  gen_jn  " & _
                                    "where  date_work BETWEEN '" & Format(DD1.Value, "yyyy-MM-dd") & _
                                    "' and  '" & Format(DD2.Value, "yyyy-MM-dd") & _
-                                    "'  " & (AllUser.Shr_Donnor) & _
+                                    "'  " & (AllUser.shr_cuntry) & "  " & (AllUser.Shr_Donnor) & _
                                        "    " & (AllUser.Office_com2) & _
                                    "    group by  ac_code   "
             MDConnection.Conn.Execute(SSQL)

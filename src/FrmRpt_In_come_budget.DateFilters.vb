@@ -275,6 +275,7 @@ Partial Public Class FrmRpt_In_come_budget
                 Else
                     Cmb_Depart_sub.Text = ""
                     txt_Depart_sub_id.Text = ""
+                    shr_cuntry = ""
                     shr_Department = ""
                 End If
             End If
@@ -300,6 +301,7 @@ Partial Public Class FrmRpt_In_come_budget
                 Else
                     Cmb_Depart_sub.Text = ""
                     txt_Depart_sub_id.Text = ""
+                    shr_cuntry = ""
                     shr_Department = ""
                 End If
             Else

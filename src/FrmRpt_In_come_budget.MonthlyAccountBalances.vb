@@ -29,23 +29,23 @@ Partial Public Class FrmRpt_In_come_budget
 
         End If
 
-        sql = "SELECT ac_code  FROM gen_jn  where  date_work BETWEEN '" & Microsoft.VisualBasic.Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Microsoft.VisualBasic.Format(dpToDate.Value, "yyyy-MM-dd") & "'" & AllUser.shr_Department & "   " & AllUser.Shr_Donnor & "     " & AllUser.Office_com2 & "   "
+        sql = "SELECT ac_code  FROM gen_jn  where  date_work BETWEEN '" & Microsoft.VisualBasic.Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Microsoft.VisualBasic.Format(dpToDate.Value, "yyyy-MM-dd") & "'" & AllUser.shr_cuntry & "   " & AllUser.Shr_Donnor & "     " & AllUser.Office_com2 & "   "
 
         MDConnection.LoadRs(sql, RSC)
 
 
         If RSC.RecordCount > 0 Then
 
-            sql = "     insert into  RPT_Barande_1 (ac_code,amt_dr,amt_cr)  SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  from  gen_jn  where  date_work BETWEEN '" & Microsoft.VisualBasic.Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Microsoft.VisualBasic.Format(dpToDate.Value, "yyyy-MM-dd") & "'  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com2 & "    group by  ac_code   "
+            sql = "     insert into  RPT_Barande_1 (ac_code,amt_dr,amt_cr)  SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  from  gen_jn  where  date_work BETWEEN '" & Microsoft.VisualBasic.Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Microsoft.VisualBasic.Format(dpToDate.Value, "yyyy-MM-dd") & "'  " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com2 & "    group by  ac_code   "
             MDConnection.Conn.Execute(sql)
 
 
-            sql = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr)  SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  from  gen_jn  where  month(date_work) ='" & Microsoft.VisualBasic.Format(CDate(txty0.Text), "MM") & "' and   year(date_work)='" & Microsoft.VisualBasic.Format(CDate(txty0.Text), "yyyy") & "'  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com2 & "    group by  ac_code   "
+            sql = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr)  SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  from  gen_jn  where  month(date_work) ='" & Microsoft.VisualBasic.Format(CDate(txty0.Text), "MM") & "' and   year(date_work)='" & Microsoft.VisualBasic.Format(CDate(txty0.Text), "yyyy") & "'  " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com2 & "    group by  ac_code   "
             MDConnection.Conn.Execute(sql)
 
         Else
 
-            sql = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr)  SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  from  gen_jn  where  month(date_work) ='" & Microsoft.VisualBasic.Format(CDate(txty0.Text), "MM") & "' and   year(date_work)='" & Microsoft.VisualBasic.Format(CDate(txty0.Text), "yyyy") & "'  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com2 & "    group by  ac_code   "
+            sql = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr)  SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  from  gen_jn  where  month(date_work) ='" & Microsoft.VisualBasic.Format(CDate(txty0.Text), "MM") & "' and   year(date_work)='" & Microsoft.VisualBasic.Format(CDate(txty0.Text), "yyyy") & "'  " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com2 & "    group by  ac_code   "
             MDConnection.Conn.Execute(sql)
 
         End If

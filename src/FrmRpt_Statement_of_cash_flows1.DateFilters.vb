@@ -168,6 +168,7 @@ Partial Public Class FrmRpt_Statement_of_cash_flows1
                 Else
                     Cmb_Depart_sub.Text = ""
                     txt_Depart_sub_id.Text = ""
+                    shr_cuntry = ""
                     shr_Department = ""
                 End If
             End If
@@ -188,6 +189,7 @@ Partial Public Class FrmRpt_Statement_of_cash_flows1
                 Else
                     Cmb_Depart_sub.Text = ""
                     txt_Depart_sub_id.Text = ""
+                    shr_cuntry = ""
                     shr_Department = ""
                 End If
             Else

@@ -84,7 +84,7 @@ Partial Public Class FrmRpt_Statement_of_cash_flows1
             ' gen_jn    
             MDConnection.LoadRs("SELECT ac_code " & _
                   " FROM gen_jn  where  date_work BETWEEN '" & Format(Me.dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & _
-                                  Format(Me.dpToDate.Value, "yyyy-MM-dd") & "'" & AllUser.shr_Department & "   " & AllUser.Shr_Donnor & _
+                                  Format(Me.dpToDate.Value, "yyyy-MM-dd") & "'" & AllUser.shr_cuntry & "   " & AllUser.Shr_Donnor & _
                                   "     " & AllUser.Office_com & "   ", RSC)
 
 
@@ -97,13 +97,13 @@ Partial Public Class FrmRpt_Statement_of_cash_flows1
                 S = "     insert into  RPT_Barande_1 (ac_code,amt_dr,amt_cr) " & _
                     " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  from  gen_jn " & _
                     " where  date_work BETWEEN '" & Format(Me.dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & _
-                                   Format(Me.dpToDate.Value, "yyyy-MM-dd") & "'  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com & "    group by  ac_code   "
+                                   Format(Me.dpToDate.Value, "yyyy-MM-dd") & "'  " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com & "    group by  ac_code   "
 
                 Conn.Execute(S)
 
                 S = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr) " & _
                    " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  from  gen_jn " & _
-                   " where  date_work < '" & Format(Me.dpFromDate.Value, "yyyy-MM-dd") & "'  " & AllUser.Shr_Donnor & "     " & AllUser.Office_com & "    group by  ac_code   "
+                   " where  date_work < '" & Format(Me.dpFromDate.Value, "yyyy-MM-dd") & "'  " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "     " & AllUser.Office_com & "    group by  ac_code   "
 
                 Conn.Execute(S)
 
@@ -111,7 +111,7 @@ Partial Public Class FrmRpt_Statement_of_cash_flows1
 
                 S = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr) " & _
                    " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  from  gen_jn " & _
-                   " where  date_work < '" & Format(Me.dpFromDate.Value, "yyyy-MM-dd") & "'  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com & "      group by  ac_code   "
+                   " where  date_work < '" & Format(Me.dpFromDate.Value, "yyyy-MM-dd") & "'  " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com & "      group by  ac_code   "
 
                 Conn.Execute(S)
 
@@ -336,7 +336,7 @@ Partial Public Class FrmRpt_Statement_of_cash_flows1
             ' gen_jn    
             S = "SELECT ac_code " & _
                   " FROM gen_jn  where  date_work BETWEEN '" & Format(Me.dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & _
-                                  Format(Me.dpToDate.Value, "yyyy-MM-dd") & "'" & AllUser.shr_Department & "   " & AllUser.Shr_Donnor & _
+                                  Format(Me.dpToDate.Value, "yyyy-MM-dd") & "'" & AllUser.shr_cuntry & "   " & AllUser.Shr_Donnor & _
                                   "   " & AllUser.Office_com & "  "
             MDConnection.LoadRs(S, RSC)
 
@@ -348,13 +348,13 @@ Partial Public Class FrmRpt_Statement_of_cash_flows1
                 S = "     insert into  RPT_Barande_1 (ac_code,amt_dr,amt_cr) " & _
                     " SELECT  ac_code,SUM (amt_USD_dr),SUM (amt_USD_cr)  from  gen_jn " & _
                     " where  date_work BETWEEN '" & Format(Me.dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & _
-                                   Format(Me.dpToDate.Value, "yyyy-MM-dd") & "'  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com & "     group by  ac_code   "
+                                   Format(Me.dpToDate.Value, "yyyy-MM-dd") & "'  " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com & "     group by  ac_code   "
 
                 Conn.Execute(S)
 
                 S = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr) " & _
                    " SELECT  ac_code,SUM (amt_USD_dr),SUM (amt_USD_cr)  from  gen_jn " & _
-                   " where  date_work < '" & Format(Me.dpFromDate.Value, "yyyy-MM-dd") & "'   " & AllUser.Shr_Donnor & "    " & AllUser.Office_com & "     group by  ac_code   "
+                   " where  date_work < '" & Format(Me.dpFromDate.Value, "yyyy-MM-dd") & "'   " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com & "     group by  ac_code   "
 
                 Conn.Execute(S)
 
@@ -364,7 +364,7 @@ Partial Public Class FrmRpt_Statement_of_cash_flows1
 
                 S = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr) " & _
                    " SELECT  ac_code,SUM (amt_USD_dr),SUM (amt_USD_cr)  from  gen_jn " & _
-                   " where  date_work < '" & Format(Me.dpFromDate.Value, "yyyy-MM-dd") & "'   " & AllUser.Shr_Donnor & "    " & AllUser.Office_com & "    group by  ac_code   "
+                   " where  date_work < '" & Format(Me.dpFromDate.Value, "yyyy-MM-dd") & "'   " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com & "    group by  ac_code   "
 
                 Conn.Execute(S)
 

@@ -219,6 +219,7 @@ Partial Public Class FrmRpt_flows_aom
                 Else
                     Cmb_Depart_sub.Text = ""
                     txt_Depart_sub_id.Text = ""
+                    AllUser.shr_cuntry = ""
                     AllUser.shr_Department = ""
                 End If
             End If
@@ -239,6 +240,7 @@ Partial Public Class FrmRpt_flows_aom
                 Else
                     Cmb_Depart_sub.Text = ""
                     txt_Depart_sub_id.Text = ""
+                    AllUser.shr_cuntry = ""
                     AllUser.shr_Department = ""
 
                 End If

@@ -439,20 +439,21 @@ Public Class StatementTests
     ''' sub-department S2, the others in S1, which the ticks pick; capital then takes 1000.
     ''' </summary>
     <Theory>
-    <InlineData("FrmRpt_BLS", "BLS", "{0}|{1}|{2}|{3}|")>
-    <InlineData("FrmRpt_BLS_liability", "BLS_liability", "{0}|{1}|{2}|{3}|")>
-    <InlineData("FrmRpt_Income_by_detail", "In_come_by_detail", "{0}|{1}|{2}|{3}|")>
-    <InlineData("FrmRpt_Income_by_Cat", "In_come_by_cat", "{0}|{1}|{2}|{3}|")>
-    <InlineData("FrmRpt_flows_kong", "Cash_flow", "{0}|{2}|{3}|")>
-    <InlineData("FrmRpt_business", "business", "{0}|{2}|{3}|")>
-    Public Sub AStatementForASubDepartmentTakesOnlyItsLines(ByVal form As String, ByVal table As String, ByVal cells As String)
+    <InlineData("FrmRpt_BLS", "BLS", "{0}|{1}|{2}|{3}|", "")>
+    <InlineData("FrmRpt_BLS_liability", "BLS_liability", "{0}|{1}|{2}|{3}|", "")>
+    <InlineData("FrmRpt_Income_by_detail", "In_come_by_detail", "{0}|{1}|{2}|{3}|", "")>
+    <InlineData("FrmRpt_Income_by_Cat", "In_come_by_cat", "{0}|{1}|{2}|{3}|", "")>
+    <InlineData("FrmRpt_flows_kong", "Cash_flow", "{0}|{2}|{3}|", "")>
+    <InlineData("FrmRpt_business", "business", "{0}|{2}|{3}|", "")>
+    <InlineData("FrmRpt_Statement_of_cash_flows1", "Cash_flow", "{0}|{2}|{3}", "+")>
+    Public Sub AStatementForASubDepartmentTakesOnlyItsLines(ByVal form As String, ByVal table As String, ByVal cells As String, ByVal direct As String)
         Ui.Run(Sub()
                    Dim f = Open(form)
                    Journal(f)
                    Q("UPDATE gen_jn SET Depart_sub_id = CASE com_id WHEN '010602' THEN 'S2' ELSE 'S1' END WHERE ac_code IN ('1191', '4191')")
                    Q("DELETE FROM Depart_sub WHERE Depart_sub_ID IN ('S1', 'S2')")
                    Q("INSERT INTO Depart_sub (Depart_id, Depart_sub_nm, Depart_sub_ID) VALUES ('1', 'ໜ່ວຍ S1', 'S1'), ('1', 'ໜ່ວຍ S2', 'S2')")
-                   Lines(f, table & "_Item", String.Format(cells, "13", "2", "ທຶນ", "Capital") & ";4191 CR")
+                   Lines(f, table & "_Item", String.Format(cells, "13", "2", "ທຶນ", "Capital") & ";4191 CR" & direct)
                    CType(C(f, "CheckBox3"), CheckBox).Checked = True
                    CType(C(f, "chk_department"), CheckBox).Checked = True
                    Run(f, "ໃບລາຍງານ")
