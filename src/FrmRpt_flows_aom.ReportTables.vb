@@ -56,14 +56,14 @@ Partial Public Class FrmRpt_flows_aom
                 Call LoadRs("SELECT acc_code  FROM Opening  where  year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "' " & shr_Department & " " & Shr_Donnor & " " & Open_code & "  ", RSC)
 
                 If RSC.RecordCount > 0 Then
-                    ' The delete and the insert go to the server as one batch. So RPT_Barande_1 is
-                    ' emptied on this path, which runs only when Opening has rows for the year.
+                    ' The delete and the insert go to the server as one batch. Without Opening rows
+                    ' for the year RPT_Barande_1 is emptied alone, so no earlier run's rows stay.
                     strSQL = "    delete RPT_Barande_1 " & _
                             " insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr) " & _
                             "     SELECT  acc_code,amt_dr,amt_cr  from  Opening    where   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "' " & shr_Department & "  " & Shr_Donnor & "   " & Open_code & " "
                     Conn.Execute(strSQL)
                 Else
-
+                    Conn.Execute("    delete RPT_Barande_1 ")
                 End If
 
                 ' S_code is appended the same way as the other filter strings and must be empty or
@@ -239,7 +239,7 @@ Partial Public Class FrmRpt_flows_aom
                             "     SELECT  acc_code,amt_dr,amt_cr  from  Opening    where   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "' " & shr_Department & "  " & Shr_Donnor & "   " & Open_code & " "
                     Conn.Execute(strSQL)
                 Else
-
+                    Conn.Execute("    delete RPT_Barande_1 ")
                 End If
 
                 Call LoadRs("SELECT ac_code  FROM gen_jn  where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & shr_cuntry & "   " & Shr_Donnor & "     " & S_code & "   ", RSC)
@@ -410,7 +410,7 @@ Partial Public Class FrmRpt_flows_aom
                         "     SELECT  acc_code,amt_USD_dr,amt_USD_cr  from  Opening    where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & shr_Department & "  " & Shr_Donnor & "   " & Open_code & " "
                 Conn.Execute(strSQL)
             Else
-
+                Conn.Execute("    delete RPT_Barande_1 ")
 
             End If
 

@@ -446,6 +446,7 @@ Public Class StatementTests
     <InlineData("FrmRpt_flows_kong", "Cash_flow", "{0}|{2}|{3}|", "")>
     <InlineData("FrmRpt_business", "business", "{0}|{2}|{3}|", "")>
     <InlineData("FrmRpt_Statement_of_cash_flows1", "Cash_flow", "{0}|{2}|{3}", "+")>
+    <InlineData("FrmRpt_flows_aom", "Cash_flow_aom", "{0}|{2}|{3}|", "")>
     Public Sub AStatementForASubDepartmentTakesOnlyItsLines(ByVal form As String, ByVal table As String, ByVal cells As String, ByVal direct As String)
         Ui.Run(Sub()
                    Dim f = Open(form)
