@@ -326,15 +326,15 @@ Partial Public Class FrmRpt_Gen_jurnal
         ' The trailing dot keeps the header 'I.1' out of its own total. Every child such as
         ' 'I.1.1' or 'I.1.7' maps to the same four-character key 'I.1.', so the group by below
         ' yields one row. For example, children with amt 100 and 50 give 'I.1' an amt of 150.
-        strSQL = "   insert into  RPT_business_sum (SF_id,amt,amt2,close_amt,lck) " & _
-       "  select LEFT (SF_id ,4) ,amt,amt2,close_amt,0 from RPT_business where LEFT (SF_id ,4)='I.1.'    "
+        strSQL = "   insert into  RPT_business_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck) " & _
+       "  select LEFT (SF_id ,4) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_business where LEFT (SF_id ,4)='I.1.'    "
 
         Conn.Execute(strSQL)
         ' Totals are staged in the same table. The summed row goes in with lck=1, then the lck=0
         ' detail rows are deleted, so this insert must run before that delete. SUM skips nulls,
         ' and if every child is null the total is null.
-        strSQL = "   insert into  RPT_business_sum ( SF_id,amt,amt2,close_amt,lck) " & _
-      "  select SF_id,sum(amt),sum(amt2),sum(close_amt),1 from RPT_business_sum  group by SF_id   "
+        strSQL = "   insert into  RPT_business_sum ( SF_id,amt,amt2,close_amt,open_amt,Total,lck) " & _
+      "  select SF_id,sum(amt),sum(amt2),sum(close_amt),sum(open_amt),sum(Total),1 from RPT_business_sum  group by SF_id   "
 
         Conn.Execute(strSQL)
 
@@ -344,7 +344,7 @@ Partial Public Class FrmRpt_Gen_jurnal
         ' This update has no join condition. It relies on RPT_business_sum holding exactly one row
         ' at this point: the lck=1 total left after the delete above. If no line starts with
         ' 'I.1.', the table is empty and the 'I.1' header keeps whatever it already held.
-        strSQL = "  update  RPT_business set RPT_business.amt= RPT_business_sum.amt ,RPT_business.amt2= RPT_business_sum.amt2 ,RPT_business.close_amt= RPT_business_sum.close_amt " & _
+        strSQL = "  update  RPT_business set RPT_business.amt= RPT_business_sum.amt ,RPT_business.amt2= RPT_business_sum.amt2 ,RPT_business.close_amt= RPT_business_sum.close_amt ,RPT_business.open_amt= RPT_business_sum.open_amt ,RPT_business.Total= RPT_business_sum.Total " & _
           " from  RPT_business_sum where RPT_business.SF_id='I.1'"
 
         Conn.Execute(strSQL)
@@ -353,19 +353,19 @@ Partial Public Class FrmRpt_Gen_jurnal
         strSQL = " delete RPT_business_sum "
 
         Conn.Execute(strSQL)
-        strSQL = "   insert into  RPT_business_sum (SF_id,amt,amt2,close_amt,lck) " & _
-       "  select LEFT (SF_id ,4) ,amt,amt2,close_amt,0 from RPT_business where LEFT (SF_id ,4)='I.2.'    "
+        strSQL = "   insert into  RPT_business_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck) " & _
+       "  select LEFT (SF_id ,4) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_business where LEFT (SF_id ,4)='I.2.'    "
 
         Conn.Execute(strSQL)
-        strSQL = "   insert into  RPT_business_sum ( SF_id,amt,amt2,close_amt,lck) " & _
-      "  select SF_id,sum(amt),sum(amt2),sum(close_amt),1 from RPT_business_sum  group by SF_id   "
+        strSQL = "   insert into  RPT_business_sum ( SF_id,amt,amt2,close_amt,open_amt,Total,lck) " & _
+      "  select SF_id,sum(amt),sum(amt2),sum(close_amt),sum(open_amt),sum(Total),1 from RPT_business_sum  group by SF_id   "
 
         Conn.Execute(strSQL)
 
         strSQL = " delete RPT_business_sum where lck=0 "
 
         Conn.Execute(strSQL)
-        strSQL = "  update  RPT_business set RPT_business.amt= RPT_business_sum.amt ,RPT_business.amt2= RPT_business_sum.amt2 ,RPT_business.close_amt= RPT_business_sum.close_amt " & _
+        strSQL = "  update  RPT_business set RPT_business.amt= RPT_business_sum.amt ,RPT_business.amt2= RPT_business_sum.amt2 ,RPT_business.close_amt= RPT_business_sum.close_amt ,RPT_business.open_amt= RPT_business_sum.open_amt ,RPT_business.Total= RPT_business_sum.Total " & _
           " from  RPT_business_sum where RPT_business.SF_id='I.2'"
 
         Conn.Execute(strSQL)
@@ -373,47 +373,47 @@ Partial Public Class FrmRpt_Gen_jurnal
         strSQL = " delete RPT_business_sum "
 
         Conn.Execute(strSQL)
-        strSQL = "   insert into  RPT_business_sum (SF_id,amt,amt2,close_amt,lck) " & _
-       "  select LEFT (SF_id ,4) ,amt,amt2,close_amt,0 from RPT_business where LEFT (SF_id ,4)='I.3.'    "
+        strSQL = "   insert into  RPT_business_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck) " & _
+       "  select LEFT (SF_id ,4) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_business where LEFT (SF_id ,4)='I.3.'    "
 
         Conn.Execute(strSQL)
-        strSQL = "   insert into  RPT_business_sum ( SF_id,amt,amt2,close_amt,lck) " & _
-      "  select SF_id,sum(amt),sum(amt2),sum(close_amt),1 from RPT_business_sum  group by SF_id   "
+        strSQL = "   insert into  RPT_business_sum ( SF_id,amt,amt2,close_amt,open_amt,Total,lck) " & _
+      "  select SF_id,sum(amt),sum(amt2),sum(close_amt),sum(open_amt),sum(Total),1 from RPT_business_sum  group by SF_id   "
 
         Conn.Execute(strSQL)
 
         strSQL = " delete RPT_business_sum where lck=0 "
 
         Conn.Execute(strSQL)
-        strSQL = "  update  RPT_business set RPT_business.amt= RPT_business_sum.amt ,RPT_business.amt2= RPT_business_sum.amt2 ,RPT_business.close_amt= RPT_business_sum.close_amt " & _
+        strSQL = "  update  RPT_business set RPT_business.amt= RPT_business_sum.amt ,RPT_business.amt2= RPT_business_sum.amt2 ,RPT_business.close_amt= RPT_business_sum.close_amt ,RPT_business.open_amt= RPT_business_sum.open_amt ,RPT_business.Total= RPT_business_sum.Total " & _
           " from  RPT_business_sum where RPT_business.SF_id='I.3'"
 
         Conn.Execute(strSQL)
         strSQL = " delete RPT_business_sum "
 
         Conn.Execute(strSQL)
-        strSQL = "   insert into  RPT_business_sum (SF_id,amt,amt2,close_amt,lck) " & _
-       "  select LEFT (SF_id ,2) ,amt,amt2,close_amt,0 from RPT_business where SF_id='I.1'    "
+        strSQL = "   insert into  RPT_business_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck) " & _
+       "  select LEFT (SF_id ,2) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_business where SF_id='I.1'    "
 
         Conn.Execute(strSQL)
 
-        strSQL = "   insert into  RPT_business_sum (SF_id,amt,amt2,close_amt,lck) " & _
-         "  select LEFT (SF_id ,2) ,amt,amt2,close_amt,0 from RPT_business where SF_id='I.2'    "
+        strSQL = "   insert into  RPT_business_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck) " & _
+         "  select LEFT (SF_id ,2) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_business where SF_id='I.2'    "
 
         Conn.Execute(strSQL)
-        strSQL = "   insert into  RPT_business_sum (SF_id,amt,amt2,close_amt,lck) " & _
-         "  select LEFT (SF_id ,2) ,amt,amt2,close_amt,0 from RPT_business where SF_id='I.3'    "
+        strSQL = "   insert into  RPT_business_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck) " & _
+         "  select LEFT (SF_id ,2) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_business where SF_id='I.3'    "
 
         Conn.Execute(strSQL)
-        strSQL = "   insert into  RPT_business_sum ( SF_id,amt,amt2,close_amt,lck) " & _
-      "  select SF_id,sum(amt),sum(amt2),sum(close_amt),1 from RPT_business_sum  group by SF_id   "
+        strSQL = "   insert into  RPT_business_sum ( SF_id,amt,amt2,close_amt,open_amt,Total,lck) " & _
+      "  select SF_id,sum(amt),sum(amt2),sum(close_amt),sum(open_amt),sum(Total),1 from RPT_business_sum  group by SF_id   "
 
         Conn.Execute(strSQL)
 
         strSQL = " delete RPT_business_sum where lck=0 "
 
         Conn.Execute(strSQL)
-        strSQL = "  update  RPT_business set RPT_business.amt= RPT_business_sum.amt ,RPT_business.amt2= RPT_business_sum.amt2 ,RPT_business.close_amt= RPT_business_sum.close_amt " & _
+        strSQL = "  update  RPT_business set RPT_business.amt= RPT_business_sum.amt ,RPT_business.amt2= RPT_business_sum.amt2 ,RPT_business.close_amt= RPT_business_sum.close_amt ,RPT_business.open_amt= RPT_business_sum.open_amt ,RPT_business.Total= RPT_business_sum.Total " & _
           " from  RPT_business_sum where RPT_business.SF_id='I'"
 
         Conn.Execute(strSQL)
@@ -422,19 +422,19 @@ Partial Public Class FrmRpt_Gen_jurnal
         Conn.Execute(strSQL)
         ' Chapter II is summed straight from its rows starting with 'II.', with no section level
         ' in between.
-        strSQL = "   insert into  RPT_business_sum (SF_id,amt,amt2,close_amt,lck) " & _
-       "  select LEFT (SF_id ,3) ,amt,amt2,close_amt,0 from RPT_business where LEFT (SF_id ,3)='II.'    "
+        strSQL = "   insert into  RPT_business_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck) " & _
+       "  select LEFT (SF_id ,3) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_business where LEFT (SF_id ,3)='II.'    "
 
         Conn.Execute(strSQL)
-        strSQL = "   insert into  RPT_business_sum ( SF_id,amt,amt2,close_amt,lck) " & _
-      "  select SF_id,sum(amt),sum(amt2),sum(close_amt),1 from RPT_business_sum  group by SF_id   "
+        strSQL = "   insert into  RPT_business_sum ( SF_id,amt,amt2,close_amt,open_amt,Total,lck) " & _
+      "  select SF_id,sum(amt),sum(amt2),sum(close_amt),sum(open_amt),sum(Total),1 from RPT_business_sum  group by SF_id   "
 
         Conn.Execute(strSQL)
 
         strSQL = " delete RPT_business_sum where lck=0 "
 
         Conn.Execute(strSQL)
-        strSQL = "  update  RPT_business set RPT_business.amt= RPT_business_sum.amt ,RPT_business.amt2= RPT_business_sum.amt2 ,RPT_business.close_amt= RPT_business_sum.close_amt " & _
+        strSQL = "  update  RPT_business set RPT_business.amt= RPT_business_sum.amt ,RPT_business.amt2= RPT_business_sum.amt2 ,RPT_business.close_amt= RPT_business_sum.close_amt ,RPT_business.open_amt= RPT_business_sum.open_amt ,RPT_business.Total= RPT_business_sum.Total " & _
           " from  RPT_business_sum where RPT_business.SF_id='II'"
 
         Conn.Execute(strSQL)
@@ -444,19 +444,19 @@ Partial Public Class FrmRpt_Gen_jurnal
         Conn.Execute(strSQL)
         ' Chapter III uses the four-character prefix 'III.', so it is summed straight from its own
         ' rows in the same way as chapter II.
-        strSQL = "   insert into  RPT_business_sum (SF_id,amt,amt2,close_amt,lck) " & _
-       "  select LEFT (SF_id ,4) ,amt,amt2,close_amt,0 from RPT_business where LEFT (SF_id ,4)='III.'    "
+        strSQL = "   insert into  RPT_business_sum (SF_id,amt,amt2,close_amt,open_amt,Total,lck) " & _
+       "  select LEFT (SF_id ,4) ,amt,amt2,close_amt,open_amt,Total,0 from RPT_business where LEFT (SF_id ,4)='III.'    "
 
         Conn.Execute(strSQL)
-        strSQL = "   insert into  RPT_business_sum ( SF_id,amt,amt2,close_amt,lck) " & _
-      "  select SF_id,sum(amt),sum(amt2),sum(close_amt),1 from RPT_business_sum  group by SF_id   "
+        strSQL = "   insert into  RPT_business_sum ( SF_id,amt,amt2,close_amt,open_amt,Total,lck) " & _
+      "  select SF_id,sum(amt),sum(amt2),sum(close_amt),sum(open_amt),sum(Total),1 from RPT_business_sum  group by SF_id   "
 
         Conn.Execute(strSQL)
 
         strSQL = " delete RPT_business_sum where lck=0 "
 
         Conn.Execute(strSQL)
-        strSQL = "  update  RPT_business set RPT_business.amt= RPT_business_sum.amt ,RPT_business.amt2= RPT_business_sum.amt2 ,RPT_business.close_amt= RPT_business_sum.close_amt " & _
+        strSQL = "  update  RPT_business set RPT_business.amt= RPT_business_sum.amt ,RPT_business.amt2= RPT_business_sum.amt2 ,RPT_business.close_amt= RPT_business_sum.close_amt ,RPT_business.open_amt= RPT_business_sum.open_amt ,RPT_business.Total= RPT_business_sum.Total " & _
         " from  RPT_business_sum where RPT_business.SF_id='III'"
 
         Conn.Execute(strSQL)
