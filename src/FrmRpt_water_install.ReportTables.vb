@@ -60,25 +60,25 @@ Partial Public Class FrmRpt_water_install
                 ' With journal rows in the range, period sums and pre-range sums are both added.
                 ' Otherwise only the pre-range sums are added, and the period columns stay empty.
                 LoadRs("SELECT ac_code  FROM gen_jn  where" & _
-                           "  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & AllUser.shr_Department & "   " & AllUser.Shr_Donnor & "     " & AllUser.Office_com2 & "   ", RSC)
+                           "  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & AllUser.shr_cuntry & "   " & AllUser.Shr_Donnor & "     " & AllUser.Office_com2 & "   ", RSC)
                 If RSC.RecordCount > 0 Then
                     ' Each insert fills one pair of columns and leaves the others null. Several
                     ' rows per account are expected and are merged further down.
                     SQLStr = "     insert into  RPT_Barande_1 (ac_code,amt_dr,amt_cr) " & _
                              " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr) " & _
                              " from  gen_jn " & _
-                             " where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com2 & "    group by  ac_code   "
+                             " where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'  " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com2 & "    group by  ac_code   "
                     Conn.Execute(SQLStr)
                     SQLStr = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr) " & _
                              " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr) " & _
                              " from  gen_jn " & _
-                             " where  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'  " & AllUser.Shr_Donnor & "     " & AllUser.Office_com2 & "    group by  ac_code   "
+                             " where  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'  " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "     " & AllUser.Office_com2 & "    group by  ac_code   "
                     Conn.Execute(SQLStr)
                 Else
                     SQLStr = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr) " & _
                              " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr) " & _
                              " from  gen_jn " & _
-                             " where  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com2 & "      group by  ac_code   "
+                             " where  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'  " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com2 & "      group by  ac_code   "
                     Conn.Execute(SQLStr)
                 End If
                 ' Nulls are zeroed before the merge. SUM over an account whose values are all null
@@ -278,23 +278,23 @@ Partial Public Class FrmRpt_water_install
                     Conn.Execute(SQLStr)
                 End If
                 LoadRs("SELECT ac_code  FROM gen_jn  where" & _
-                           "  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & AllUser.shr_Department & "   " & AllUser.Shr_Donnor & "     " & AllUser.Office_com2 & "   ", RSC)
+                           "  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & AllUser.shr_cuntry & "   " & AllUser.Shr_Donnor & "     " & AllUser.Office_com2 & "   ", RSC)
                 If RSC.RecordCount > 0 Then
                     SQLStr = "     insert into  RPT_Barande_1 (ac_code,amt_dr,amt_cr) " & _
                              " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr) " & _
                              " from  gen_jn " & _
-                             " where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com2 & "    group by  ac_code   "
+                             " where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'  " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com2 & "    group by  ac_code   "
                     Conn.Execute(SQLStr)
                     SQLStr = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr) " & _
                              " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr) " & _
                              " from  gen_jn " & _
-                             " where  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'  " & AllUser.Shr_Donnor & "     " & AllUser.Office_com2 & "    group by  ac_code   "
+                             " where  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'  " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "     " & AllUser.Office_com2 & "    group by  ac_code   "
                     Conn.Execute(SQLStr)
                 Else
                     SQLStr = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr) " & _
                              " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr) " & _
                              " from  gen_jn " & _
-                             " where  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com2 & "      group by  ac_code   "
+                             " where  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'  " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com2 & "      group by  ac_code   "
                     Conn.Execute(SQLStr)
                 End If
                 SQLStr = "  update RPT_Barande_1 set open_amt_dr=0 where open_amt_dr is null" & _

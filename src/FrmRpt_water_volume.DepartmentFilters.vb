@@ -131,6 +131,7 @@ Partial Public Class FrmRpt_water_volume
                 Else
                     Cmb_Depart_sub.Text = ""
                     txt_Depart_sub_id.Text = ""
+                    shr_cuntry = ""
                     shr_Department = ""
                 End If
 
@@ -153,6 +154,7 @@ Partial Public Class FrmRpt_water_volume
                 Else
                     Cmb_Depart_sub.Text = ""
                     txt_Depart_sub_id.Text = ""
+                    shr_cuntry = ""
                     shr_Department = ""
                 End If
 

@@ -70,24 +70,24 @@ Partial Public Class FrmRpt_water_volume
                 LoadRs(
                     "SELECT ac_code  FROM gen_jn  where  date_work BETWEEN '" &
                     Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" &
-                    AllUser.shr_Department & "   " & AllUser.Shr_Donnor & "     " & AllUser.Office_com2 & "   ", RSC)
+                    AllUser.shr_cuntry & "   " & AllUser.Shr_Donnor & "     " & AllUser.Office_com2 & "   ", RSC)
                 If RSC.RecordCount > 0 Then
                     Sql = "     insert into  RPT_Barande_1 (ac_code,amt_dr,amt_cr) " _
                           & " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  from  gen_jn " _
                           & " where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" &
                           Format(dpToDate.Value, "yyyy-MM-dd") &
-                          "'  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com2 & "    group by  ac_code   "
+                          "'  " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com2 & "    group by  ac_code   "
                     Conn.Execute(Sql)
                     Sql = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr) " _
                           & " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  from  gen_jn " _
                           & " where  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'  " &
-                          AllUser.Shr_Donnor & "     " & AllUser.Office_com2 & "    group by  ac_code   "
+                          AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "     " & AllUser.Office_com2 & "    group by  ac_code   "
                     Conn.Execute(Sql)
                 Else
                     Sql = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr) " _
                           & " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  from  gen_jn " _
                           & " where  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'  " &
-                          AllUser.Shr_Donnor & "    " & AllUser.Office_com2 & "      group by  ac_code   "
+                          AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com2 & "      group by  ac_code   "
                     Conn.Execute(Sql)
                 End If
 
@@ -365,24 +365,24 @@ Partial Public Class FrmRpt_water_volume
                 LoadRs(
                     "SELECT ac_code  FROM gen_jn  where  date_work BETWEEN '" &
                     Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" &
-                    AllUser.shr_Department & "   " & AllUser.Shr_Donnor & "     " & AllUser.Office_com2 & "   ", RSC)
+                    AllUser.shr_cuntry & "   " & AllUser.Shr_Donnor & "     " & AllUser.Office_com2 & "   ", RSC)
                 If RSC.RecordCount > 0 Then
                     Sql = "     insert into  RPT_Barande_1 (ac_code,amt_dr,amt_cr) " _
                           & " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  from  gen_jn " _
                           & " where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" &
                           Format(dpToDate.Value, "yyyy-MM-dd") &
-                          "'  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com2 & "    group by  ac_code   "
+                          "'  " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com2 & "    group by  ac_code   "
                     Conn.Execute(Sql)
                     Sql = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr) " _
                           & " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  from  gen_jn " _
                           & " where  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'  " &
-                          AllUser.Shr_Donnor & "     " & AllUser.Office_com2 & "    group by  ac_code   "
+                          AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "     " & AllUser.Office_com2 & "    group by  ac_code   "
                     Conn.Execute(Sql)
                 Else
                     Sql = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr) " _
                           & " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  from  gen_jn " _
                           & " where  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'  " &
-                          AllUser.Shr_Donnor & "    " & AllUser.Office_com2 & "      group by  ac_code   "
+                          AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com2 & "      group by  ac_code   "
                     Conn.Execute(Sql)
                 End If
 

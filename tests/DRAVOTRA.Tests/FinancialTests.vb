@@ -204,6 +204,13 @@ Public Class FinancialTests
                    Assert.Equal(10D, CDec(Scalar("SELECT amt FROM " & table & " WHERE SF_id = ?", qtyLine)))
                    Assert.Equal(1149.9D, CDec(Scalar("SELECT amt2 FROM " & table & " WHERE SF_id = '01.1'")))
                    Assert.Contains(report, Preview().Text)
+                   ' Sub-department S1 ticked: the lines of offices 010101 and 0101; then a
+                   ' department without sub-departments: every line again.
+                   TickSubDepartment(f) : Run(f)
+                   Assert.Equal(10999D, CDec(Scalar("SELECT amt FROM " & table & " WHERE SF_id = '01.1'")))
+                   TickDepartmentWithoutSubDepartments(f) : Run(f)
+                   Assert.Equal(11499D, CDec(Scalar("SELECT amt FROM " & table & " WHERE SF_id = '01.1'")))
+                   C(f, "chk_department").Checked = False
                    ' Donor D1 picked: the lines of office 010101 alone.
                    Q("UPDATE gen_jn SET don_id = CASE com_id WHEN '010101' THEN 'D1' ELSE 'D2' END")
                    C(f, "Cmb_donner").SelectedItem = "D1"
