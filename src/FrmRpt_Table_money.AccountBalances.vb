@@ -163,23 +163,23 @@ Partial Public Class FrmRpt_Table_money
                 MDConnection.Conn.Execute(sStockCode1)
             End If
 
-            MDConnection.LoadRs("SELECT ac_code  FROM gen_jn  where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & AllUser.shr_Department & "   " & AllUser.Shr_Donnor & "     " & AllUser.Office_com2 & "   ", RSC)
+            MDConnection.LoadRs("SELECT ac_code  FROM gen_jn  where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & AllUser.shr_cuntry & "   " & AllUser.Shr_Donnor & "     " & AllUser.Office_com2 & "   ", RSC)
 
             ' The gen_jn opening rows for year txty0 are inserted in both branches. Only the
             ' period totals depend on the probe finding rows.
             If RSC.RecordCount > 0 Then
 
                 sStockCode1 = "     insert into  RPT_Barande_1 (ac_code,amt_dr,amt_cr)  " & _
-                "SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  from  gen_jn  where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com2 & "    group by  ac_code   "
+                "SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  from  gen_jn  where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'  " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com2 & "    group by  ac_code   "
                 MDConnection.Conn.Execute(sStockCode1)
 
                 sStockCode1 = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr)  " & _
                  "SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  from  gen_jn  where  year(date_work) = '" & txty0.Text.Replace("'", "''") & "'" & _
-                    "    " & AllUser.Shr_Donnor & "   " & AllUser.Office_com2 & "    group by  ac_code   "
+                    "    " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "   " & AllUser.Office_com2 & "    group by  ac_code   "
                 MDConnection.Conn.Execute(sStockCode1)
             Else
                 sStockCode1 = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr)  " & _
-                "SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  from  gen_jn  where  year(date_work) = '" & txty0.Text.Replace("'", "''") & "'  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com2 & "      group by  ac_code   "
+                "SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  from  gen_jn  where  year(date_work) = '" & txty0.Text.Replace("'", "''") & "'  " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com2 & "      group by  ac_code   "
                 MDConnection.Conn.Execute(sStockCode1)
             End If
 
@@ -242,23 +242,23 @@ Partial Public Class FrmRpt_Table_money
             End If
 
 
-            MDConnection.LoadRs("SELECT ac_code  FROM gen_jn  where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & AllUser.shr_Department & "   " & AllUser.Shr_Donnor & "     " & AllUser.Office_com2 & "   ", RSC)
+            MDConnection.LoadRs("SELECT ac_code  FROM gen_jn  where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & AllUser.shr_cuntry & "   " & AllUser.Shr_Donnor & "     " & AllUser.Office_com2 & "   ", RSC)
 
             If RSC.RecordCount > 0 Then
 
                 sStockCode1 = "     insert into  RPT_Barande_1 (ac_code,amt_dr,amt_cr)  " & _
-                "SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  from  gen_jn  where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com2 & "    group by  ac_code   "
+                "SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  from  gen_jn  where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'  " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "    " & AllUser.Office_com2 & "    group by  ac_code   "
                 MDConnection.Conn.Execute(sStockCode1)
 
                 ' date_work before From, combined with the From year, keeps only earlier entries
                 ' of the same year. A From date in mid-March adds the entries from the first of
                 ' January up to the day before.
                 sStockCode1 = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr)  " & _
-                 "SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  from  gen_jn  where  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "'  " & AllUser.Shr_Donnor & " and   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "'     " & AllUser.Office_com2 & "    group by  ac_code   "
+                 "SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  from  gen_jn  where  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "'  " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & " and   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "'     " & AllUser.Office_com2 & "    group by  ac_code   "
                 MDConnection.Conn.Execute(sStockCode1)
             Else
                 sStockCode1 = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr)  " & _
-                "SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  from  gen_jn  where  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'  " & AllUser.Shr_Donnor & "  and   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "'   " & AllUser.Office_com2 & "      group by  ac_code   "
+                "SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  from  gen_jn  where  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'  " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "  and   year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "'   " & AllUser.Office_com2 & "      group by  ac_code   "
                 MDConnection.Conn.Execute(sStockCode1)
             End If
 

@@ -223,6 +223,7 @@ Partial Public Class FrmRpt_Table_money
                 Else
                     Cmb_Depart_sub.Text = ""
                     txt_Depart_sub_id.Text = ""
+                    shr_cuntry = ""
                     shr_Department = ""
                 End If
             End If
@@ -247,6 +248,7 @@ Partial Public Class FrmRpt_Table_money
                 Else
                     Cmb_Depart_sub.Text = ""
                     txt_Depart_sub_id.Text = ""
+                    shr_cuntry = ""
                     shr_Department = ""
                 End If
             Else

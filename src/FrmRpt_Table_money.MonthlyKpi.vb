@@ -40,12 +40,12 @@ Partial Public Class FrmRpt_Table_money
             ' with MONTH() and YEAR().
             LoadRs("SELECT ac_code  FROM gen_jn  where  month(date_work) ='" & Format(CDate(txty0.Text), "MM") & "' and " & _
                "  year(date_work)='" & Format(CDate(txty0.Text), "yyyy") & "'  " & _
-              shr_Department & "   " & Shr_Donnor & _
+              shr_cuntry & "   " & Shr_Donnor & _
               "     " & Office_com2 & "   ", RSC)
             If RSC.RecordCount > 0 Then
                 Sql = "     insert into  RPT_KPI_Table_item_ac (ac_code,amt_dr,amt_cr,lck)  SELECT  ac_code,SUM (amt_dr),SUM (amt_cr),0  from  gen_jn  where month(date_work) ='" & Format(CDate(txty0.Text), "MM") & "' and " & _
                 "  year(date_work)='" & Format(CDate(txty0.Text), "yyyy") & "'   " & _
-                Shr_Donnor & "    " & Office_com2 & "    group by  ac_code   "
+                shr_cuntry & "  " & Shr_Donnor & "    " & Office_com2 & "    group by  ac_code   "
                 Conn.Execute(Sql)
             End If
 
@@ -59,12 +59,12 @@ Partial Public Class FrmRpt_Table_money
             ' This is the second journal source. The month of dpFromDate feeds the amt1_* columns,
             ' which become the this-year plan figures below.
             LoadRs("SELECT ac_code  FROM gen_jn  where month(date_work)='" & Format(dpFromDate.Value, "MM") & "' and " & _
-                " year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "' " & shr_Department & "   " & _
+                " year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "' " & shr_cuntry & "   " & _
                 Shr_Donnor & "     " & Office_com2 & "   ", RSC)
             If RSC.RecordCount > 0 Then
                 Sql = "     insert into  RPT_KPI_Table_item_ac (ac_code,amt1_dr,amt1_cr,lck)  SELECT   ac_code,SUM (amt_dr),SUM (amt_cr),0  from  gen_jn  where   month(date_work)='" & Format(dpFromDate.Value, "MM") & "' and " & _
                 " year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "'  " & _
-                Shr_Donnor & "    " & Office_com2 & "    group by  ac_code   "
+                shr_cuntry & "  " & Shr_Donnor & "    " & Office_com2 & "    group by  ac_code   "
                 Conn.Execute(Sql)
                 Sql = " update  RPT_KPI_Table_item_ac set amt1_DR_CR=amt1_dr-amt1_cr   "
                 Conn.Execute(Sql)

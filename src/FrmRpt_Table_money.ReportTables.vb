@@ -50,7 +50,7 @@ Partial Public Class FrmRpt_Table_money
             ' This checks that journal rows exist for the year before the insert runs. Val returns
             ' 0 for non-numeric text, so such a year matches no rows and the insert is skipped.
             LoadRs("SELECT ac_code " & _
-                                " FROM gen_jn  where  year(date_work)='" & Val(txty0.Text) & "' " & shr_Department & _
+                                " FROM gen_jn  where  year(date_work)='" & Val(txty0.Text) & "' " & shr_cuntry & _
                                 "   " & Shr_Donnor & _
                                 "     " & Office_com2 & _
                                 "   ", RSC)
@@ -61,7 +61,7 @@ Partial Public Class FrmRpt_Table_money
                 ' This sums the journal per account for the year in txty0 into amt_dr and amt_cr.
                 x = "     insert into  RPT_KPI_Table_item_ac (ac_code,amt_dr,amt_cr,lck) " & _
                       " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr),0  from  gen_jn  where year(date_work)='" & Val(txty0.Text) & "'  " & _
-                    Shr_Donnor & "    " & Office_com2 & _
+                    shr_cuntry & "  " & Shr_Donnor & "    " & Office_com2 & _
                     "    group by  ac_code   "
                 Conn.Execute(x)
 
@@ -77,7 +77,7 @@ Partial Public Class FrmRpt_Table_money
             Conn.Execute(x)
             ' This year comes straight from the From date and fills the amt1_* journal columns.
             LoadRs("SELECT ac_code " & _
-                                  " FROM gen_jn  where  year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "' " & shr_Department & _
+                                  " FROM gen_jn  where  year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "' " & shr_cuntry & _
                                   "   " & Shr_Donnor & _
                                   "     " & Office_com2 & _
                                   "   ", RSC)
@@ -86,7 +86,7 @@ Partial Public Class FrmRpt_Table_money
 
                 x = "     insert into  RPT_KPI_Table_item_ac (ac_code,amt1_dr,amt1_cr,lck) " & _
                     " SELECT   ac_code,SUM (amt_dr),SUM (amt_cr),0  from  gen_jn  where year(date_work)='" & Format(dpFromDate.Value, "yyyy") & "'  " & _
-                  Shr_Donnor & "    " & Office_com2 & _
+                  shr_cuntry & "  " & Shr_Donnor & "    " & Office_com2 & _
                   "    group by  ac_code   "
                 Conn.Execute(x)
 
