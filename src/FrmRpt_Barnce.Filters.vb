@@ -128,6 +128,7 @@ Partial Public Class FrmRpt_Barnce
                     ' none, so the old ID is not left behind.
                     Cmb_Depart_sub.Text = ""
                     txt_Depart_sub_id.Text = ""
+                    shr_cuntry = ""
                     shr_Department = ""
                 End If
             End If
@@ -142,15 +143,13 @@ Partial Public Class FrmRpt_Barnce
                     ' This fires Cmb_Depart_sub_SelectedIndexChanged, which sets txt_Depart_sub_id
                     ' before the two filters below read it.
                     Cmb_Depart_sub.SelectedIndex = 0
-                    ' shr_cuntry is shared with the donor filter in
-                    ' Cmb_donner_SelectedIndexChanged, so whichever of the sub-department or the
-                    ' donor was chosen last decides what shr_cuntry holds. shr_Department filters
-                    ' the Opening table, while shr_cuntry filters gen_jn.
+                    ' shr_Department filters the Opening table, while shr_cuntry filters gen_jn.
                     shr_cuntry = " AND gen_jn.Depart_sub_id = N'" & EscapeSql(txt_Depart_sub_id.Text) & "' "
                     shr_Department = " AND Opening.Depart_sub_id = N'" & EscapeSql(txt_Depart_sub_id.Text) & "' "
                 Else
                     Cmb_Depart_sub.Text = ""
                     txt_Depart_sub_id.Text = ""
+                    shr_cuntry = ""
                     shr_Department = ""
                 End If
             Else
@@ -263,14 +262,12 @@ Partial Public Class FrmRpt_Barnce
         End If
         RsDonner.Close()
 
-        ' Index 0 is the first donor-list entry and always clears both donor filters.
+        ' Index 0 is the first donor-list entry and always clears the donor filter.
         If Cmb_donner.SelectedIndex = 0 Then
-            shr_cuntry = ""
             Shr_Donnor = ""
         Else
-            ' This overwrites any sub-department filter held in shr_cuntry. Shr_Donnor carries the
-            ' same donor ID without a table prefix.
-            shr_cuntry = " AND AP_Donnor.Don_ID = N'" & EscapeSql(txtdonner_ID.Text) & "' "
+            ' Shr_Donnor carries the donor ID without a table prefix, so the sub-department filter
+            ' held in shr_cuntry stays beside it.
             Shr_Donnor = " AND Don_ID = N'" & EscapeSql(txtdonner_ID.Text) & "' "
         End If
 

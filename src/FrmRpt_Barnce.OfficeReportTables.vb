@@ -58,11 +58,11 @@ Partial Public Class FrmRpt_Barnce
             Else
 
             End If
-            MDConnection.LoadRs("SELECT ac_code  FROM gen_jn  where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & AllUser.shr_Department & "  " & AllUser.Shr_Donnor & "  " & AllUser.S_code & " " & strBal & " ", RSC)
+            MDConnection.LoadRs("SELECT ac_code  FROM gen_jn  where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "  " & AllUser.S_code & " " & strBal & " ", RSC)
             If RSC.RecordCount > 0 Then
                 STRSQL = "     insert into  RPT_Barande_1 (com_ID,ac_code,amt_dr,amt_cr)  " & _
                   "SELECT gen_jn.com_ID, gen_jn.ac_code,SUM (gen_jn.amt_dr),SUM (gen_jn.amt_cr)  from  gen_jn  " & _
-                  "INNER JOIN AP_Office on gen_jn .com_ID = AP_Office .off_id     where AP_Office.ck ='1'  and gen_jn.date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'  " & AllUser.Shr_Donnor & " " & AllUser.S_code & " " & strBal & "    group by  gen_jn.com_ID,gen_jn.ac_code   "
+                  "INNER JOIN AP_Office on gen_jn .com_ID = AP_Office .off_id     where AP_Office.ck ='1'  and gen_jn.date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'  " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & " " & AllUser.S_code & " " & strBal & "    group by  gen_jn.com_ID,gen_jn.ac_code   "
                 MDConnection.Conn.Execute(STRSQL)
                 ' Journal entries from the start of the from date's year up to the day before the
                 ' from date are counted as opening, on top of the Opening table rows.
@@ -70,7 +70,7 @@ Partial Public Class FrmRpt_Barnce
                " gen_jn.com_ID,gen_jn.ac_code,SUM (gen_jn.amt_dr),SUM (gen_jn.amt_cr)  from  gen_jn " & _
                 " INNER JOIN AP_Office on gen_jn .com_ID = AP_Office .off_id     where AP_Office.ck ='1' " & _
                " and gen_jn.date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' " & _
-                " and   year(gen_jn.date_work)='" & Format(dpFromDate.Value, "yyyy") & "'  " & AllUser.Shr_Donnor & " " & AllUser.S_code & " " & strBal & "     group by  gen_jn.com_ID,gen_jn.ac_code   "
+                " and   year(gen_jn.date_work)='" & Format(dpFromDate.Value, "yyyy") & "'  " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & " " & AllUser.S_code & " " & strBal & "     group by  gen_jn.com_ID,gen_jn.ac_code   "
                 MDConnection.Conn.Execute(STRSQL)
             Else
                 ' Opening activity is still added when the period has no journal rows, so accounts
@@ -79,7 +79,7 @@ Partial Public Class FrmRpt_Barnce
                " gen_jn.com_ID,gen_jn.ac_code,SUM (gen_jn.amt_dr),SUM (gen_jn.amt_cr)  from  gen_jn " & _
                 " INNER JOIN AP_Office on gen_jn .com_ID = AP_Office .off_id     where AP_Office.ck ='1' " & _
                " and gen_jn.date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' " & _
-                " and   year(gen_jn.date_work)='" & Format(dpFromDate.Value, "yyyy") & "'  " & AllUser.Shr_Donnor & " " & AllUser.S_code & " " & strBal & "     group by  gen_jn.com_ID,gen_jn.ac_code   "
+                " and   year(gen_jn.date_work)='" & Format(dpFromDate.Value, "yyyy") & "'  " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & " " & AllUser.S_code & " " & strBal & "     group by  gen_jn.com_ID,gen_jn.ac_code   "
                 MDConnection.Conn.Execute(STRSQL)
             End If
 
@@ -143,10 +143,10 @@ Partial Public Class FrmRpt_Barnce
 
             End If
 
-            MDConnection.LoadRs("SELECT ac_code  FROM gen_jn  where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & AllUser.shr_Department & " " & AllUser.Shr_Donnor & "  " & AllUser.S_code & "", RSC)
+            MDConnection.LoadRs("SELECT ac_code  FROM gen_jn  where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & AllUser.shr_cuntry & " " & AllUser.Shr_Donnor & "  " & AllUser.S_code & "", RSC)
             If RSC.RecordCount > 0 Then
                 STRSQL = "     insert into  RPT_Barande_1 (ac_code,amt_dr,amt_cr)  SELECT  ac_code,SUM (amt_USD_dr),SUM (amt_USD_cr)  from  gen_jn " & _
-                 " where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "' " & AllUser.Shr_Donnor & " " & AllUser.S_code & "    group by  ac_code   "
+                 " where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "' " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & " " & AllUser.S_code & "    group by  ac_code   "
                 MDConnection.Conn.Execute(STRSQL)
 
                 ' In USD, every journal entry before the from date counts as opening, with no
@@ -154,13 +154,13 @@ Partial Public Class FrmRpt_Barnce
                 STRSQL = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr)  SELECT " & _
                " ac_code,SUM (amt_USD_dr),SUM (amt_USD_cr)  from  gen_jn " & _
                " where  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' " & _
-                AllUser.Shr_Donnor & " " & AllUser.S_code & "    group by  ac_code   "
+                AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & " " & AllUser.S_code & "    group by  ac_code   "
                 MDConnection.Conn.Execute(STRSQL)
             Else
                 STRSQL = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr)  SELECT " & _
                " ac_code,SUM (amt_USD_dr),SUM (amt_USD_cr)  from  gen_jn " & _
                " where  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' " & _
-                AllUser.Shr_Donnor & " " & AllUser.S_code & "    group by  ac_code   "
+                AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & " " & AllUser.S_code & "    group by  ac_code   "
                 MDConnection.Conn.Execute(STRSQL)
             End If
 

@@ -56,21 +56,21 @@ Partial Public Class FrmRpt_Barnce
             End If
 
 
-            Call LoadRs("SELECT ac_code  FROM gen_jn  where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & shr_Department & "  " & Shr_Donnor & "  " & s_code & " " & strKh & " ", RSC)
+            Call LoadRs("SELECT ac_code  FROM gen_jn  where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & shr_cuntry & "  " & Shr_Donnor & "  " & s_code & " " & strKh & " ", RSC)
 
             If RSC.RecordCount > 0 Then
 
-                STR_delete = "     insert into  RPT_Barande_1 (ac_code,amt_dr,amt_cr)  SELECT  gen_jn.ac_code,SUM (gen_jn.amt_dr),SUM (gen_jn.amt_cr)  from  gen_jn  INNER JOIN AP_Office on gen_jn .com_ID = AP_Office .off_id     where AP_Office.ck ='1'  and gen_jn.date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'  " & Shr_Donnor & " " & s_code & " " & strKh & "    group by  gen_jn.ac_code   "
+                STR_delete = "     insert into  RPT_Barande_1 (ac_code,amt_dr,amt_cr)  SELECT  gen_jn.ac_code,SUM (gen_jn.amt_dr),SUM (gen_jn.amt_cr)  from  gen_jn  INNER JOIN AP_Office on gen_jn .com_ID = AP_Office .off_id     where AP_Office.ck ='1'  and gen_jn.date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'  " & shr_cuntry & "  " & Shr_Donnor & " " & s_code & " " & strKh & "    group by  gen_jn.ac_code   "
                 Conn.Execute(STR_delete)
                 ' Adds journal entries dated before the from-date within the same year as opening
                 ' amounts, on top of the Opening table figures.
-                STR_delete = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr)  SELECT  gen_jn.ac_code,SUM (gen_jn.amt_dr),SUM (gen_jn.amt_cr)  from  gen_jn  INNER JOIN AP_Office on gen_jn .com_ID = AP_Office .off_id     where AP_Office.ck ='1'  and gen_jn.date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'  and   year(gen_jn.date_work)='" & Format(dpFromDate.Value, "yyyy") & "'  " & Shr_Donnor & " " & s_code & " " & strKh & "     group by  gen_jn.ac_code   "
+                STR_delete = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr)  SELECT  gen_jn.ac_code,SUM (gen_jn.amt_dr),SUM (gen_jn.amt_cr)  from  gen_jn  INNER JOIN AP_Office on gen_jn .com_ID = AP_Office .off_id     where AP_Office.ck ='1'  and gen_jn.date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'  and   year(gen_jn.date_work)='" & Format(dpFromDate.Value, "yyyy") & "'  " & shr_cuntry & "  " & Shr_Donnor & " " & s_code & " " & strKh & "     group by  gen_jn.ac_code   "
                 Conn.Execute(STR_delete)
 
             Else
                 ' Without period entries, only the earlier entries of the same year feed the
                 ' opening amounts.
-                STR_delete = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr)  SELECT  gen_jn.ac_code,SUM (gen_jn.amt_dr),SUM (gen_jn.amt_cr)  from  gen_jn  INNER JOIN AP_Office on gen_jn .com_ID = AP_Office .off_id     where AP_Office.ck ='1'  and gen_jn.date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'  and   year(gen_jn.date_work)='" & Format(dpFromDate.Value, "yyyy") & "'  " & Shr_Donnor & " " & s_code & " " & strKh & "     group by  ac_code   "
+                STR_delete = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr)  SELECT  gen_jn.ac_code,SUM (gen_jn.amt_dr),SUM (gen_jn.amt_cr)  from  gen_jn  INNER JOIN AP_Office on gen_jn .com_ID = AP_Office .off_id     where AP_Office.ck ='1'  and gen_jn.date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'  and   year(gen_jn.date_work)='" & Format(dpFromDate.Value, "yyyy") & "'  " & shr_cuntry & "  " & Shr_Donnor & " " & s_code & " " & strKh & "     group by  ac_code   "
                 Conn.Execute(STR_delete)
 
             End If
@@ -119,19 +119,19 @@ Partial Public Class FrmRpt_Barnce
             End If
 
 
-            Call LoadRs("SELECT ac_code  FROM gen_jn  where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & shr_Department & " " & Shr_Donnor & "  " & s_code & "", RSC)
+            Call LoadRs("SELECT ac_code  FROM gen_jn  where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & shr_cuntry & " " & Shr_Donnor & "  " & s_code & "", RSC)
 
             If RSC.RecordCount > 0 Then
 
-                STR_dr = "     insert into  RPT_Barande_1 (ac_code,amt_dr,amt_cr)  SELECT  ac_code,SUM (amt_USD_dr),SUM (amt_USD_cr)  from  gen_jn  where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "' " & Shr_Donnor & " " & s_code & "    group by  ac_code   "
+                STR_dr = "     insert into  RPT_Barande_1 (ac_code,amt_dr,amt_cr)  SELECT  ac_code,SUM (amt_USD_dr),SUM (amt_USD_cr)  from  gen_jn  where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "' " & shr_cuntry & "  " & Shr_Donnor & " " & s_code & "    group by  ac_code   "
                 Conn.Execute(STR_dr)
                 ' In dollars, every journal entry before the from-date counts toward opening, with
                 ' no limit to the from-date's year.
-                STR_dr = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr)  SELECT  ac_code,SUM (amt_USD_dr),SUM (amt_USD_cr)  from  gen_jn  where  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' " & Shr_Donnor & " " & s_code & "    group by  ac_code   "
+                STR_dr = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr)  SELECT  ac_code,SUM (amt_USD_dr),SUM (amt_USD_cr)  from  gen_jn  where  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' " & shr_cuntry & "  " & Shr_Donnor & " " & s_code & "    group by  ac_code   "
                 Conn.Execute(STR_dr)
 
             Else
-                STR_dr = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr)  SELECT  ac_code,SUM (amt_USD_dr),SUM (amt_USD_cr)  from  gen_jn  where  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' " & Shr_Donnor & " " & s_code & "    group by  ac_code   "
+                STR_dr = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr)  SELECT  ac_code,SUM (amt_USD_dr),SUM (amt_USD_cr)  from  gen_jn  where  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' " & shr_cuntry & "  " & Shr_Donnor & " " & s_code & "    group by  ac_code   "
                 Conn.Execute(STR_dr)
 
             End If

@@ -153,6 +153,7 @@ Partial Public Class FrmRpt_Barnce2
                 Else
                     Cmb_Depart_sub.Text = ""
                     txt_Depart_sub_id.Text = ""
+                    shr_cuntry = ""
                     shr_Department = ""
                 End If
             End If
@@ -171,14 +172,13 @@ Partial Public Class FrmRpt_Barnce2
                     ' This raises Cmb_Depart_sub_SelectedIndexChanged, which sets
                     ' txt_Depart_sub_id before the two filters below are built from it.
                     Cmb_Depart_sub.SelectedIndex = 0
-                    ' shr_cuntry is also written by Cmb_donner_SelectedIndexChanged, so it holds
-                    ' whichever of the two selections was made last.
                     shr_cuntry = " AND gen_jn.Depart_sub_id = N'" & Replace(txt_Depart_sub_id.Text, "'", "''") & "' "
                     shr_Department = " AND Opening.Depart_sub_id = N'" & Replace(txt_Depart_sub_id.Text, "'", "''") & "' "
                 Else
 
                     Cmb_Depart_sub.Text = ""
                     txt_Depart_sub_id.Text = ""
+                    shr_cuntry = ""
                     shr_Department = ""
                 End If
             Else
@@ -294,10 +294,8 @@ Partial Public Class FrmRpt_Barnce2
         ' The first entry removes the donor filter; any other entry filters both queries by its
         ' Don_ID.
         If Cmb_donner.SelectedIndex = 0 Then
-            shr_cuntry = ""
             Shr_Donnor = ""
         Else
-            shr_cuntry = " AND AP_Donnor.Don_ID = N'" & Replace(txtdonner_ID.Text, "'", "''") & "' "
             Shr_Donnor = " AND Don_ID = N'" & Replace(txtdonner_ID.Text, "'", "''") & "' "
         End If
     End Sub

@@ -71,7 +71,7 @@ Partial Public Class FrmRpt_Barnce2
                 ' inserts follow.
                 MyARr(0) = "SELECT ac_code " & _
                        " FROM gen_jn  where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & _
-                       AllUser.shr_Department & "  " & AllUser.Shr_Donnor & "  " & AllUser.Office_com2 & ""
+                       AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "  " & AllUser.Office_com2 & ""
                 LoadRs(Join(MyARr, ""), RSC)
                 If RSC.RecordCount > 0 Then
                     ReDim MyARr(8)
@@ -82,7 +82,7 @@ Partial Public Class FrmRpt_Barnce2
                     MyARr(0) = "     insert into  RPT_Barande_1 (ac_code,amt_dr,amt_cr) " & _
                                 " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr) " & _
                                 " from  gen_jn " & _
-                                " where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'  " & AllUser.Shr_Donnor & " " & AllUser.Office_com2 & " " & _
+                                " where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'  " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & " " & AllUser.Office_com2 & " " & _
                                 "  group by  ac_code   "
 
                     SSQL = Join(MyARr, "")
@@ -92,7 +92,7 @@ Partial Public Class FrmRpt_Barnce2
                     MyARr(0) = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr) " & _
                             " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr) " & _
                             " from  gen_jn " & _
-                            " where  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' " & AllUser.Shr_Donnor & " " & AllUser.Office_com2 & "  " & _
+                            " where  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & " " & AllUser.Office_com2 & "  " & _
                             "  group by  ac_code   "
 
                     SSQL = Join(MyARr, "")
@@ -104,7 +104,7 @@ Partial Public Class FrmRpt_Barnce2
                     MyARr(0) = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr) " & _
                                 " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr) " & _
                                 " from  gen_jn " & _
-                                " where  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'  " & AllUser.Shr_Donnor & " " & AllUser.Office_com2 & " " & _
+                                " where  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'  " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & " " & AllUser.Office_com2 & " " & _
                                 "  group by  ac_code   "
 
                     SSQL = Join(MyARr, "")
@@ -289,7 +289,7 @@ Partial Public Class FrmRpt_Barnce2
                 ' This probe checks gen_jn only. Its row count decides how gen_jn is read below.
                 MyARr(0) = "SELECT ac_code " & _
                       " FROM gen_jn  where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & _
-                      AllUser.shr_Department & "  " & AllUser.Shr_Donnor & "  " & AllUser.Office_com2 & ""
+                      AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "  " & AllUser.Office_com2 & ""
                 LoadRs(Join(MyARr, ""), RSC)
                 If RSC.RecordCount > 0 Then
 
@@ -297,7 +297,7 @@ Partial Public Class FrmRpt_Barnce2
                     MyARr(0) = "     insert into  RPT_Barande_1 (ac_code,amt_dr,amt_cr) " & _
                                 " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr) " & _
                                 " from  gen_jn " & _
-                                " where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'  " & AllUser.Shr_Donnor & " " & AllUser.Office_com2 & " " & _
+                                " where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'  " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & " " & AllUser.Office_com2 & " " & _
                                 "  group by  ac_code   "
                     SSQL = Join(MyARr, "")
                     Conn.Execute((SSQL))
@@ -306,7 +306,7 @@ Partial Public Class FrmRpt_Barnce2
                     MyARr(0) = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr) " & _
                             " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr) " & _
                             " from  gen_jn " & _
-                            " where  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' " & AllUser.Shr_Donnor & " " & AllUser.Office_com2 & "  " & _
+                            " where  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & " " & AllUser.Office_com2 & "  " & _
                             "  group by  ac_code   "
                     SSQL = Join(MyARr, "")
                     Conn.Execute((SSQL))
@@ -344,7 +344,7 @@ Partial Public Class FrmRpt_Barnce2
                     MyARr(0) = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr) " & _
                            " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr) " & _
                            " from  gen_jn " & _
-                           " where  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'  " & AllUser.Shr_Donnor & " " & AllUser.Office_com2 & " " & _
+                           " where  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'  " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & " " & AllUser.Office_com2 & " " & _
                            "  group by  ac_code   "
                     SSQL = Join(MyARr, "")
                     Conn.Execute((SSQL))
@@ -443,7 +443,7 @@ Partial Public Class FrmRpt_Barnce2
             ReDim MyARr(10)
             MyARr(0) = "SELECT ac_code " & _
                     " FROM gen_jn  where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & _
-                    AllUser.shr_Department & " " & AllUser.Shr_Donnor & "  " & AllUser.Office_com2 & ""
+                    AllUser.shr_cuntry & " " & AllUser.Shr_Donnor & "  " & AllUser.Office_com2 & ""
             LoadRs(Join(MyARr, ""), RSC)
             If RSC.RecordCount > 0 Then
                 ReDim MyARr(8)
@@ -452,7 +452,7 @@ Partial Public Class FrmRpt_Barnce2
                 MyARr(0) = "     insert into  RPT_Barande_1 (ac_code,amt_dr,amt_cr) " & _
                                 " SELECT  ac_code,SUM (amt_USD_dr),SUM (amt_USD_cr) " & _
                                 " from  gen_jn " & _
-                                " where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "' " & AllUser.Shr_Donnor & " " & AllUser.Office_com2 & "  " & _
+                                " where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "' " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & " " & AllUser.Office_com2 & "  " & _
                                 "  group by  ac_code   "
                 SSQL2 = Join(MyARr, "")
                 Conn.Execute((SSQL2))
@@ -461,7 +461,7 @@ Partial Public Class FrmRpt_Barnce2
                 MyARr(0) = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr) " & _
                             " SELECT  ac_code,SUM (amt_USD_dr),SUM (amt_USD_cr) " & _
                             " from  gen_jn " & _
-                            " where  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' " & AllUser.Shr_Donnor & " " & AllUser.Office_com2 & "  " & _
+                            " where  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & " " & AllUser.Office_com2 & "  " & _
                             "  group by  ac_code   "
                 SSQL2 = Join(MyARr, "")
                 Conn.Execute((SSQL2))
@@ -473,7 +473,7 @@ Partial Public Class FrmRpt_Barnce2
                 MyARr(0) = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr) " & _
                            " SELECT  ac_code,SUM (amt_USD_dr),SUM (amt_USD_cr) " & _
                            " from  gen_jn " & _
-                           " where  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' " & AllUser.Shr_Donnor & " " & AllUser.Office_com2 & "  " & _
+                           " where  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & " " & AllUser.Office_com2 & "  " & _
                            "  group by  ac_code   "
                 SSQL2 = Join(MyARr, "")
                 Conn.Execute((SSQL2))

@@ -137,7 +137,7 @@ Partial Public Class FrmRpt_Barnce_10Col
             If chk_department.Checked = True Then
                 Cmb_Depart_sub.Items.Clear()
                 load_Cmb("select  *  from Depart_sub   where Depart_id=N'" & Replace(Trim(txtdepart_ID.Text), "'", "''") & "' ", "Depart_sub_nm", Cmb_Depart_sub)
-                If Cmb_Depart_sub.Items.Count > 0 Then Cmb_Depart_sub.SelectedIndex = 0 Else Cmb_Depart_sub.Text = "" : txt_Depart_sub_id.Text = "" : Shr_Department = ""
+                If Cmb_Depart_sub.Items.Count > 0 Then Cmb_Depart_sub.SelectedIndex = 0 Else Cmb_Depart_sub.Text = "" : txt_Depart_sub_id.Text = "" : shr_cuntry = "" : Shr_Department = ""
             End If
         End If
     End Sub
@@ -158,6 +158,7 @@ Partial Public Class FrmRpt_Barnce_10Col
                 Else
                     Cmb_Depart_sub.Text = ""
                     txt_Depart_sub_id.Text = ""
+                    shr_cuntry = ""
                     Shr_Department = ""
                 End If
             Else
@@ -174,8 +175,6 @@ Partial Public Class FrmRpt_Barnce_10Col
         LoadRs("Select * From Depart_sub Where Depart_sub_nm=N'" & Replace(Trim(Cmb_Depart_sub.Text), "'", "''") & "'   ", oRs)
         If oRs.RecordCount > 0 Then
             Me.txt_Depart_sub_id.Text = Trim(oRs.Fields("Depart_sub_id").Value)
-            ' shr_cuntry is also assigned by the donor combo. Whichever handler ran last decides
-            ' its value.
             shr_cuntry = " AND gen_jn.Depart_sub_id = N'" & Replace(Me.txt_Depart_sub_id.Text, "'", "''") & "' "
             Shr_Department = " AND Opening.Depart_sub_id = N'" & Replace(Me.txt_Depart_sub_id.Text, "'", "''") & "' "
         End If
@@ -264,12 +263,10 @@ Partial Public Class FrmRpt_Barnce_10Col
             txtdonner_ID.Text = Trim(oRs.Fields("Don_ID").Value)
         End If
         oRs.Close()
-        ' Index 0 means no donor filter. shr_cuntry uses the AP_Donnor table name; Shr_Donnor uses
-        ' the bare column.
+        ' Index 0 means no donor filter. Shr_Donnor uses the bare column.
         If Cmb_donner.SelectedIndex = 0 Then
-            shr_cuntry = "" : Shr_Donnor = ""
+            Shr_Donnor = ""
         Else
-            shr_cuntry = " AND AP_Donnor.Don_ID = N'" & Replace(Me.txtdonner_ID.Text, "'", "''") & "' "
             Shr_Donnor = " AND Don_ID = N'" & Replace(Me.txtdonner_ID.Text, "'", "''") & "' "
         End If
     End Sub

@@ -47,11 +47,11 @@ Partial Public Class FrmRpt_Barnce_10Col
             Else
             End If
 
-            LoadRs("SELECT ac_code  FROM gen_jn  where  date_work BETWEEN '" & Format(Me.dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(Me.dpToDate.Value, "yyyy-MM-dd") & "'" & AllUser.shr_Department & "  " & AllUser.Shr_Donnor & "  " & AllUser.S_code & " " & ss & " ", RSC)
+            LoadRs("SELECT ac_code  FROM gen_jn  where  date_work BETWEEN '" & Format(Me.dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(Me.dpToDate.Value, "yyyy-MM-dd") & "'" & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & "  " & AllUser.S_code & " " & ss & " ", RSC)
             If RSC.RecordCount > 0 Then
                 strSQL = "     insert into  RPT_Barande_10Col1 (Com_id,ac_code,amt_dr,amt_cr)  SELECT gen_jn.Com_id, gen_jn.ac_code,SUM (gen_jn.amt_dr),SUM (gen_jn.amt_cr)" & _
                         " from  gen_jn  INNER JOIN AP_Office on gen_jn .com_ID = AP_Office .off_id " & _
-                       "    where AP_Office.ck ='1'  and gen_jn.date_work   BETWEEN '" & Format(Me.dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(Me.dpToDate.Value, "yyyy-MM-dd") & "'  " & AllUser.Shr_Donnor & " " & AllUser.S_code & " " & ss & "    group by  gen_jn.Com_id, ac_code   "
+                       "    where AP_Office.ck ='1'  and gen_jn.date_work   BETWEEN '" & Format(Me.dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(Me.dpToDate.Value, "yyyy-MM-dd") & "'  " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & " " & AllUser.S_code & " " & ss & "    group by  gen_jn.Com_id, ac_code   "
                 Conn.Execute(strSQL)
 
                 ' Pre-period movement runs from the start of the from-date's year up to the day
@@ -59,7 +59,7 @@ Partial Public Class FrmRpt_Barnce_10Col
                 ' column.
                 strSQL = "     insert into  RPT_Barande_10Col1 (Com_id,ac_code,Pream_dr,Pream_cr)  SELECT   gen_jn.Com_id,gen_jn.ac_code,SUM (gen_jn.amt_dr),SUM (gen_jn.amt_cr) " & _
                          " from  gen_jn  INNER JOIN AP_Office on gen_jn .com_ID = AP_Office .off_id " & _
-                        "    where AP_Office.ck ='1'  and gen_jn.date_work     < '" & Format(Me.dpFromDate.Value, "yyyy-MM-dd") & "'  and   year(gen_jn.date_work)='" & Format(Me.dpFromDate.Value, "yyyy") & "'  " & AllUser.Shr_Donnor & " " & AllUser.S_code & " " & ss & "     group by   gen_jn.Com_id,ac_code   "
+                        "    where AP_Office.ck ='1'  and gen_jn.date_work     < '" & Format(Me.dpFromDate.Value, "yyyy-MM-dd") & "'  and   year(gen_jn.date_work)='" & Format(Me.dpFromDate.Value, "yyyy") & "'  " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & " " & AllUser.S_code & " " & ss & "     group by   gen_jn.Com_id,ac_code   "
                 Conn.Execute(strSQL)
 
             Else
@@ -68,7 +68,7 @@ Partial Public Class FrmRpt_Barnce_10Col
                 ' period columns then stay null until the zeroing below.
                 strSQL = "     insert into  RPT_Barande_10Col1 (Com_id,ac_code,Pream_dr,Pream_cr)  SELECT   gen_jn.Com_id,gen_jn.ac_code,SUM (gen_jn.amt_dr),SUM (gen_jn.amt_cr) " & _
                         " from  gen_jn  INNER JOIN AP_Office on gen_jn .com_ID = AP_Office .off_id " & _
-                       "    where AP_Office.ck ='1'  and gen_jn.date_work     < '" & Format(Me.dpFromDate.Value, "yyyy-MM-dd") & "'  and   year(gen_jn.date_work)='" & Format(Me.dpFromDate.Value, "yyyy") & "'  " & AllUser.Shr_Donnor & " " & AllUser.S_code & " " & ss & "     group by   gen_jn.Com_id,ac_code   "
+                       "    where AP_Office.ck ='1'  and gen_jn.date_work     < '" & Format(Me.dpFromDate.Value, "yyyy-MM-dd") & "'  and   year(gen_jn.date_work)='" & Format(Me.dpFromDate.Value, "yyyy") & "'  " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & " " & AllUser.S_code & " " & ss & "     group by   gen_jn.Com_id,ac_code   "
                 Conn.Execute(strSQL)
             End If
 
@@ -152,22 +152,22 @@ Partial Public Class FrmRpt_Barnce_10Col
                        "  from  Opening    where  date_work < '" & Format(Me.dpFromDate.Value, "yyyy-MM-dd") & "'" & AllUser.shr_Department & " " & AllUser.Shr_Donnor & " " & AllUser.Office_Open & " "
                 Conn.Execute(strSQL)
             End If
-            LoadRs("SELECT ac_code  FROM gen_jn  where  date_work BETWEEN '" & Format(Me.dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(Me.dpToDate.Value, "yyyy-MM-dd") & "'" & AllUser.shr_Department & " " & AllUser.Shr_Donnor & "  " & AllUser.Office_com2 & "", RSC)
+            LoadRs("SELECT ac_code  FROM gen_jn  where  date_work BETWEEN '" & Format(Me.dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(Me.dpToDate.Value, "yyyy-MM-dd") & "'" & AllUser.shr_cuntry & " " & AllUser.Shr_Donnor & "  " & AllUser.Office_com2 & "", RSC)
             If RSC.RecordCount > 0 Then
                 strSQL = "     insert into  RPT_Barande_1 (ac_code,amt_dr,amt_cr)  SELECT  ac_code,SUM (amt_USD_dr),SUM (amt_USD_cr) " & _
-                           " from  gen_jn  where  date_work BETWEEN '" & Format(Me.dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(Me.dpToDate.Value, "yyyy-MM-dd") & "' " & AllUser.Shr_Donnor & " " & AllUser.Office_com2 & "    group by  ac_code   "
+                           " from  gen_jn  where  date_work BETWEEN '" & Format(Me.dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(Me.dpToDate.Value, "yyyy-MM-dd") & "' " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & " " & AllUser.Office_com2 & "    group by  ac_code   "
                 Conn.Execute(strSQL)
 
                 ' In the USD report, all journal movement before the from date, with no year
                 ' limit, is added to the opening columns. There is no separate pre-period column
                 ' here.
                 strSQL = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr)  SELECT  ac_code,SUM (amt_USD_dr),SUM (amt_USD_cr) " & _
-                        " from  gen_jn  where  date_work < '" & Format(Me.dpFromDate.Value, "yyyy-MM-dd") & "' " & AllUser.Shr_Donnor & " " & AllUser.Office_com2 & "    group by  ac_code   "
+                        " from  gen_jn  where  date_work < '" & Format(Me.dpFromDate.Value, "yyyy-MM-dd") & "' " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & " " & AllUser.Office_com2 & "    group by  ac_code   "
                 Conn.Execute(strSQL)
             Else
                 ' Same prior-movement load as above, for when the period has no journal rows.
                 strSQL = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr)  SELECT  ac_code,SUM (amt_USD_dr),SUM (amt_USD_cr) " & _
-                        " from  gen_jn  where  date_work < '" & Format(Me.dpFromDate.Value, "yyyy-MM-dd") & "' " & AllUser.Shr_Donnor & " " & AllUser.Office_com2 & "    group by  ac_code   "
+                        " from  gen_jn  where  date_work < '" & Format(Me.dpFromDate.Value, "yyyy-MM-dd") & "' " & AllUser.shr_cuntry & "  " & AllUser.Shr_Donnor & " " & AllUser.Office_com2 & "    group by  ac_code   "
                 Conn.Execute(strSQL)
             End If
 

@@ -61,14 +61,14 @@ Partial Public Class FrmRpt_Barnce_10Col
 
             ' This query only checks whether any journal rows fall in the range. If there are
             ' none, only the prior-period movement is inserted.
-            LoadRs("SELECT ac_code  FROM gen_jn  where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & shr_Department & "  " & Shr_Donnor & "  " & S_code & " " & WhereCode & " ", RSC)
+            LoadRs("SELECT ac_code  FROM gen_jn  where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & shr_cuntry & "  " & Shr_Donnor & "  " & S_code & " " & WhereCode & " ", RSC)
 
             If RSC.RecordCount > 0 Then
                 Dim sql As String
                 sql = "     insert into  RPT_Barande_10Col1 (ac_code,amt_dr,amt_cr)  " & _
                 "SELECT  gen_jn.ac_code,SUM (gen_jn.amt_dr),SUM (gen_jn.amt_cr) " & _
                 "from  gen_jn  INNER JOIN AP_Office on gen_jn .com_ID = AP_Office .off_id   " & _
-                "  where AP_Office.ck ='1'  and gen_jn.date_work   BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'  " & Shr_Donnor & " " & S_code & " " & WhereCode & "    group by  ac_code   "
+                "  where AP_Office.ck ='1'  and gen_jn.date_work   BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'  " & shr_cuntry & "  " & Shr_Donnor & " " & S_code & " " & WhereCode & "    group by  ac_code   "
                 Conn.Execute(sql)
                 ' Prior-period rows are entries before the from date within the same calendar year
                 ' as the from date. With a March from date, only that year's January and February
@@ -76,14 +76,14 @@ Partial Public Class FrmRpt_Barnce_10Col
                 sql = "     insert into  RPT_Barande_10Col1 (ac_code,Pream_dr,Pream_cr)  " & _
                 "SELECT  gen_jn.ac_code,SUM (gen_jn.amt_dr),SUM (gen_jn.amt_cr)  " & _
                 "from  gen_jn  INNER JOIN AP_Office on gen_jn .com_ID = AP_Office .off_id   " & _
-                "  where AP_Office.ck ='1'  and gen_jn.date_work     < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'  and   year(gen_jn.date_work)='" & Format(dpFromDate.Value, "yyyy") & "'  " & Shr_Donnor & " " & S_code & " " & WhereCode & "     group by  ac_code   "
+                "  where AP_Office.ck ='1'  and gen_jn.date_work     < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'  and   year(gen_jn.date_work)='" & Format(dpFromDate.Value, "yyyy") & "'  " & shr_cuntry & "  " & Shr_Donnor & " " & S_code & " " & WhereCode & "     group by  ac_code   "
                 Conn.Execute(sql)
             Else
                 Dim sql As String
                 sql = "     insert into  RPT_Barande_10Col1 (ac_code,Pream_dr,Pream_cr)  " & _
                 "SELECT  gen_jn.ac_code,SUM (gen_jn.amt_dr),SUM (gen_jn.amt_cr)  " & _
                 "from  gen_jn  INNER JOIN AP_Office on gen_jn .com_ID = AP_Office .off_id   " & _
-                "  where AP_Office.ck ='1'  and   gen_jn.date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'  and   year(gen_jn.date_work)='" & Format(dpFromDate.Value, "yyyy") & "'  " & Shr_Donnor & " " & S_code & "   group by  gen_jn.ac_code   "
+                "  where AP_Office.ck ='1'  and   gen_jn.date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'  and   year(gen_jn.date_work)='" & Format(dpFromDate.Value, "yyyy") & "'  " & shr_cuntry & "  " & Shr_Donnor & " " & S_code & "   group by  gen_jn.ac_code   "
                 Conn.Execute(sql)
 
             End If
@@ -182,26 +182,26 @@ Partial Public Class FrmRpt_Barnce_10Col
 
             End If
 
-            LoadRs("SELECT ac_code  FROM gen_jn  where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & shr_Department & " " & Shr_Donnor & "  " & Office_com2 & "", RSC)
+            LoadRs("SELECT ac_code  FROM gen_jn  where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & shr_cuntry & " " & Shr_Donnor & "  " & Office_com2 & "", RSC)
 
             If RSC.RecordCount > 0 Then
                 Dim sql As String
                 sql = "     insert into  RPT_Barande_1 (ac_code,amt_dr,amt_cr)  " & _
                 "SELECT  ac_code,SUM (amt_USD_dr),SUM (amt_USD_cr)  " & _
-                "from  gen_jn  where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "' " & Shr_Donnor & " " & Office_com2 & "    group by  ac_code   "
+                "from  gen_jn  where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "' " & shr_cuntry & "  " & Shr_Donnor & " " & Office_com2 & "    group by  ac_code   "
                 Conn.Execute(sql)
                 ' In this branch, journal entries before the from date go into the opening
                 ' columns, so opening means the Opening rows plus every earlier journal total,
                 ' with no year limit.
                 sql = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr)  " & _
                 "SELECT  ac_code,SUM (amt_USD_dr),SUM (amt_USD_cr)  " & _
-                "from  gen_jn  where  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' " & Shr_Donnor & " " & Office_com2 & "    group by  ac_code   "
+                "from  gen_jn  where  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' " & shr_cuntry & "  " & Shr_Donnor & " " & Office_com2 & "    group by  ac_code   "
                 Conn.Execute(sql)
             Else
                 Dim sql As String
                 sql = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr)  " & _
                 "SELECT  ac_code,SUM (amt_USD_dr),SUM (amt_USD_cr)  " & _
-                "from  gen_jn  where  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' " & Shr_Donnor & " " & Office_com2 & "    group by  ac_code   "
+                "from  gen_jn  where  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' " & shr_cuntry & "  " & Shr_Donnor & " " & Office_com2 & "    group by  ac_code   "
 
                 Conn.Execute(sql)
 

@@ -176,6 +176,39 @@ Public Class LedgerTests
             End Sub)
     End Sub
 
+    ''' <summary>
+    ''' A ticked sub-department S1 takes only its lines: cash pays the expense, 300, and the
+    ''' opening, of no sub-department, stays out; a department without sub-departments and a
+    ''' donor then take every line again.
+    ''' </summary>
+    <Theory>
+    <InlineData("FrmRpt_Barnce", "RPT_Barande")>
+    <InlineData("FrmRpt_Barnce2", "RPT_Barande")>
+    <InlineData("FrmRpt_Barnce_10Col", "RPT_Barande_10Col")>
+    Public Sub ATrialBalanceForASubDepartmentTakesOnlyItsLines(ByVal form As String, ByVal table As String)
+        Run(Sub()
+                Ledger(2047)
+                Q("UPDATE gen_jn SET Depart_sub_id = CASE certify WHEN 'TB-2047-1' THEN 'S1' ELSE 'S2' END WHERE certify LIKE 'TB-2047-%'")
+                Q("DELETE FROM Depart_sub WHERE Depart_sub_ID IN ('S1', 'S2')")
+                Q("INSERT INTO Depart_sub (Depart_id, Depart_sub_nm, Depart_sub_ID) VALUES ('1', 'ໜ່ວຍ S1', 'S1'), ('1', 'ໜ່ວຍ S2', 'S2')")
+                Dim f = Open(NewForm(form))
+                C(f, "OptDuring").Checked = True
+                C(f, "dpFromDate").Value = #1/1/2047#
+                C(f, "dpToDate").Value = #12/31/2047#
+                C(f, "ComboBox1").SelectedIndex = 0
+                C(f, "CheckBox3").Checked = True
+                C(f, "chk_department").Checked = True
+                Dim cash = Function() CStr(Scalar("SELECT concat_ws(' ', close_amt_dr::int, close_amt_cr::int) FROM " & table & " WHERE ac_code = '11102047'"))
+                C(f, "Button3").PerformClick()
+                Assert.Equal("0 300", cash())
+                TickDepartmentWithoutSubDepartments(f) : C(f, "Button3").PerformClick()
+                Assert.Equal("1200 0", cash())
+                C(f, "Cmb_donner").SelectedItem = "ທຶນ T5" : C(f, "Button3").PerformClick()
+                Assert.Equal("1200 0", cash())
+                f.Close()
+            End Sub)
+    End Sub
+
     <Fact>
     Public Sub LedgerRunsEachAccountsBalanceOnFromItsOpening()
         Run(Sub()
