@@ -265,6 +265,7 @@ Partial Public Class FrmRpt_Gen_jurnal
                 Else
                     Cmb_Depart_sub.Text = ""
                     txt_Depart_sub_id.Text = ""
+                    shr_cuntry = ""
                     shr_Department = ""
 
                 End If
@@ -289,6 +290,7 @@ Partial Public Class FrmRpt_Gen_jurnal
                 Else
                     Cmb_Depart_sub.Text = ""
                     txt_Depart_sub_id.Text = ""
+                    shr_cuntry = ""
                     shr_Department = ""
                 End If
             Else

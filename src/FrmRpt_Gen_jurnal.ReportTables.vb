@@ -58,20 +58,20 @@ Partial Public Class FrmRpt_Gen_jurnal
             ' If journal entries fall inside the range, their sums go in as period movement. In
             ' either case, entries before the from date are added to the opening columns. BETWEEN
             ' includes both dates while < excludes the from date, so no day is counted in both.
-            strSQL = "SELECT ac_code  FROM gen_jn  where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & shr_Department & "   " & Shr_Donnor & "     " & Office_com2 & "   "
+            strSQL = "SELECT ac_code  FROM gen_jn  where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & shr_cuntry & "   " & Shr_Donnor & "     " & Office_com2 & "   "
 
             Call LoadRs(strSQL, RSC)
             If RSC.RecordCount > 0 Then
                 strSQL = "     insert into  RPT_Barande_1 (ac_code,amt_dr,amt_cr) "
-                strSQL = strSQL + " " & "SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  from  gen_jn " & " where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'  " & Shr_Donnor & "    " & Office_com2 & "    group by  ac_code   "
+                strSQL = strSQL + " " & "SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  from  gen_jn " & " where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'  " & shr_cuntry & "  " & Shr_Donnor & "    " & Office_com2 & "    group by  ac_code   "
                 Conn.Execute(strSQL)
 
                 strSQL = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr) "
-                strSQL = strSQL + " " & "SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  from  gen_jn  where  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'  " & Shr_Donnor & "     " & Office_com2 & "    group by  ac_code   "
+                strSQL = strSQL + " " & "SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  from  gen_jn  where  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'  " & shr_cuntry & "  " & Shr_Donnor & "     " & Office_com2 & "    group by  ac_code   "
                 Conn.Execute(strSQL)
             Else
                 strSQL = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr) "
-                strSQL = strSQL + " " & "SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  from  gen_jn  where  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'  " & Shr_Donnor & "    " & Office_com2 & "      group by  ac_code   "
+                strSQL = strSQL + " " & "SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  from  gen_jn  where  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'  " & shr_cuntry & "  " & Shr_Donnor & "    " & Office_com2 & "      group by  ac_code   "
                 Conn.Execute(strSQL)
             End If
             ' Each insert into RPT_Barande_1 fills either the opening or the period columns,
@@ -203,19 +203,19 @@ Partial Public Class FrmRpt_Gen_jurnal
                 strSQL = strSQL + "     SELECT  acc_code,amt_USD_dr,amt_USD_cr  from  Opening   " & " where  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'" & shr_Department & "  " & Shr_Donnor & ""
                 Conn.Execute(strSQL)
             End If
-            strSQL = "SELECT ac_code  FROM gen_jn  where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & shr_Department & "   " & Shr_Donnor & "   " & Office_com & "  "
+            strSQL = "SELECT ac_code  FROM gen_jn  where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & shr_cuntry & "   " & Shr_Donnor & "   " & Office_com & "  "
             Call LoadRs(strSQL, RSC)
             If RSC.RecordCount > 0 Then
                 strSQL = "     insert into  RPT_Barande_1 (ac_code,amt_dr,amt_cr) " & _
-                " SELECT  ac_code,SUM (amt_USD_dr),SUM (amt_USD_cr)  from  gen_jn  where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'  " & Shr_Donnor & "    " & Office_com & "     group by  ac_code   "
+                " SELECT  ac_code,SUM (amt_USD_dr),SUM (amt_USD_cr)  from  gen_jn  where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'  " & shr_cuntry & "  " & Shr_Donnor & "    " & Office_com & "     group by  ac_code   "
                 Conn.Execute(strSQL)
                 strSQL = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr) " & _
-                " SELECT  ac_code,SUM (amt_USD_dr),SUM (amt_USD_cr)  from  gen_jn  where  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'   " & Shr_Donnor & "    " & Office_com & "     group by  ac_code   "
+                " SELECT  ac_code,SUM (amt_USD_dr),SUM (amt_USD_cr)  from  gen_jn  where  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'   " & shr_cuntry & "  " & Shr_Donnor & "    " & Office_com & "     group by  ac_code   "
 
                 Conn.Execute(strSQL)
             Else
                 strSQL = "     insert into  RPT_Barande_1 (ac_code,open_amt_dr,open_amt_cr) " & _
-                " SELECT  ac_code,SUM (amt_USD_dr),SUM (amt_USD_cr)  from  gen_jn  where  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'   " & Shr_Donnor & "    " & Office_com & "    group by  ac_code   "
+                " SELECT  ac_code,SUM (amt_USD_dr),SUM (amt_USD_cr)  from  gen_jn  where  date_work < '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "'   " & shr_cuntry & "  " & Shr_Donnor & "    " & Office_com & "    group by  ac_code   "
 
                 Conn.Execute(strSQL)
             End If
