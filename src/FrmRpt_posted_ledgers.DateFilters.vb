@@ -249,6 +249,7 @@ Partial Public Class FrmRpt_posted_ledgers
                 Else
                     Cmb_Depart_sub.Text = ""
                     txt_Depart_sub_id.Text = ""
+                    shr_cuntry = ""
                     shr_Department = ""
                 End If
 
@@ -273,6 +274,7 @@ Partial Public Class FrmRpt_posted_ledgers
                 Else
                     Cmb_Depart_sub.Text = ""
                     txt_Depart_sub_id.Text = ""
+                    shr_cuntry = ""
                     shr_Department = ""
                 End If
 

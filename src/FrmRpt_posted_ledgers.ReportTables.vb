@@ -201,7 +201,7 @@ Partial Public Class FrmRpt_posted_ledgers
         End If
 
         MDConnection.LoadRs("SELECT ac_code " & _
-                            " FROM gen_jn  where  date_work BETWEEN '" & Format(Me.dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(Me.dpToDate.Value, "yyyy-MM-dd") & "'" & AllUser.shr_Department & "  ", RSC)
+                            " FROM gen_jn  where  date_work BETWEEN '" & Format(Me.dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(Me.dpToDate.Value, "yyyy-MM-dd") & "'" & AllUser.shr_cuntry & "  ", RSC)
 
         ' With journal entries in the range, their sums become movement. Otherwise the prior
         ' fiscal year's journal is added to RPT_Barande_2, closed, and carried in as opening.
@@ -209,14 +209,14 @@ Partial Public Class FrmRpt_posted_ledgers
 
             str = "     insert into  RPT_Barande_1 (ac_code,amt_dr,amt_cr)" & _
                           "  SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  from  gen_jn " & _
-                          " where  date_work BETWEEN '" & Format(Me.dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(Me.dpToDate.Value, "yyyy-MM-dd") & "' " & _
+                          " where  date_work BETWEEN '" & Format(Me.dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(Me.dpToDate.Value, "yyyy-MM-dd") & "' " & AllUser.shr_cuntry & _
                           "  group by  ac_code   "
             MDConnection.Conn.Execute(str)
 
         Else
             str = "     insert into  RPT_Barande_2 (ac_code,amt_dr,amt_cr)" & _
                            "  SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  from  gen_jn " & _
-                           " where  date_work BETWEEN '" & Format(CDate(Y_Y & "-10-01"), "yyyy-MM-dd") & "' and  '" & Format(CDate(Y_Y_2 & "-09-30"), "yyyy-MM-dd") & "' " & _
+                           " where  date_work BETWEEN '" & Format(CDate(Y_Y & "-10-01"), "yyyy-MM-dd") & "' and  '" & Format(CDate(Y_Y_2 & "-09-30"), "yyyy-MM-dd") & "' " & AllUser.shr_cuntry & _
                            "  group by  ac_code   "
 
             MDConnection.Conn.Execute(str)

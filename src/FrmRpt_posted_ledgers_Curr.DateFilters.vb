@@ -162,6 +162,7 @@ Partial Public Class FrmRpt_posted_ledgers_Curr
                 Else
                     Cmb_Depart_sub.Text = ""
                     txt_Depart_sub_id.Text = ""
+                    shr_cuntry = ""
                     shr_Department = ""
 
                 End If
@@ -185,6 +186,7 @@ Partial Public Class FrmRpt_posted_ledgers_Curr
                 Else
                     Cmb_Depart_sub.Text = ""
                     txt_Depart_sub_id.Text = ""
+                    shr_cuntry = ""
                     shr_Department = ""
 
                 End If

@@ -197,17 +197,17 @@ Partial Public Class FrmRpt_posted_ledgers_Curr
 
         ' Journal totals for the range go in as movement. When there are none, the prior-period
         ' journal is added to RPT_Barande_2 and closed into opening amounts instead.
-        LoadRs("SELECT ac_code  FROM gen_jn  where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & shr_Department & "  ", RSC)
+        LoadRs("SELECT ac_code  FROM gen_jn  where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'" & shr_cuntry & "  ", RSC)
 
         If RSC.RecordCount > 0 Then
             sql1 = "     insert into  RPT_Barande_1 (ac_code,amt_dr,amt_cr) " &
-            " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  from  gen_jn  where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "'   group by  ac_code   "
+            " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  from  gen_jn  where  date_work BETWEEN '" & Format(dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(dpToDate.Value, "yyyy-MM-dd") & "' " & shr_cuntry & "  group by  ac_code   "
 
             Conn.Execute(sql1)
 
         Else
             sql1 = "     insert into  RPT_Barande_2 (ac_code,amt_dr,amt_cr) " &
-            " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  from  gen_jn  where  date_work BETWEEN '" & Format(CDate(Year_1 & "-10-01"), "yyyy-MM-dd") & "' and  '" & Format(CDate(Year_2 & "-09-30"), "yyyy-MM-dd") & "'   group by  ac_code   "
+            " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  from  gen_jn  where  date_work BETWEEN '" & Format(CDate(Year_1 & "-10-01"), "yyyy-MM-dd") & "' and  '" & Format(CDate(Year_2 & "-09-30"), "yyyy-MM-dd") & "' " & shr_cuntry & "  group by  ac_code   "
 
             Conn.Execute(sql1)
 

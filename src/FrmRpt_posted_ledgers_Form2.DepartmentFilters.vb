@@ -147,6 +147,7 @@ Partial Public Class FrmRpt_posted_ledgers_Form2
                 Else
                     Cmb_Depart_sub.Text = ""
                     txt_Depart_sub_id.Text = ""
+                    shr_cuntry = ""
                     shr_Department = ""
                 End If
             End If
@@ -169,6 +170,7 @@ Partial Public Class FrmRpt_posted_ledgers_Form2
                 Else
                     Cmb_Depart_sub.Text = ""
                     txt_Depart_sub_id.Text = ""
+                    shr_cuntry = ""
                     shr_Department = ""
                 End If
             Else

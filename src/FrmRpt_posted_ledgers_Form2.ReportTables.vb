@@ -181,7 +181,7 @@ Partial Public Class FrmRpt_posted_ledgers_Form2
 
         End If
 
-        MDConnection.LoadRs("SELECT ac_code  FROM gen_jn  where  date_work BETWEEN '" + Format(dpFromDate.Value, "yyyy-MM-dd") + "' and  '" + Format(dpToDate.Value, "yyyy-MM-dd") + "'" + AllUser.shr_Department + "  ", RSC)
+        MDConnection.LoadRs("SELECT ac_code  FROM gen_jn  where  date_work BETWEEN '" + Format(dpFromDate.Value, "yyyy-MM-dd") + "' and  '" + Format(dpToDate.Value, "yyyy-MM-dd") + "'" + AllUser.shr_cuntry + "  ", RSC)
 
         If RSC.RecordCount > 0 Then
 
@@ -189,7 +189,7 @@ Partial Public Class FrmRpt_posted_ledgers_Form2
             ' that also has opening rows are merged later by the group-by into RPT_Barande.
             strSql = "     insert into  RPT_Barande_1 (ac_code,amt_dr,amt_cr) " _
                     + " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  from  gen_jn " _
-                    + " where  date_work BETWEEN '" + Format(dpFromDate.Value, "yyyy-MM-dd") + "' and  '" + Format(dpToDate.Value, "yyyy-MM-dd") + "'  " _
+                    + " where  date_work BETWEEN '" + Format(dpFromDate.Value, "yyyy-MM-dd") + "' and  '" + Format(dpToDate.Value, "yyyy-MM-dd") + "'  " + AllUser.shr_cuntry _
                     + " group by  ac_code   "
             MDConnection.Conn.Execute(strSql)
 
@@ -200,7 +200,7 @@ Partial Public Class FrmRpt_posted_ledgers_Form2
             ' openings.
             strSql = "     insert into  RPT_Barande_2 (ac_code,amt_dr,amt_cr) " _
                    + " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  from  gen_jn " _
-                   + " where  date_work BETWEEN '" + Format(CDate(yr1 & "-10-01"), "yyyy-MM-dd") + "' and  '" + Format(CDate(yr2 & "-09-30"), "yyyy-MM-dd") + "'  " _
+                   + " where  date_work BETWEEN '" + Format(CDate(yr1 & "-10-01"), "yyyy-MM-dd") + "' and  '" + Format(CDate(yr2 & "-09-30"), "yyyy-MM-dd") + "'  " + AllUser.shr_cuntry _
                    + " group by  ac_code   "
             MDConnection.Conn.Execute(strSql)
 

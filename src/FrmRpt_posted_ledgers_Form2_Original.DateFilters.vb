@@ -156,6 +156,7 @@ Partial Public Class FrmRpt_posted_ledgers_Form2_Original
                 Else
                     Cmb_Depart_sub.Text = ""
                     txt_Depart_sub_id.Text = ""
+                    shr_cuntry = ""
                     shr_Department = ""
 
                 End If
@@ -178,6 +179,7 @@ Partial Public Class FrmRpt_posted_ledgers_Form2_Original
                 Else
                     Me.Cmb_Depart_sub.Text = ""
                     Me.txt_Depart_sub_id.Text = ""
+                    shr_cuntry = ""
                     shr_Department = ""
                 End If
             Else

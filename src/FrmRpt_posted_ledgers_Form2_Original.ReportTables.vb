@@ -179,18 +179,18 @@ Partial Public Class FrmRpt_posted_ledgers_Form2_Original
         ' movements. Otherwise the prior window's movements are netted in RPT_Barande_2 and
         ' carried over as openings.
         Call LoadRs("SELECT ac_code " & _
-                   " FROM gen_jn  where  date_work BETWEEN '" & Format(Me.dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(Me.dpToDate.Value, "yyyy-MM-dd") & "'" & AllUser.shr_Department & "  ", RSC)
+                   " FROM gen_jn  where  date_work BETWEEN '" & Format(Me.dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(Me.dpToDate.Value, "yyyy-MM-dd") & "'" & AllUser.shr_cuntry & "  ", RSC)
         If RSC.RecordCount > 0 Then
 
             Sqlopen = "     insert into  RPT_Barande_1 (ac_code,amt_dr,amt_cr) " & _
                     " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  from  gen_jn " & _
-                    " where  date_work BETWEEN '" & Format(Me.dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(Me.dpToDate.Value, "yyyy-MM-dd") & "'  " & _
+                    " where  date_work BETWEEN '" & Format(Me.dpFromDate.Value, "yyyy-MM-dd") & "' and  '" & Format(Me.dpToDate.Value, "yyyy-MM-dd") & "'  " & AllUser.shr_cuntry & _
                     " group by  ac_code   "
             Conn.Execute(Sqlopen)
         Else
             Sqlopen = "     insert into  RPT_Barande_2 (ac_code,amt_dr,amt_cr) " & _
                     " SELECT  ac_code,SUM (amt_dr),SUM (amt_cr)  from  gen_jn " & _
-                    " where  date_work BETWEEN '" & Format(CDate(y1 & "-10" & "-01"), "yyyy-MM-dd") & "' and  '" & Format(CDate(y2 & "-09" & "-30"), "yyyy-MM-dd") & "'  " & _
+                    " where  date_work BETWEEN '" & Format(CDate(y1 & "-10" & "-01"), "yyyy-MM-dd") & "' and  '" & Format(CDate(y2 & "-09" & "-30"), "yyyy-MM-dd") & "'  " & AllUser.shr_cuntry & _
                     " group by  ac_code   "
             Conn.Execute(Sqlopen)
             Sqlopen = "  update RPT_Barande_2 set open_amt_dr=0 where open_amt_dr is null " & _
