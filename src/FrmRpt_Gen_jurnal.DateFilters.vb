@@ -308,8 +308,6 @@ Partial Public Class FrmRpt_Gen_jurnal
         LoadRs("Select * From Depart_sub Where Depart_sub_nm=N'" & Replace(Trim(Cmb_Depart_sub.Text), "'", "''") & "'   ", RsLoad)
         If RsLoad.RecordCount > 0 Then
             txt_Depart_sub_id.Text = Trim(RsLoad.Fields("Depart_sub_id").Value)
-            ' shr_cuntry is also written by the donor handler, so whichever handler ran last
-            ' decides its value.
             shr_cuntry = " AND gen_jn.Depart_sub_id = N'" & Replace(txt_Depart_sub_id.Text, "'", "''") & "' "
             shr_Department = " AND Opening.Depart_sub_id = N'" & Replace(txt_Depart_sub_id.Text, "'", "''") & "' "
         End If
@@ -410,12 +408,11 @@ Partial Public Class FrmRpt_Gen_jurnal
 
         End If
         RsLoad.Close()
-        ' Index 0 means no donor filter; choosing it clears shr_cuntry, including any
-        ' sub-department condition it held.
+        ' Index 0 means no donor filter.
         If Cmb_donner.SelectedIndex = 0 Then
-            shr_cuntry = ""
+            Shr_Donnor = ""
         Else
-            shr_cuntry = " AND AP_Donnor.Don_ID = N'" & Replace(txtdonner_ID.Text, "'", "''") & "' "
+            Shr_Donnor = " AND Don_ID = N'" & Replace(txtdonner_ID.Text, "'", "''") & "' "
         End If
     End Sub
 
