@@ -38,8 +38,7 @@ Public Class FinancialTests
     ''' </summary>
     Private Shared Sub TickSubDepartment(ByVal f As Form)
         Q("UPDATE gen_jn SET Depart_sub_id = CASE com_id WHEN '010102' THEN 'S2' ELSE 'S1' END")
-        Q("DELETE FROM Depart_sub WHERE Depart_sub_ID IN ('S1', 'S2')")
-        Q("INSERT INTO Depart_sub (Depart_id, Depart_sub_nm, Depart_sub_ID) VALUES ('1', 'ໜ່ວຍ S1', 'S1'), ('1', 'ໜ່ວຍ S2', 'S2')")
+        AddSubDepartments()
         C(f, "CheckBox3").Checked = True
         C(f, "chk_department").Checked = True
     End Sub

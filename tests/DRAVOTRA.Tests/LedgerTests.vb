@@ -189,8 +189,7 @@ Public Class LedgerTests
         Run(Sub()
                 Ledger(2047)
                 Q("UPDATE gen_jn SET Depart_sub_id = CASE certify WHEN 'TB-2047-1' THEN 'S1' ELSE 'S2' END WHERE certify LIKE 'TB-2047-%'")
-                Q("DELETE FROM Depart_sub WHERE Depart_sub_ID IN ('S1', 'S2')")
-                Q("INSERT INTO Depart_sub (Depart_id, Depart_sub_nm, Depart_sub_ID) VALUES ('1', 'ໜ່ວຍ S1', 'S1'), ('1', 'ໜ່ວຍ S2', 'S2')")
+                AddSubDepartments()
                 Dim f = Open(NewForm(form))
                 C(f, "OptDuring").Checked = True
                 C(f, "dpFromDate").Value = #1/1/2047#

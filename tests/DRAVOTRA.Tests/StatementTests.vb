@@ -452,8 +452,7 @@ Public Class StatementTests
                    Dim f = Open(form)
                    Journal(f)
                    Q("UPDATE gen_jn SET Depart_sub_id = CASE com_id WHEN '010602' THEN 'S2' ELSE 'S1' END WHERE ac_code IN ('1191', '4191')")
-                   Q("DELETE FROM Depart_sub WHERE Depart_sub_ID IN ('S1', 'S2')")
-                   Q("INSERT INTO Depart_sub (Depart_id, Depart_sub_nm, Depart_sub_ID) VALUES ('1', 'ໜ່ວຍ S1', 'S1'), ('1', 'ໜ່ວຍ S2', 'S2')")
+                   AddSubDepartments()
                    Lines(f, table & "_Item", String.Format(cells, "13", "2", "ທຶນ", "Capital") & ";4191 CR" & direct)
                    CType(C(f, "CheckBox3"), CheckBox).Checked = True
                    CType(C(f, "chk_department"), CheckBox).Checked = True

@@ -261,6 +261,12 @@ Public Module Steps
         C(f, "Cmb_Depart").SelectedItem = "ພະແນກ 2"
     End Sub
 
+    ''' <summary>Sub-departments S1 and S2, both under department 1.</summary>
+    Public Sub AddSubDepartments()
+        Q("DELETE FROM Depart_sub WHERE Depart_sub_ID IN ('S1', 'S2')")
+        Q("INSERT INTO Depart_sub (Depart_id, Depart_sub_nm, Depart_sub_ID) VALUES ('1', 'ໜ່ວຍ S1', 'S1'), ('1', 'ໜ່ວຍ S2', 'S2')")
+    End Sub
+
     ''' <summary>Donors D1 and D2, for the donor list of a form opened after.</summary>
     Public Sub AddDonors()
         Q("DELETE FROM AP_Donnor WHERE Don_ID IN ('D1', 'D2')")
